@@ -1,0 +1,52 @@
+Partial Class frmDBLIMS
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents chkUseCOM As System.Windows.Forms.CheckBox
+    Public WithEvents chkUseTCPIP As System.Windows.Forms.CheckBox
+    Public WithEvents chkUseDataBase As System.Windows.Forms.CheckBox
+    Public WithEvents lstConnection As System.Windows.Forms.ComboBox
+    Public WithEvents rbtOracle As System.Windows.Forms.RadioButton
+    Public WithEvents rbtODBC As System.Windows.Forms.RadioButton
+    Public WithEvents rbtOLE As System.Windows.Forms.RadioButton
+    Public WithEvents rbtSQLServer As System.Windows.Forms.RadioButton
+    Public WithEvents cmdPassword As System.Windows.Forms.Button
+    Public WithEvents cmdUser_Name As System.Windows.Forms.Button
+    Public WithEvents Label21 As System.Windows.Forms.Label
+    Public WithEvents txtDatabase As System.Windows.Forms.TextBox
+    Public WithEvents cmdDB_Name As System.Windows.Forms.Button
+    Public WithEvents Label22 As System.Windows.Forms.Label
+    Public WithEvents Label23 As System.Windows.Forms.Label
+    Public WithEvents Label24 As System.Windows.Forms.Label
+    Public WithEvents Label25 As System.Windows.Forms.Label
+    Public WithEvents txtPassword As System.Windows.Forms.TextBox
+    Public WithEvents txtUser As System.Windows.Forms.TextBox
+    Public WithEvents txtTable As System.Windows.Forms.TextBox
+    Public WithEvents txtConnection As System.Windows.Forms.TextBox
+    Public WithEvents GridLIMS2 As System.Windows.Forms.DataGridView
+    Public WithEvents lstAnzahl As System.Windows.Forms.ComboBox
+    Public WithEvents Label26 As System.Windows.Forms.Label
+    Public WithEvents GridDB1 As System.Windows.Forms.DataGridView
+    Public WithEvents chkUseNothing As System.Windows.Forms.CheckBox
+    Public WithEvents cmdConnect As System.Windows.Forms.Button
+    Public WithEvents cmdTable_Name As System.Windows.Forms.Button
+    Public WithEvents cmdServer_Name As System.Windows.Forms.Button
+    Public WithEvents txtServerName As System.Windows.Forms.TextBox
+    Public WithEvents Label27 As System.Windows.Forms.Label
+    Public WithEvents Label20 As System.Windows.Forms.Label
+    Public WithEvents Label19 As System.Windows.Forms.Label
+    Public WithEvents Label18 As System.Windows.Forms.Label
+    Public WithEvents chkUseAcron As System.Windows.Forms.CheckBox
+    Public WithEvents grpBBoxAcron As System.Windows.Forms.GroupBox
+    Public WithEvents chkKleineSchätzwerte2 As System.Windows.Forms.CheckBox
+    Public WithEvents Label30 As System.Windows.Forms.Label
+    Public WithEvents txtDateiName2 As System.Windows.Forms.TextBox
+    Public WithEvents txtDateiPfad2 As System.Windows.Forms.TextBox
+    Public WithEvents Label31 As System.Windows.Forms.Label
+    Public WithEvents cmdPath2 As System.Windows.Forms.Button
+    Public WithEvents chkProbeTyp As System.Windows.Forms.CheckBox
+    Public WithEvents chkProbenehmer As System.Windows.Forms.CheckBox
+    Public WithEvents chkProbenahmedatum As System.Windows.Forms.CheckBox
+    Public WithEvents cmdOpen As System.Windows.Forms.Button
+    Public WithEvents chkACRON_Type As System.Windows.Forms.CheckBox
+    Public WithEvents chkACRON_Place As System.Windows.Forms.CheckBox
+End Class

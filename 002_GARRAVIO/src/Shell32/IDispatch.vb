@@ -1,0 +1,26 @@
+Imports System.Runtime.InteropServices
+Imports System.Runtime.InteropServices.ComTypes
+
+Namespace Shell32
+    ''' <summary>
+    ''' Declared as IUnknown-based with the IDispatch IID, so these four methods fill IDispatch's
+    ''' slots in order.
+    ''' </summary>
+    <InterfaceType(ComInterfaceType.InterfaceIsIUnknown), Guid("00020400-0000-0000-c000-000000000046")> _
+ Friend Interface IDispatch
+        ''' <summary>
+        ''' PreserveSig returns the raw result as Integer instead of throwing on failure.
+        ''' </summary>
+        <PreserveSig()> _
+        Function GetTypeInfoCount() As Integer
+        ''' <summary>
+        ''' Without PreserveSig, a failing result becomes an exception and the type info becomes the
+        ''' return value.
+        ''' </summary>
+        Function GetTypeInfo(<MarshalAs(UnmanagedType.U4)> ByVal iTInfo As Integer, <MarshalAs(UnmanagedType.U4)> ByVal lcid As Integer) As ITypeInfo
+        <PreserveSig()> _
+        Function GetIDsOfNames(ByRef riid As Guid, ByVal rgsNames() As String, <MarshalAs(UnmanagedType.U4)> ByVal cNames As Integer, <MarshalAs(UnmanagedType.U4)> ByVal lcid As Integer, ByVal rgDispId() As Integer) As Integer
+        <PreserveSig()> _
+        Function Invoke(ByVal dispIdMember As Integer, ByRef riid As Guid, <MarshalAs(UnmanagedType.U4)> ByVal lcid As Integer, <MarshalAs(UnmanagedType.U4)> ByVal dwFlags As Integer, ByRef pDispParams As DISPPARAMS, <Out()> ByVal pVarResult() As Object, ByRef pExcepInfo As EXCEPINFO, <Out()> ByVal pArgErr() As IntPtr) As Integer
+    End Interface
+End Namespace

@@ -1,0 +1,278 @@
+Imports CultureInfo = System.Globalization.CultureInfo
+Imports System.Runtime.InteropServices
+Imports Excel = Microsoft.Office.Interop.Excel
+
+Partial Friend Class clsDruckdokument
+  Implements IDisposable
+  Private MyParent As GARRAVIO.frmUVIS = Nothing
+  Private CI As CultureInfo = CultureInfo.InvariantCulture
+  Private disposed As Boolean = False
+  Private Banner As Image = Nothing
+
+  '--- wichtige Variable ---
+
+  Private Font16 As Font = Nothing
+  Private Font16IT As Font = Nothing
+  Private Font12IT As Font = Nothing
+  Private Font12 As Font = Nothing
+  Private Font10 As Font = Nothing
+  Private Font10Greek As Font = Nothing
+  Private Font10BoldGreek As Font = Nothing
+  Private Font12BoldGreek As Font = Nothing
+  Private Font9Greek As Font = Nothing
+  Private Font10Bold As Font = Nothing
+  Private Font9 As Font = Nothing
+  Private Font9Bold As Font = Nothing
+  Private Font9BoldItalic As Font = Nothing
+  Private Font12Bold As Font = Nothing
+  Private Font12Normal As Font = Nothing
+  Private Font8 As Font = Nothing
+  Private Font7 As Font = Nothing
+
+  Private blackPen1 As Pen = Nothing
+  Private blackPen2 As Pen = Nothing
+  Private blackPen3 As Pen = Nothing
+
+  Private Pinsel As SolidBrush = Nothing
+  Private Testbreite As Double = 0.0
+  Private Rechteck As Rectangle
+  Private IstUV As Int32 = 0
+  Private Seite As Int32 = 1
+  Private AnzahlSeiten As Int32 = 1
+  Private X As Double = 0.0
+  Private Y As Double = 0.0
+  Private DoPrint As Boolean = True
+
+  Friend WriteOnly Property Is_UV() As Int32
+    Set(ByVal Value As Int32)
+      IstUV = Value
+    End Set
+  End Property
+
+  Friend WriteOnly Property Page() As Int32
+    Set(ByVal value As Int32)
+      Seite = value
+    End Set
+  End Property
+
+  Friend WriteOnly Property Pages() As Int32
+    Set(ByVal value As Int32)
+      AnzahlSeiten = value
+    End Set
+  End Property
+
+  Friend ReadOnly Property Last_Y_Position() As Double
+    Get
+      Return Y
+    End Get
+  End Property
+
+  Friend ReadOnly Property Last_X_Position() As Double
+    Get
+      Return X
+    End Get
+  End Property
+
+  Friend WriteOnly Property Do_Print() As Boolean
+    Set(ByVal value As Boolean)
+      DoPrint = value
+    End Set
+  End Property
+
+
+  Friend ReadOnly Property IsDisposed() As Boolean
+    Get
+      Return disposed
+    End Get
+  End Property
+
+#Region "Disposal"
+
+  Private Sub CleanUp()
+    Try
+      Banner = Nothing
+      If Not Font16 Is Nothing Then
+        Font16.Dispose()
+        Font16 = Nothing
+      End If
+      If Not Font16IT Is Nothing Then
+        Font16IT.Dispose()
+        Font16IT = Nothing
+      End If
+      If Not Font12IT Is Nothing Then
+        Font12IT.Dispose()
+        Font12IT = Nothing
+      End If
+      If Not Font12 Is Nothing Then
+        Font12.Dispose()
+        Font12 = Nothing
+      End If
+      If Not Font10 Is Nothing Then
+        Font10.Dispose()
+        Font10 = Nothing
+      End If
+      If Not Font10Greek Is Nothing Then
+        Font10Greek.Dispose()
+        Font10Greek = Nothing
+      End If
+      If Not Font10BoldGreek Is Nothing Then
+        Font10BoldGreek.Dispose()
+        Font10BoldGreek = Nothing
+      End If
+      If Not Font12BoldGreek Is Nothing Then
+        Font12BoldGreek.Dispose()
+        Font12BoldGreek = Nothing
+      End If
+      If Not Font9Greek Is Nothing Then
+        Font9Greek.Dispose()
+        Font9Greek = Nothing
+      End If
+      If Not Font10Bold Is Nothing Then
+        Font10Bold.Dispose()
+        Font10Bold = Nothing
+      End If
+      If Not Font9 Is Nothing Then
+        Font9.Dispose()
+        Font9 = Nothing
+      End If
+      If Not Font9Bold Is Nothing Then
+        Font9Bold.Dispose()
+        Font9Bold = Nothing
+      End If
+      If Not Font9BoldItalic Is Nothing Then
+        Font9BoldItalic.Dispose()
+        Font9BoldItalic = Nothing
+      End If
+      If Not Font12Bold Is Nothing Then
+        Font12Bold.Dispose()
+        Font12Bold = Nothing
+      End If
+      If Not Font12Normal Is Nothing Then
+        Font12Normal.Dispose()
+        Font12Normal = Nothing
+      End If
+      If Not Font8 Is Nothing Then
+        Font8.Dispose()
+        Font8 = Nothing
+      End If
+      If Not Font7 Is Nothing Then
+        Font7.Dispose()
+        Font7 = Nothing
+      End If
+
+      If Not blackPen1 Is Nothing Then
+        blackPen1.Dispose()
+        blackPen1 = Nothing
+      End If
+      If Not blackPen2 Is Nothing Then
+        blackPen2.Dispose()
+        blackPen2 = Nothing
+      End If
+      If Not blackPen3 Is Nothing Then
+        blackPen3.Dispose()
+        blackPen3 = Nothing
+      End If
+
+      If Not Pinsel Is Nothing Then
+        Pinsel.Dispose()
+        Pinsel = Nothing
+      End If
+
+      Rechteck = Nothing
+
+    Catch ex As Exception
+      WriteError("Sub CleanUp", ex)
+    End Try
+  End Sub
+
+  Protected Overridable Overloads Sub Dispose(ByVal disposing As Boolean)
+    Try
+      If Not disposed Then
+        If disposing Then
+          CleanUp()
+          ' Free unmanaged resources, this part is not needed.
+          disposed = True
+        End If
+      End If
+      disposed = True
+    Catch ex As Exception
+      WriteError("Overridable Overloads Sub Dispose, disposing = " & disposing.ToString, ex)
+    End Try
+  End Sub
+
+  Friend Overloads Sub Dispose() Implements IDisposable.Dispose
+    ' Do not change this code.  Put cleanup code in Dispose(ByVal disposing As Boolean) above.
+    Try
+      Dispose(True)
+      GC.SuppressFinalize(Me)
+    Catch ex As Exception
+      WriteError("Overloads Sub Dispose", ex)
+    End Try
+  End Sub
+
+#End Region
+
+  ''' <summary>
+  ''' Sub WriteError (alterntives Programm), write error to logfile and show messagebox
+  ''' </summary>
+  ''' <param name="Caller">name of the caller sub </param>
+  ''' <param name="e">Exception e</param>
+  ''' <remarks></remarks>
+  Private Sub WriteError(ByVal Caller As String, ByVal e As Exception)
+    Try
+      Dim Text As String = "Class clsDruckdokument, " & Caller & vbCrLf & e.ToString
+      MyParent.WriteErrorM(Text, e)
+    Catch
+    End Try
+  End Sub
+
+  Friend Sub New()
+    Try
+      Testbreite = 0.0
+      IstUV = 0
+      Seite = 1
+      AnzahlSeiten = 1
+
+      Font16 = New Font("Arial", 16, FontStyle.Bold)
+      Font16IT = New Font("Arial", 16, FontStyle.Bold Or FontStyle.Italic)
+      Font12IT = New Font("Arial", 12, FontStyle.Bold Or FontStyle.Italic)
+      Font12 = New Font("Arial", 12, FontStyle.Regular)
+      Font10 = New Font("Arial", 10, FontStyle.Regular)
+      Font10Greek = New Font("Symbol", 10, FontStyle.Regular)
+      Font10BoldGreek = New Font("Symbol", 10, FontStyle.Bold)
+      Font12BoldGreek = New Font("Symbol", 12, FontStyle.Bold)
+      Font9Greek = New Font("Symbol", 9, FontStyle.Regular)
+      Font10Bold = New Font("Arial", 10, FontStyle.Bold)
+      Font9 = New Font("Arial", 9, FontStyle.Regular)
+      Font9Bold = New Font("Arial", 9, FontStyle.Bold)
+      Font9BoldItalic = New Font("Arial", 9, FontStyle.Bold Or FontStyle.Italic)
+      Font12Bold = New Font("Arial", 12, FontStyle.Bold)
+      Font12Normal = New Font("Arial", 12, FontStyle.Regular)
+      Font8 = New Font("Arial", 8)
+      Font7 = New Font("Arial", 7)
+
+      blackPen1 = New Pen(Color.Black, 1)
+      blackPen2 = New Pen(Color.Black, 2)
+      blackPen3 = New Pen(Color.Black, 3)
+
+      Pinsel = New SolidBrush(Color.Black)
+
+    Catch ex As Exception
+      WriteError("Sub New", ex)
+    End Try
+  End Sub
+
+  Friend Property SetMyParent() As GARRAVIO.frmUVIS
+    Get
+      Return MyParent
+    End Get
+    Set(ByVal Value As GARRAVIO.frmUVIS)
+      MyParent = Value
+    End Set
+  End Property
+
+  Friend Sub PreparePage(ByRef Doc As System.Drawing.Printing.PrintDocument, ByRef e As System.Drawing.Printing.PrintPageEventArgs, ByVal GUID As String, ByVal Titel As String)
+    PrintPage(Doc, e, GUID, Titel)
+  End Sub
+
+End Class

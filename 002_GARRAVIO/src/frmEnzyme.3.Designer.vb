@@ -1,0 +1,57 @@
+Partial Class frmEnzyme
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Public WithEvents lstTest As System.Windows.Forms.ComboBox
+    Public WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Public WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Public WithEvents Label6 As System.Windows.Forms.Label
+    Public WithEvents Label5 As System.Windows.Forms.Label
+    Public WithEvents Label4 As System.Windows.Forms.Label
+    Public WithEvents Label3 As System.Windows.Forms.Label
+    Public WithEvents Label2 As System.Windows.Forms.Label
+    Public WithEvents Label1 As System.Windows.Forms.Label
+    Public WithEvents lblF3 As System.Windows.Forms.Label
+    Public WithEvents lblF2 As System.Windows.Forms.Label
+    Public WithEvents lblF1 As System.Windows.Forms.Label
+    Public WithEvents lblEcoeff As System.Windows.Forms.Label
+    Public WithEvents Label11 As System.Windows.Forms.Label
+    Public WithEvents Label10 As System.Windows.Forms.Label
+    Public WithEvents lstAnzahl As System.Windows.Forms.ComboBox
+    Public WithEvents lblAnzahl As System.Windows.Forms.Label
+    Public WithEvents cmdPrint As System.Windows.Forms.Button
+    Public WithEvents cmdAbbrechen As System.Windows.Forms.Button
+    Public WithEvents cmdCopy As System.Windows.Forms.Button
+    Public WithEvents cmdOK As System.Windows.Forms.Button
+    Public WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Public WithEvents Grid1 As System.Windows.Forms.DataGridView
+    Public WithEvents lblMessung As System.Windows.Forms.Label
+    Public WithEvents txtInfo As System.Windows.Forms.TextBox
+    Public WithEvents lblT3 As System.Windows.Forms.Label
+    Public WithEvents lblT2 As System.Windows.Forms.Label
+    Public WithEvents Label7 As System.Windows.Forms.Label
+    Public WithEvents lblT1 As System.Windows.Forms.Label
+    Public WithEvents Label8 As System.Windows.Forms.Label
+    Public WithEvents Label9 As System.Windows.Forms.Label
+    Public WithEvents cmdStopUhr As System.Windows.Forms.Button
+    Public WithEvents lblStern As System.Windows.Forms.Label
+    Public WithEvents chkManuell As System.Windows.Forms.CheckBox
+    Public WithEvents cmdRechnen As System.Windows.Forms.Button
+    Public WithEvents cmdStartUhr As System.Windows.Forms.Button
+    Public WithEvents lblTableInfo As System.Windows.Forms.Label
+    Public WithEvents cmdOpenOffice As System.Windows.Forms.Button
+    Public WithEvents cmdExcel As System.Windows.Forms.Button
+    Public WithEvents GroupBox5 As System.Windows.Forms.GroupBox
+    Public WithEvents chkDoppel As System.Windows.Forms.CheckBox
+    Public WithEvents chkKennung As System.Windows.Forms.CheckBox
+    Public WithEvents chkUhr As System.Windows.Forms.CheckBox
+    Public WithEvents chkLuft As System.Windows.Forms.CheckBox
+    Public WithEvents chkKontrolle As System.Windows.Forms.CheckBox
+    Public WithEvents chkEinzeln As System.Windows.Forms.CheckBox
+    Public WithEvents cmdWeiter As System.Windows.Forms.Button
+    Public WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Public WithEvents txtEinwaage As System.Windows.Forms.TextBox
+    Public WithEvents lblEinwaage As System.Windows.Forms.Label
+    Public WithEvents rbtUnit3 As System.Windows.Forms.RadioButton
+    Public WithEvents rbtUnit2 As System.Windows.Forms.RadioButton
+End Class

@@ -1,0 +1,57 @@
+Partial Class frmFarbe
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents lblToolTip As System.Windows.Forms.Label
+    Public WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
+    Public WithEvents Label1 As System.Windows.Forms.Label
+    Public WithEvents BoxSettings As System.Windows.Forms.GroupBox
+    Public WithEvents txtReport As System.Windows.Forms.TextBox
+    Public WithEvents BoxFarbe As System.Windows.Forms.GroupBox
+    Public WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Public WithEvents PictureBox1 As System.Windows.Forms.PictureBox
+    Public WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Public WithEvents cmdDeleteRef As System.Windows.Forms.Button
+    Public WithEvents cmdSaveRef As System.Windows.Forms.Button
+    Public WithEvents txtRefName As System.Windows.Forms.TextBox
+    Public WithEvents chkDelta As System.Windows.Forms.CheckBox
+    Public WithEvents lstRef As System.Windows.Forms.ComboBox
+    Public WithEvents lblSelRef As System.Windows.Forms.Label
+    Public WithEvents PrintDocument2 As System.Drawing.Printing.PrintDocument
+    Public WithEvents lblSysInfo As System.Windows.Forms.Label
+    Public WithEvents PrintDocument3 As System.Drawing.Printing.PrintDocument
+    Public WithEvents lstFarbmessung As System.Windows.Forms.ComboBox
+    Public WithEvents lstIntegration As System.Windows.Forms.ComboBox
+    Public WithEvents lblKüvette As System.Windows.Forms.Label
+    Public WithEvents lstKlettFilter As System.Windows.Forms.ComboBox
+    Public WithEvents lblCal10 As System.Windows.Forms.Label
+    Public WithEvents lblCal50 As System.Windows.Forms.Label
+    Public WithEvents lblCal20 As System.Windows.Forms.Label
+    Public WithEvents lblCal14 As System.Windows.Forms.Label
+    Public WithEvents chkRGB As System.Windows.Forms.CheckBox
+    Public WithEvents cmdLöschen As System.Windows.Forms.Button
+    Public WithEvents cmdOK As System.Windows.Forms.Button
+    Public WithEvents cmdPrint As System.Windows.Forms.Button
+    Public WithEvents cmdCopy As System.Windows.Forms.Button
+    Public WithEvents chkNeu1 As System.Windows.Forms.CheckBox
+    Public WithEvents txtICUMSA As System.Windows.Forms.TextBox
+    Public WithEvents lblICUMSA As System.Windows.Forms.Label
+    Public WithEvents Label2 As System.Windows.Forms.Label
+    Public WithEvents lblProbe As System.Windows.Forms.Label
+    Public WithEvents txtProbe As System.Windows.Forms.TextBox
+    Public WithEvents cmdNormfarbtafel As System.Windows.Forms.Button
+    Public WithEvents chkLAB As System.Windows.Forms.CheckBox
+    Public WithEvents cmdShowColor As System.Windows.Forms.Button
+    Public WithEvents lblCal40 As System.Windows.Forms.Label
+    Public WithEvents lstDE As System.Windows.Forms.ComboBox
+    Public WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Public WithEvents lblErgebnis1 As System.Windows.Forms.Label
+    Public WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Public WithEvents cmdStop As System.Windows.Forms.Button
+    Public WithEvents GroupBox4 As System.Windows.Forms.GroupBox
+    Public WithEvents rbt10Grad As System.Windows.Forms.RadioButton
+    Public WithEvents rbt2Grad As System.Windows.Forms.RadioButton
+    Public WithEvents lstLicht As System.Windows.Forms.ComboBox
+    Public WithEvents chkUseList As System.Windows.Forms.CheckBox
+    Public WithEvents chkKuevettenkennung As System.Windows.Forms.CheckBox
+    Public WithEvents chkPresentReport As System.Windows.Forms.CheckBox
+End Class

@@ -1,0 +1,49 @@
+Partial Class frmNanocheck
+    Inherits System.Windows.Forms.Form
+
+    Public WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Public WithEvents lstLots As System.Windows.Forms.ComboBox
+    Public WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Public WithEvents txtSample2_8 As System.Windows.Forms.TextBox
+    Public WithEvents txtSample1_8 As System.Windows.Forms.TextBox
+    Public WithEvents txtSample2_7 As System.Windows.Forms.TextBox
+    Public WithEvents txtSample1_7 As System.Windows.Forms.TextBox
+    Public WithEvents txtSample2_6 As System.Windows.Forms.TextBox
+    Public WithEvents txtSample1_6 As System.Windows.Forms.TextBox
+    Public WithEvents txtSample2_5 As System.Windows.Forms.TextBox
+    Public WithEvents txtSample1_5 As System.Windows.Forms.TextBox
+    Public WithEvents txtSample2_4 As System.Windows.Forms.TextBox
+    Public WithEvents txtSample1_4 As System.Windows.Forms.TextBox
+    Public WithEvents txtSample2_3 As System.Windows.Forms.TextBox
+    Public WithEvents txtSample1_3 As System.Windows.Forms.TextBox
+    Public WithEvents txtSample2_2 As System.Windows.Forms.TextBox
+    Public WithEvents txtSample1_2 As System.Windows.Forms.TextBox
+    Public WithEvents txtSample2_1 As System.Windows.Forms.TextBox
+    Public WithEvents txtSample1_1 As System.Windows.Forms.TextBox
+    Public WithEvents Label10 As System.Windows.Forms.Label
+    Public WithEvents Label9 As System.Windows.Forms.Label
+    Public WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Public WithEvents cmdInternet As System.Windows.Forms.Button
+    Public WithEvents cmdBeipackzettel As System.Windows.Forms.Button
+    Public WithEvents cmdOK As System.Windows.Forms.Button
+    Public WithEvents txtWL8 As System.Windows.Forms.TextBox
+    Public WithEvents txtWL7 As System.Windows.Forms.TextBox
+    Public WithEvents txtWL6 As System.Windows.Forms.TextBox
+    Public WithEvents txtWL5 As System.Windows.Forms.TextBox
+    Public WithEvents txtWL4 As System.Windows.Forms.TextBox
+    Public WithEvents txtWL3 As System.Windows.Forms.TextBox
+    Public WithEvents txtWL2 As System.Windows.Forms.TextBox
+    Public WithEvents txtWL1 As System.Windows.Forms.TextBox
+    Public WithEvents Label2 As System.Windows.Forms.Label
+    Public WithEvents Label1 As System.Windows.Forms.Label
+    Public WithEvents txtDate As System.Windows.Forms.TextBox
+    Public WithEvents txtLOT2 As System.Windows.Forms.TextBox
+    Public WithEvents lstLots2 As System.Windows.Forms.ComboBox
+    Public WithEvents Label4 As System.Windows.Forms.Label
+    Public WithEvents Label3 As System.Windows.Forms.Label
+    Public WithEvents cmdBeenden As System.Windows.Forms.Button
+    Public WithEvents lstYear As System.Windows.Forms.ComboBox
+    Public WithEvents lstMonth As System.Windows.Forms.ComboBox
+    Public WithEvents cmdDelete As System.Windows.Forms.Button
+    Public WithEvents cmdAll As System.Windows.Forms.Button
+End Class

@@ -1,0 +1,60 @@
+Partial Class frmUVIS
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnConnect As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnSystem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnVerbinden As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnBeenden As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnTrennen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnTrennen As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnKinetik2 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripProgressBar1 As System.Windows.Forms.ToolStripProgressBar
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnEinstellungen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnBio As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents btnInternet As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnDeleteAllLabels As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripStatusLabel12 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripSeparator10 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnOpenOriginal As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnAusOriginal As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnSondermethoden As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnSpecial As System.Windows.Forms.ToolStripButton
+    Friend WithEvents mnDeletePresentLabels As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnDeletePresentLine As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripStatusLabel13 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents mnGrafik As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnCopyGraphic As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnSaveGraphic As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnStandard As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnLOGFiles As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnHash As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnMulti As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnFarbe As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnGUID As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnOpenOffice As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnSetMessen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnScanImport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator15 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripSeparator14 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnImportANDI As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripStatusLabel14 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabel15 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents ToolStripStatusLabel16 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents mnEnzyme As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnBier As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mn_Oonline As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mn_Ooffline As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mn_Ostandard As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mn_Okinetic As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mn_Omulti As System.Windows.Forms.ToolStripMenuItem
+
+End Class
