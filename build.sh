@@ -1,0 +1,11 @@
+#!/bin/bash
+# Builds every part that compiles (All.sln) and runs all tests under Mono in a virtual screen.
+set -e
+cd "$(dirname "$0")"
+dotnet build All.sln -c Release -nologo -v q
+RUNNER=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
+status=0
+for t in */tests/*/bin/Release/net48/*.Tests.dll; do
+  (cd "$(dirname "$t")" && MONO_IOMAP=all xvfb-run -a mono "$RUNNER" "$(basename "$t")" -noshadow) || status=1
+done
+exit $status
