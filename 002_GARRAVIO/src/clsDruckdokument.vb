@@ -275,4 +275,101 @@ Partial Friend Class clsDruckdokument
     PrintPage(Doc, e, GUID, Titel)
   End Sub
 
+  ''' <summary>
+  ''' Draws the page head: the customer's logo and address lines as set in frmAdressverwaltung,
+  ''' the title with the photometer type, the document ID (when GUID is given) and the page
+  ''' counter. Last_X_Position and Last_Y_Position then give where the page body starts. With
+  ''' Do_Print = False only these positions are worked out.
+  ''' </summary>
+  Private Sub PrintPage(ByRef Doc As System.Drawing.Printing.PrintDocument, ByRef e As System.Drawing.Printing.PrintPageEventArgs, ByVal GUID As String, ByVal Titel As String)
+    Try
+      Dim Links As Double = 60.0
+      Dim Breite As Double = e.PageBounds.Width - 2 * Links
+      Dim Text As String = String.Empty
+      X = Links
+      Y = 40.0
+
+      '--- Logo: width in percent of the line, 0 left, 1 centre, 2 right, 3 like 0 ---
+      Banner = MyParent._Customer.Image
+      If MyParent._Printer.UseLogo AndAlso Banner IsNot Nothing AndAlso Banner.Width > 0 Then
+        Dim BW As Double = Breite * MyParent._Customer.ImageSize / 100.0
+        Dim BH As Double = BW * Banner.Height / Banner.Width
+        X = Links
+        If MyParent._Customer.ImagePosition = 1 Then X = Links + (Breite - BW) / 2.0
+        If MyParent._Customer.ImagePosition = 2 Then X = Links + Breite - BW
+        Rechteck = New Rectangle(CInt(X), CInt(Y), CInt(BW), CInt(BH))
+        If DoPrint Then e.Graphics.DrawImage(Banner, Rechteck)
+        Y += BH + 5.0
+      End If
+
+      '--- Address: line 1 bold left part and normal right part, line 2 normal, line 3 bold italic ---
+      With MyParent._Customer
+        Dim Leerzeichen As New StringFormat(StringFormat.GenericDefault)
+        Leerzeichen.FormatFlags = Leerzeichen.FormatFlags Or StringFormatFlags.MeasureTrailingSpaces
+        Dim Z1LBreite As Double = e.Graphics.MeasureString(.Z1L & " ", Font9Bold, New PointF(0, 0), Leerzeichen).Width
+        Leerzeichen.Dispose()
+        Testbreite = Z1LBreite + e.Graphics.MeasureString(.Z1R, Font9).Width
+        X = AlignX(Links, Breite)
+        If DoPrint Then e.Graphics.DrawString(.Z1L, Font9Bold, Pinsel, CSng(X), CSng(Y))
+        X += Z1LBreite
+        If DoPrint Then e.Graphics.DrawString(.Z1R, Font9, Pinsel, CSng(X), CSng(Y))
+        Y += e.Graphics.MeasureString("TEST", Font9Bold).Height
+
+        Testbreite = e.Graphics.MeasureString(.Z2, Font9).Width
+        X = AlignX(Links, Breite)
+        If DoPrint Then e.Graphics.DrawString(.Z2, Font9, Pinsel, CSng(X), CSng(Y))
+        Y += e.Graphics.MeasureString("TEST", Font9).Height
+
+        Testbreite = e.Graphics.MeasureString(.Z3, Font9BoldItalic).Width
+        X = AlignX(Links, Breite)
+        If DoPrint Then e.Graphics.DrawString(.Z3, Font9BoldItalic, Pinsel, CSng(X), CSng(Y))
+        Y += e.Graphics.MeasureString("TEST", Font9BoldItalic).Height + 5.0
+      End With
+      If DoPrint Then e.Graphics.DrawLine(blackPen2, CSng(Links), CSng(Y), CSng(Links + Breite), CSng(Y))
+      Y += 10.0
+
+      '--- Title, centred, and the photometer type (Is_UV as ConnectionType: 1 is VIS) ---
+      If Titel <> String.Empty Then
+        Testbreite = e.Graphics.MeasureString(Titel, Font16).Width
+        If DoPrint Then e.Graphics.DrawString(Titel, Font16, Pinsel, CSng(Links + (Breite - Testbreite) / 2.0), CSng(Y))
+        Y += e.Graphics.MeasureString(Titel, Font16).Height
+      End If
+      If IstUV = 1 Then Text = "QUARIRIA® VIS" Else Text = "QUARIRIA® UV/VIS"
+      Testbreite = e.Graphics.MeasureString(Text, Font12IT).Width
+      If DoPrint Then e.Graphics.DrawString(Text, Font12IT, Pinsel, CSng(Links + (Breite - Testbreite) / 2.0), CSng(Y))
+      Y += e.Graphics.MeasureString(Text, Font12IT).Height + 5.0
+
+      '--- Document ID left, page counter right ---
+      If GUID <> String.Empty Then
+        Text = "Document ID : " & GUID
+        If DoPrint Then e.Graphics.DrawString(Text, Font8, Pinsel, CSng(Links), CSng(Y))
+      End If
+      Text = MyParent._lang.GetLangVal("Print", "Seite") & " " & Seite.ToString(CI) & " / " & AnzahlSeiten.ToString(CI)
+      Testbreite = e.Graphics.MeasureString(Text, Font8).Width
+      If DoPrint Then e.Graphics.DrawString(Text, Font8, Pinsel, CSng(Links + Breite - Testbreite), CSng(Y))
+      Y += e.Graphics.MeasureString(Text, Font8).Height + 2.0
+      If DoPrint Then e.Graphics.DrawLine(blackPen1, CSng(Links), CSng(Y), CSng(Links + Breite), CSng(Y))
+
+      X = Links
+      Y += 15.0
+
+    Catch ex As Exception
+      WriteError("Sub PrintPage, GUID = " & GUID & ", Titel = " & Titel, ex)
+    End Try
+  End Sub
+
+  ''' <summary>
+  ''' Start of a line Testbreite wide after the address alignment: 0 left, 1 centre, 2 right.
+  ''' </summary>
+  Private Function AlignX(ByVal Links As Double, ByVal Breite As Double) As Double
+    Select Case MyParent._Customer.Position
+      Case 1
+        Return Links + (Breite - Testbreite) / 2.0
+      Case 2
+        Return Links + Breite - Testbreite
+      Case Else
+        Return Links
+    End Select
+  End Function
+
 End Class

@@ -292,6 +292,13 @@ Friend Class clsEncryptor
   End Function
 
   ''' <summary>
+  ''' Result of Is_File_Encrypted: no plain text marker found, the file is encrypted
+  ''' </summary>
+  Friend Enum Encryption As Int32
+    ENCRYPTED = 0
+  End Enum
+
+  ''' <summary>
   ''' Is_File_Encrypted, Tests if File on Inipath is Encrrypted
   ''' </summary>
   ''' <param name="Inipath">Path to an xml or ini file</param>

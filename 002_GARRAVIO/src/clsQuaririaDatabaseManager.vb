@@ -98,9 +98,10 @@ Friend Class clsQuaririaDatabaseManager
         End Get
     End Property
 
-    Friend ReadOnly Property Get_Local_XML_Names(ByVal Sprache As String) As String()
+    Default Friend ReadOnly Property GetLanguage(ByVal Sprache As String) As String()
         Get
-            ' Rebuilds the shared LocalXMLNames for Sprache, so captions of tables built
+            ' The column names in Sprache, read as GetLanguage(Sprache) or as the default
+            ' property. Rebuilds the shared LocalXMLNames for Sprache, so captions of tables built
             ' afterwards follow this language too.
             Initialize_XML_Names(LocalXMLNames, LocalXMLNames5, Sprache)
             Return LocalXMLNames

@@ -21,6 +21,6 @@ Namespace Shell32
         <PreserveSig()> _
         Function GetIDsOfNames(ByRef riid As Guid, ByVal rgsNames() As String, <MarshalAs(UnmanagedType.U4)> ByVal cNames As Integer, <MarshalAs(UnmanagedType.U4)> ByVal lcid As Integer, ByVal rgDispId() As Integer) As Integer
         <PreserveSig()> _
-        Function Invoke(ByVal dispIdMember As Integer, ByRef riid As Guid, <MarshalAs(UnmanagedType.U4)> ByVal lcid As Integer, <MarshalAs(UnmanagedType.U4)> ByVal dwFlags As Integer, ByRef pDispParams As DISPPARAMS, <Out()> ByVal pVarResult() As Object, ByRef pExcepInfo As EXCEPINFO, <Out()> ByVal pArgErr() As IntPtr) As Integer
+        Function Invoke(ByVal dispIdMember As Integer, ByRef riid As Guid, <MarshalAs(UnmanagedType.U4)> ByVal lcid As Integer, <MarshalAs(UnmanagedType.U4)> ByVal dwFlags As Integer, ByRef pDispParams As ComTypes.DISPPARAMS, <Out()> ByVal pVarResult() As Object, ByRef pExcepInfo As ComTypes.EXCEPINFO, <Out()> ByVal pArgErr() As IntPtr) As Integer
     End Interface
 End Namespace
