@@ -10,7 +10,6 @@ Imports SpreadsheetML
 
 Partial Friend Class frmUVIS
     Inherits System.Windows.Forms.Form
-    Friend Property Batch_List As System.Data.DataSet
 
     Private Sub ReadScanLabels(ByRef cdf As clsNetCDF, ByRef lbldimID() As Integer, ByRef HasSavedPeaks As Boolean, ByVal Z As Integer)
         Dim VariableID As Integer = 0
