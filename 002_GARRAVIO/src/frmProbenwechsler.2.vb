@@ -439,7 +439,7 @@ Partial Friend Class frmProbenwechsler
         End Try
     End Sub
 
-    Private Sub frmProbenwechsler_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmProbenwechsler_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         '************************************************************************************************
         'Beschreibung:      Sub Event zum Beenden des Fensters
         'Parameter:         -
@@ -483,7 +483,271 @@ Partial Friend Class frmProbenwechsler
         End Try
     End Sub
 
-    Public Sub Dispose()
+    Friend Property SetMyParent() As frmUVIS
+        Get
+            Return MyParent
+        End Get
+        Set(ByVal Value As frmUVIS)
+            ' Must be set before the form is shown, because Load reads the parent's batch list,
+            ' result table and settings.
+            MyParent = Value
+        End Set
+    End Property
+
+    Private Sub frmProbenwechsler_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        '************************************************************************************************
+        'Beschreibung:      Fenster vorbereiten: Puffer, Tabellen, Pfade, Listen und Texte
+        'Parameter:         -
+        'Rückgabewert:      -
+        '************************************************************************************************
+        Try
+            CI = System.Globalization.CultureInfo.InvariantCulture
+            cr = Chr(13)
+            Protocol = New Text.StringBuilder
+            SemikolonFile = New Text.StringBuilder
+            ' Scan(0) takes the zero scan and Scan(1) the sample scan of the colour run.
+            ReDim Scan(1)
+            StandardMeasurement = New frmUVIS.StandardMeasurement
+            ' Without a method from the list, the export keeps the default number 650.
+            LeftMethod = New frmUVIS.MethodParameter
+            LeftMethod.MethodNumber = "650"
+            LeftMethod.Form = String.Empty
+            ' -99 means no standard failed, so a stop asks for confirmation first.
+            StandardFailedPos = -99
+            NullPos = -1
+
+            IniPath = frmUVIS.Data_Path & "\ini\autosampler.ini"
+            ColorFavoritePath = frmUVIS.Data_Path & "\ini\favorites.xml"
+
+            SampleDataset = MyParent.Batch_List
+            SampleList = SampleDataset.Tables(0)
+
+            CreateExTable()
+            ExportTable = MyParent._Quariria_DB_Manager.Get_Data_Table
+
+            ' The index order is read back as 10, 14, 20, 40 and 50 mm (MeasureScan).
+            lstKuevette.Items.Clear()
+            lstKuevette.Items.Add("10 mm")
+            lstKuevette.Items.Add("14 mm")
+            lstKuevette.Items.Add("20 mm")
+            lstKuevette.Items.Add("40 mm")
+            lstKuevette.Items.Add("50 mm")
+
+            Using Units As New clsUnits
+                Units.SetMyParent = MyParent
+                Units.Get_List = lstEinheit
+            End Using
+
+            Set_Text()
+
+            cmdStop.Enabled = False
+            Button24.Enabled = False
+            cmdPause.Enabled = False
+            ProgressBar1.Visible = False
+            lblResult.Text = String.Empty
+            lblExt.Text = String.Empty
+            lblEinheit.Text = String.Empty
+            lblPos.Text = String.Empty
+            lblProbe.Text = String.Empty
+            lblStatus.Text = String.Empty
+            lblMainStatus.Text = String.Empty
+        Catch ex As Exception
+            WriteError("Sub frmProbenwechsler_Load", ex)
+        End Try
+    End Sub
+
+    Private Sub frmProbenwechsler_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+        '************************************************************************************************
+        'Beschreibung:      Standardmodus, Einstellungen laden und Autosampler suchen
+        'Parameter:         -
+        'Rückgabewert:      -
+        '************************************************************************************************
+        Try
+            If IsActivated Then Exit Sub
+            ' From here on the control handlers act, so the settings loaded below also set the
+            ' dependent controls (zero position, rinse side, air reference).
+            IsActivated = True
+
+            ' Standard methods are the default mode; the handler loads the method list and the
+            ' result table.
+            chkLoadStandardMethods.Checked = True
+
+            ' The defaults are shown first; a settings file then overrides them. Without a file
+            ' one is created, so SaveSettings has a row to write to.
+            LoadStandardSettings()
+            If File.Exists(IniPath) Then
+                LoadSettings()
+            Else
+                CreateSettings()
+            End If
+
+            Application.UseWaitCursor = True
+            Me.Refresh()
+            FillPortList()
+            FindAutosampler()
+        Catch ex As Exception
+            WriteError("Sub frmProbenwechsler_Shown", ex)
+        End Try
+        Application.UseWaitCursor = False
+    End Sub
+
+    Friend Sub Set_Text()
+        '************************************************************************************************
+        'Beschreibung:      Texte und ToolTips in der eingestellten Sprache setzen
+        'Parameter:         -
+        'Rückgabewert:      -
+        '************************************************************************************************
+        Try
+            Me.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "Me.Text")
+            If OnlineFenster IsNot Nothing AndAlso Not OnlineFenster.IsDisposed Then
+                OnlineFenster.Parent_Title = Me.Text
+            End If
+
+            GroupBox1.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "System")
+            Label9.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "COMPort")
+            Label3.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "Pumpzeit")
+            Label4.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "Tauchtiefe")
+            cmdInit.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "cmdInit")
+
+            BoxNull.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "BoxNull")
+            rbtNULLTeller.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "rbtNULLTeller")
+            rbtNULLLinks.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "rbtNULLLinks")
+            rbtNULLRechts.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "rbtNULLRechts")
+            chkLuft.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "chkLuft")
+            chkLuftIndikator.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "chkLuftIndikator")
+
+            GroupBox3.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "Spuelen")
+            rbtLinks.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "rbtLinks")
+            rbtRechts.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "rbtRechts")
+            chkVor.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "chkVor")
+            chkNach.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "chkNach")
+            chkNadelspülen.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "chkNadelspuelen")
+
+            GroupBox4.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "Methode")
+            chkLoadStandardMethods.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "Standard")
+            chkLoadColorMethods.Text = MyParent._lang.GetLangVal("frmFarbe", "BoxFarbe")
+            chkLoadMultiWLMethods.Text = MyParent._lang.GetLangVal("frmUVIS", "mnMulti")
+            lblMethode.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "Methode") & " :"
+            Label1.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "PosVon") & " :"
+            Label2.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "PosBis") & " :"
+            ' In scan mode Label13 names the upper end, as chkLoadScanMethods_CheckedChanged sets it.
+            If chkLoadScanMethods.Checked Then
+                Label13.Text = MyParent._lang.GetLangVal("frmBericht", "End") & " :"
+            Else
+                Label13.Text = MyParent._lang.GetLangVal("frmCreateMethod", "WL") & " :"
+            End If
+            lblWL2.Text = MyParent._lang.GetLangVal("frmCreateMethod", "WL") & " :"
+            Label14.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "Dezimalen") & " :"
+            Label15.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "Einheit") & " :"
+            Label16.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "Kuevette") & " :"
+
+            GroupBox6.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "Status")
+            lblProbe2.Text = MyParent._lang.GetLangVal("General", "Probe") & " :"
+
+            ' The buttons of GroupBox10 repeat those of GroupBox5 and get the same tooltips.
+            ToolTip1.SetToolTip(cmdOK, MyParent._lang.GetLangVal("frmStandard", "ToolTipOK"))
+            ToolTip1.SetToolTip(Button23, MyParent._lang.GetLangVal("frmStandard", "ToolTipOK"))
+            ToolTip1.SetToolTip(cmdStop, MyParent._lang.GetLangVal("General", "ToolTipStopBatchList"))
+            ToolTip1.SetToolTip(Button24, MyParent._lang.GetLangVal("General", "ToolTipStopBatchList"))
+            ToolTip1.SetToolTip(cmdPause, MyParent._lang.GetLangVal("frmProbenwechsler", "Pause"))
+            ToolTip1.SetToolTip(cmdBeenden, MyParent._lang.GetLangVal("General", "CloseWindow"))
+            ToolTip1.SetToolTip(Button14, MyParent._lang.GetLangVal("General", "CloseWindow"))
+            ToolTip1.SetToolTip(cmdHome, MyParent._lang.GetLangVal("frmProbenwechsler", "cmdHome"))
+            ToolTip1.SetToolTip(Button15, MyParent._lang.GetLangVal("frmProbenwechsler", "cmdHome"))
+            ToolTip1.SetToolTip(cmdSpülen, MyParent._lang.GetLangVal("frmProbenwechsler", "cmdSpuelen"))
+            ToolTip1.SetToolTip(Button16, MyParent._lang.GetLangVal("frmProbenwechsler", "cmdSpuelen"))
+            ToolTip1.SetToolTip(cmdSuchen, MyParent._lang.GetLangVal("frmProbenwechsler", "cmdSuchen"))
+            ToolTip1.SetToolTip(Button17, MyParent._lang.GetLangVal("frmProbenwechsler", "cmdSuchen"))
+            ToolTip1.SetToolTip(cmdText, MyParent._lang.GetLangVal("frmUVIS", "SaveFileDialog ASCII"))
+            ToolTip1.SetToolTip(Button18, MyParent._lang.GetLangVal("frmUVIS", "SaveFileDialog ASCII"))
+            ToolTip1.SetToolTip(cmdPrint, MyParent._lang.GetLangVal("General", "PrintProtocol") & MyParent._lang.GetLangVal("General", "Preview"))
+            ToolTip1.SetToolTip(Button19, MyParent._lang.GetLangVal("General", "PrintProtocol") & MyParent._lang.GetLangVal("General", "Preview"))
+            ToolTip1.SetToolTip(cmdOpenOffice, MyParent._lang.GetLangVal("frmOnline", "ToolTipOpenOffice"))
+            ToolTip1.SetToolTip(Button20, MyParent._lang.GetLangVal("frmOnline", "ToolTipOpenOffice"))
+            ToolTip1.SetToolTip(cmdExcel, MyParent._lang.GetLangVal("frmOnline", "ToolTip2"))
+            ToolTip1.SetToolTip(Button21, MyParent._lang.GetLangVal("frmOnline", "ToolTip2"))
+            ToolTip1.SetToolTip(cmdCopy, MyParent._lang.GetLangVal("frmStandard", "ToolTipCopy"))
+            ToolTip1.SetToolTip(Button22, MyParent._lang.GetLangVal("frmStandard", "ToolTipCopy"))
+            ToolTip1.SetToolTip(cmdStandard, MyParent._lang.GetLangVal("frmProbenwechsler", "Standard"))
+            ToolTip1.SetToolTip(cmdInit, MyParent._lang.GetLangVal("frmProbenwechsler", "cmdInit"))
+        Catch ex As Exception
+            WriteError("Sub Set_Text", ex)
+        End Try
+    End Sub
+
+    Private Sub CleanUP()
+        '************************************************************************************************
+        'Beschreibung:      Einstellungen sichern, Schnittstelle schließen, Speicher freigeben
+        'Parameter:         -
+        'Rückgabewert:      -
+        '************************************************************************************************
+        Try
+            ' dtSettings exists only after Shown, so a form that was never shown saves nothing.
+            If dtSettings IsNot Nothing Then SaveSettings()
+
+            ClearCom()
+
+            ' The result table stays open with its rows; only the lock of this window is lifted.
+            If OnlineFenster IsNot Nothing AndAlso Not OnlineFenster.IsDisposed Then
+                OnlineFenster.Is_Locked = False
+            End If
+            OnlineFenster = Nothing
+
+            ' Colour and multi-wavelength windows opened from here go back to working alone.
+            If FarbenFenster IsNot Nothing AndAlso Not FarbenFenster.IsDisposed Then
+                FarbenFenster.Parent_Form = Nothing
+            End If
+            FarbenFenster = Nothing
+            If MultiWLFenster IsNot Nothing AndAlso Not MultiWLFenster.IsDisposed Then
+                MultiWLFenster.Parent_Form = Nothing
+            End If
+            MultiWLFenster = Nothing
+
+            ExRow = Nothing
+            If ExTable IsNot Nothing Then
+                ExTable.Dispose()
+                ExTable = Nothing
+            End If
+            ExportRow = Nothing
+            ExportTable = Nothing
+            drSettings = Nothing
+            dtSettings = Nothing
+            If dsSettings IsNot Nothing Then
+                dsSettings.Dispose()
+                dsSettings = Nothing
+            End If
+            drStandards = Nothing
+            dtStandards = Nothing
+            dsStandards = Nothing
+            drMultiWL = Nothing
+            dtMultiWL = Nothing
+            dsMultiWL = Nothing
+            dvColor = Nothing
+            If dtColor IsNot Nothing Then
+                dtColor.Dispose()
+                dtColor = Nothing
+            End If
+            SampleList = Nothing
+            SampleDataset = Nothing
+            Protocol = Nothing
+            SemikolonFile = Nothing
+            Scan = Nothing
+            Commands = Nothing
+        Catch ex As Exception
+            WriteError("Sub CleanUP", ex)
+        End Try
+    End Sub
+
+    Private Sub WriteError(ByVal Caller As String, ByVal e As Exception)
+        ' Failures while logging are swallowed, so WriteError never throws into the Catch that
+        ' called it.
+        Try
+            MyParent.WriteErrorM("Form " & Me.Name & ", " & Caller & vbCrLf & e.ToString, e)
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Public Overloads Sub Dispose()
         Try
             ' SuppressFinalize after Dispose(True) keeps the finalizer from cleaning up a second
             ' time.

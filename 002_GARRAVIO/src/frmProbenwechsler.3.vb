@@ -4,6 +4,149 @@ Partial Friend Class frmProbenwechsler
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
+    ''' Standard setup. It fills the blank from the rack, or from the left or right rinse vessel,
+    ''' reads the raw zero values of the photometer at the method wavelength (set in
+    ''' BeginAutosamplerSequence) and then starts the sample loop over Start to Ende.
+    ''' </summary>
+    Private Sub Measure()
+
+        Try
+
+            '=====  küvetten vorhanden? Informationen eingeben
+            If Not PrepareStart() Then
+                Exit Sub
+            End If
+
+            '=====  Zu Leerbecher fahren oder Leerwert bei bestimmten Rack-Position einlesen
+            If rbtNULLTeller.Checked = True Then
+
+                NullPos = CInt(Val(Me.txtNullpos.Text))
+                lblStatus.Text = MyParent._lang.GetLangVal("frmAutoSampler", "NullPos") & " (Pos. " & NullPos.ToString(CI) & ")"
+
+                '=====  in Gefäß Null gehen
+                If Not GeheZuPosition(NullPos) Then
+                    System.Media.SystemSounds.Exclamation.Play()
+                    Exit Sub
+                End If
+                If MyParent._Software.Abbrechen Then MessungAbbrechen(1) : Exit Sub
+
+                '=====  Unterkante der Nadel 5 mm unter OK eintauchen
+                If Not NadelEintauchen(Tiefe) Then
+                    System.Media.SystemSounds.Exclamation.Play()
+                    Exit Sub
+                End If
+                If MyParent._Software.Abbrechen Then MessungAbbrechen(2) : Exit Sub
+
+                '=====  Nullprobe pumpen
+                lblStatus.Text = MyParent._lang.GetLangVal("frmAutoSampler", "NullFuellen")
+                If Not Pumpen(Pumpzeit) Then
+                    System.Media.SystemSounds.Exclamation.Play()
+                    Exit Sub
+                End If
+                If MyParent._Software.Abbrechen Then MessungAbbrechen(3) : Exit Sub
+
+                '=====  Nadel wieder hochfahren
+                If Not NadelHochfahren() Then
+                    System.Media.SystemSounds.Exclamation.Play()
+                    Exit Sub
+                End If
+                If MyParent._Software.Abbrechen Then MessungAbbrechen(4) : Exit Sub
+
+            Else
+
+                If rbtNULLLinks.Checked = True Then
+                    '=====  Zum Spülgefäß fahren
+                    lblStatus.Text = MyParent._lang.GetLangVal("frmAutoSampler", "NullLinks")
+                    If Not Send_GeheSpülgefäß_Links() Then
+                        System.Media.SystemSounds.Exclamation.Play()
+                        Exit Sub
+                    End If
+                Else
+                    lblStatus.Text = MyParent._lang.GetLangVal("frmAutoSampler", "NullRechts")
+                    If Not Send_GeheSpülgefäß_Rechts() Then
+                        System.Media.SystemSounds.Exclamation.Play()
+                        Exit Sub
+                    End If
+                End If
+                If MyParent._Software.Abbrechen Then MessungAbbrechen(5) : Exit Sub
+
+                If Not NadelEintauchen(Tiefe) Then
+                    System.Media.SystemSounds.Exclamation.Play()
+                    Exit Sub
+                End If
+                If MyParent._Software.Abbrechen Then MessungAbbrechen(6) : Exit Sub
+
+                lblStatus.Text = MyParent._lang.GetLangVal("frmAutoSampler", "NullFuellen")
+                If Not Pumpen(Pumpzeit) Then
+                    System.Media.SystemSounds.Exclamation.Play()
+                    Exit Sub
+                End If
+                If MyParent._Software.Abbrechen Then MessungAbbrechen(7) : Exit Sub
+
+                If Not NadelHochfahren() Then
+                    System.Media.SystemSounds.Exclamation.Play()
+                    Exit Sub
+                End If
+                If MyParent._Software.Abbrechen Then MessungAbbrechen(8) : Exit Sub
+
+            End If 'if_rbtNULLTeller
+
+            '=====  ggf. Luftpolster pumpen
+            If chkLuftIndikator.Checked Then
+                lblStatus.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "ErzeugeLuftIndikator")
+                If Not Pumpen(1) Then
+                    System.Media.SystemSounds.Exclamation.Play()
+                    Exit Sub
+                End If
+                If MyParent._Software.Abbrechen Then MessungAbbrechen(9) : Exit Sub
+            End If
+
+            lblStatus.Text = String.Empty
+            lblStatus.Refresh()
+
+            '=====  Leerreferenzküvette einsetzen
+            If Not chkLuft.Checked Then
+                If Not MyParent.InsertZeroCuvetteInPhotometer(String.Empty) Then HaltMeasurement() : Exit Sub
+            End If
+
+            'LastCell holen
+            LastCell = MyParent._Com1.GetCuvette
+
+            '=====  Leerwert messen: Rohwerte von Referenz- und Messkanal, GetExt rechnet damit
+            lblStatus.Text = MyParent._lang.GetLangVal("frmAutoSampler", "Messen")
+            lblStatus.Refresh()
+            ZeroRefRaw = MyParent._Com1.GetNewRefRawValue()
+            ZeroMeasRaw = MyParent._Com1.GetNewMeasRawValue()
+
+            'Massives Lese-Problem => Abbruch
+            If Not MyParent._Com1.Status Then
+                Zeile = MyParent._lang.GetLangVal("General", "PhotometerError")
+                MessageBox.Show(Zeile, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Error)
+                HaltMeasurement()
+                Exit Sub
+            End If
+            If MyParent._Software.Abbrechen Then MessungAbbrechen(10) : Exit Sub
+
+            lblStatus.Text = String.Empty
+            lblStatus.Refresh()
+
+            ' The blank takes one step of the progress bar, ahead of the sample positions.
+            If ProgressBar1.Value < ProgressBar1.Maximum Then
+                ProgressBar1.Value += 1
+            Else : ProgressBar1.Value = 0
+            End If
+
+            ' BeginAutosamplerSequence has already set the wavelength.
+            Measure2(Start, Ende, False)
+
+        Catch ex As Exception
+            WriteError("Sub Measure", ex)
+            HaltMeasurement()
+        End Try
+
+    End Sub
+
+    ''' <summary>
     ''' Runs the single-wavelength sequence over rack positions myStart to myEnde, skipping NullPos.
     ''' Each position is approached, filled, measured, saved and optionally rinsed. The device
     ''' wavelength is set first only when SetWL is True.

@@ -448,6 +448,69 @@ Partial Friend Class frmProbenwechsler
         End Try
     End Function
 
+    '*************************************************************************
+    'Tabelle der Ergebnisse für Protokoll, Zwischenablage und Export
+    '************************************************************************
+    Private Sub CreateExTable()
+        Try
+            ' MakeProtocol prints the columns 2, 3, 12, 13 and 5 (position, name, absorbance,
+            ' result, standard check), so the order is fixed.
+            ExTable = New DataTable
+            ExTable.Locale = CI
+            ExTable.Columns.Add("Index", System.Type.GetType("System.Int32"))       '0
+            ExTable.Columns.Add("Method", System.Type.GetType("System.String"))     '1
+            ExTable.Columns.Add("Pos", System.Type.GetType("System.Int32"))         '2
+            ExTable.Columns.Add("Name", System.Type.GetType("System.String"))       '3
+            ExTable.Columns.Add("WL", System.Type.GetType("System.String"))         '4
+            ExTable.Columns.Add("Standard", System.Type.GetType("System.String"))   '5
+            ExTable.Columns.Add("Date", System.Type.GetType("System.String"))       '6
+            ExTable.Columns.Add("Time", System.Type.GetType("System.String"))       '7
+            ExTable.Columns.Add("Dilution", System.Type.GetType("System.Int32"))    '8
+            ExTable.Columns.Add("Unit", System.Type.GetType("System.String"))       '9
+            ExTable.Columns.Add("Operator", System.Type.GetType("System.String"))   '10
+            ExTable.Columns.Add("SN", System.Type.GetType("System.String"))         '11
+            ExTable.Columns.Add("Abs", System.Type.GetType("System.Double"))        '12
+            ExTable.Columns.Add("Result", System.Type.GetType("System.Double"))     '13
+        Catch ex As Exception
+            WriteError("Sub CreateExTable", ex)
+        End Try
+    End Sub
+
+    '*************************************************************************
+    'Eine Messung (Position i) in die Ergebnistabelle schreiben
+    '************************************************************************
+    Private Sub FillExRow(ByVal i As Integer, ByVal Name As String, ByVal Ergebnis As Double, ByVal StandardFehler As Boolean)
+        Try
+            ExRow = ExTable.NewRow()
+            ExRow(0) = ExTable.Rows.Count
+            ExRow(1) = lstMethode.Text.Trim
+            ExRow(2) = i
+            ExRow(3) = Name
+            ExRow(4) = lstWellenlänge.Text.Trim
+            ' The same remarks as SaveExportDataset; rows without a standard stay empty.
+            If StandardMeasurement.NominalValue > 0 Then
+                If StandardFehler Then
+                    ExRow(5) = "Std.Failed"
+                Else
+                    ExRow(5) = "Std.OK"
+                End If
+            Else
+                ExRow(5) = String.Empty
+            End If
+            ExRow(6) = MyParent.Get_Date_String
+            ExRow(7) = MyParent.Get_Time_String
+            ExRow(8) = Verdünnungsfaktor
+            ExRow(9) = lstEinheit.Text
+            ExRow(10) = MyParent._MN_User.User_Name
+            ExRow(11) = MyParent._Geraet.LetzteSeriennummer
+            ExRow(12) = Ext
+            ExRow(13) = Ergebnis
+            ExTable.Rows.Add(ExRow)
+        Catch ex As Exception
+            WriteError("Sub FillExRow, i = " & i.ToString(CI) & ", Name = " & Name, ex)
+        End Try
+    End Sub
+
     '**************************************************************************
     'Immidiates
     '**************************************************************************
@@ -682,6 +745,77 @@ Partial Friend Class frmProbenwechsler
     End Sub
 
     '*************************************************************************
+    'Bedienelemente während der Sequenz sperren; nur Stop und Pause bleiben
+    '************************************************************************
+    Private Sub DisableButtons()
+        SetButtons(False)
+    End Sub
+
+    '*************************************************************************
+    'Bedienelemente nach der Sequenz wieder freigeben
+    '************************************************************************
+    Private Sub EnableButtons()
+        SetButtons(True)
+    End Sub
+
+    ''' <summary>
+    ''' The buttons of GroupBox10 repeat those of GroupBox5 and follow them. Spreadsheet and text
+    ''' export come back only in standard mode; the other modes switch them off.
+    ''' </summary>
+    Private Sub SetButtons(ByVal Frei As Boolean)
+        Try
+            cmdOK.Enabled = Frei
+            Button23.Enabled = Frei
+            cmdStop.Enabled = Not Frei
+            Button24.Enabled = Not Frei
+            cmdInit.Enabled = Frei
+            cmdSuchen.Enabled = Frei
+            Button17.Enabled = Frei
+            cmdSpülen.Enabled = Frei
+            Button16.Enabled = Frei
+            cmdHome.Enabled = Frei
+            Button15.Enabled = Frei
+            cmdBeenden.Enabled = Frei
+            Button14.Enabled = Frei
+            cmdStandard.Enabled = Frei
+            cmdCopy.Enabled = Frei
+            Button22.Enabled = Frei
+            cmdPrint.Enabled = Frei
+            Button19.Enabled = Frei
+            lstCOM.Enabled = Frei
+            chkLoadStandardMethods.Enabled = Frei
+            chkLoadMultiWLMethods.Enabled = Frei
+            chkLoadColorMethods.Enabled = Frei
+            chkLoadScanMethods.Enabled = Frei
+            lstMethode.Enabled = Frei
+            txtVonProbe.Enabled = Frei
+            txtBisProbe.Enabled = Frei
+            txtPumpzeit.Enabled = Frei
+            txtEintauchen.Enabled = Frei
+            BoxNull.Enabled = Frei
+            GroupBox3.Enabled = Frei
+
+            If Frei And chkLoadStandardMethods.Checked Then
+                cmdText.Enabled = True
+                Button18.Enabled = True
+                MyParent.CheckOfficeButton(cmdExcel, True)
+                MyParent.CheckOfficeButton(cmdOpenOffice, False)
+                Button21.Enabled = cmdExcel.Enabled
+                Button20.Enabled = cmdOpenOffice.Enabled
+            Else
+                cmdText.Enabled = False
+                Button18.Enabled = False
+                cmdExcel.Enabled = False
+                Button21.Enabled = False
+                cmdOpenOffice.Enabled = False
+                Button20.Enabled = False
+            End If
+        Catch ex As Exception
+            WriteError("Sub SetButtons, Frei = " & Frei.ToString, ex)
+        End Try
+    End Sub
+
+    '*************************************************************************
     'Zurücksetzen
     '************************************************************************
     Private Sub ResetMethod()
@@ -855,6 +989,166 @@ Partial Friend Class frmProbenwechsler
 
     End Sub
 
+    '*************************************************************************
+    'Methodenliste für die gewählte Art (Standard, Multi-WL, Farbe, Scan) füllen
+    '************************************************************************
+    Private Sub GetMetList()
+        Try
+            lstMethode.Items.Clear()
+            lstMethode.Text = String.Empty
+            Unten = 0
+            Oben = 0
+
+            If chkLoadColorMethods.Checked Then
+                ' The colour favourites, in the order of frmFarbe.lstFavoriten, because cmdOK_Click
+                ' hands the selected index over to that list.
+                dtColor = New DataTable
+                dtColor.Locale = CI
+                If IO.File.Exists(ColorFavoritePath) Then
+                    MyParent._Writer.Reset_XML_Counter()
+                    MyParent._Writer.DT_Read_XML(ColorFavoritePath, dtColor, System.Text.Encoding.GetEncoding("windows-1252"))
+                End If
+                dvColor = New DataView(dtColor)
+                If dtColor.Columns.Contains("deleted") Then dvColor.RowFilter = "[deleted] = False"
+                For i As Integer = 0 To dvColor.Count - 1
+                    lstMethode.Items.Add(dvColor.Item(i).Row("favorite_name").ToString())
+                Next
+
+            ElseIf chkLoadMultiWLMethods.Checked Then
+                ' Multi-wavelength methods (type 1) in the order of frmMultiWL.lstMethoden, because
+                ' OpenFormMultiWL hands the selected index over to that list.
+                dsMultiWL = MyParent._Quariria_DB_Manager.Get_Special_Methods_Data_Set()
+                dtMultiWL = GetMethodTable(dsMultiWL, "1")
+                For Each r As DataRow In dtMultiWL.Rows
+                    lstMethode.Items.Add(r("Method_NUMBER").ToString & "  " & r("Method_NAME").ToString)
+                Next
+
+            Else
+                ' Standard methods are type 0, scan methods type 2.
+                dsStandards = MyParent._Quariria_DB_Manager.Get_Special_Methods_Data_Set()
+                If chkLoadScanMethods.Checked Then
+                    dtStandards = GetMethodTable(dsStandards, "2")
+                Else
+                    dtStandards = GetMethodTable(dsStandards, "0")
+                End If
+                For Each r As DataRow In dtStandards.Rows
+                    lstMethode.Items.Add(r("Method_NUMBER").ToString & "  " & r("Method_NAME").ToString)
+                Next
+            End If
+
+            ' With at most one method the box takes a free name, marked by the star; the mode
+            ' handlers switch to a fixed list when there are more.
+            If lstMethode.Items.Count > 1 Then
+                lblStern.Visible = False
+                lstMethode.DropDownStyle = ComboBoxStyle.DropDownList
+            Else
+                lblStern.Visible = True
+                lstMethode.DropDownStyle = ComboBoxStyle.DropDown
+            End If
+
+        Catch ex As Exception
+            WriteError("Sub GetMetList", ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Copy of the methods of one type that are not deleted, in file order, so that a list index
+    ''' is also the row index.
+    ''' </summary>
+    Private Function GetMethodTable(ByVal ds As DataSet, ByVal Typ As String) As DataTable
+        Dim Quelle As DataTable = ds.Tables(0)
+        Dim Ziel As DataTable = Quelle.Clone()
+        For Each r As DataRow In Quelle.Rows
+            If r("Method_TYPE").ToString.Trim <> Typ Then Continue For
+            If Not IsDBNull(r("DELETED")) AndAlso CBool(r("DELETED")) Then Continue For
+            Ziel.ImportRow(r)
+        Next
+        Return Ziel
+    End Function
+
+    ''' <summary>
+    ''' Takes a standard method from the method file into LeftMethod. Factors and ranges get "."
+    ''' as decimal separator, so Val reads them in full.
+    ''' </summary>
+    Private Sub SetLeftMethod(ByVal r As DataRow)
+        LeftMethod = New frmUVIS.MethodParameter
+        LeftMethod.MethodNumber = r("Method_NUMBER").ToString
+        LeftMethod.MethodName = r("Method_NAME").ToString
+        LeftMethod.MethodType = r("Method_TYPE").ToString
+        LeftMethod.Wavelength1 = r("WAVELENGTH_1").ToString
+        LeftMethod.Unit = r("UNIT").ToString
+        LeftMethod.Form = r("FORM").ToString
+        LeftMethod.Cuvette = r("CUVETTE").ToString
+        LeftMethod.F0 = r("F0").ToString.Replace(",", ".")
+        LeftMethod.F1 = r("F1").ToString.Replace(",", ".")
+        LeftMethod.F2 = r("F2").ToString.Replace(",", ".")
+        LeftMethod.F3 = r("F3").ToString.Replace(",", ".")
+        LeftMethod.F4 = r("F4").ToString.Replace(",", ".")
+        LeftMethod.Range1 = r("RANGE_1").ToString.Replace(",", ".")
+        LeftMethod.Range2 = r("RANGE_2").ToString.Replace(",", ".")
+        LeftMethod.Decimals = r("DECIMALS").ToString
+        ' The method file stores "0" for no unit and no form.
+        If LeftMethod.Unit = "0" Then LeftMethod.Unit = String.Empty
+        If LeftMethod.Form = "0" Then LeftMethod.Form = String.Empty
+    End Sub
+
+    ''' <summary>
+    ''' Selects the cuvette in lstKuevette by its path length in mm; an unknown value leaves the
+    ''' selection as it is.
+    ''' </summary>
+    Private Sub SetKuevette(ByVal Kuevette As String)
+        Select Case Kuevette.Trim
+            Case "10" : lstKuevette.SelectedIndex = 0
+            Case "14" : lstKuevette.SelectedIndex = 1
+            Case "20" : lstKuevette.SelectedIndex = 2
+            Case "40" : lstKuevette.SelectedIndex = 3
+            Case "50" : lstKuevette.SelectedIndex = 4
+        End Select
+    End Sub
+
+    '*************************************************************************
+    'Prüft die Eingaben vor dem Start; -99 = alles in Ordnung, sonst Nummer des Feldes
+    '************************************************************************
+    Private Function CheckFields() As Integer
+        Try
+            If Val(txtEintauchen.Text.Trim) <= 0 Then Return 1
+            If Val(txtPumpzeit.Text.Trim) <= 0 Then Return 2
+            If Not IsConnected Then Return 3
+            If rbtNULLTeller.Checked And Val(txtNullpos.Text.Trim) < 1 Then Return 4
+            If Val(txtVonProbe.Text.Trim) < 1 Then Return 5
+            If Val(txtBisProbe.Text.Trim) < Val(txtVonProbe.Text.Trim) Then Return 6
+            If chkLoadStandardMethods.Checked And Val(lstWellenlänge.Text.Trim) <= 0 Then Return 7
+            If lstKuevette.SelectedIndex = -1 Then Return 8
+            ' Colour and multi-wavelength runs take their settings from the selected entry.
+            If (chkLoadColorMethods.Checked Or chkLoadMultiWLMethods.Checked) And lstMethode.SelectedIndex = -1 Then Return 9
+            Return -99
+        Catch ex As Exception
+            WriteError("Function CheckFields", ex)
+        End Try
+        Return 0
+    End Function
+
+    '*************************************************************************
+    'Stellt sicher, dass die Ergebnistabelle (Online-Fenster, Autosampler) offen ist
+    '************************************************************************
+    Private Sub CheckOnlineWindow()
+        Try
+            If OnlineFenster IsNot Nothing AndAlso Not OnlineFenster.IsDisposed Then Exit Sub
+
+            ' Multi-wavelength and scan modes close the table; standard and colour need it again.
+            If MyParent.Online_Window_Is_Nothing Then
+                MyParent.MakeNewOnlineWindow(12, False, False, String.Empty, String.Empty, String.Empty)
+            End If
+            OnlineFenster = MyParent.Get_Online_Window
+            If OnlineFenster Is Nothing Then Exit Sub
+            OnlineFenster.Is_Locked = True
+            OnlineFenster.Parent_Title = Me.Text
+            Me.BringToFront()
+        Catch ex As Exception
+            WriteError("Sub CheckOnlineWindow", ex)
+        End Try
+    End Sub
+
 #End Region
 
 #Region " HelpFunctions "
@@ -989,6 +1283,275 @@ Partial Friend Class frmProbenwechsler
         MessungLäuft = False
         MyParent.HaltMeasurement(True)
         lblStatus.Text = String.Empty
+        lblStatus.Refresh()
+    End Sub
+
+    '*************************************************************************
+    'Bricht die laufende Sequenz an Prüfstelle Nummer ab
+    '************************************************************************
+    Private Sub MessungAbbrechen(ByVal Nummer As Integer)
+        Try
+            ' The autosampler is stopped first (movement and pump), then the run is reset. The
+            ' number tells in the log at which checkpoint the stop was noticed.
+            Send_Stop(Nummer)
+            HaltMeasurement()
+            cmdPause.Enabled = False
+            lblMainStatus.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "AbbruchMeldung")
+            lblMainStatus.Refresh()
+        Catch ex As Exception
+            WriteError("Sub MessungAbbrechen, Nummer = " & Nummer.ToString(CI), ex)
+        End Try
+    End Sub
+
+#End Region
+
+#Region " Autosampler-Befehle "
+
+    '*************************************************************************
+    ' Autosampler AS 53, serial protocol. All command texts the program sends are in this region.
+    '
+    ' Line:    9600 baud, 8 data bits, no parity, 1 stop bit, no handshake, windows-1252.
+    ' Framing: each command is plain ASCII text ended by CR (Chr(13)). The device answers each
+    '          command with exactly one line ended by CR (a LF around it is ignored), no echo.
+    '          Fields are separated by ";".
+    '
+    '  command   meaning                                                 reply
+    '  ID        identify                                                AS53;<version>  e.g. AS53;1.00
+    '  IN        initialise: reference run of tray, arm and needle,     OK at once; the run goes on,
+    '            ends with the needle up over the right rinse vessel    ST reports busy until done
+    '  ST        status                                                  ST;<busy>;<error>  each 1 or 0
+    '  SP        stop every movement and the hose pump                   OK
+    '  GP;<n>    turn the tray to sample position n (1, 2, ...)          OK when reached
+    '  PP        move the needle arm over the sample position            OK when reached
+    '  SL        move the needle arm over the left rinse vessel          OK when reached
+    '  SR        move the needle arm over the right rinse vessel         OK when reached
+    '  TA;<s>    needle to depth s steps of 0.125 mm, 0 = needle up      OK when reached
+    '            (depth 60 mm = TA;480)
+    '  PE        hose pump on                                            OK
+    '  PA        hose pump off                                           OK
+    '
+    ' Any command may be answered with ER;<number> instead: the routine then returns False and
+    ' sets IsError. No complete reply within the wait time also returns False. Wait times: ID and
+    ' ST 1.5 s; IN, SP, PE and PA 5 s; GP, PP, SL, SR and TA 60 s, because those replies come only
+    ' when the movement is done.
+    '*************************************************************************
+    Private Const AS_Kennung As String = "AS53"
+    Private Const AS_Baudrate As Integer = 9600
+    Private Const AS_WarteKurz As Integer = 1500
+    Private Const AS_WarteBefehl As Integer = 5000
+    Private Const AS_WarteFahrt As Integer = 60000
+
+    Private Function Send_Initialize() As Boolean
+        Return SendeBefehl("IN", AS_WarteBefehl)
+    End Function
+
+    Private Function Send_Status() As Boolean
+        ' Only a complete status line updates IsBusy and IsError.
+        If Not SendeAnfrage("ST", AS_WarteKurz) Then Return False
+        If Commands.Length < 3 OrElse Commands(0) <> "ST" Then Return False
+        IsBusy = (Commands(1).Trim = "1")
+        IsError = (Commands(2).Trim = "1")
+        Return True
+    End Function
+
+    Private Function Send_Stop(ByVal Stelle As Integer) As Boolean
+        ' Stelle is the checkpoint of MessungAbbrechen, 9999 when the window is closed.
+        MyParent._Writer.Save_Message = "   --- autosampler stop, checkpoint " & Stelle.ToString(CI)
+        Return SendeBefehl("SP", AS_WarteBefehl)
+    End Function
+
+    Private Function Send_GeheProbe(ByVal Pos As Integer) As Boolean
+        Return SendeBefehl("GP;" & Pos.ToString(CI), AS_WarteFahrt)
+    End Function
+
+    Private Function Send_Probenposition() As Boolean
+        Return SendeBefehl("PP", AS_WarteFahrt)
+    End Function
+
+    Private Function Send_GeheSpülgefäß_Links() As Boolean
+        Return SendeBefehl("SL", AS_WarteFahrt)
+    End Function
+
+    Private Function Send_GeheSpülgefäß_Rechts() As Boolean
+        Return SendeBefehl("SR", AS_WarteFahrt)
+    End Function
+
+    Private Function Send_Tauchen(ByVal Schritte As Integer) As Boolean
+        Return SendeBefehl("TA;" & Schritte.ToString(CI), AS_WarteFahrt)
+    End Function
+
+    Private Function Send_SchlauchpumpeEin() As Boolean
+        Return SendeBefehl("PE", AS_WarteBefehl)
+    End Function
+
+    Private Function Send_SchlauchpumpeAus() As Boolean
+        Return SendeBefehl("PA", AS_WarteBefehl)
+    End Function
+
+    ''' <summary>
+    ''' Sends a command that the device confirms with OK. Any other reply is a device error.
+    ''' </summary>
+    Private Function SendeBefehl(ByVal Befehl As String, ByVal Wartezeit As Integer) As Boolean
+        If Not SendeAnfrage(Befehl, Wartezeit) Then Return False
+        If InBuffer = "OK" Then Return True
+        IsError = True
+        MyParent._Writer.Save_Message = "   --- autosampler, " & Befehl & " answered " & InBuffer
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' Writes Befehl and CR and waits up to Wartezeit ms for the reply line. InBuffer then holds the
+    ''' reply without CR and LF, Commands its fields. False when the port is closed or no complete
+    ''' line came in time.
+    ''' </summary>
+    Private Function SendeAnfrage(ByVal Befehl As String, ByVal Wartezeit As Integer) As Boolean
+        InBuffer = String.Empty
+        Commands = New String() {}
+        Try
+            If COM1 Is Nothing OrElse Not COM1.IsOpen Then Return False
+
+            Command = Befehl & cr
+            COM1.DiscardInBuffer()
+            COM1.Write(Command)
+
+            Dim Antwort As New Text.StringBuilder
+            Dim Ende As Date = Date.Now.AddMilliseconds(Wartezeit)
+            Dim p As Integer = -1
+            ' DoEvents keeps the window responding during long movements, so Stop and Pause can
+            ' be clicked; their flags are read at the next checkpoint.
+            Do
+                Antwort.Append(COM1.ReadExisting())
+                p = Antwort.ToString.IndexOf(cr, StringComparison.Ordinal)
+                If p > -1 Then Exit Do
+                System.Windows.Forms.Application.DoEvents()
+                System.Threading.Thread.Sleep(20)
+            Loop While Date.Now < Ende
+
+            If p = -1 Then
+                MyParent._Writer.Save_Message = "   --- autosampler, no answer to " & Befehl
+                Return False
+            End If
+
+            InBuffer = Antwort.ToString.Substring(0, p).Replace(Chr(10), String.Empty).Trim
+            Commands = InBuffer.Split(";"c)
+            Return True
+        Catch ex As Exception
+            WriteError("Function SendeAnfrage, Befehl = " & Befehl, ex)
+        End Try
+        InBuffer = String.Empty
+        Return False
+    End Function
+
+    '*************************************************************************
+    'Liste der seriellen Schnittstellen füllen
+    '************************************************************************
+    Private Sub FillPortList()
+        Try
+            lstCOM.Items.Clear()
+            Dim Ports() As String = IO.Ports.SerialPort.GetPortNames()
+            Array.Sort(Ports)
+            For Each Port As String In Ports
+                ' The photometer's port and ports held by another program instance are left out.
+                If Port = MyParent._Geraet.BenutzterPortName Then Continue For
+                If Not MyParent._COM_Checker.Is_COM_Free(Port) Then Continue For
+                If Not lstCOM.Items.Contains(Port) Then lstCOM.Items.Add(Port)
+            Next
+            ' The port the autosampler was found at last is tried first.
+            Dim Alt As String = MyParent._Geraet.UsedAutosamplerPort
+            If Alt <> String.Empty Then
+                If lstCOM.Items.Contains(Alt) Then lstCOM.Items.Remove(Alt)
+                lstCOM.Items.Insert(0, Alt)
+            End If
+        Catch ex As Exception
+            WriteError("Sub FillPortList", ex)
+        End Try
+    End Sub
+
+    '*************************************************************************
+    'Autosampler an den Schnittstellen der Liste suchen
+    '************************************************************************
+    Private Sub FindAutosampler()
+        Try
+            ' AutoFind keeps lstCOM_SelectedIndexChanged from connecting while the search sets the
+            ' list.
+            AutoFind = True
+            lblStatus.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "SucheAutosampler")
+            lblStatus.Refresh()
+            IsConnected = False
+            For i As Integer = 0 To lstCOM.Items.Count - 1
+                If ConnectAutosampler(lstCOM.Items(i).ToString) Then
+                    lstCOM.SelectedIndex = i
+                    Exit For
+                End If
+            Next
+            ShowConnection()
+        Catch ex As Exception
+            WriteError("Sub FindAutosampler", ex)
+        End Try
+        AutoFind = False
+    End Sub
+
+    ''' <summary>
+    ''' Opens PortName and asks for the identification. True and the port stays open when an AS 53
+    ''' answers; the port is then kept in _Geraet.UsedAutosamplerPort and reserved.
+    ''' </summary>
+    Private Function ConnectAutosampler(ByVal PortName As String) As Boolean
+        Try
+            ' The photometer's port is never probed, the identification would go to the photometer.
+            If PortName = String.Empty Or PortName = MyParent._Geraet.BenutzterPortName Then Return False
+            If Not MyParent._COM_Checker.Is_COM_Free(PortName) Then Return False
+
+            ClearCom()
+            COM1 = New IO.Ports.SerialPort(PortName, AS_Baudrate, IO.Ports.Parity.None, 8, IO.Ports.StopBits.One)
+            COM1.Handshake = IO.Ports.Handshake.None
+            COM1.Encoding = System.Text.Encoding.GetEncoding(1252)
+            COM1.ReadTimeout = 500
+            COM1.WriteTimeout = 500
+            COM1.Open()
+            Com1Stream = COM1.BaseStream
+
+            If SendeAnfrage("ID", AS_WarteKurz) AndAlso Commands(0) = AS_Kennung Then
+                If Commands.Length > 1 Then UsedVersion = Commands(1) Else UsedVersion = String.Empty
+                IsConnected = True
+                IsError = False
+                MyParent._Geraet.UsedAutosamplerPort = PortName
+                MyParent._COM_Checker.Register_COM(PortName, "frmProbenwechsler, ConnectAutosampler", "Autosampler")
+                MyParent._Writer.Save_Message = "   --- autosampler AS 53 " & UsedVersion & " connected to " & PortName
+                Return True
+            End If
+        Catch ex As Exception
+            ' A port that cannot be opened is normal during the search and only noted.
+            MyParent._Writer.Save_Message = "   --- no autosampler at " & PortName & " : " & ex.Message
+        End Try
+        ClearCom()
+        Return False
+    End Function
+
+    Private Sub ClearCom()
+        Try
+            IsConnected = False
+            If COM1 Is Nothing Then Exit Sub
+            If COM1.IsOpen Then
+                Try
+                    If Com1Stream IsNot Nothing Then Com1Stream.Close()
+                Catch ex As Exception
+                End Try
+                COM1.Close()
+            End If
+            COM1.Dispose()
+        Catch ex As Exception
+            WriteError("Sub ClearCom", ex)
+        End Try
+        COM1 = Nothing
+        Com1Stream = Nothing
+    End Sub
+
+    Private Sub ShowConnection()
+        If IsConnected Then
+            lblStatus.Text = "Autosampler AS 53 " & UsedVersion & " : " & COM1.PortName
+        Else
+            lblStatus.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "KeinAutosampler")
+        End If
         lblStatus.Refresh()
     End Sub
 

@@ -254,7 +254,7 @@ Partial Class frmProbenwechsler
         End Try
     End Sub
 
-    Private Sub cmdStop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdStop.Click
+    Private Sub cmdStop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdStop.Click, Button24.Click
         Dim Msg As String = String.Empty
         Try
             ' -99 means no standard failed. Only then is the operator asked to confirm. A failed
@@ -312,7 +312,7 @@ Partial Class frmProbenwechsler
     End Sub
 
 
-    Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
+    Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click, Button23.Click
 
         Dim startBeep As Boolean = False
         Try
@@ -731,6 +731,70 @@ Partial Class frmProbenwechsler
             End If
         Catch ex As Exception
             WriteError("Sub cmdBeenden_Click", ex)
+        End Try
+    End Sub
+
+    Private Sub lstCOM_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstCOM.SelectedIndexChanged
+        Try
+            ' Selections made by the search itself (AutoFind) or while the form is set up are
+            ' not connections the user asked for.
+            If Not IsActivated Or AutoFind Then Exit Sub
+            If lstCOM.SelectedIndex < 0 Then Exit Sub
+            If IsConnected AndAlso COM1 IsNot Nothing AndAlso COM1.PortName = lstCOM.Text Then Exit Sub
+
+            Application.UseWaitCursor = True
+            lblStatus.Text = MyParent._lang.GetLangVal("frmProbenwechsler", "SucheAutosampler")
+            lblStatus.Refresh()
+            ConnectAutosampler(lstCOM.Text)
+            ShowConnection()
+        Catch ex As Exception
+            WriteError("Sub lstCOM_SelectedIndexChanged", ex)
+        End Try
+        Application.UseWaitCursor = False
+    End Sub
+
+    Private Sub lstMethode_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstMethode.SelectedIndexChanged
+        Try
+            ' Also runs while LoadSettings restores the saved method, so LeftMethod and the factors
+            ' match the shown method before any run.
+            Dim i As Integer = lstMethode.SelectedIndex
+            If i < 0 Then Exit Sub
+
+            If chkLoadStandardMethods.Checked Then
+                drStandards = dtStandards.Rows(i)
+                SetLeftMethod(drStandards)
+                lstWellenlänge.Text = LeftMethod.Wavelength1
+                lstEinheit.Text = LeftMethod.Unit
+                SetKuevette(LeftMethod.Cuvette)
+                txtF0.Text = LeftMethod.F0
+                txtF1.Text = LeftMethod.F1
+                txtF2.Text = LeftMethod.F2
+                txtF3.Text = LeftMethod.F3
+                txtF4.Text = LeftMethod.F4
+                txtDezimalen.Text = LeftMethod.Decimals
+                ' SaveResult marks results outside Unten..Oben with "<" or ">".
+                Unten = Val(LeftMethod.Range1)
+                Oben = Val(LeftMethod.Range2)
+
+            ElseIf chkLoadMultiWLMethods.Checked Then
+                ' The wavelengths are measured by frmMultiWL; cuvette and decimals are shown here.
+                drMultiWL = dtMultiWL.Rows(i)
+                SetKuevette(drMultiWL("CUVETTE").ToString)
+                txtDezimalen.Text = drMultiWL("DECIMALS").ToString
+
+            ElseIf chkLoadScanMethods.Checked Then
+                drStandards = dtStandards.Rows(i)
+                Dim WL1 As Integer = CInt(Val(drStandards("WAVELENGTH_1").ToString))
+                Dim WL2 As Integer = CInt(Val(drStandards("WAVELENGTH_2").ToString))
+                ' lstWL2 takes the lower and lstWellenlänge the upper end, as cmdOK_Click checks.
+                lstWL2.Text = Math.Min(WL1, WL2).ToString(CI)
+                lstWellenlänge.Text = Math.Max(WL1, WL2).ToString(CI)
+                SetKuevette(drStandards("CUVETTE").ToString)
+            End If
+            ' A colour favourite brings its own settings into frmFarbe; nothing is taken over here.
+
+        Catch ex As Exception
+            WriteError("Sub lstMethode_SelectedIndexChanged", ex)
         End Try
     End Sub
 End Class
