@@ -220,6 +220,9 @@ Partial Friend Class frmDBLIMS
 
                 ReDim fParent._LIMS.AdditionalFieldPosition(gridDataAnzahl - 1)
                 fParent._LIMS.AdditionalFieldPosition.Initialize()
+
+                ' frmAddFenster fills one value per field; kept values stay.
+                ReDim Preserve fParent._LIMS.AdditionalFieldValue(gridDataAnzahl - 1)
                 If gridDataAnzahl > 0 Then
                     Message.Append("LIMS.AdditionalFields : " + vbCrLf)
                     For i = 0 To gridDataAnzahl - 1
