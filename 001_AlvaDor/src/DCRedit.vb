@@ -23,8 +23,7 @@ Public Class DCRedit
         Dim res As DialogResult = OpenFile.ShowDialog
         If File.Exists(OpenFile.FileName) And (Not res = DialogResult.Cancel) Then
             dgvSprache.DataSource = Nothing 'detach the datastore
-            ' Clear removes rows only, so columns from a previously opened file stay in the table.
-            langTBL.Clear()
+            langTBL = New DataTable("Sprache") 'drop rows and columns of a previously opened file
             langTBL.ReadXml(OpenFile.FileName)
             Filename = OpenFile.FileName
             dgvSprache.DataSource = langTBL 'attach the datastore to refresh the screen
@@ -48,12 +47,14 @@ Public Class DCRedit
         Dim LName As String = InputBox("Language Name ?", "Create New Language")
         ' A name that already exists throws a DuplicateNameException.
         langTBL.Columns.Add(New DataColumn(LName))
+        dgvSprache.DataSource = Nothing : dgvSprache.DataSource = langTBL 'reattach, so the grid shows the new column
         dgvSprache.Refresh()
     End Sub
     Private Sub miDelLang_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miDelLang.Click
         ' Uses the column of the first selected cell, so at least one cell must be selected.
         Dim LName As String = langTBL.Columns(dgvSprache.SelectedCells(0).ColumnIndex).ColumnName
         langTBL.Columns.Remove(LName)
+        dgvSprache.DataSource = Nothing : dgvSprache.DataSource = langTBL 'reattach, so the grid drops the column
         dgvSprache.Refresh()
     End Sub
     Private Sub miSFsaveM_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miSFsaveM.Click
