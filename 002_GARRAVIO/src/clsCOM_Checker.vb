@@ -323,7 +323,7 @@ Friend Class clsCOM_Checker
 
                 CnN = Row("PORT_NAME").ToString
 
-                If dicCOM.ContainsKey(CnN) = False Then dicCOM.Add(CnN, dicCOM.Count)
+                If dicCOM.ContainsKey(CnN) = False Then dicCOM.Add(CnN, CInt(Row("PROCESS_ID")))
 
             Next
 

@@ -72,7 +72,7 @@ Friend Class clsRemoteControl
     ''' <summary>
     ''' Keyed by port name, filled by GetFriendlyNames for devices that match an exclusion.
     ''' </summary>
-    Private RestrictedPorts As New Collections.Collection
+    Private RestrictedPorts As New Microsoft.VisualBasic.Collection
 
 #End Region
 
@@ -497,7 +497,7 @@ Friend Class clsRemoteControl
                     Me.Beschäftigt = False
                 Else
                     Me.MyParent.ToolStripProgressBar1.Minimum = 0
-                    Me.MyParent.ToolStripProgressBar1.Maximum = CInt(myStrings.GetUpperBound(0))
+                    Me.MyParent.ToolStripProgressBar1.Maximum = CInt(myPorts.GetUpperBound(0))
                     Me.MyParent.ToolStripProgressBar1.Value = 0
                     Me.MyParent.ToolStripProgressBar1.Visible = True
                     Dim CopyComName As New StringBuilder(1000)
@@ -2208,6 +2208,11 @@ Friend Class clsRemoteControl
             Dim myPorts() As String = System.IO.Ports.SerialPort.GetPortNames()
             ' RestrictedPorts is rebuilt on every call, so it only reflects the last enumeration.
             If Me.RestrictedPorts.Count > 0 Then Me.RestrictedPorts.Clear()
+            ' Without WMI (Mono) no device names can be read: the plain port list is returned,
+            ' with the COMn links of the working folder, which Mono opens under these names.
+            If myComCollection Is Nothing Then
+                Return myPorts.Union(From f In Directory.GetFiles(".", "COM*") Select Path.GetFileName(f)).ToArray()
+            End If
             For Each Port As ManagementObject In myComCollection
                 Dim fullName As String = Port.Item("Name").ToString.Trim
                 For Each portName As String In myPorts

@@ -3,8 +3,6 @@ Imports System.Drawing
 Partial Friend Class frmKennlinien
     Inherits System.Windows.Forms.Form
 
-    Dim SN()(), RefSN()(), dExt()() As Double
-
     ''' <summary>
     ''' Draws the single-page self-test report for five wavelengths. Output appears only on the call
     ''' where Seite becomes 1, so Seite must be 0 before a print run starts. HasMorePages is never
@@ -132,7 +130,7 @@ Partial Friend Class frmKennlinien
                 ' For the first wavelength the reference row is printed whenever a connection type
                 ' is set, even if chkStatistik is off. For the other four wavelengths it is
                 ' printed only when chkStatistik is checked.
-                If MyParent._Geraet.ConnectionType <> ConnectionType.NONE Then
+                If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.NONE Then
 
                     yPos += 1.2 * HeightZeileBold
 
@@ -201,7 +199,7 @@ Partial Friend Class frmKennlinien
                 e.Graphics.DrawString(drawString, Font12Bold, drawbrush, xPos, yPos)
 
                 If chkStatistik.Checked Then
-                    If MyParent._Geraet.ConnectionType <> ConnectionType.NONE Then
+                    If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.NONE Then
                         ' Here the reference row advances by a normal line height, while in the
                         ' first block it advances by a bold line height.
                         yPos = yPos + 1.2 * HeightZeile
@@ -263,7 +261,7 @@ Partial Friend Class frmKennlinien
                 e.Graphics.DrawString(drawString, Font12Bold, drawbrush, xPos, yPos)
 
                 If chkStatistik.Checked Then
-                    If MyParent._Geraet.ConnectionType <> ConnectionType.NONE Then
+                    If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.NONE Then
                         yPos = yPos + 1.2 * HeightZeile
                         xPos = xPos + e.Graphics.MeasureString(WLS(2) & " nm : ", Font12Normal).Width
 
@@ -322,7 +320,7 @@ Partial Friend Class frmKennlinien
 
                 If chkStatistik.Checked Then
 
-                    If MyParent._Geraet.ConnectionType <> ConnectionType.NONE Then
+                    If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.NONE Then
                         yPos = yPos + 1.2 * HeightZeile
                         xPos = xPos + e.Graphics.MeasureString(WLS(3) & " nm : ", Font12Normal).Width
 
@@ -382,7 +380,7 @@ Partial Friend Class frmKennlinien
                 If chkStatistik.Checked Then
 
                     ' This block compares ConnectionType with 0, while the blocks above compare it
-                    ' with ConnectionType.NONE.
+                    ' with CONNECTION_TYPE.NONE.
                     If MyParent._Geraet.ConnectionType <> 0 Then
                         yPos = yPos + 1.2 * HeightZeile
                         xPos = xPos + e.Graphics.MeasureString(WLS(4) & " nm : ", Font12Normal).Width

@@ -15,13 +15,6 @@ Partial Class frmKennlinien
 
     ' -----------------------------------------------------------
 
-    ''' <summary>
-    ''' The code indexes SN and RefSN as [wavelength 0..4][0 = ratio in percent, 1 = log value] and
-    ''' dExt as [level 0.5/1/2][wavelength 0..4]. They are not allocated here, so they must already
-    ''' hold 5×2 and 3×5 entries.
-    ''' </summary>
-    Private SN()() As Double
-
 #End Region
 
 #Region "Variant 2: HolmiumWavelengths"
@@ -325,7 +318,7 @@ Partial Class frmKennlinien
             MyParent._MNMessage.BringToFront()
             ' Keeps the air-measurement notice on screen for 3 s before it is hidden and measuring
             ' starts.
-            Sleep(3000)
+            frmUVIS.Sleep(3000)
             ProgressBar1.Minimum = 0
             ProgressBar1.Maximum = 8
             ProgressBar1.Value = 0
@@ -606,10 +599,10 @@ Partial Class frmKennlinien
             ' The test cuvette must report container "10". It is read up to three times, with 3 s
             ' between reads, before the run is abandoned.
             If KüvettenContainer <> "10" Then 'Küvettencontainer Nr. 10
-                Sleep(3000)
+                frmUVIS.Sleep(3000)
                 KüvettenContainer = MyParent._Com1.GetCuvette()
                 If KüvettenContainer <> "10" Then
-                    Sleep(3000)
+                    frmUVIS.Sleep(3000)
 
                     ' Ein dritter Versuch ....
                     KüvettenContainer = MyParent._Com1.GetCuvette()

@@ -7,12 +7,6 @@ Partial Friend Class frmKennlinien
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Indexed as SN(wavelength)(k). k = 0 is printed as a percentage rounded to 2 places, and k =
-    ''' 1 is printed rounded to 3 places on admin reports only.
-    ''' </summary>
-    Private SN()() As Double
-
-    ''' <summary>
     ''' Rebuilds OriginalData as the reference-solution report: header lines, then one
     ''' semicolon-separated table of seven wavelengths for each of the two solutions, then the
     ''' overall verdict. If any step throws, the error is logged and not rethrown, so OriginalData

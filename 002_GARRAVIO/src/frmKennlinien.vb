@@ -59,15 +59,6 @@ Partial Friend Class frmKennlinien
 
     Private WLS() As String
 
-    ''' <summary>
-    ''' These are jagged arrays, so each inner array is allocated separately and may differ in
-    ''' length.
-    ''' </summary>
-    Private Reproduzierbarkeit()() As Double
-    Private SN()() As Double
-    Private RefSN()() As Double
-    Private dExt()() As Double
-
     Private OriginalData As Text.StringBuilder
 
     Dim Font12Bold As Font
