@@ -55,40 +55,40 @@ Partial Class frmFarbe
             ' Only the ten cuvette slots of position Dif are cleared; results of other positions
             ' stay. Fn and fFn are not cleared, because the scaling loop overwrites them.
             For x = 0 To 9
-                Me.FF(0, Dif, x) = 0 'X
-                Me.FF(1, Dif, x) = 0 'Y
-                Me.FF(2, Dif, x) = 0 'Z
+                Me.FF(0)(Dif)(x) = 0 'X
+                Me.FF(1)(Dif)(x) = 0 'Y
+                Me.FF(2)(Dif)(x) = 0 'Z
                 'Standartabweichung
-                Me.fFF(0, Dif, x) = 0
-                Me.fFF(1, Dif, x) = 0
-                Me.fFF(2, Dif, x) = 0
+                Me.fFF(0)(Dif)(x) = 0
+                Me.fFF(1)(Dif)(x) = 0
+                Me.fFF(2)(Dif)(x) = 0
 
                 'Berechnung CIE-Zahlen FlashLight (11° Farbvaleur)
-                Me.FFFL(0, Dif, x) = 0 'X
-                Me.FFFL(1, Dif, x) = 0 'Y
-                Me.FFFL(2, Dif, x) = 0 'Z
+                Me.FFFL(0)(Dif)(x) = 0 'X
+                Me.FFFL(1)(Dif)(x) = 0 'Y
+                Me.FFFL(2)(Dif)(x) = 0 'Z
                 'Standartabweichung
-                Me.fFFFL(0, Dif, x) = 0
-                Me.fFFFL(1, Dif, x) = 0
-                Me.fFFFL(2, Dif, x) = 0
+                Me.fFFFL(0)(Dif)(x) = 0
+                Me.fFFFL(1)(Dif)(x) = 0
+                Me.fFFFL(2)(Dif)(x) = 0
 
                 'Berechnung CIE-Zahlen Lichtart A
-                Me.FFA(0, Dif, x) = 0 'X
-                Me.FFA(1, Dif, x) = 0 'Y
-                Me.FFA(2, Dif, x) = 0 'Z
+                Me.FFA(0)(Dif)(x) = 0 'X
+                Me.FFA(1)(Dif)(x) = 0 'Y
+                Me.FFA(2)(Dif)(x) = 0 'Z
                 'Standartabweichung
-                Me.fFFA(0, Dif, x) = 0
-                Me.fFFA(1, Dif, x) = 0
-                Me.fFFA(2, Dif, x) = 0
+                Me.fFFA(0)(Dif)(x) = 0
+                Me.fFFA(1)(Dif)(x) = 0
+                Me.fFFA(2)(Dif)(x) = 0
 
                 'Deviation
-                Me.FFDev(0, Dif, x) = 0
-                Me.FFDev(1, Dif, x) = 0
-                Me.FFDev(2, Dif, x) = 0
+                Me.FFDev(0)(Dif)(x) = 0
+                Me.FFDev(1)(Dif)(x) = 0
+                Me.FFDev(2)(Dif)(x) = 0
                 'Standartabweichung
-                Me.fFFDev(0, Dif, x) = 0 'X
-                Me.fFFDev(1, Dif, x) = 0 'Y
-                Me.fFFDev(2, Dif, x) = 0 'Z
+                Me.fFFDev(0)(Dif)(x) = 0 'X
+                Me.fFFDev(1)(Dif)(x) = 0 'Y
+                Me.fFFDev(2)(Dif)(x) = 0 'Z
             Next
 
             'Faktorisierung der Strahlung bei Küvetten größer 10mm
@@ -103,8 +103,8 @@ Partial Class frmFarbe
             For j = 0 To 9
                 ' Row 470 is filled from row 469 in all ten columns when it is exactly 0, with
                 ' value and error checked separately. The arrays must have at least 471 rows.
-                If Trans2(470, j) = 0 Then Trans2(470, j) = Trans2(469, j)
-                If fTrans2(470, j) = 0 Then fTrans2(470, j) = fTrans2(469, j)
+                If Trans2(470)(j) = 0 Then Trans2(470)(j) = Trans2(469)(j)
+                If fTrans2(470)(j) = 0 Then fTrans2(470)(j) = fTrans2(469)(j)
             Next
 
 
@@ -115,17 +115,17 @@ Partial Class frmFarbe
             ' 0.25 give 0.005. A source of exactly 0 avoids the division, and its error is copied
             ' unscaled.
             For i = Startwert To Endwert  'WellenlängenSchleife
-                Me.Trans2(i, 6) = Me.GetRadiation(Me.Trans2(i, KuevettenIndex), Messwert)
-                If Me.Trans2(i, KuevettenIndex) <> 0 Then
-                    Me.fTrans2(i, 6) = Me.Trans2(i, 6) / Me.Trans2(i, KuevettenIndex) * Me.fTrans2(i, KuevettenIndex) 'berechnung rel. Fehler
+                Me.Trans2(i)(6) = Me.GetRadiation(Me.Trans2(i)(KuevettenIndex), Messwert)
+                If Me.Trans2(i)(KuevettenIndex) <> 0 Then
+                    Me.fTrans2(i)(6) = Me.Trans2(i)(6) / Me.Trans2(i)(KuevettenIndex) * Me.fTrans2(i)(KuevettenIndex) 'berechnung rel. Fehler
                 Else
-                    Me.fTrans2(i, 6) = Me.fTrans2(i, KuevettenIndex)
+                    Me.fTrans2(i)(6) = Me.fTrans2(i)(KuevettenIndex)
                 End If
             Next i
             ' Repeated for column 6, because the loop above rewrites that column and can store 0
             ' at row 470 again.
-            If Me.Trans2(470, 6) = 0 Then Me.Trans2(470, 6) = Me.Trans2(469, 6)
-            If Me.fTrans2(470, 6) = 0 Then Me.fTrans2(470, 6) = Me.fTrans2(469, 6)
+            If Me.Trans2(470)(6) = 0 Then Me.Trans2(470)(6) = Me.Trans2(469)(6)
+            If Me.fTrans2(470)(6) = 0 Then Me.fTrans2(470)(6) = Me.fTrans2(469)(6)
 
             'Integrationsschritt
             Dim Intervall = Me.Get_Integral_Interval()
@@ -141,24 +141,24 @@ Partial Class frmFarbe
             If Intervall = 1 Then
                 For i = Startwert To Endwert    'WellenlängenSchleife
                     'X
-                    Me.Xn = Me.Xn + Me.SpektralWerte(i, 0) * Me.Strahlung(i)
+                    Me.Xn = Me.Xn + Me.SpektralWerte(i)(0) * Me.Strahlung(i)
                     'Y
-                    Me.Yn = Me.Yn + Me.SpektralWerte(i, 1) * Me.Strahlung(i)
+                    Me.Yn = Me.Yn + Me.SpektralWerte(i)(1) * Me.Strahlung(i)
                     'Z
-                    Me.Zn = Me.Zn + Me.SpektralWerte(i, 2) * Me.Strahlung(i)
+                    Me.Zn = Me.Zn + Me.SpektralWerte(i)(2) * Me.Strahlung(i)
                     'Lichtart A
-                    Me.XnA = Me.XnA + Me.SpektralWerte(i, 0) * Me.StrahlungA(i)
-                    Me.YnA = Me.YnA + Me.SpektralWerte(i, 1) * Me.StrahlungA(i)
-                    Me.ZnA = Me.ZnA + Me.SpektralWerte(i, 2) * Me.StrahlungA(i)
+                    Me.XnA = Me.XnA + Me.SpektralWerte(i)(0) * Me.StrahlungA(i)
+                    Me.YnA = Me.YnA + Me.SpektralWerte(i)(1) * Me.StrahlungA(i)
+                    Me.ZnA = Me.ZnA + Me.SpektralWerte(i)(2) * Me.StrahlungA(i)
                     'Flash Light 11° Farbwerte & Dev
-                    Me.XnFL11 = Me.XnFL11 + Me.SpektralWerte(i, 0) * Me.StrahlungFL11(i)
-                    Me.YnFL11 = Me.YnFL11 + Me.SpektralWerte(i, 1) * Me.StrahlungFL11(i)
-                    Me.ZnFL11 = Me.ZnFL11 + Me.SpektralWerte(i, 2) * Me.StrahlungFL11(i)
+                    Me.XnFL11 = Me.XnFL11 + Me.SpektralWerte(i)(0) * Me.StrahlungFL11(i)
+                    Me.YnFL11 = Me.YnFL11 + Me.SpektralWerte(i)(1) * Me.StrahlungFL11(i)
+                    Me.ZnFL11 = Me.ZnFL11 + Me.SpektralWerte(i)(2) * Me.StrahlungFL11(i)
                     ' The Dev sums are weighted with the difference between SpektralWerte and
                     ' DevObserver rather than with SpektralWerte alone.
-                    Me.XnDev = Me.XnDev + (Me.SpektralWerte(i, 0) - Me.DevObserver(i, 0)) * Me.Strahlung(i)
-                    Me.YnDev = Me.YnDev + (Me.SpektralWerte(i, 1) - Me.DevObserver(i, 1)) * Me.Strahlung(i)
-                    Me.ZnDev = Me.ZnDev + (Me.SpektralWerte(i, 2) - Me.DevObserver(i, 2)) * Me.Strahlung(i)
+                    Me.XnDev = Me.XnDev + (Me.SpektralWerte(i)(0) - Me.DevObserver(i)(0)) * Me.Strahlung(i)
+                    Me.YnDev = Me.YnDev + (Me.SpektralWerte(i)(1) - Me.DevObserver(i)(1)) * Me.Strahlung(i)
+                    Me.ZnDev = Me.ZnDev + (Me.SpektralWerte(i)(2) - Me.DevObserver(i)(2)) * Me.Strahlung(i)
 
                     For j = 0 To 9  'Küvettenschleife
                         ' Gardner weighting applies only to cuvette 0, only with list entry 6 and
@@ -176,47 +176,47 @@ Partial Class frmFarbe
                                 Next
                             End If
 
-                            Me.FF(0, Dif, j) = Me.FF(0, Dif, j) + Me.SpektralWerte(i, 0) * Me.Strahlung(i) * Me.Trans2(i, j) * Me.GardnerTrans(i)
-                            Me.FF(1, Dif, j) = Me.FF(1, Dif, j) + Me.SpektralWerte(i, 1) * Me.Strahlung(i) * Me.Trans2(i, j) * Me.GardnerTrans(i)
-                            Me.FF(2, Dif, j) = Me.FF(2, Dif, j) + Me.SpektralWerte(i, 2) * Me.Strahlung(i) * Me.Trans2(i, j) * Me.GardnerTrans(i)
-                            Me.fFF(0, Dif, j) = Me.fFF(0, Dif, j) + Me.SpektralWerte(i, 0) * Me.Strahlung(i) * Me.fTrans2(i, j) * Me.GardnerTrans(i)
-                            Me.fFF(1, Dif, j) = Me.fFF(1, Dif, j) + Me.SpektralWerte(i, 1) * Me.Strahlung(i) * Me.fTrans2(i, j) * Me.GardnerTrans(i)
-                            Me.fFF(2, Dif, j) = Me.fFF(2, Dif, j) + Me.SpektralWerte(i, 2) * Me.Strahlung(i) * Me.fTrans2(i, j) * Me.GardnerTrans(i)
+                            Me.FF(0)(Dif)(j) = Me.FF(0)(Dif)(j) + Me.SpektralWerte(i)(0) * Me.Strahlung(i) * Me.Trans2(i)(j) * Me.GardnerTrans(i)
+                            Me.FF(1)(Dif)(j) = Me.FF(1)(Dif)(j) + Me.SpektralWerte(i)(1) * Me.Strahlung(i) * Me.Trans2(i)(j) * Me.GardnerTrans(i)
+                            Me.FF(2)(Dif)(j) = Me.FF(2)(Dif)(j) + Me.SpektralWerte(i)(2) * Me.Strahlung(i) * Me.Trans2(i)(j) * Me.GardnerTrans(i)
+                            Me.fFF(0)(Dif)(j) = Me.fFF(0)(Dif)(j) + Me.SpektralWerte(i)(0) * Me.Strahlung(i) * Me.fTrans2(i)(j) * Me.GardnerTrans(i)
+                            Me.fFF(1)(Dif)(j) = Me.fFF(1)(Dif)(j) + Me.SpektralWerte(i)(1) * Me.Strahlung(i) * Me.fTrans2(i)(j) * Me.GardnerTrans(i)
+                            Me.fFF(2)(Dif)(j) = Me.fFF(2)(Dif)(j) + Me.SpektralWerte(i)(2) * Me.Strahlung(i) * Me.fTrans2(i)(j) * Me.GardnerTrans(i)
                         Else
-                            Me.FF(0, Dif, j) = Me.FF(0, Dif, j) + Me.SpektralWerte(i, 0) * Me.Strahlung(i) * Me.Trans2(i, j)
-                            Me.FF(1, Dif, j) = Me.FF(1, Dif, j) + Me.SpektralWerte(i, 1) * Me.Strahlung(i) * Me.Trans2(i, j)
-                            Me.FF(2, Dif, j) = Me.FF(2, Dif, j) + Me.SpektralWerte(i, 2) * Me.Strahlung(i) * Me.Trans2(i, j)
-                            Me.fFF(0, Dif, j) = Me.fFF(0, Dif, j) + Me.SpektralWerte(i, 0) * Me.Strahlung(i) * Me.fTrans2(i, j)
-                            Me.fFF(1, Dif, j) = Me.fFF(1, Dif, j) + Me.SpektralWerte(i, 1) * Me.Strahlung(i) * Me.fTrans2(i, j)
-                            Me.fFF(2, Dif, j) = Me.fFF(2, Dif, j) + Me.SpektralWerte(i, 2) * Me.Strahlung(i) * Me.fTrans2(i, j)
+                            Me.FF(0)(Dif)(j) = Me.FF(0)(Dif)(j) + Me.SpektralWerte(i)(0) * Me.Strahlung(i) * Me.Trans2(i)(j)
+                            Me.FF(1)(Dif)(j) = Me.FF(1)(Dif)(j) + Me.SpektralWerte(i)(1) * Me.Strahlung(i) * Me.Trans2(i)(j)
+                            Me.FF(2)(Dif)(j) = Me.FF(2)(Dif)(j) + Me.SpektralWerte(i)(2) * Me.Strahlung(i) * Me.Trans2(i)(j)
+                            Me.fFF(0)(Dif)(j) = Me.fFF(0)(Dif)(j) + Me.SpektralWerte(i)(0) * Me.Strahlung(i) * Me.fTrans2(i)(j)
+                            Me.fFF(1)(Dif)(j) = Me.fFF(1)(Dif)(j) + Me.SpektralWerte(i)(1) * Me.Strahlung(i) * Me.fTrans2(i)(j)
+                            Me.fFF(2)(Dif)(j) = Me.fFF(2)(Dif)(j) + Me.SpektralWerte(i)(2) * Me.Strahlung(i) * Me.fTrans2(i)(j)
                         End If
 
                         'Flash Light 11° Farbwerte
-                        fTX(0) = Me.SpektralWerte(i, 0) * Me.Strahlung(i) * Me.fTrans2(i, j)
-                        fTX(1) = Me.SpektralWerte(i, 1) * Me.Strahlung(i) * Me.fTrans2(i, j)
-                        fTX(2) = Me.SpektralWerte(i, 2) * Me.Strahlung(i) * Me.fTrans2(i, j)
-                        Me.FFFL(0, Dif, j) = Me.FFFL(0, Dif, j) + Me.SpektralWerte(i, 0) * Me.StrahlungFL11(i) * Me.Trans2(i, j)
-                        Me.FFFL(1, Dif, j) = Me.FFFL(1, Dif, j) + Me.SpektralWerte(i, 1) * Me.StrahlungFL11(i) * Me.Trans2(i, j)
-                        Me.FFFL(2, Dif, j) = Me.FFFL(2, Dif, j) + Me.SpektralWerte(i, 2) * Me.StrahlungFL11(i) * Me.Trans2(i, j)
-                        Me.fFFFL(0, Dif, j) = Me.fFFFL(0, Dif, j) + Me.SpektralWerte(i, 0) * Me.StrahlungFL11(i) * Me.fTrans2(i, j)
-                        Me.fFFFL(1, Dif, j) = Me.fFFFL(1, Dif, j) + Me.SpektralWerte(i, 1) * Me.StrahlungFL11(i) * Me.fTrans2(i, j)
-                        Me.fFFFL(2, Dif, j) = Me.fFFFL(2, Dif, j) + Me.SpektralWerte(i, 2) * Me.StrahlungFL11(i) * Me.fTrans2(i, j)
+                        fTX(0) = Me.SpektralWerte(i)(0) * Me.Strahlung(i) * Me.fTrans2(i)(j)
+                        fTX(1) = Me.SpektralWerte(i)(1) * Me.Strahlung(i) * Me.fTrans2(i)(j)
+                        fTX(2) = Me.SpektralWerte(i)(2) * Me.Strahlung(i) * Me.fTrans2(i)(j)
+                        Me.FFFL(0)(Dif)(j) = Me.FFFL(0)(Dif)(j) + Me.SpektralWerte(i)(0) * Me.StrahlungFL11(i) * Me.Trans2(i)(j)
+                        Me.FFFL(1)(Dif)(j) = Me.FFFL(1)(Dif)(j) + Me.SpektralWerte(i)(1) * Me.StrahlungFL11(i) * Me.Trans2(i)(j)
+                        Me.FFFL(2)(Dif)(j) = Me.FFFL(2)(Dif)(j) + Me.SpektralWerte(i)(2) * Me.StrahlungFL11(i) * Me.Trans2(i)(j)
+                        Me.fFFFL(0)(Dif)(j) = Me.fFFFL(0)(Dif)(j) + Me.SpektralWerte(i)(0) * Me.StrahlungFL11(i) * Me.fTrans2(i)(j)
+                        Me.fFFFL(1)(Dif)(j) = Me.fFFFL(1)(Dif)(j) + Me.SpektralWerte(i)(1) * Me.StrahlungFL11(i) * Me.fTrans2(i)(j)
+                        Me.fFFFL(2)(Dif)(j) = Me.fFFFL(2)(Dif)(j) + Me.SpektralWerte(i)(2) * Me.StrahlungFL11(i) * Me.fTrans2(i)(j)
 
                         'Berechnung CIE-Zahlen Lichtart A
-                        Me.FFA(0, Dif, j) = Me.FFA(0, Dif, j) + Me.SpektralWerte(i, 0) * Me.StrahlungA(i) * Me.Trans2(i, j)
-                        Me.FFA(1, Dif, j) = Me.FFA(1, Dif, j) + Me.SpektralWerte(i, 1) * Me.StrahlungA(i) * Me.Trans2(i, j)
-                        Me.FFA(2, Dif, j) = Me.FFA(2, Dif, j) + Me.SpektralWerte(i, 2) * Me.StrahlungA(i) * Me.Trans2(i, j)
-                        Me.fFFA(0, Dif, j) = Me.fFFA(0, Dif, j) + Me.SpektralWerte(i, 0) * Me.StrahlungA(i) * Me.fTrans2(i, j)
-                        Me.fFFA(1, Dif, j) = Me.fFFA(1, Dif, j) + Me.SpektralWerte(i, 1) * Me.StrahlungA(i) * Me.fTrans2(i, j)
-                        Me.fFFA(2, Dif, j) = Me.fFFA(2, Dif, j) + Me.SpektralWerte(i, 2) * Me.StrahlungA(i) * Me.fTrans2(i, j)
+                        Me.FFA(0)(Dif)(j) = Me.FFA(0)(Dif)(j) + Me.SpektralWerte(i)(0) * Me.StrahlungA(i) * Me.Trans2(i)(j)
+                        Me.FFA(1)(Dif)(j) = Me.FFA(1)(Dif)(j) + Me.SpektralWerte(i)(1) * Me.StrahlungA(i) * Me.Trans2(i)(j)
+                        Me.FFA(2)(Dif)(j) = Me.FFA(2)(Dif)(j) + Me.SpektralWerte(i)(2) * Me.StrahlungA(i) * Me.Trans2(i)(j)
+                        Me.fFFA(0)(Dif)(j) = Me.fFFA(0)(Dif)(j) + Me.SpektralWerte(i)(0) * Me.StrahlungA(i) * Me.fTrans2(i)(j)
+                        Me.fFFA(1)(Dif)(j) = Me.fFFA(1)(Dif)(j) + Me.SpektralWerte(i)(1) * Me.StrahlungA(i) * Me.fTrans2(i)(j)
+                        Me.fFFA(2)(Dif)(j) = Me.fFFA(2)(Dif)(j) + Me.SpektralWerte(i)(2) * Me.StrahlungA(i) * Me.fTrans2(i)(j)
 
                         'Regler
-                        Me.FFDev(0, Dif, j) = Me.FFDev(0, Dif, j) + (Me.SpektralWerte(i, 0) - Me.DevObserver(i, 0)) * Me.Strahlung(i) * Me.Trans2(i, j)
-                        Me.FFDev(1, Dif, j) = Me.FFDev(1, Dif, j) + (Me.SpektralWerte(i, 1) - Me.DevObserver(i, 1)) * Me.Strahlung(i) * Me.Trans2(i, j)
-                        Me.FFDev(2, Dif, j) = Me.FFDev(2, Dif, j) + (Me.SpektralWerte(i, 2) - Me.DevObserver(i, 2)) * Me.Strahlung(i) * Me.Trans2(i, j)
-                        Me.fFFDev(0, Dif, j) = Me.fFFDev(0, Dif, j) + (Me.SpektralWerte(i, 0) - Me.DevObserver(i, 0)) * Me.Strahlung(i) * Me.fTrans2(i, j)
-                        Me.fFFDev(1, Dif, j) = Me.fFFDev(1, Dif, j) + (Me.SpektralWerte(i, 1) - Me.DevObserver(i, 1)) * Me.Strahlung(i) * Me.fTrans2(i, j)
-                        Me.fFFDev(2, Dif, j) = Me.fFFDev(2, Dif, j) + (Me.SpektralWerte(i, 2) - Me.DevObserver(i, 2)) * Me.Strahlung(i) * Me.fTrans2(i, j)
+                        Me.FFDev(0)(Dif)(j) = Me.FFDev(0)(Dif)(j) + (Me.SpektralWerte(i)(0) - Me.DevObserver(i)(0)) * Me.Strahlung(i) * Me.Trans2(i)(j)
+                        Me.FFDev(1)(Dif)(j) = Me.FFDev(1)(Dif)(j) + (Me.SpektralWerte(i)(1) - Me.DevObserver(i)(1)) * Me.Strahlung(i) * Me.Trans2(i)(j)
+                        Me.FFDev(2)(Dif)(j) = Me.FFDev(2)(Dif)(j) + (Me.SpektralWerte(i)(2) - Me.DevObserver(i)(2)) * Me.Strahlung(i) * Me.Trans2(i)(j)
+                        Me.fFFDev(0)(Dif)(j) = Me.fFFDev(0)(Dif)(j) + (Me.SpektralWerte(i)(0) - Me.DevObserver(i)(0)) * Me.Strahlung(i) * Me.fTrans2(i)(j)
+                        Me.fFFDev(1)(Dif)(j) = Me.fFFDev(1)(Dif)(j) + (Me.SpektralWerte(i)(1) - Me.DevObserver(i)(1)) * Me.Strahlung(i) * Me.fTrans2(i)(j)
+                        Me.fFFDev(2)(Dif)(j) = Me.fFFDev(2)(Dif)(j) + (Me.SpektralWerte(i)(2) - Me.DevObserver(i)(2)) * Me.Strahlung(i) * Me.fTrans2(i)(j)
                     Next j
                 Next i
             Else
@@ -227,54 +227,54 @@ Partial Class frmFarbe
                     StrahlungFL11X = Me.StrahlungFL11(z) * Intervall
                     StrahlungAX = Me.StrahlungA(z) * Intervall
                     'X
-                    Me.Xn = Me.Xn + Me.SpektralWerte(i, 0) * StrahlungX
+                    Me.Xn = Me.Xn + Me.SpektralWerte(i)(0) * StrahlungX
                     'Y
-                    Me.Yn = Me.Yn + Me.SpektralWerte(i, 1) * StrahlungX
+                    Me.Yn = Me.Yn + Me.SpektralWerte(i)(1) * StrahlungX
                     'Z
-                    Me.Zn = Me.Zn + Me.SpektralWerte(i, 2) * StrahlungX
+                    Me.Zn = Me.Zn + Me.SpektralWerte(i)(2) * StrahlungX
                     'Flash Light 11° Farbwerte
-                    Me.XnFL11 = Me.XnFL11 + Me.SpektralWerte(i, 0) * StrahlungFL11X
-                    Me.YnFL11 = Me.YnFL11 + Me.SpektralWerte(i, 1) * StrahlungFL11X
-                    Me.ZnFL11 = Me.ZnFL11 + Me.SpektralWerte(i, 2) * StrahlungFL11X
+                    Me.XnFL11 = Me.XnFL11 + Me.SpektralWerte(i)(0) * StrahlungFL11X
+                    Me.YnFL11 = Me.YnFL11 + Me.SpektralWerte(i)(1) * StrahlungFL11X
+                    Me.ZnFL11 = Me.ZnFL11 + Me.SpektralWerte(i)(2) * StrahlungFL11X
                     'Regler
-                    Me.XnDev = Me.XnDev + (Me.SpektralWerte(i, 0) - Me.DevObserver(i, 0)) * StrahlungX
-                    Me.YnDev = Me.YnDev + (Me.SpektralWerte(i, 1) - Me.DevObserver(i, 1)) * StrahlungX
-                    Me.ZnDev = Me.ZnDev + (Me.SpektralWerte(i, 2) - Me.DevObserver(i, 2)) * StrahlungX
+                    Me.XnDev = Me.XnDev + (Me.SpektralWerte(i)(0) - Me.DevObserver(i)(0)) * StrahlungX
+                    Me.YnDev = Me.YnDev + (Me.SpektralWerte(i)(1) - Me.DevObserver(i)(1)) * StrahlungX
+                    Me.ZnDev = Me.ZnDev + (Me.SpektralWerte(i)(2) - Me.DevObserver(i)(2)) * StrahlungX
 
                     'Berechnung CIE-Zahlen KÜVETTENSCHLEIFE
                     For j = 0 To 9
-                        Me.FF(0, Dif, j) = Me.FF(0, Dif, j) + Me.SpektralWerte(i, 0) * Me.Trans2(i, j) * StrahlungX
-                        Me.FF(1, Dif, j) = Me.FF(1, Dif, j) + Me.SpektralWerte(i, 1) * Me.Trans2(i, j) * StrahlungX
-                        Me.FF(2, Dif, j) = Me.FF(2, Dif, j) + Me.SpektralWerte(i, 2) * Me.Trans2(i, j) * StrahlungX
+                        Me.FF(0)(Dif)(j) = Me.FF(0)(Dif)(j) + Me.SpektralWerte(i)(0) * Me.Trans2(i)(j) * StrahlungX
+                        Me.FF(1)(Dif)(j) = Me.FF(1)(Dif)(j) + Me.SpektralWerte(i)(1) * Me.Trans2(i)(j) * StrahlungX
+                        Me.FF(2)(Dif)(j) = Me.FF(2)(Dif)(j) + Me.SpektralWerte(i)(2) * Me.Trans2(i)(j) * StrahlungX
 
-                        Me.fFF(0, Dif, j) = Me.fFF(0, Dif, j) + Me.SpektralWerte(i, 0) * Me.fTrans2(i, j) * StrahlungX
-                        Me.fFF(1, Dif, j) = Me.fFF(1, Dif, j) + Me.SpektralWerte(i, 1) * Me.fTrans2(i, j) * StrahlungX
-                        Me.fFF(2, Dif, j) = Me.fFF(2, Dif, j) + Me.SpektralWerte(i, 2) * Me.fTrans2(i, j) * StrahlungX
+                        Me.fFF(0)(Dif)(j) = Me.fFF(0)(Dif)(j) + Me.SpektralWerte(i)(0) * Me.fTrans2(i)(j) * StrahlungX
+                        Me.fFF(1)(Dif)(j) = Me.fFF(1)(Dif)(j) + Me.SpektralWerte(i)(1) * Me.fTrans2(i)(j) * StrahlungX
+                        Me.fFF(2)(Dif)(j) = Me.fFF(2)(Dif)(j) + Me.SpektralWerte(i)(2) * Me.fTrans2(i)(j) * StrahlungX
 
                         'Flash Light 11° Farbwerte
-                        Me.FFFL(0, Dif, j) = Me.FFFL(0, Dif, j) + Me.SpektralWerte(i, 0) * Me.Trans2(i, j) * StrahlungFL11X
-                        Me.FFFL(1, Dif, j) = Me.FFFL(1, Dif, j) + Me.SpektralWerte(i, 1) * Me.Trans2(i, j) * StrahlungFL11X
-                        Me.FFFL(2, Dif, j) = Me.FFFL(2, Dif, j) + Me.SpektralWerte(i, 2) * Me.Trans2(i, j) * StrahlungFL11X
+                        Me.FFFL(0)(Dif)(j) = Me.FFFL(0)(Dif)(j) + Me.SpektralWerte(i)(0) * Me.Trans2(i)(j) * StrahlungFL11X
+                        Me.FFFL(1)(Dif)(j) = Me.FFFL(1)(Dif)(j) + Me.SpektralWerte(i)(1) * Me.Trans2(i)(j) * StrahlungFL11X
+                        Me.FFFL(2)(Dif)(j) = Me.FFFL(2)(Dif)(j) + Me.SpektralWerte(i)(2) * Me.Trans2(i)(j) * StrahlungFL11X
 
-                        Me.fFFFL(0, Dif, j) = Me.fFFFL(0, Dif, j) + Me.SpektralWerte(i, 0) * Me.fTrans2(i, j) * StrahlungFL11X
-                        Me.fFFFL(1, Dif, j) = Me.fFFFL(1, Dif, j) + Me.SpektralWerte(i, 1) * Me.fTrans2(i, j) * StrahlungFL11X
-                        Me.fFFFL(2, Dif, j) = Me.fFFFL(2, Dif, j) + Me.SpektralWerte(i, 2) * Me.fTrans2(i, j) * StrahlungFL11X
+                        Me.fFFFL(0)(Dif)(j) = Me.fFFFL(0)(Dif)(j) + Me.SpektralWerte(i)(0) * Me.fTrans2(i)(j) * StrahlungFL11X
+                        Me.fFFFL(1)(Dif)(j) = Me.fFFFL(1)(Dif)(j) + Me.SpektralWerte(i)(1) * Me.fTrans2(i)(j) * StrahlungFL11X
+                        Me.fFFFL(2)(Dif)(j) = Me.fFFFL(2)(Dif)(j) + Me.SpektralWerte(i)(2) * Me.fTrans2(i)(j) * StrahlungFL11X
 
                         'Berechnung CIE-Zahlen Lichtart A
-                        Me.FFA(0, Dif, j) = Me.FFA(0, Dif, j) + Me.SpektralWerte(i, 0) * Me.Trans2(i, j) * StrahlungAX
-                        Me.FFA(1, Dif, j) = Me.FFA(1, Dif, j) + Me.SpektralWerte(i, 1) * Me.Trans2(i, j) * StrahlungAX
-                        Me.FFA(2, Dif, j) = Me.FFA(2, Dif, j) + Me.SpektralWerte(i, 2) * Me.Trans2(i, j) * StrahlungAX
+                        Me.FFA(0)(Dif)(j) = Me.FFA(0)(Dif)(j) + Me.SpektralWerte(i)(0) * Me.Trans2(i)(j) * StrahlungAX
+                        Me.FFA(1)(Dif)(j) = Me.FFA(1)(Dif)(j) + Me.SpektralWerte(i)(1) * Me.Trans2(i)(j) * StrahlungAX
+                        Me.FFA(2)(Dif)(j) = Me.FFA(2)(Dif)(j) + Me.SpektralWerte(i)(2) * Me.Trans2(i)(j) * StrahlungAX
 
-                        Me.fFFA(0, Dif, j) = Me.fFFA(0, Dif, j) + Me.SpektralWerte(i, 0) * Me.fTrans2(i, j) * StrahlungAX
-                        Me.fFFA(1, Dif, j) = Me.fFFA(1, Dif, j) + Me.SpektralWerte(i, 1) * Me.fTrans2(i, j) * StrahlungAX
-                        Me.fFFA(2, Dif, j) = Me.fFFA(2, Dif, j) + Me.SpektralWerte(i, 2) * Me.fTrans2(i, j) * StrahlungAX
+                        Me.fFFA(0)(Dif)(j) = Me.fFFA(0)(Dif)(j) + Me.SpektralWerte(i)(0) * Me.fTrans2(i)(j) * StrahlungAX
+                        Me.fFFA(1)(Dif)(j) = Me.fFFA(1)(Dif)(j) + Me.SpektralWerte(i)(1) * Me.fTrans2(i)(j) * StrahlungAX
+                        Me.fFFA(2)(Dif)(j) = Me.fFFA(2)(Dif)(j) + Me.SpektralWerte(i)(2) * Me.fTrans2(i)(j) * StrahlungAX
 
-                        Me.FFDev(0, Dif, j) = Me.FFDev(0, Dif, j) + (Me.SpektralWerte(i, 0) - Me.DevObserver(i, 0)) * Me.Trans2(i, j) * StrahlungX
-                        Me.FFDev(1, Dif, j) = Me.FFDev(1, Dif, j) + (Me.SpektralWerte(i, 1) - Me.DevObserver(i, 1)) * Me.Trans2(i, j) * StrahlungX
-                        Me.FFDev(2, Dif, j) = Me.FFDev(2, Dif, j) + (Me.SpektralWerte(i, 2) - Me.DevObserver(i, 2)) * Me.Trans2(i, j) * StrahlungX
-                        Me.fFFDev(0, Dif, j) = Me.fFFDev(0, Dif, j) + (Me.SpektralWerte(i, 0) - Me.DevObserver(i, 0)) * Me.fTrans2(i, j) * StrahlungX
-                        Me.fFFDev(1, Dif, j) = Me.fFFDev(1, Dif, j) + (Me.SpektralWerte(i, 1) - Me.DevObserver(i, 1)) * Me.fTrans2(i, j) * StrahlungX
-                        Me.fFFDev(2, Dif, j) = Me.fFFDev(2, Dif, j) + (Me.SpektralWerte(i, 2) - Me.DevObserver(i, 2)) * Me.fTrans2(i, j) * StrahlungX
+                        Me.FFDev(0)(Dif)(j) = Me.FFDev(0)(Dif)(j) + (Me.SpektralWerte(i)(0) - Me.DevObserver(i)(0)) * Me.Trans2(i)(j) * StrahlungX
+                        Me.FFDev(1)(Dif)(j) = Me.FFDev(1)(Dif)(j) + (Me.SpektralWerte(i)(1) - Me.DevObserver(i)(1)) * Me.Trans2(i)(j) * StrahlungX
+                        Me.FFDev(2)(Dif)(j) = Me.FFDev(2)(Dif)(j) + (Me.SpektralWerte(i)(2) - Me.DevObserver(i)(2)) * Me.Trans2(i)(j) * StrahlungX
+                        Me.fFFDev(0)(Dif)(j) = Me.fFFDev(0)(Dif)(j) + (Me.SpektralWerte(i)(0) - Me.DevObserver(i)(0)) * Me.fTrans2(i)(j) * StrahlungX
+                        Me.fFFDev(1)(Dif)(j) = Me.fFFDev(1)(Dif)(j) + (Me.SpektralWerte(i)(1) - Me.DevObserver(i)(1)) * Me.fTrans2(i)(j) * StrahlungX
+                        Me.fFFDev(2)(Dif)(j) = Me.fFFDev(2)(Dif)(j) + (Me.SpektralWerte(i)(2) - Me.DevObserver(i)(2)) * Me.fTrans2(i)(j) * StrahlungX
                     Next
                 Next i
             End If 'Intervall
@@ -289,100 +289,100 @@ Partial Class frmFarbe
                 ' Each light family is scaled with its own factor. Errors use the same factor as
                 ' their values, so relative errors are unchanged. The white sums Xn, XnFL11, XnA
                 ' and XnDev are not scaled here.
-                Me.FF(0, Dif, j) = Me.CIEFaktor * Me.FF(0, Dif, j)
-                Me.FF(1, Dif, j) = Me.CIEFaktor * Me.FF(1, Dif, j)
-                Me.FF(2, Dif, j) = Me.CIEFaktor * Me.FF(2, Dif, j)
+                Me.FF(0)(Dif)(j) = Me.CIEFaktor * Me.FF(0)(Dif)(j)
+                Me.FF(1)(Dif)(j) = Me.CIEFaktor * Me.FF(1)(Dif)(j)
+                Me.FF(2)(Dif)(j) = Me.CIEFaktor * Me.FF(2)(Dif)(j)
                 'Standartabweichung
-                Me.fFF(0, Dif, j) = Me.CIEFaktor * Me.fFF(0, Dif, j)
-                Me.fFF(1, Dif, j) = Me.CIEFaktor * Me.fFF(1, Dif, j)
-                Me.fFF(2, Dif, j) = Me.CIEFaktor * Me.fFF(2, Dif, j)
+                Me.fFF(0)(Dif)(j) = Me.CIEFaktor * Me.fFF(0)(Dif)(j)
+                Me.fFF(1)(Dif)(j) = Me.CIEFaktor * Me.fFF(1)(Dif)(j)
+                Me.fFF(2)(Dif)(j) = Me.CIEFaktor * Me.fFF(2)(Dif)(j)
 
                 'Regler
-                Me.FFDev(0, Dif, j) = Me.CIEFaktorDev * Me.FFDev(0, Dif, j)
-                Me.FFDev(1, Dif, j) = Me.CIEFaktorDev * Me.FFDev(1, Dif, j)
-                Me.FFDev(2, Dif, j) = Me.CIEFaktorDev * Me.FFDev(2, Dif, j)
+                Me.FFDev(0)(Dif)(j) = Me.CIEFaktorDev * Me.FFDev(0)(Dif)(j)
+                Me.FFDev(1)(Dif)(j) = Me.CIEFaktorDev * Me.FFDev(1)(Dif)(j)
+                Me.FFDev(2)(Dif)(j) = Me.CIEFaktorDev * Me.FFDev(2)(Dif)(j)
                 'Standartabweichung
-                Me.fFFDev(0, Dif, j) = Me.CIEFaktorDev * Me.fFFDev(0, Dif, j)
-                Me.fFFDev(1, Dif, j) = Me.CIEFaktorDev * Me.fFFDev(1, Dif, j)
-                Me.fFFDev(2, Dif, j) = Me.CIEFaktorDev * Me.fFFDev(2, Dif, j)
+                Me.fFFDev(0)(Dif)(j) = Me.CIEFaktorDev * Me.fFFDev(0)(Dif)(j)
+                Me.fFFDev(1)(Dif)(j) = Me.CIEFaktorDev * Me.fFFDev(1)(Dif)(j)
+                Me.fFFDev(2)(Dif)(j) = Me.CIEFaktorDev * Me.fFFDev(2)(Dif)(j)
 
                 'Flashlight 11° Farbvaleur
-                Me.FFFL(0, Dif, j) = Me.CIEFaktorFL11 * Me.FFFL(0, Dif, j)
-                Me.FFFL(1, Dif, j) = Me.CIEFaktorFL11 * Me.FFFL(1, Dif, j)
-                Me.FFFL(2, Dif, j) = Me.CIEFaktorFL11 * Me.FFFL(2, Dif, j)
+                Me.FFFL(0)(Dif)(j) = Me.CIEFaktorFL11 * Me.FFFL(0)(Dif)(j)
+                Me.FFFL(1)(Dif)(j) = Me.CIEFaktorFL11 * Me.FFFL(1)(Dif)(j)
+                Me.FFFL(2)(Dif)(j) = Me.CIEFaktorFL11 * Me.FFFL(2)(Dif)(j)
                 'Standartabweichung
-                Me.fFFFL(0, Dif, j) = Me.CIEFaktorFL11 * Me.fFFFL(0, Dif, j)
-                Me.fFFFL(1, Dif, j) = Me.CIEFaktorFL11 * Me.fFFFL(1, Dif, j)
-                Me.fFFFL(2, Dif, j) = Me.CIEFaktorFL11 * Me.fFFFL(2, Dif, j)
+                Me.fFFFL(0)(Dif)(j) = Me.CIEFaktorFL11 * Me.fFFFL(0)(Dif)(j)
+                Me.fFFFL(1)(Dif)(j) = Me.CIEFaktorFL11 * Me.fFFFL(1)(Dif)(j)
+                Me.fFFFL(2)(Dif)(j) = Me.CIEFaktorFL11 * Me.fFFFL(2)(Dif)(j)
 
                 'Lichtart A
-                Me.FFA(0, Dif, j) = Me.CIEFaktorA * Me.FFA(0, Dif, j)
-                Me.FFA(1, Dif, j) = Me.CIEFaktorA * Me.FFA(1, Dif, j)
-                Me.FFA(2, Dif, j) = Me.CIEFaktorA * Me.FFA(2, Dif, j)
+                Me.FFA(0)(Dif)(j) = Me.CIEFaktorA * Me.FFA(0)(Dif)(j)
+                Me.FFA(1)(Dif)(j) = Me.CIEFaktorA * Me.FFA(1)(Dif)(j)
+                Me.FFA(2)(Dif)(j) = Me.CIEFaktorA * Me.FFA(2)(Dif)(j)
                 'Standartabweichung
-                Me.fFFA(0, Dif, j) = Me.CIEFaktorA * Me.fFFA(0, Dif, j)
-                Me.fFFA(1, Dif, j) = Me.CIEFaktorA * Me.fFFA(1, Dif, j)
-                Me.fFFA(2, Dif, j) = Me.CIEFaktorA * Me.fFFA(2, Dif, j)
+                Me.fFFA(0)(Dif)(j) = Me.CIEFaktorA * Me.fFFA(0)(Dif)(j)
+                Me.fFFA(1)(Dif)(j) = Me.CIEFaktorA * Me.fFFA(1)(Dif)(j)
+                Me.fFFA(2)(Dif)(j) = Me.CIEFaktorA * Me.fFFA(2)(Dif)(j)
 
                 ' Chromaticity coordinates per cuvette: X 30, Y 40 and Z 30 give x 0.3, y 0.4 and
                 ' z 0.3. A sum of 0 does not throw for Double; Fn and fFn become NaN or infinity
                 ' instead.
-                sQG = Me.FF(0, Dif, j) + Me.FF(1, Dif, j) + Me.FF(2, Dif, j)
+                sQG = Me.FF(0)(Dif)(j) + Me.FF(1)(Dif)(j) + Me.FF(2)(Dif)(j)
 
                 'CIE Normfarbwerte
-                Me.Fn(0, Dif, j) = Me.FF(0, Dif, j) / sQG
-                Me.Fn(1, Dif, j) = Me.FF(1, Dif, j) / sQG
-                Me.Fn(2, Dif, j) = Me.FF(2, Dif, j) / sQG
+                Me.Fn(0)(Dif)(j) = Me.FF(0)(Dif)(j) / sQG
+                Me.Fn(1)(Dif)(j) = Me.FF(1)(Dif)(j) / sQG
+                Me.Fn(2)(Dif)(j) = Me.FF(2)(Dif)(j) / sQG
 
                 'relat. Fehler
-                Me.fFn(0, Dif, j) = Me.fFF(0, Dif, j) * (Me.FF(1, Dif, j) + Me.FF(2, Dif, j)) / (sQG) ^ 2
-                Me.fFn(0, Dif, j) = Me.fFn(0, Dif, j) + Me.fFF(1, Dif, j) / (sQG) ^ 2
-                Me.fFn(0, Dif, j) = Me.fFn(0, Dif, j) + Me.fFF(2, Dif, j) / (sQG) ^ 2
-                Me.fFn(0, Dif, j) = Me.fFn(0, Dif, j) / 2
+                Me.fFn(0)(Dif)(j) = Me.fFF(0)(Dif)(j) * (Me.FF(1)(Dif)(j) + Me.FF(2)(Dif)(j)) / (sQG) ^ 2
+                Me.fFn(0)(Dif)(j) = Me.fFn(0)(Dif)(j) + Me.fFF(1)(Dif)(j) / (sQG) ^ 2
+                Me.fFn(0)(Dif)(j) = Me.fFn(0)(Dif)(j) + Me.fFF(2)(Dif)(j) / (sQG) ^ 2
+                Me.fFn(0)(Dif)(j) = Me.fFn(0)(Dif)(j) / 2
 
-                Me.fFn(1, Dif, j) = Me.fFF(1, Dif, j) * (Me.FF(0, Dif, j) + Me.FF(2, Dif, j)) / (sQG) ^ 2
-                Me.fFn(1, Dif, j) = Me.fFn(1, Dif, j) + Me.fFF(0, Dif, j) / (sQG) ^ 2
-                Me.fFn(1, Dif, j) = Me.fFn(1, Dif, j) + Me.fFF(2, Dif, j) / (sQG) ^ 2
-                Me.fFn(1, Dif, j) = Me.fFn(1, Dif, j) / 2
+                Me.fFn(1)(Dif)(j) = Me.fFF(1)(Dif)(j) * (Me.FF(0)(Dif)(j) + Me.FF(2)(Dif)(j)) / (sQG) ^ 2
+                Me.fFn(1)(Dif)(j) = Me.fFn(1)(Dif)(j) + Me.fFF(0)(Dif)(j) / (sQG) ^ 2
+                Me.fFn(1)(Dif)(j) = Me.fFn(1)(Dif)(j) + Me.fFF(2)(Dif)(j) / (sQG) ^ 2
+                Me.fFn(1)(Dif)(j) = Me.fFn(1)(Dif)(j) / 2
 
-                Me.fFn(2, Dif, j) = Me.fFF(2, Dif, j) * (Me.FF(0, Dif, j) + Me.FF(1, Dif, j)) / (sQG) ^ 2
-                Me.fFn(2, Dif, j) = Me.fFn(2, Dif, j) + Me.fFF(0, Dif, j) / (sQG) ^ 2
-                Me.fFn(2, Dif, j) = Me.fFn(2, Dif, j) + Me.fFF(1, Dif, j) / (sQG) ^ 2
-                Me.fFn(2, Dif, j) = Me.fFn(2, Dif, j) / 2
+                Me.fFn(2)(Dif)(j) = Me.fFF(2)(Dif)(j) * (Me.FF(0)(Dif)(j) + Me.FF(1)(Dif)(j)) / (sQG) ^ 2
+                Me.fFn(2)(Dif)(j) = Me.fFn(2)(Dif)(j) + Me.fFF(0)(Dif)(j) / (sQG) ^ 2
+                Me.fFn(2)(Dif)(j) = Me.fFn(2)(Dif)(j) + Me.fFF(1)(Dif)(j) / (sQG) ^ 2
+                Me.fFn(2)(Dif)(j) = Me.fFn(2)(Dif)(j) / 2
             Next
 
 
             'Überprüfung Weiß Referenz X > Xn
             For j = 0 To 9
-                If Me.FF(0, Dif, j) > Me.Xn Then Me.FF(0, Dif, j) = Me.Xn
-                If Me.FF(1, Dif, j) > Me.Yn Then Me.FF(1, Dif, j) = Me.Yn
-                If Me.FF(2, Dif, j) > Me.Zn Then Me.FF(2, Dif, j) = Me.Zn
+                If Me.FF(0)(Dif)(j) > Me.Xn Then Me.FF(0)(Dif)(j) = Me.Xn
+                If Me.FF(1)(Dif)(j) > Me.Yn Then Me.FF(1)(Dif)(j) = Me.Yn
+                If Me.FF(2)(Dif)(j) > Me.Zn Then Me.FF(2)(Dif)(j) = Me.Zn
 
                 'LED
-                If Me.FFFL(0, Dif, j) > Me.XnFL11 Then Me.FFFL(0, Dif, j) = Me.XnFL11
-                If Me.FFFL(1, Dif, j) > Me.YnFL11 Then Me.FFFL(1, Dif, j) = Me.YnFL11
-                If Me.FFFL(2, Dif, j) > Me.ZnFL11 Then Me.FFFL(2, Dif, j) = Me.ZnFL11
+                If Me.FFFL(0)(Dif)(j) > Me.XnFL11 Then Me.FFFL(0)(Dif)(j) = Me.XnFL11
+                If Me.FFFL(1)(Dif)(j) > Me.YnFL11 Then Me.FFFL(1)(Dif)(j) = Me.YnFL11
+                If Me.FFFL(2)(Dif)(j) > Me.ZnFL11 Then Me.FFFL(2)(Dif)(j) = Me.ZnFL11
 
                 'A
-                If Me.FFA(0, Dif, j) > Me.XnA Then Me.FFA(0, Dif, j) = Me.XnA
-                If Me.FFA(1, Dif, j) > Me.YnA Then Me.FFA(1, Dif, j) = Me.YnA
-                If Me.FFA(2, Dif, j) > Me.ZnA Then Me.FFA(2, Dif, j) = Me.ZnA
+                If Me.FFA(0)(Dif)(j) > Me.XnA Then Me.FFA(0)(Dif)(j) = Me.XnA
+                If Me.FFA(1)(Dif)(j) > Me.YnA Then Me.FFA(1)(Dif)(j) = Me.YnA
+                If Me.FFA(2)(Dif)(j) > Me.ZnA Then Me.FFA(2)(Dif)(j) = Me.ZnA
                 'Dev
-                If Me.FFDev(0, Dif, j) > Me.XnDev Then Me.FFDev(0, Dif, j) = Me.XnDev
-                If Me.FFDev(1, Dif, j) > Me.YnDev Then Me.FFDev(1, Dif, j) = Me.YnDev
-                If Me.FFDev(2, Dif, j) > Me.ZnDev Then Me.FFDev(2, Dif, j) = Me.ZnDev
+                If Me.FFDev(0)(Dif)(j) > Me.XnDev Then Me.FFDev(0)(Dif)(j) = Me.XnDev
+                If Me.FFDev(1)(Dif)(j) > Me.YnDev Then Me.FFDev(1)(Dif)(j) = Me.YnDev
+                If Me.FFDev(2)(Dif)(j) > Me.ZnDev Then Me.FFDev(2)(Dif)(j) = Me.ZnDev
             Next
 
 
             '6.3.2. Absorptionswerte (a)
-            Me.DXYZ(0, Dif) = clsColor.Get_Density(Me.FF(0, Dif, Me.KuevettenIndex), Me.Xn)
-            Me.DXYZ(1, Dif) = clsColor.Get_Density(Me.FF(1, Dif, Me.KuevettenIndex), Me.Yn)
-            Me.DXYZ(2, Dif) = clsColor.Get_Density(Me.FF(2, Dif, Me.KuevettenIndex), Me.Zn)
+            Me.DXYZ(0)(Dif) = clsColor.Get_Density(Me.FF(0)(Dif)(Me.KuevettenIndex), Me.Xn)
+            Me.DXYZ(1)(Dif) = clsColor.Get_Density(Me.FF(1)(Dif)(Me.KuevettenIndex), Me.Yn)
+            Me.DXYZ(2)(Dif) = clsColor.Get_Density(Me.FF(2)(Dif)(Me.KuevettenIndex), Me.Zn)
 
             'Berechnung relativer Fehler
-            Me.dDXYZ(0, Dif) = clsColor.Get_DeltaDensity(Me.FF(0, Dif, Me.KuevettenIndex), Me.fFF(0, Dif, Me.KuevettenIndex), Me.Xn)
-            Me.dDXYZ(1, Dif) = clsColor.Get_DeltaDensity(Me.FF(1, Dif, Me.KuevettenIndex), Me.fFF(1, Dif, Me.KuevettenIndex), Me.Yn)
-            Me.dDXYZ(2, Dif) = clsColor.Get_DeltaDensity(Me.FF(2, Dif, Me.KuevettenIndex), Me.fFF(2, Dif, Me.KuevettenIndex), Me.Zn)
+            Me.dDXYZ(0)(Dif) = clsColor.Get_DeltaDensity(Me.FF(0)(Dif)(Me.KuevettenIndex), Me.fFF(0)(Dif)(Me.KuevettenIndex), Me.Xn)
+            Me.dDXYZ(1)(Dif) = clsColor.Get_DeltaDensity(Me.FF(1)(Dif)(Me.KuevettenIndex), Me.fFF(1)(Dif)(Me.KuevettenIndex), Me.Yn)
+            Me.dDXYZ(2)(Dif) = clsColor.Get_DeltaDensity(Me.FF(2)(Dif)(Me.KuevettenIndex), Me.fFF(2)(Dif)(Me.KuevettenIndex), Me.Zn)
 
             ' White-point chromaticity of the reference light, passed to the whiteness and LUV
             ' calculations. For example, Xn 95, Yn 100 and Zn 105 give x1 0.317 and y1 0.333.

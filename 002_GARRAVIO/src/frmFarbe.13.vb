@@ -2,17 +2,6 @@ Partial Friend Class frmFarbe
     Inherits System.Windows.Forms.Form
 
 #Region "Improved and euclidean Color values and Lab2k "
-    Private aStern()() As Double
-    Private fa()() As Double
-    Private fb()() As Double
-    Private Ext()() As Double
-    Private FF()()() As Double
-    Private fFF()()() As Double
-    Private FFFL()()() As Double
-    Private FFDev()()() As Double
-    Private FFA()()() As Double
-    Private fFn()()() As Double
-    Private Trans()() As Double
 #End Region
 
     Private Sub FillDeltaRow(ByVal Dif As Integer)

@@ -13,11 +13,6 @@ Inherits System.Windows.Forms.Form
 #End Region
 #End Region
 #Region "CalculateLUV(parts, 3, 7)"
-    ''' <summary>
-    ''' Indexed as (component)(Dif)(cuvette slot). Components 0, 1 and 2 go with Xn, Yn and Zn.
-    ''' </summary>
-    Private FF()()() As Double
-    Private Fn()()() As Double
 #End Region
 
     ''' <summary>
@@ -491,6 +486,91 @@ Inherits System.Windows.Forms.Form
             fIodFarbZahl(Dif) = Round(fIodFarbZahl(Dif), 2)
         Catch ex As Exception
             WriteError("clsFarbe_Tools, Sub CalculateIod, Dif = " & Dif.ToString(CI), ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Pt-Co (APHA/Hazen) colour number after ASTM D 5386-05 for the sample at Dif. The XYZ of the
+    ''' measured cuvette are taken to illuminant C first, and KuevettenIndex (0 = 10 mm to 4 = 50 mm)
+    ''' picks the calibration curve in clsColor. -99 marks a value that could not be computed.
+    ''' </summary>
+    Private Sub CalculatePtCo(ByVal Dif As Integer)
+        Try
+            PtCoFarbZahl(Dif) = -99
+            dPtCoFarbZahl(Dif) = -99
+            strPtCoFarbZahl(Dif) = "***"
+            Dim XYZ() As Double = Farbrechner.Check_XYZ_For_C2(FF(0)(Dif)(KuevettenIndex), FF(1)(Dif)(KuevettenIndex), FF(2)(Dif)(KuevettenIndex), lstLicht.SelectedIndex, True)
+            Dim PtCo() As Double = Farbrechner.Calculate_PtCo_New(XYZ(0), XYZ(1), XYZ(2), fFF(0)(Dif)(KuevettenIndex), fFF(1)(Dif)(KuevettenIndex), fFF(2)(Dif)(KuevettenIndex), KuevettenIndex)
+            PtCoFarbZahl(Dif) = PtCo(0)
+            dPtCoFarbZahl(Dif) = PtCo(1)
+            ' The text follows the limits of GetPtCo_Report: below 5 approximate, above 1000 (10 to
+            ' 20 mm) or 750 (40 and 50 mm) out of range.
+            If PtCoFarbZahl(Dif) > -99 Then
+                If PtCoFarbZahl(Dif) < 5 Then
+                    strPtCoFarbZahl(Dif) = "< 5 (~" & PtCoFarbZahl(Dif).ToString(CI) & ")"
+                ElseIf KuevettenIndex < 3 And PtCoFarbZahl(Dif) > 1000 Then
+                    strPtCoFarbZahl(Dif) = "> 1000 (~" & PtCoFarbZahl(Dif).ToString(CI) & ")"
+                ElseIf KuevettenIndex >= 3 And PtCoFarbZahl(Dif) > 750 Then
+                    strPtCoFarbZahl(Dif) = "> 750 (~" & PtCoFarbZahl(Dif).ToString(CI) & ")"
+                Else
+                    strPtCoFarbZahl(Dif) = PtCoFarbZahl(Dif).ToString(CI) & " (" & PM & dPtCoFarbZahl(Dif).ToString(CI) & ")"
+                End If
+            End If
+        Catch ex As Exception
+            WriteError("clsFarbe_Tools, Sub CalculatePtCo, Dif = " & Dif.ToString(CI), ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Fills MetamerieIndexIlmA, MetamerieIndexIlmFL and MetamerieIndexObs with one index per dE
+    ''' formula in the order of lstDE (CIE-76, CIE-94, CIE-2000, DIN99, CMC 1:1, CMC 2:1). The
+    ''' sample at Dif is compared with sample 0 when Dif is 1, and with the selected reference
+    ''' (ColorRefValues) when Dif is 0. As in DIN 6172, its L*a*b* under illuminant A, under FL11 and
+    ''' for the deviate observer are first corrected by the difference of the pair under the
+    ''' present illuminant and observer; the difference that remains is the metameric index.
+    ''' </summary>
+    Private Sub CalculateMetamericIndices(ByVal Dif As Integer)
+        Try
+            ' Row 0 is illuminant A, row 1 FL11 and row 2 the deviate observer.
+            Dim Indices()() As Double = {MetamerieIndexIlmA, MetamerieIndexIlmFL, MetamerieIndexObs}
+            Dim Weiss()() As Double = {New Double() {XnA, ZnA}, New Double() {XnFL11, ZnFL11}, New Double() {XnDev, ZnDev}}
+            Dim ProbeXYZ()() As Double = {New Double() {FFA(0)(Dif)(KuevettenIndex), FFA(1)(Dif)(KuevettenIndex), FFA(2)(Dif)(KuevettenIndex)}, _
+                                          New Double() {FFFL(0)(Dif)(KuevettenIndex), FFFL(1)(Dif)(KuevettenIndex), FFFL(2)(Dif)(KuevettenIndex)}, _
+                                          New Double() {FFDev(0)(Dif)(KuevettenIndex), FFDev(1)(Dif)(KuevettenIndex), FFDev(2)(Dif)(KuevettenIndex)}}
+            Dim ProbeLab() As Double = {LStern(Dif)(KuevettenIndex), aStern(Dif)(KuevettenIndex), bStern(Dif)(KuevettenIndex)}
+            Dim StandardXYZ()() As Double
+            Dim StandardLab() As Double
+            If Dif = 0 Then
+                StandardXYZ = New Double()() {New Double() {ColorRefValues(43), ColorRefValues(44), ColorRefValues(45)}, _
+                                              New Double() {ColorRefValues(34), ColorRefValues(35), ColorRefValues(36)}, _
+                                              New Double() {ColorRefValues(40), ColorRefValues(41), ColorRefValues(42)}}
+                StandardLab = New Double() {ColorRefValues(0), ColorRefValues(1), ColorRefValues(2)}
+            Else
+                StandardXYZ = New Double()() {New Double() {FFA(0)(0)(KuevettenIndex), FFA(1)(0)(KuevettenIndex), FFA(2)(0)(KuevettenIndex)}, _
+                                              New Double() {FFFL(0)(0)(KuevettenIndex), FFFL(1)(0)(KuevettenIndex), FFFL(2)(0)(KuevettenIndex)}, _
+                                              New Double() {FFDev(0)(0)(KuevettenIndex), FFDev(1)(0)(KuevettenIndex), FFDev(2)(0)(KuevettenIndex)}}
+                StandardLab = New Double() {LStern(0)(KuevettenIndex), aStern(0)(KuevettenIndex), bStern(0)(KuevettenIndex)}
+            End If
+
+            For k As Integer = 0 To 2
+                Dim S() As Double = Farbrechner.XYZ_To_Lab(StandardXYZ(k), Weiss(k)(0), Weiss(k)(1))
+                Dim P() As Double = Farbrechner.XYZ_To_Lab(ProbeXYZ(k), Weiss(k)(0), Weiss(k)(1))
+                ' The sample is moved by its difference to the standard under the present
+                ' illuminant and observer.
+                For c As Integer = 0 To 2
+                    P(c) = P(c) - (ProbeLab(c) - StandardLab(c))
+                Next
+                Dim S99()() As Double = Farbrechner.Get_L99(S(0), S(1), S(2), 0, 0, 0)
+                Dim P99()() As Double = Farbrechner.Get_L99(P(0), P(1), P(2), 0, 0, 0)
+                Indices(k)(0) = Farbrechner.Delta_E_CIE1976(S(0), S(1), S(2), P(0), P(1), P(2))
+                Indices(k)(1) = Farbrechner.Delta_E_CIE1994(S(0), clsColor.Get_C_Stern(S(1), S(2)), Farbrechner.Get_H(S(1), S(2)), P(0), clsColor.Get_C_Stern(P(1), P(2)), Farbrechner.Get_H(P(1), P(2)))
+                Indices(k)(2) = Farbrechner.Delta_E_CIE2000(S(0), S(1), S(2), P(0), P(1), P(2))
+                Indices(k)(3) = Farbrechner.Delta_E_CIE1976(S99(0)(0), S99(1)(0), S99(2)(0), P99(0)(0), P99(1)(0), P99(2)(0))
+                Indices(k)(4) = Farbrechner.Delta_E_CMC(S(0), S(1), S(2), P(0), P(1), P(2), 1.0#)
+                Indices(k)(5) = Farbrechner.Delta_E_CMC(S(0), S(1), S(2), P(0), P(1), P(2), 2.0#)
+            Next
+        Catch ex As Exception
+            WriteError("clsFarbe_Tools, Sub CalculateMetamericIndices, Dif = " & Dif.ToString(CI), ex)
         End Try
     End Sub
 End Class

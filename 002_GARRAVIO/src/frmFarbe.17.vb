@@ -14,7 +14,7 @@ Imports GARRAVIO.frmUVIS
 
 Partial Friend Class frmFarbe
     Inherits System.Windows.Forms.Form
-    Dim Verduennungsfaktor As Integer = 0
+    Friend Verduennungsfaktor As Integer = 0
     ''' <summary>
     ''' The rows are created in New with 4 values each (indices 0 to 3), and fFaerbung is built the
     ''' same way.

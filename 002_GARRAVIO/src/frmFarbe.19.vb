@@ -8,13 +8,6 @@ Imports GARRAVIO.clsService
 Partial Friend Class frmFarbe
 	Inherits System.Windows.Forms.Form
 	
-    ''' <summary>
-    ''' Plab(0..2) hold the X, Y and Z white point components; the second index picks the illuminant
-    ''' and observer pair, even for 2° and odd for 10°: 0/1 D65, 2/3 C, 4/5 A, 6/7 D50, 8/9 D55,
-    ''' 10/11 D75, 12/13 FL11.
-    ''' </summary>
-    Private Plab()() As Double
-
     Private SpektralWerte()() As Double
 
 #Region "Function and Sub to Manage Favorite List"

@@ -5,7 +5,6 @@ Imports System.Text
 Partial Friend Class frmFarbe
     Inherits System.Windows.Forms.Form
 
-    Private FF()()() As Double
 
     Private Sub lstLicht_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstLicht.SelectedIndexChanged
 

@@ -237,6 +237,79 @@ Partial Friend Class frmFarbe
 
     End Sub
 
+    ''' <summary>
+    ''' Builds the empty result table that cmdExcel and cmdOpenOffice export. ExportMeasurement
+    ''' fills it by column position, so the order is fixed.
+    ''' </summary>
+    Private Sub CreateExTable()
+        Try
+            ExTable = New DataTable
+            ExTable.Locale = CI
+            ExTable.Columns.Add("Index", System.Type.GetType("System.Int32"))       '0
+            ExTable.Columns.Add("Name", System.Type.GetType("System.String"))       '1
+            ExTable.Columns.Add("Scale", System.Type.GetType("System.String"))      '2
+            ExTable.Columns.Add("Illuminant", System.Type.GetType("System.String")) '3
+            ExTable.Columns.Add("Observer", System.Type.GetType("System.String"))   '4
+            ExTable.Columns.Add("Cuvette", System.Type.GetType("System.String"))    '5
+            ExTable.Columns.Add("X", System.Type.GetType("System.Double"))          '6
+            ExTable.Columns.Add("Y", System.Type.GetType("System.Double"))          '7
+            ExTable.Columns.Add("Z", System.Type.GetType("System.Double"))          '8
+            ' Column names are compared without case, so the chromaticity columns cannot be
+            ' called x and y beside X and Y.
+            ExTable.Columns.Add("x (xyY)", System.Type.GetType("System.Double"))    '9
+            ExTable.Columns.Add("y (xyY)", System.Type.GetType("System.Double"))    '10
+            ExTable.Columns.Add("L*", System.Type.GetType("System.Double"))         '11
+            ExTable.Columns.Add("a*", System.Type.GetType("System.Double"))         '12
+            ExTable.Columns.Add("b*", System.Type.GetType("System.Double"))         '13
+            ExTable.Columns.Add("Result", System.Type.GetType("System.String"))     '14
+            ExTable.Columns.Add("Dilution", System.Type.GetType("System.Int32"))    '15
+            ExTable.Columns.Add("Date", System.Type.GetType("System.String"))       '16
+            ExTable.Columns.Add("Time", System.Type.GetType("System.String"))       '17
+            ExTable.Columns.Add("Operator", System.Type.GetType("System.String"))   '18
+            ExTable.Columns.Add("SN", System.Type.GetType("System.String"))         '19
+        Catch ex As Exception
+            WriteError("Sub CreateExTable", ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Writes the measurement at position Dif into ExTable: the values of the measured cuvette
+    ''' (KuevettenIndex) and, as Result, the text that lblErgebnis1 shows for the selected scale.
+    ''' </summary>
+    Private Sub ExportMeasurement(ByVal Dif As Integer)
+        Try
+            ExRow = ExTable.NewRow()
+            ' The index is the row count before the add, so rows are numbered 0, 1, 2.
+            ExRow(0) = ExTable.Rows.Count
+            ExRow(1) = txtProbe.Text.Trim
+            ExRow(2) = lstFarbmessung.Text.Trim
+            ExRow(3) = lstLicht.Text.Trim
+            If rbt2Grad.Checked Then
+                ExRow(4) = "2°"
+            Else
+                ExRow(4) = "10°"
+            End If
+            ExRow(5) = FirstCuvette & " mm"
+            ExRow(6) = Math.Round(FF(0)(Dif)(KuevettenIndex), 2)
+            ExRow(7) = Math.Round(FF(1)(Dif)(KuevettenIndex), 2)
+            ExRow(8) = Math.Round(FF(2)(Dif)(KuevettenIndex), 2)
+            ExRow(9) = Math.Round(Fn(0)(Dif)(KuevettenIndex), 4)
+            ExRow(10) = Math.Round(Fn(1)(Dif)(KuevettenIndex), 4)
+            ExRow(11) = LStern(Dif)(KuevettenIndex)
+            ExRow(12) = aStern(Dif)(KuevettenIndex)
+            ExRow(13) = bStern(Dif)(KuevettenIndex)
+            ExRow(14) = lblErgebnis1.Text
+            ExRow(15) = Verduennungsfaktor
+            ExRow(16) = MyParent.Get_Date_String
+            ExRow(17) = MyParent.Get_Time_String
+            ExRow(18) = MyParent._MN_User.User_Name
+            ExRow(19) = MyParent._Geraet.LetzteSeriennummer
+            ExTable.Rows.Add(ExRow)
+        Catch ex As Exception
+            WriteError("Sub ExportMeasurement, Dif = " & Dif.ToString(CI), ex)
+        End Try
+    End Sub
+
 #End Region
 
 

@@ -8,15 +8,6 @@ Imports System.Text
 Partial Friend Class frmFarbe
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' DXYZ and dDXYZ are indexed (channel)(sample). LStern and fL are indexed (sample)(cuvette)
-    ''' and read at KuevettenIndex. The one-dimensional arrays are indexed by sample, 0 or 1.
-    ''' </summary>
-    Dim DXYZ()() As Double
-    Dim dDXYZ()() As Double
-    Dim LStern()() As Double
-    Dim fL()() As Double
-    Dim HeaderIsWritten()() As Boolean
 #Region "CIE L*u*v*"
     ''' <summary>
     ''' Builds the L*u*v* report block. Dif &lt; 1 reports sample 0 alone and exports it. Dif = 1

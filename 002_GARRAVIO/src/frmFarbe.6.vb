@@ -9,7 +9,6 @@ Partial Class frmFarbe
 #Region "Private Constants,Variables and Properties"
 
 
-	Private bStern()() As Double
 
 	'Stringvariable for the indicical representation on the result label (p/m)
 

@@ -3,23 +3,7 @@ Imports System.Text
 Partial Friend Class frmFarbe
     Inherits System.Windows.Forms.Form
 
-    Friend Faerbung()() As Double       ' Färbung
 
-    ''' <summary>
-    ''' These arrays are indexed as (component)(Dif). A first component of -99 marks a value that
-    ''' was not computed, and that block is left out of the report.
-    ''' </summary>
-    Private RGB()() As Integer       ' RGB
-    Private HSB()() As Double        ' HSB
-    Private HSL()() As Double        ' HSL
-    Private YUV()() As Double        ' YUV
-    Private CMYK()() As Double       ' CMYK
-
-    ''' <summary>
-    ''' Indexed as (channel)(Dif)(KuevettenIndex).
-    ''' </summary>
-    Private FF()()() As Double
-    Private fFaerbung()() As Double
 
 
     Private Function GetRGB_Report(ByVal Dif As Integer, ByVal ColorMode As Integer) As String

@@ -6,14 +6,6 @@ Imports System.Drawing.Drawing2D
 Partial Friend Class frmFarbe
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' FF, FFFL, FFA, FFDev and their f-prefixed partners are indexed (component 0..2 for X, Y,
-    ''' Z)(Dif)(cuvette). A value of -99 in the per-Dif arrays marks a result that was not computed
-    ''' and is reported as "---".
-    ''' </summary>
-    Private DXYZ()(), dDXYZ()(), Plab()() As Double
-    Private FF()()(), FFFL()()(), fFFFL()()(), FFDev()()(), fFFDev()()() As Double
-    Private FFA()()(), fFFA()()() As Double
 
 #Region "FormTools"
 

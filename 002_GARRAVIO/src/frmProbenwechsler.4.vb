@@ -264,6 +264,7 @@ Partial Friend Class frmProbenwechsler
                     ' Farbenfenster Scanauswertung
 
                     lblStatus.Text = "Color Analysis"
+                    FarbenFenster.ExportRowIsSet = False
                     FarbenFenster.Scanauswertung(0)
                     Me.BringToFront()
 
