@@ -1791,8 +1791,8 @@ Friend Class clsRegression
     ''' <summary>
     ''' Limits in x units for the linear fit. d(0), returned as Decision_Limit, is Sy1·t/B·√(1/z +
     ''' 1/N + Xquer²/QX), with the one-sided t for N − 2 degrees of freedom. d(1), Detection_Limit,
-    ''' is twice d(0). d(2), Determination_Limit, uses three times Sy1, the two-sided t, and (d(0) −
-    ''' Xquer)² in place of Xquer². Example: Sy1 = 0.01, t = 1.833, B = 0.5 and a root of 1.2 give
+    ''' is twice d(0). d(2), Determination_Limit, uses three times Sy1, the two-sided t, and (3·d(0) −
+    ''' Xquer)² in place of Xquer², the estimate k·d(0) standing for the determination limit. Example: Sy1 = 0.01, t = 1.833, B = 0.5 and a root of 1.2 give
     ''' d(0) ≈ 0.0440 and d(1) ≈ 0.0880.
     ''' </summary>
     Private Function Get_Detection_Borders(ByVal z As Integer, ByVal Significance As Double) As Double()
@@ -1810,7 +1810,7 @@ Friend Class clsRegression
 
                 d(1) = 2 * d(0)
                 T_Wert = Get_T_Value(ZTeiler - 2, 2)
-                d(2) = 3 * Sy1 * T_Wert / B * Math.Sqrt(1 / z + 1 / ZTeiler + ((d(0) - Xquer) ^ 2 / QX))
+                d(2) = 3 * Sy1 * T_Wert / B * Math.Sqrt(1 / z + 1 / ZTeiler + ((3 * d(0) - Xquer) ^ 2 / QX))
 
                 Status2 = "OK"
             Else

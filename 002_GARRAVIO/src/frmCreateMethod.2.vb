@@ -264,10 +264,10 @@ Partial Friend Class frmCreateMethod
     End Sub
 
     ''' <summary>
-    ''' Shadows hides the inherited parameterless Dispose. Any exception from the protected
+    ''' Overloads the inherited parameterless Dispose. Any exception from the protected
     ''' Dispose(True) is swallowed.
     ''' </summary>
-    Public Shadows Sub Dispose()
+    Public Overloads Sub Dispose()
         Try
             Dispose(True)
             GC.SuppressFinalize(Me)

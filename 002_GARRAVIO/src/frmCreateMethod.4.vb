@@ -1,5 +1,3 @@
-Imports MN_Photometer_Library
-
 Partial Friend Class frmCreateMethod
     Inherits System.Windows.Forms.Form
 
@@ -12,11 +10,8 @@ Partial Friend Class frmCreateMethod
             ' being created. When editing, the number is kept as it is and the title is not cut to
             ' 15 characters here.
             If Me.IsPhotometerMethod And Not MyParent._Software.IsInEditMode Then
-                ' IsMetFree reports its answer through _Com1.Status rather than a return value.
-                ' Status must therefore be read right after this call and before any other _Com1
-                ' call.
-                MyParent._Com1.IsMetFree(Me.lstNummer.Text.Trim)
-                If MyParent._Com1.Status = False Then
+                ' IsMetFree answers "true" for a free number and "false" for a taken one.
+                If LCase(MyParent._Com1.IsMetFree(Me.lstNummer.Text.Trim)) <> "true" Then
                     Me.lblNummer.ForeColor = Color.Red
                     Media.SystemSounds.Hand.Play()
                     ' A taken number turns the label red and stops the check. No method fields are

@@ -1,7 +1,6 @@
 Imports Microsoft.Office.Interop
 Imports System.Globalization
 Imports System.Resources
-Imports GARRAVIO.ModGlobalData
 
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Friend Class frmCreateMethod

@@ -520,7 +520,7 @@ Partial Friend Class frmMethodCenter
 			dv1.Sort = "Method_NUMBER, Method_Name, CREATED DESC"
 
 			If IstVonScanMenu Then
-				dv1.RowFilter = "[Method_TYPE] = 2 OR [Method_TYPE] = 4 AND [DELETED] = False" ' nur Kinetik - oder Multi - Or Spectra - Methoden werden angezeigt
+				dv1.RowFilter = "([Method_TYPE] = 2 OR [Method_TYPE] = 4) AND [DELETED] = False" ' nur Kinetik - oder Multi - Or Spectra - Methoden werden angezeigt
 			Else
 				' Rows flagged DELETED stay in the table and are only hidden by the view. This is
 				' what lets cmRestoreDeleted bring them back.

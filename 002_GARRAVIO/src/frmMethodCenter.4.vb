@@ -101,6 +101,10 @@ Partial Friend Class frmMethodCenter
             RightMethod.F2 = RightMethod.F2.Replace(",", ".")
             RightMethod.F3 = RightMethod.F3.Replace(",", ".")
             RightMethod.F4 = RightMethod.F4.Replace(",", ".")
+            RightMethod.F1 = RightMethod.F1.Replace(",", ".")
+            RightMethod.F2 = RightMethod.F2.Replace(",", ".")
+            RightMethod.F3 = RightMethod.F3.Replace(",", ".")
+            RightMethod.F4 = RightMethod.F4.Replace(",", ".")
             RightMethod.Range1 = RightMethod.Range1.Replace(",", ".")
             RightMethod.Range2 = RightMethod.Range2.Replace(",", ".")
 
@@ -450,10 +454,9 @@ Partial Friend Class frmMethodCenter
             ' called.
             Kinetic_Intervall = CInt(LeftMethod.Time1.Trim)
             Kinetic_Anzahl = CInt(LeftMethod.Time2.Trim)
-            ' The count includes the reading at zero. With Time2 = 5 and Interval = 30, it is 5 *
-            ' 60 / 30 + 1 = 11 readings. Interval is the form field left by ScanKineticAusführen,
-            ' not Time1.
-            Kinetic_Anzahl = CInt((Kinetic_Anzahl * 60) / (Interval) + 1)
+            ' The count includes the reading at zero. With Time2 = 5 and Time1 = 30, it is 5 *
+            ' 60 / 30 + 1 = 11 readings.
+            Kinetic_Anzahl = CInt((Kinetic_Anzahl * 60) / (Kinetic_Intervall) + 1)
 
             MyParent.MakeKinetic(Messwellenlänge, Kinetic_Anzahl, Kinetic_Intervall, Kinetic_Küvettenart)
 

@@ -67,8 +67,8 @@ Partial Class frmMethodCenter
             s &= MyParent._lang.GetLangVal("frmCreateMethod", "lblReaktionszeit2") & " 2 : " & tmp.Time2 & vbNewLine
             s &= "BAR-Code : " & tmp.BAR_Code_Number.ToString(CI).Trim & vbNewLine
             s &= MyParent._lang.GetLangVal("Photometer", "Einheit") & " : " & tmp.Unit & vbNewLine
-            ' Only the string "0" shows TRUE. Any other value, including empty, shows FALSE.
-            If tmp.MeasureTurbidity = "0" Then
+            ' Only the string "1" shows TRUE. Any other value, including empty, shows FALSE.
+            If tmp.MeasureTurbidity = "1" Then
                 s &= MyParent._lang.GetLangVal("frmStandard", "chkNTU") & " : TRUE" & vbNewLine
             Else
                 s &= MyParent._lang.GetLangVal("frmStandard", "chkNTU") & " : FALSE" & vbNewLine

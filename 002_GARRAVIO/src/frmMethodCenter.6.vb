@@ -483,7 +483,7 @@ Partial Friend Class frmMethodCenter
         Try
             DataGrid1Selected(0)
             Hinweisfenster.Left = e.Location.X + 50
-            Hinweisfenster.Top = e.Location.X + 20
+            Hinweisfenster.Top = e.Location.Y + 20
             Hinweisfenster.BringToFront()
             Hinweisfenster.Show()
         Catch Ex As Exception

@@ -11,21 +11,8 @@ Partial Friend Class frmMethodCenter
 
     Dim MyParent As frmUVIS
 
-    Dim dt1 As DataTable
-    Dim ds2 As DataSet 'Database
-    Dim dt2 As DataTable
-    Dim dr2 As DataRow
-
     Dim dv1 As DataView
     Dim Hinweisfenster As frmViewHinweis
-
-    Dim Anzahl As Integer
-
-    ''' <summary>
-    ''' LastMethodIndex starts at 0, the default for an Integer field. That is also a valid first
-    ''' row index, so 0 does not mean that no method has been chosen yet.
-    ''' </summary>
-    Private LastMethodIndex As Integer
 
 #End Region
 

@@ -370,7 +370,7 @@ Partial Friend Class frmStatistik
                 Wert = Wert.Replace(",", ".")
                 FromVal = Val(Wert)
 
-                Wert = Grid1.Rows(Grid1.Rows.Count - 2).Cells(1).Value.ToString
+                Wert = Grid1.Rows(Grid1.Rows.Count - 1).Cells(1).Value.ToString
                 Wert = Wert.Replace(",", ".")
                 ToVal = Val(Wert)
 
@@ -386,13 +386,9 @@ Partial Friend Class frmStatistik
                 _frmSaveMethod.lstMinuten.SelectedIndex = 0
                 _frmSaveMethod.lstSekunden.SelectedIndex = 0
 
-                ' Regression index 0 is saved as calculation type "1", and every other index as
-                ' "0".
-                If lstReg.SelectedIndex = 0 Then
-                    _frmSaveMethod.SetCalculationType = "1"
-                Else
-                    _frmSaveMethod.SetCalculationType = "0"
-                End If
+                ' The calculation type is the regression index: 0 linear, 1 quadratic, 2 cubic,
+                ' 3 fourth degree, as the method database derives it from F2 to F4.
+                _frmSaveMethod.SetCalculationType = lstReg.SelectedIndex.ToString(CI)
 
                 _frmSaveMethod.Caller = Me
                 _frmSaveMethod.StartPosition = FormStartPosition.CenterScreen

@@ -30,6 +30,7 @@ Partial Friend Class frmStatistik
         Dim Alpha As String
 
         Try
+            MyParent.SetProtocolLanguage()
 
             ReDim Firma(3)
             ' The customer's lines are used only when Z1L is filled. Otherwise all four lines come
@@ -238,6 +239,7 @@ Partial Friend Class frmStatistik
             MyStb.Append(Firma(0) & "    " & Firma(1) & ControlChars.NewLine)
             MyStb.Append(Firma(2) & ControlChars.NewLine)
             MyStb.Append(Firma(3) & ControlChars.NewLine)
+            Clipboard.SetText(MyStb.ToString)
 
 
         Catch ex As System.Exception
@@ -388,7 +390,7 @@ Partial Friend Class frmStatistik
                 Dim _checksum As String
                 ' The scratch file is read back as windows-1252. The encrypted payload and the
                 ' final file use the same encoding, and OpenXMLMethod expects it.
-                _data = MyParent._Writer.ReadText(FPath, IO.FileMode.Open, Text.Encoding.GetEncoding("windows-1252"))
+                _data = MyParent._Writer.ReadText(FPath, IO.FileMode.Open, System.Text.Encoding.GetEncoding("windows-1252"))
                 ' The encryptor on the parent keeps state. Set_Data, then Encrypt or Decrypt, then
                 ' Get_Data must run in this order without another caller in between.
                 MyParent._Encryptor.Set_Data = _data.ToString
@@ -399,7 +401,7 @@ Partial Friend Class frmStatistik
                 ' The file layout is encrypted text, then Terminator, then checksum. OpenXMLMethod
                 ' relies on exactly this order.
                 _data = _data & Terminator & _checksum
-                MyParent._Writer.SaveText(_data, pfad, IO.FileMode.Create, Text.Encoding.GetEncoding("windows-1252"))
+                MyParent._Writer.SaveText(_data, pfad, IO.FileMode.Create, System.Text.Encoding.GetEncoding("windows-1252"))
 
                 SavedAsFile = True
                 Return True
@@ -601,7 +603,7 @@ Partial Friend Class frmStatistik
                 Exit Sub
             End If
 
-            _data = MyParent._Writer.ReadText(Pfad, IO.FileMode.Open, Text.Encoding.GetEncoding("windows-1252"))
+            _data = MyParent._Writer.ReadText(Pfad, IO.FileMode.Open, System.Text.Encoding.GetEncoding("windows-1252"))
 
             ' The split uses the first ordinal occurrence of Terminator. The encrypted text must
             ' therefore never contain Terminator, or the checksum check fails even on an intact
@@ -668,13 +670,13 @@ Partial Friend Class frmStatistik
 
             'Lese XML-Text aus und öffne XML-Datei
             _tempfile = MyParent.Get_Method_Folder & "\tmp.xml"
-            MyParent._Writer.SaveText(_data, _tempfile, IO.FileMode.Create, Text.Encoding.GetEncoding("windows-1252"))
+            MyParent._Writer.SaveText(_data, _tempfile, IO.FileMode.Create, System.Text.Encoding.GetEncoding("windows-1252"))
 
             ' The first attempt parses the decrypted text as is. The retry encodes µ and ß across
             ' the whole XML text with the shared overload, then rewrites the same scratch file.
             If Not OpenXMLText(_tempfile) Then
                 _tempdata = Get_XML_Unit(_data)
-                MyParent._Writer.SaveText(_tempdata, _tempfile, IO.FileMode.Create, Text.Encoding.GetEncoding("windows-1252"))
+                MyParent._Writer.SaveText(_tempdata, _tempfile, IO.FileMode.Create, System.Text.Encoding.GetEncoding("windows-1252"))
                 If Not OpenXMLText(_tempfile) Then
                     _message = MyParent._lang.GetLangVal("General", "ImpossibleToLoad")
                     MessageBox.Show(_message, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Error)

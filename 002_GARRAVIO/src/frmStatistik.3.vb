@@ -415,7 +415,7 @@ Partial Friend Class frmStatistik
 
     'Messreihe
 
-    Private _Ersteller As Erstellt
+    Friend _Ersteller As Erstellt
 
     Friend Property SetMyParent() As frmUVIS
         Get
@@ -423,6 +423,7 @@ Partial Friend Class frmStatistik
         End Get
         Set(ByVal value As frmUVIS)
             MyParent = value
+            Det.SetMyParent = value
 
             ext = MyParent._lang.GetLangVal("frmStatistik", "Spalte2")
         End Set

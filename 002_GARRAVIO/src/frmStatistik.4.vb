@@ -191,8 +191,8 @@ Partial Friend Class frmStatistik
             End If
 
             ' The instrument reply is split on SEP and its second field holds the absorbance.
-            ' Points become commas before the split.
-            z = z.Replace(".", ",")
+            ' Val reads only a dot, so commas become dots before the split.
+            z = z.Replace(",", ".")
             seps = z.Split(SEP)
             l = 5
             ' A leading minus takes one character, so six characters are kept instead of five. For

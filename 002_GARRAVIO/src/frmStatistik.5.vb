@@ -398,12 +398,10 @@ Partial Friend Class frmStatistik
                 End Select
             Next
 
-            ' Force_Zero is set to False again before Regression, so the inverse fit always has a
-            ' free intercept whatever ForceZero is.
+            ' The inverse fit goes through zero when the forward fit did.
             Det.Used_Values = UseY
             Det.Force_Zero = ForceZero
             Det.Values = WerteY
-            Det.Force_Zero = False
             Det.Regression = Reg
             If Det.Status = "OK" Then
                 Select Case Reg

@@ -221,7 +221,7 @@ Partial Friend Class frmStatistik
 
             btgr = System.Drawing.Graphics.FromImage(Picture1.Image)
             x1 = Xstr(Xmin - D1)
-            y1 = Ystr(A(0) + B(0) * x1)
+            y1 = Ystr(A(0) + B(0) * (Xmin - D1))
 
             ' The step is 0.5 % of Xmax, about 200 segments across the range. Example: Xmax = 2
             ' gives a step of 0.01.
@@ -362,7 +362,7 @@ Partial Friend Class frmStatistik
 
             If Bestimmungsgrenze > 0 And Bestimmungsgrenze <= Xmax And lstReg.SelectedIndex = 0 Then
                 yv = Bestimmungsgrenze * B(0) + A(0)
-                y0 = Sy0(0) * T * Math.Sqrt(1 / p + 1 / WahrePunkte + ((yv - X_quer) ^ 2) / Sxx)
+                y0 = Sy0(0) * T * Math.Sqrt(1 / p + 1 / WahrePunkte + ((Bestimmungsgrenze - X_quer) ^ 2) / Sxx)
                 ' The determination limit is drawn at the lower band edge, not on the calibration
                 ' line itself.
                 yv -= y0

@@ -5,6 +5,11 @@ Imports Microsoft.Office.Interop.Excel
 Partial Friend Class frmStatistik
     Inherits System.Windows.Forms.Form
 
+    ' Mode of CheckSaved: 0 = closing, 1 = data are dropped (load, delete).
+    Private Enum eCommand
+        BreakClick = 1
+    End Enum
+
     Private Function Löschen(ByVal Anzeigen As Boolean) As Boolean
         Dim i, RowNumber As Integer
         Dim Message As String
@@ -169,7 +174,9 @@ Partial Friend Class frmStatistik
 
 
     Private Sub PrintDocument1_EndPrint(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PrintDocument1.EndPrint
-        ' The page counter restarts so the next print job begins from the first page.
+        ' The page counter and the first standard restart so the next print job begins from the
+        ' first page.
         Seite = 0
+        StartIndex = 0
     End Sub
 End Class

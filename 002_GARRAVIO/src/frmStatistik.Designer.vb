@@ -91,11 +91,7 @@ Partial Class frmStatistik
     Private Const Grenze As Double = 0.03
     Private Const MarginX As Integer = 10
     Private Const MarginY As Integer = 10
-    Private StrichabstandX As Integer
-    Private StrichabstandY As Integer
-    Private WahrePunkte As Integer
     Private FirstCuvette As String
-    Private RoundX As Integer
     Private DeleteFromFileLoad As Boolean
     Private ext As String
     Private Dezimalzeichen As Char
