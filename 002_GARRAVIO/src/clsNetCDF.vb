@@ -167,7 +167,7 @@ Friend Class clsNetCDF
 
             Length = Len(Value)
 
-            error_status = NativeMethods.nc_Put_Att_Text(cdfid, varid, Att_Name, Length, Value)
+            error_status = NativeMethods.nc_Put_Att_Text(cdfid, varid, Att_Name, New IntPtr(Length), Value)
 
             If error_status <> 0 Then
                 ErrorText = "Sub CDF_PutTextATT" + Chr(13) + Chr(10)
@@ -448,9 +448,11 @@ Friend Class clsNetCDF
         '%PARAM:DimID ist die ID der Dimension
         '%RETURN:DIM_Len (Lenght) einer Float-Variable
         Dim myValue As Integer
+        Dim myLength As IntPtr
         Try
             myValue = 0
-            error_status = NativeMethods.nc_Inq_DimLen(cdfid, DimId, myValue)
+            error_status = NativeMethods.nc_Inq_DimLen(cdfid, DimId, myLength)
+            myValue = myLength.ToInt32
             If error_status <> 0 Then
                 ErrorText = "Function CDF_GetDimLen" + Chr(13) + Chr(10)
                 ErrorText = ErrorText + "DIM_ID = " + DimId.ToString(CI) + ", VALUE = " + myValue.ToString(CI) + Chr(13) + Chr(10)
@@ -764,7 +766,7 @@ Friend Class clsNetCDF
         '%SUB: CDF_DefDim
         '%PARAM: dimname ist eine DIM_ID
         Try
-            error_status = NativeMethods.nc_Def_Dim(cdfid, dimname, length, dimid)
+            error_status = NativeMethods.nc_Def_Dim(cdfid, dimname, New IntPtr(length), dimid)
             If error_status <> 0 Then
                 ErrorText = "Sub CDF_DefDim" + Chr(13) + Chr(10)
                 ErrorText = ErrorText + "CDF_ID = " + varid.ToString(CI) + ", DIM_NAME = " + dimname + Chr(13) + Chr(10)
@@ -870,11 +872,11 @@ Friend Class clsNetCDF
         '%FUNC: CDF_Get_Version
         '%RETURN: Version und Subversion der NetCDF32.dll
         Try
-            Dim myVersion As Integer
+            Dim myVersion As IntPtr
             Dim myByteStr As IntPtr
 
             myVersion = NativeMethods.nc_Inq_LibVers
-            myByteStr = New IntPtr(myVersion)
+            myByteStr = myVersion
             Return Marshal.PtrToStringAnsi(myByteStr)
 
         Catch ex As Exception
@@ -889,11 +891,11 @@ Friend Class clsNetCDF
         '%PARAM: ErrNo enthält die Fehlernummer
         '%RETURN: Standard-NetCDF Fehlertext für die gelieferte Fehlernummer
         Try
-            Dim errormsg As Integer
+            Dim errormsg As IntPtr
             Dim myErrorText As IntPtr
 
             errormsg = NativeMethods.nc_StrError(ErrNo)
-            myErrorText = New IntPtr(errormsg)
+            myErrorText = errormsg
             Return Marshal.PtrToStringAnsi(myErrorText)
 
         Catch ex As Exception

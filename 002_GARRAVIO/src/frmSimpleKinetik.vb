@@ -263,9 +263,12 @@ Partial Friend Class frmSimpleKinetik
 
 #Region "Interval and Time"
 
-    Private Sub lstInterval_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lstInterval_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstInterval.SelectedIndexChanged
         Try
             If Not Me.IsActivated Then Exit Sub
+            If lstInterval.Text.Trim.Length > 0 Then
+                Me.MyParent.SetControlWindow(lstInterval)
+            End If
             If lstInterval.SelectedIndex = 14 Then
                 lstZeit.SelectedIndex = 6
             End If
@@ -280,9 +283,12 @@ Partial Friend Class frmSimpleKinetik
         End Try
     End Sub
 
-    Private Sub lstZeit_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lstZeit_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstZeit.SelectedIndexChanged
         Try
             If Not Me.IsActivated Then Exit Sub
+            If lstZeit.Text.Trim.Length > 0 Then
+                Me.MyParent.SetControlWindow(lstZeit)
+            End If
             If lstInterval.SelectedIndex = 14 And lstZeit.SelectedIndex < 4 Then
                 lstZeit.SelectedIndex = 6
             End If
@@ -297,21 +303,6 @@ Partial Friend Class frmSimpleKinetik
         End Try
     End Sub
 
-    Private Sub lstZeit_SelectedIndexChanged_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstZeit.SelectedIndexChanged
-        If Not Me.IsActivated Then Exit Sub
-
-        If lstZeit.Text.Trim.Length > 0 Then
-            Me.MyParent.SetControlWindow(lstZeit)
-        End If
-    End Sub
-
-    Private Sub lstInterval_SelectedIndexChanged_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstInterval.SelectedIndexChanged
-        If Not Me.IsActivated Then Exit Sub
-
-        If lstInterval.Text.Trim.Length > 0 Then
-            Me.MyParent.SetControlWindow(lstInterval)
-        End If
-    End Sub
 #End Region
 
 #Region "Küvette"
