@@ -2,6 +2,8 @@
 # Builds every part that compiles (All.sln) and runs all tests under Mono in a virtual screen.
 set -e
 cd "$(dirname "$0")"
+# The modem-line library that lets Mono's SerialPort open the stand-in devices' pseudo-terminals.
+mkdir -p stubs/ptyfix/bin && cc -shared -fPIC -O2 -o stubs/ptyfix/bin/libptyfix.so stubs/ptyfix/ptyfix.c -ldl
 dotnet build All.sln -c Release -nologo -v q
 RUNNER=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
 status=0

@@ -651,7 +651,7 @@ Friend Class clsFP100
             If disposed Then Exit Sub
             Application.DoEvents()
             'Read the pump response from the device buffer
-            Dim ReadExisting As String = Me.Com1.ReadExisting
+            Dim ReadExisting As String = If(Me.Com1.BytesToRead > 0, Me.Com1.ReadExisting, String.Empty)
             ' Chunks that contain the sent command text are dropped. If the first read is empty or
             ' dropped, the method waits Sekunden seconds and reads once more.
             If ReadExisting.IndexOf(Command, StringComparison.CurrentCulture) = -1 And Not ReadExisting = String.Empty Then
@@ -660,7 +660,7 @@ Friend Class clsFP100
                 frmUVIS.Sleep(CInt(Sekunden * 1000))
                 Application.DoEvents()
                 'Read the pump response from the device buffer
-                ReadExisting = Me.Com1.ReadExisting
+                ReadExisting = If(Me.Com1.BytesToRead > 0, Me.Com1.ReadExisting, String.Empty)
                 If ReadExisting.IndexOf(Command, StringComparison.CurrentCulture) = -1 And Not ReadExisting = String.Empty Then
                     ComEingang += ReadExisting
                 End If

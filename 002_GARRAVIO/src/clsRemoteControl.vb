@@ -793,7 +793,7 @@ Friend Class clsRemoteControl
                                 Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
                             End Try
 
-                            If Me.Com1.IsOpen Then
+                            If Me.Com1.IsOpen AndAlso Me.Com1.BytesToRead > 0 Then
                                 myString = Me.Com1.ReadExisting
                             End If
 
@@ -957,14 +957,14 @@ Friend Class clsRemoteControl
                 Me.Com1Stream = Me.Com1.BaseStream
             End If
 
-            If Me.Com1.IsOpen Then
+            If Me.Com1.IsOpen AndAlso Me.Com1.BytesToRead > 0 Then
                 Me.strbldUhrEingang.Append(Me.Com1.ReadExisting)
             End If
             ' Lets pending messages run and gives the port time to deliver more bytes before the
             ' second read, so a frame split across two reads is more likely to be complete.
             Application.DoEvents()
 
-            If Me.Com1.IsOpen Then
+            If Me.Com1.IsOpen AndAlso Me.Com1.BytesToRead > 0 Then
                 Me.strbldUhrEingang.Append(Me.Com1.ReadExisting)
             End If
 

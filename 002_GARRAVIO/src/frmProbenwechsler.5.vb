@@ -1420,7 +1420,7 @@ Partial Friend Class frmProbenwechsler
             ' DoEvents keeps the window responding during long movements, so Stop and Pause can
             ' be clicked; their flags are read at the next checkpoint.
             Do
-                Antwort.Append(COM1.ReadExisting())
+                If COM1.BytesToRead > 0 Then Antwort.Append(COM1.ReadExisting())
                 p = Antwort.ToString.IndexOf(cr, StringComparison.Ordinal)
                 If p > -1 Then Exit Do
                 System.Windows.Forms.Application.DoEvents()
