@@ -201,7 +201,7 @@ Friend Class clsMemorySeparator
       Next
       MyParentForm.SetDatagridColor()
       Application.UseWaitCursor = False
-      MyParent.ToolStripProgressBar1.Value = 100
+      MyParent.ToolStripProgressBar1.Value = MyParent.ToolStripProgressBar1.Maximum
       ' Runs after all rows are in, since each row's decimal count in Item 12 sets its display
       ' format.
       SetDecimals()
@@ -255,7 +255,7 @@ Friend Class clsMemorySeparator
       Next
       MyParentForm.SetDatagridColor()
       Application.UseWaitCursor = False
-      MyParent.ToolStripProgressBar1.Value = 100
+      MyParent.ToolStripProgressBar1.Value = MyParent.ToolStripProgressBar1.Maximum
       SetDecimals()
       MyParent.ToolStripProgressBar1.Visible = False
       MyParentForm.CheckQuaririaData()

@@ -194,7 +194,7 @@ Friend Class clsWriteXMLSpreadSheet
                         If intRaw > 0 Or DisplayFirstHeader Then
                             For p = 0 To ExTable2.Columns.Count - 1
                                 cell = row.AddCell
-                                cell.Datentyp = CellDataTypes.InlineString
+                                cell.Datentyp = CellDataTypes.String
                                 cell.Value = ExTable2.Columns(p).ColumnName
                                 cell.SetStyle(hStyle)
                             Next
@@ -207,7 +207,7 @@ Friend Class clsWriteXMLSpreadSheet
                                 cell = row.AddCell
 #Region "workaround for text"
                                 If ExTable2.Columns(Zelle).DataType Is System.Type.GetType("System.String") Then
-                                    cell.Datentyp = CellDataTypes.InlineString
+                                    cell.Datentyp = CellDataTypes.String
                                     If ExRow(Zelle) Is System.DBNull.Value Then
                                         cell.Value = String.Empty
                                     Else
@@ -216,7 +216,7 @@ Friend Class clsWriteXMLSpreadSheet
                                     cell.SetStyle(strStyle)
                                 Else
                                     If ExTable2.Columns(Zelle).DataType Is System.Type.GetType("System.Boolean") Then
-                                        cell.Datentyp = CellDataTypes.Bool
+                                        cell.Datentyp = CellDataTypes.Boolean
                                         ' A DBNull in a Boolean column makes this conversion
                                         ' throw, which ends the whole export with 0.
                                         If CType(ExRow(Zelle), Boolean) Then
@@ -404,9 +404,11 @@ Friend Class clsWriteXMLSpreadSheet
         Try
             Select Case StyleType
                 Case StyleFormat.IsText
-                    style.NumberFormat = eStyleNumberFormat.sTextFormat
+                    ' Text is Excel's number format "@".
+                    style.NumberFormat = eStyleNumberFormat.ExcelNumberFormatSyntax
+                    style.NumberFormatString = "@"
                 Case StyleFormat.IsNumber
-                    style.NumberFormat = eStyleNumberFormat.sNumberFormat
+                    style.NumberFormat = eStyleNumberFormat.ExcelNumberFormatSyntax
                     ' A negative digit count means the parent's Table_Digits decides the number
                     ' format.
                     If Digits < 0 Then
@@ -415,14 +417,14 @@ Friend Class clsWriteXMLSpreadSheet
                         style.NumberFormatString = frmUVIS.GetDecimalFormat(Digits)
                     End If
                 Case StyleFormat.IsDate
-                    style.NumberFormat = eStyleNumberFormat.sShortDateTimeFormat
+                    style.NumberFormat = eStyleNumberFormat.GeneralDate
             End Select
 
             font.FontName = FontName
             font.FontSize = FontSize
             ' Color equality includes the known-color identity. A color built from ARGB values
-            ' matching Navy is not equal to Color.Navy and falls through to Automatic. Any color
-            ' not listed also gives Automatic.
+            ' matching Navy is not equal to Color.Navy and falls through to black. Any color
+            ' not listed also gives black.
             Select Case fColor
                 Case Color.Red
                     font.SetColor(SpreadsheetMlColorNames.Red)
@@ -449,22 +451,22 @@ Friend Class clsWriteXMLSpreadSheet
                 Case Color.Aqua
                     font.SetColor(SpreadsheetMlColorNames.Aqua)
                 Case Else
-                    font.SetColor(SpreadsheetMlColorNames.Automatic)
+                    font.SetColor(SpreadsheetMlColorNames.Black)
             End Select
 
 
             If IsItalic Then
-                font.Italic = eSwitcher._On
+                font.Italic = eSwitcher.On
             Else
-                font.Italic = eSwitcher._Off
+                font.Italic = eSwitcher.Off
             End If
             If IsBold Then
-                font.Bold = eSwitcher._On
+                font.Bold = eSwitcher.On
             Else
-                font.Bold = eSwitcher._Off
+                font.Bold = eSwitcher.Off
             End If
             style.Font = font
-            style.HoriAlignement = eStyleAlignmentHorizontal.sHoriLeft
+            style.HoriAlignement = eStyleAlignmentHorizontal.Left
         Catch exSHF As Exception
             Dim strI(15) As String
             strI(0) = "Function GetStyle, ID = "

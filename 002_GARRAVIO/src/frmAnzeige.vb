@@ -277,8 +277,7 @@ Friend Class frmAnzeige
                 ' An empty path after OK is treated like empty content.
                 If pRes.Path = String.Empty Then SystemSounds.Hand.Play() : Exit Sub
                 ' Keeps the folder part, e.g. "C:\Data\r.txt" gives "C:\Data".
-                Dim lIdx As Integer = pRes.Path.LastIndexOf("\", System.StringComparison.Ordinal)
-                MyParent.Anzeige_Save_Path = (pRes.Path.Substring(0, lIdx))
+                MyParent.Anzeige_Save_Path = IO.Path.GetDirectoryName(pRes.Path)
 
                 ' FileMode.Create overwrites an existing file of the same name.
                 MyParent._Writer.SaveText(Inhalt, pRes.Path, FileMode.Create, Encoding.GetEncoding("windows-1252"))

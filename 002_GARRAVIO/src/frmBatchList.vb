@@ -240,8 +240,7 @@ Friend Class frmBatchList
 
         i = 0
 
-        ' This is whatever table the grid is bound to now, which after loading an old-layout file
-        ' is dt2, not dt.
+        ' This is whatever table the grid is bound to now.
         Dim dt3 As DataTable = CType(DGV.DataSource, DataTable)
 
         Try
@@ -583,6 +582,9 @@ Friend Class frmBatchList
                     Next i
                     DGV.DataSource = dt2
                     MyParent.Batch_List = ds2
+                    ' The converted list is the one shown, saved and cleared from here on.
+                    ds = ds2
+                    dt = dt2
                 Else
                     DGV.DataSource = dt
                     MyParent.Batch_List = ds

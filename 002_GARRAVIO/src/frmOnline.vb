@@ -415,8 +415,9 @@ Friend Class frmOnline
         End Try
 
         ' Runs after the Try block, so the cancel flag is reset even when the cleanup above
-        ' failed. MyParent is cleared last.
-        MyParent._Software.Abbrechen = False
+        ' failed. MyParent is cleared last; the form's Dispose can run CleanUp a second time
+        ' (an MDI child is disposed on close and again by its MDI client), then it is Nothing.
+        If MyParent IsNot Nothing Then MyParent._Software.Abbrechen = False
         MyParent = Nothing
 
     End Sub
@@ -660,7 +661,6 @@ Friend Class frmOnline
     Private Sub SetUhr()
         Try
             Uhr = New Timers.Timer
-            AddHandler Uhr.Elapsed, AddressOf Uhr_Elapsed
             ' System.Timers interval in milliseconds, taken from the LIMS settings.
             Uhr.Interval = MyParent._LIMS.TimerInterval
             Uhr.Enabled = True
@@ -1170,6 +1170,9 @@ Friend Class frmOnline
             Next
 
             If aktRow < 0 Or aktRow > dt.Rows.Count - 1 Then
+                ' No flagged row is left, so the export run ends although the last sent row was
+                ' not the last table row.
+                MyParent._LIS_Export_Runs = False
                 Return False
             End If
 
@@ -2202,7 +2205,7 @@ naechstesElement:
                     If chkInverse.Checked Then .Inverse_Rows = True
                     If Append Then .Append_Text = True
                     .Save_To_File = Pfad
-                    SaveText = .Save(dt)
+                    SaveText = .Set_Export_Table(dt)
                 End With
             End Using
 
@@ -2233,9 +2236,7 @@ naechstesElement:
                         .SetMyParent = MyParent
                         Feldliste = GetSortColumns()
                         .Get_Ref_Table_Definition = dt.Clone
-                        .Grid_To_XML = Feldliste
-                        .Pass_Grid_Inverse = chkInverse.Checked
-                        .SetGrid = Grid1
+                        .Get_Online_Data_Grid(Feldliste, chkInverse.Checked) = Grid1
                         myResult = .CopyGridToXML(Pfad)
                     End With
                 End Using
@@ -2274,9 +2275,7 @@ naechstesElement:
 
                     With CopyingObject
                         .SetMyParent = MyParent
-                        .Sortierfeld = ActSortfeld
-                        .Pass_Grid_Inverse = chkInverse.Checked
-                        .SetGrid = Grid1
+                        .Get_Online_Data_Grid(ActSortfeld, chkInverse.Checked) = Grid1
                         CopyResult = .CopyGridToEXCEL(Path, Append)
                     End With
                 End Using
@@ -2285,9 +2284,7 @@ naechstesElement:
                 Using CopyingObject = New clsCopyOpenOffice
                     With CopyingObject
                         .SetMyParent = MyParent
-                        .Sortierfeld = ActSortfeld
-                        .Pass_Grid_Inverse = chkInverse.Checked
-                        .SetGrid = Grid1
+                        .Get_Online_Data_Grid(ActSortfeld, chkInverse.Checked) = Grid1
                         CopyResult = .CopyGridToOpenOffice(Path, Append)
                     End With
                 End Using
