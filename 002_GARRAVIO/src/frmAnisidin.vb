@@ -94,6 +94,7 @@ Friend Class frmAnisidin
         Catch ex As Exception
             WriteError("Sub frmAnisidin_FormClosing", ex)
         End Try
+        CleanUp(sender, e)
     End Sub
 
     ''' <summary>

@@ -289,7 +289,7 @@ Partial Friend Class frmBier
     ''' call through a Form or IDisposable reference runs the base Dispose instead. All exceptions
     ''' here are swallowed.
     ''' </summary>
-    Public Shadows Sub Dispose()
+    Public Overloads Sub Dispose()
         Try
             ' Take yourself off of the Finalization queue 
             ' to prevent finalization code for this object

@@ -22,9 +22,6 @@ Partial Class frmBier
     Private Test_Version As String = String.Empty
     Private Einheit As String = String.Empty
     Private Verdünnung As String = String.Empty
-    Private Kupfer()() As Double = Nothing
-    Private Cyclamat()() As Double = Nothing
-    Private Eisen()() As Double = Nothing
     ''' <summary>
     ''' A single X/Y pair: index 0 is X, index 1 is Y.
     ''' </summary>

@@ -358,7 +358,7 @@ Partial Friend Class frmBier
 		End Try
 	End Sub
 
-	Private Sub txtProbe_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+	Private Sub txtProbe_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtProbe.KeyUp
 		If e.KeyCode = Keys.Enter Then
 			cmdOK_Click(sender, e)
 		End If

@@ -825,4 +825,40 @@ Partial Friend Class frmEnzyme
             Formel_4(Probe, Parameter)
         Next
     End Sub
+    Private Sub Calculate_5()
+        Dim Probe As Integer = 0, Parameter As Integer = 0
+
+        ' Formula 5 takes each parameter with its own factor F1 to F3.
+        For Parameter = 0 To AnzahlParameter - 1
+            For Probe = 0 To AnzahlProben - 1
+                Formel_5(Probe, Parameter)
+            Next
+        Next
+    End Sub
+    Private Sub Calculate_6(ByVal Pararameter As Integer)
+        Dim Probe As Integer = 0, Parameter As Integer = 0
+
+        ' Formel_6(Pararameter) sets the blank differences (-99 or 0) and those of the first
+        ' sample block (-99 or 1). Parameter 0 then stores dESacc per sample, which parameter 1
+        ' needs, so -99 runs the parameters in ascending order.
+        Formel_6(Pararameter)
+        If Pararameter = -99 Then
+            For Parameter = 0 To AnzahlParameter - 1
+                For Probe = 0 To AnzahlProben - 1
+                    Formel_6(Probe, Parameter)
+                Next
+            Next
+        Else
+            For Probe = 0 To AnzahlProben - 1
+                Formel_6(Probe, Pararameter)
+            Next
+        End If
+    End Sub
+    Private Sub Calculate_7()
+        ' Formula 7 works on the pairs of the starch layouts: every even row is a blank and the
+        ' row after it its sample.
+        For Row As Integer = 0 To dtMessErgebnis.Rows.Count - 2 Step 2
+            Formel_7(Row)
+        Next
+    End Sub
 End Class

@@ -247,7 +247,7 @@ Partial Friend Class frmEnzyme
                     Anz = Anz + CInt(e.Graphics.MeasureString((Format(CDbl(drTestDaten("F_Down1")), "0")), Font12Bold).Width)
                 End If
 
-                e.Graphics.DrawLine(blackPen2, xPos, yPos, xPos + Anz, yPos)
+                e.Graphics.DrawLine(blackPen2, CSng(xPos), CSng(yPos), CSng(xPos + Anz), CSng(yPos))
 
                 yPos = yPos - 20
 
@@ -288,7 +288,7 @@ Partial Friend Class frmEnzyme
 
                     xPos = xPos + (e.Graphics.MeasureString(Testname, Font12Bold).Width + 10)
 
-                    e.Graphics.DrawLine(blackPen2, xPos, yPos, xPos + Anz, yPos)
+                    e.Graphics.DrawLine(blackPen2, CSng(xPos), CSng(yPos), CSng(xPos + Anz), CSng(yPos))
                     yPos = yPos - 20
 
                     Testname = "   V  x  M"
@@ -528,9 +528,9 @@ Partial Friend Class frmEnzyme
                         ' The opening bracket is drawn as three lines: a vertical from 30 above to
                         ' 50 below the baseline, with 15-unit serifs. SV keeps the baseline so the
                         ' closing bracket spans the same height.
-                        e.Graphics.DrawLine(blackPen3, xPos, yPos - 30, xPos, yPos + 50)
-                        e.Graphics.DrawLine(blackPen3, xPos, yPos - 30, xPos + 15, yPos - 30)
-                        e.Graphics.DrawLine(blackPen3, xPos, yPos + 50, xPos + 15, yPos + 50)
+                        e.Graphics.DrawLine(blackPen3, CSng(xPos), CSng(yPos - 30), CSng(xPos), CSng(yPos + 50))
+                        e.Graphics.DrawLine(blackPen3, CSng(xPos), CSng(yPos - 30), CSng(xPos + 15), CSng(yPos - 30))
+                        e.Graphics.DrawLine(blackPen3, CSng(xPos), CSng(yPos + 50), CSng(xPos + 15), CSng(yPos + 50))
 
                         SV = yPos
 
@@ -602,7 +602,7 @@ Partial Friend Class frmEnzyme
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
 
                         yPos = YDown
-                        e.Graphics.DrawLine(blackPen3, myDown, yPos + 10, xPos, yPos + 10)
+                        e.Graphics.DrawLine(blackPen3, CSng(myDown), CSng(yPos + 10), CSng(xPos), CSng(yPos + 10))
 
                         yPos = yPos + 20
                         xPos = myDown
@@ -633,17 +633,17 @@ Partial Friend Class frmEnzyme
                         ' Returns to the saved baseline so the closing bracket matches the opening
                         ' one in height.
                         yPos = SV
-                        e.Graphics.DrawLine(blackPen3, xPos, yPos - 30, xPos, yPos + 50)
-                        e.Graphics.DrawLine(blackPen3, xPos, yPos - 30, xPos - 15, yPos - 30)
-                        e.Graphics.DrawLine(blackPen3, xPos, yPos + 50, xPos - 15, yPos + 50)
+                        e.Graphics.DrawLine(blackPen3, CSng(xPos), CSng(yPos - 30), CSng(xPos), CSng(yPos + 50))
+                        e.Graphics.DrawLine(blackPen3, CSng(xPos), CSng(yPos - 30), CSng(xPos - 15), CSng(yPos - 30))
+                        e.Graphics.DrawLine(blackPen3, CSng(xPos), CSng(yPos + 50), CSng(xPos - 15), CSng(yPos + 50))
                         xPos = xPos + 10
                         Testname = " - "
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         xPos = xPos + 10
-                        e.Graphics.DrawLine(blackPen3, xPos, yPos - 30, xPos, yPos + 50)
-                        e.Graphics.DrawLine(blackPen3, xPos, yPos - 30, xPos + 15, yPos - 30)
-                        e.Graphics.DrawLine(blackPen3, xPos, yPos + 50, xPos + 15, yPos + 50)
+                        e.Graphics.DrawLine(blackPen3, CSng(xPos), CSng(yPos - 30), CSng(xPos), CSng(yPos + 50))
+                        e.Graphics.DrawLine(blackPen3, CSng(xPos), CSng(yPos - 30), CSng(xPos + 15), CSng(yPos - 30))
+                        e.Graphics.DrawLine(blackPen3, CSng(xPos), CSng(yPos + 50), CSng(xPos + 15), CSng(yPos + 50))
                         SV = yPos
                         xPos = xPos + 5
                         Testname = "(" & Testname1
@@ -703,7 +703,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = YDown
-                        e.Graphics.DrawLine(blackPen3, myDown, yPos + 10, xPos, yPos + 10)
+                        e.Graphics.DrawLine(blackPen3, CSng(myDown), CSng(yPos + 10), CSng(xPos), CSng(yPos + 10))
                         yPos = yPos + 20
                         xPos = myDown
                         Testname = "(" & Testname1
@@ -731,9 +731,9 @@ Partial Friend Class frmEnzyme
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         xPos = xPos + 10
                         yPos = SV
-                        e.Graphics.DrawLine(blackPen3, xPos, yPos - 30, xPos, yPos + 50)
-                        e.Graphics.DrawLine(blackPen3, xPos, yPos - 30, xPos - 15, yPos - 30)
-                        e.Graphics.DrawLine(blackPen3, xPos, yPos + 50, xPos - 15, yPos + 50)
+                        e.Graphics.DrawLine(blackPen3, CSng(xPos), CSng(yPos - 30), CSng(xPos), CSng(yPos + 50))
+                        e.Graphics.DrawLine(blackPen3, CSng(xPos), CSng(yPos - 30), CSng(xPos - 15), CSng(yPos - 30))
+                        e.Graphics.DrawLine(blackPen3, CSng(xPos), CSng(yPos + 50), CSng(xPos - 15), CSng(yPos + 50))
 
                         ' Clears the brackets, which reach 50 units below the baseline.
                         yPos = yPos + Zeile10 * 2
@@ -1155,7 +1155,7 @@ Partial Friend Class frmEnzyme
                     Anz = Anz + CInt(e.Graphics.MeasureString((Format(CDbl(drTestDaten("F_Down1")), "0")), Font12Bold).Width + 10)
                 End If
 
-                e.Graphics.DrawLine(blackPen2, xPos, yPos, xPos + Anz, yPos)
+                e.Graphics.DrawLine(blackPen2, CSng(xPos), CSng(yPos), CSng(xPos + Anz), CSng(yPos))
 
                 yPos = yPos - 20
 
@@ -1218,7 +1218,7 @@ Partial Friend Class frmEnzyme
                     yPos = yPos + 10
 
                     Anz = e.Graphics.MeasureString("e  x  d  x  v  x  1000", Font12Bold).Width + 10
-                    e.Graphics.DrawLine(blackPen2, xPos, yPos, xPos + Anz, yPos)
+                    e.Graphics.DrawLine(blackPen2, CSng(xPos), CSng(yPos), CSng(xPos + Anz), CSng(yPos))
                     yPos = yPos - 20
 
                     Testname = "   V  x  M"
@@ -1387,7 +1387,7 @@ Partial Friend Class frmEnzyme
 
                 ' Bar width is the weighed-amount text plus 10.
                 Anz = CInt(e.Graphics.MeasureString(Testname, Font12Bold).Width + 10)
-                e.Graphics.DrawLine(blackPen2, xPos, yPos, xPos + Anz, yPos)
+                e.Graphics.DrawLine(blackPen2, CSng(xPos), CSng(yPos), CSng(xPos + Anz), CSng(yPos))
                 yPos = yPos - 20
                 ' The numerator is indented 30 units from the bar start and drawn 5 units higher
                 ' than the other numerators.

@@ -9,7 +9,7 @@ Partial Friend Class frmEnzyme
     ''' <summary>
     ''' Resetting Seite here makes the next print job start counting from zero.
     ''' </summary>
-    Private Sub PrintDocument2_EndPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PrintDocument2.EndPrint
+    Private Sub PrintDocument2_EndPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PrintDocument2.EndPrint, PrintDocument1.EndPrint
         Seite = 0
     End Sub
 

@@ -251,7 +251,7 @@ Partial Friend Class frmEnzyme
                     breiteSummenformel = CInt(e.Graphics.MeasureString("d  x  v  x  1000", Font12Bold).Width + 10)
                 End If
 
-                e.Graphics.DrawLine(blackPen2, xTextposition, yTextposition, xTextposition + breiteSummenformel, yTextposition)
+                e.Graphics.DrawLine(blackPen2, CSng(xTextposition), CSng(yTextposition), CSng(xTextposition + breiteSummenformel), CSng(yTextposition))
                 yTextposition = yTextposition - 20
                 Zeile = "   V  x  M"
                 e.Graphics.DrawString(Zeile, Font12Bold, Pinsel, xTextposition, yTextposition)
@@ -283,7 +283,7 @@ Partial Friend Class frmEnzyme
                     ' numerator, so the bar covers both.
                     breiteSummenformel = CInt(e.Graphics.MeasureString("v + R1 + R2", Font12Bold).Width + 10)
 
-                    e.Graphics.DrawLine(blackPen2, xTextposition, yTextposition, xTextposition + breiteSummenformel, yTextposition)
+                    e.Graphics.DrawLine(blackPen2, CSng(xTextposition), CSng(yTextposition), CSng(xTextposition + breiteSummenformel), CSng(yTextposition))
                     yTextposition = yTextposition - 20
 
                     Zeile = "   v  +  R1"
@@ -309,7 +309,7 @@ Partial Friend Class frmEnzyme
 
                         breiteSummenformel = CInt(e.Graphics.MeasureString("v + R1 + R2 + R3", Font12Bold).Width + 10)
 
-                        e.Graphics.DrawLine(blackPen2, xTextposition, yTextposition, xTextposition + breiteSummenformel, yTextposition)
+                        e.Graphics.DrawLine(blackPen2, CSng(xTextposition), CSng(yTextposition), CSng(xTextposition + breiteSummenformel), CSng(yTextposition))
                         yTextposition = yTextposition - 20
 
                         Zeile = "   v  +  R1 + R2"
@@ -329,7 +329,7 @@ Partial Friend Class frmEnzyme
 
                     breiteSummenformel = CInt(e.Graphics.MeasureString("v + R1 + R2 + R3", Font12Bold).Width + 10)
 
-                    e.Graphics.DrawLine(blackPen2, xTextposition, yTextposition, xTextposition + breiteSummenformel, yTextposition)
+                    e.Graphics.DrawLine(blackPen2, CSng(xTextposition), CSng(yTextposition), CSng(xTextposition + breiteSummenformel), CSng(yTextposition))
                     yTextposition = yTextposition - 20
 
                     Zeile = "   v  +  R1"
@@ -347,7 +347,7 @@ Partial Friend Class frmEnzyme
 
                     breiteSummenformel = CInt(e.Graphics.MeasureString("v + R1 + R2 + R3", Font12Bold).Width + 10)
 
-                    e.Graphics.DrawLine(blackPen2, xTextposition, yTextposition, xTextposition + breiteSummenformel, yTextposition)
+                    e.Graphics.DrawLine(blackPen2, CSng(xTextposition), CSng(yTextposition), CSng(xTextposition + breiteSummenformel), CSng(yTextposition))
                     yTextposition = yTextposition - 20
 
                     Zeile = "   v  +  R1 + R2"
@@ -644,7 +644,7 @@ Partial Friend Class frmEnzyme
                     breiteSummenformel = CInt(e.Graphics.MeasureString("e  x  d  x  v  x  1000", Font12Bold).Width + 10)
                 End If
 
-                e.Graphics.DrawLine(blackPen2, xTextposition, yTextposition, xTextposition + breiteSummenformel, yTextposition)
+                e.Graphics.DrawLine(blackPen2, CSng(xTextposition), CSng(yTextposition), CSng(xTextposition + breiteSummenformel), CSng(yTextposition))
                 yTextposition = yTextposition - 20
 
                 Zeile = "   V  x  M"
@@ -703,7 +703,7 @@ Partial Friend Class frmEnzyme
                     yTextposition = yTextposition + 10
 
                     breiteSummenformel = CInt(e.Graphics.MeasureString("d  x  v  x  1000", Font12Bold).Width + 10)
-                    e.Graphics.DrawLine(blackPen2, xTextposition, yTextposition, xTextposition + breiteSummenformel, yTextposition)
+                    e.Graphics.DrawLine(blackPen2, CSng(xTextposition), CSng(yTextposition), CSng(xTextposition + breiteSummenformel), CSng(yTextposition))
                     yTextposition = yTextposition - 20
 
                     Zeile = "   V  x  M"
@@ -895,7 +895,7 @@ Partial Friend Class frmEnzyme
                 ' the bar and for the text after it.
                 breiteBS = CInt(e.Graphics.MeasureString(Zeile, Font12Bold).Width + 10)
 
-                e.Graphics.DrawLine(blackPen2, xTextposition, yTextposition, xTextposition + breiteBS, yTextposition)
+                e.Graphics.DrawLine(blackPen2, CSng(xTextposition), CSng(yTextposition), CSng(xTextposition + breiteBS), CSng(yTextposition))
 
                 yTextposition = yTextposition - 20
                 ' The numerator is indented 30 units and raised 5 more than the other

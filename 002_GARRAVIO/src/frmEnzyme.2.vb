@@ -458,6 +458,35 @@ Partial Friend Class frmEnzyme
 
 #End Region
 
+#Region " Sub LoadDataSet "
+
+    ''' <summary>
+    ''' Reads the test kits of uvtest.xml (EnzymPfad(0)) into dsTestDaten. Each row is one test, in
+    ''' the order of lstTest, so lstTest.SelectedIndex picks its row in lstTest_SelectedIndexChanged.
+    ''' The list shows the German or English test name by the program language.
+    ''' </summary>
+    Private Sub LoadDataSet()
+        Try
+            MyParent._Writer.Reset_XML_Counter()
+            MyParent._Writer.DS_Read_XML(EnzymPfad(0), dsTestDaten, MyParent._Writer.Find_XML_Encoding(EnzymPfad(0)))
+            dtTestDaten = dsTestDaten.Tables(0)
+
+            lstTest.Items.Clear()
+            For Each drTest As DataRow In dtTestDaten.Rows
+                If MyParent.Language = "Deutsch" Then
+                    lstTest.Items.Add(drTest("Name_DE").ToString)
+                Else
+                    lstTest.Items.Add(drTest("Name_EN").ToString)
+                End If
+            Next
+
+        Catch ex As Exception
+            WriteError("Sub LoadDataSet, Pfad = " & EnzymPfad(0), ex)
+        End Try
+    End Sub
+
+#End Region
+
 #Region " Sub chkKennung_CheckedChanged "
 
     Private Sub chkKennung_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkKennung.CheckedChanged

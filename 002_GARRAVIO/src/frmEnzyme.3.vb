@@ -418,6 +418,183 @@ Partial Friend Class frmEnzyme
         If txtInfo.Text.Trim <> String.Empty Then MyParent.SetControlWindow(txtInfo)
     End Sub
 
+    ''' <summary>
+    ''' Enter in the sample description starts the measurement like cmdOK.
+    ''' </summary>
+    Private Sub txtInfo_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtInfo.KeyUp
+        If e.KeyCode = Keys.Enter AndAlso cmdOK.Enabled AndAlso cmdOK.Visible Then cmdOK_Click(sender, e)
+    End Sub
+
+    ''' <summary>
+    ''' A check box (ST) is committed at once, so its value reaches the table and CellValueChanged
+    ''' without leaving the cell.
+    ''' </summary>
+    Private Sub Grid1_CurrentCellDirtyStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Grid1.CurrentCellDirtyStateChanged
+        Try
+            If Grid1.IsCurrentCellDirty AndAlso TypeOf Grid1.CurrentCell Is DataGridViewCheckBoxCell Then
+                Grid1.CommitEdit(DataGridViewDataErrorContexts.Commit)
+            End If
+        Catch ex As Exception
+            WriteError("Sub Grid1_CurrentCellDirtyStateChanged", ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' An entry of the user in the table recalculates the results once they exist. FillField
+    ''' (IsAutomatic) and the calculation itself (IsSystem) write cells too and are left out.
+    ''' </summary>
+    Private Sub Grid1_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles Grid1.CellValueChanged
+        If Not IsActivated Or IsAutomatic Or IsSystem Or MessungLäuft Or e.RowIndex < 0 Then Exit Sub
+        Try
+            If IsCalculated Then
+                IsSystem = True
+                Calculate()
+            End If
+        Catch ex As Exception
+            WriteError("Sub Grid1_CellValueChanged, e.RowIndex = " & e.RowIndex.ToString(CI) & ", e.ColumnIndex = " & e.ColumnIndex.ToString(CI), ex)
+        End Try
+        IsSystem = False
+    End Sub
+
+    ''' <summary>
+    ''' A value the column cannot take is reported with its column and row; the cell gets its stored
+    ''' value back.
+    ''' </summary>
+    Private Sub Grid1_DataError(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewDataErrorEventArgs) Handles Grid1.DataError
+        Try
+            Dim Meldung As String = MyParent._lang.GetLangVal("General", "DataGridError")
+            Meldung &= " " & MyParent._lang.GetLangVal("General", "DataGridColumn") & " " & e.ColumnIndex.ToString(CI)
+            Meldung &= " " & MyParent._lang.GetLangVal("General", "DataGridRow") & " " & e.RowIndex.ToString(CI)
+            MessageBox.Show(Meldung, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Grid1.CancelEdit()
+        Catch ex As Exception
+            WriteError("Sub Grid1_DataError", ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The unit buttons act on the row of the selected cell (rbtUnit_CheckedChanged), so entering
+    ''' or clicking a calculated row shows the unit stored in its Unit column (1 to 4; -99 before
+    ''' the first calculation leaves the buttons as they are).
+    ''' </summary>
+    Private Sub Grid1_CellEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles Grid1.CellEnter, Grid1.CellClick
+        If Not IsActivated Or IsSystem Or e.RowIndex < 0 Then Exit Sub
+        Try
+            Dim Einheit() As RadioButton = {rbtUnit1, rbtUnit2, rbtUnit3, rbtUnit4}
+            Dim Unit As Object = Grid1.Rows(e.RowIndex).Cells("Unit").Value
+            If Unit Is DBNull.Value OrElse CInt(Unit) < 1 OrElse CInt(Unit) > 4 Then Exit Sub
+            IsSystem = True
+            Einheit(CInt(Unit) - 1).Checked = True
+        Catch ex As Exception
+            WriteError("Sub Grid1_CellEnter, e.RowIndex = " & e.RowIndex.ToString(CI), ex)
+        End Try
+        IsSystem = False
+    End Sub
+
+    ''' <summary>
+    ''' In manual entry a double click opens a writable cell for typing.
+    ''' </summary>
+    Private Sub Grid1_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles Grid1.CellDoubleClick
+        Try
+            If e.RowIndex < 0 Or e.ColumnIndex < 0 Or MessungLäuft Then Exit Sub
+            If chkManuell.Checked AndAlso Not Grid1.Rows(e.RowIndex).Cells(e.ColumnIndex).ReadOnly Then Grid1.BeginEdit(True)
+        Catch ex As Exception
+            WriteError("Sub Grid1_CellDoubleClick, e.RowIndex = " & e.RowIndex.ToString(CI), ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Ctrl and a double click on the form by an authenticated administrator show the hidden
+    ''' simulation button, which fills the table with test readings and calculates them.
+    ''' </summary>
+    Private Sub frmEnzyme_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.DoubleClick
+        If Control.ModifierKeys = Keys.Control And MyParent._MN_User.Is_Administrator And MyParent._MN_User.Is_Authenticated Then
+            cmdSimulation.Visible = True
+            cmdSimulation.Enabled = True
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Double clicking a value of the test lets the operator change it for this run in frmInputBox
+    ''' (the test file stays as it is): the E coefficient (Label 0), factors 1 to 3 (Label 1 to 3,
+    ''' computed there from V, M, dil, v and the formula factor; the labels show ten times the
+    ''' factor), the wait times 1 to 3 in minutes (Label 4 to 6) and the dilution factors df1, df2
+    ''' (Label 7, 8). The dialog hands its value back through Input_Box or Input_Box_2.
+    ''' </summary>
+    Private Sub lblWert_DoubleClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles lblEcoeff.DoubleClick, lblF1.DoubleClick, lblF2.DoubleClick, lblF3.DoubleClick, lblT1.DoubleClick, lblT2.DoubleClick, lblT3.DoubleClick, lbldf11.DoubleClick, lbldf22.DoubleClick
+        Dim Werte() As Label = {lblEcoeff, lblF1, lblF2, lblF3, lblT1, lblT2, lblT3, lbldf11, lbldf22}
+        Dim Titel() As Label = {Label3, Label4, Label5, Label6, Label7, Label8, Label9, lbldf1, lbldf2}
+        Dim Index As Integer = Array.IndexOf(Werte, sender)
+        Try
+            If MessungLäuft Or lstTest.SelectedIndex < 0 Or drTestDaten Is Nothing Then
+                System.Media.SystemSounds.Hand.Play()
+                Exit Sub
+            End If
+            InputBox = String.Empty
+            InputBox2 = Nothing
+            Using dlg As New frmInputBox
+                dlg.SetMyParent = MyParent
+                dlg.Get_Form = Me
+                dlg.Get_Label = Index
+                dlg.Test_No = TestID
+                dlg.Get_Text = Titel(Index).Text
+                Select Case Index
+                    Case 0
+                        dlg.TextBox1.Text = Epsilon.ToString(CI)
+                    Case 1, 2, 3
+                        ' F_UP1 and F_Down1 belong to factor 1 only, as in the printed formula.
+                        If Index = 1 Then
+                            dlg.Get_Values = New Double() {CDbl(drTestDaten("V1")), CDbl(drTestDaten("M1")), CDbl(drTestDaten("F_UP1")), ProbeVolumen(0), CDbl(drTestDaten("F_Down1"))}
+                        Else
+                            dlg.Get_Values = New Double() {CDbl(drTestDaten("V" & Index.ToString(CI))), CDbl(drTestDaten("M" & Index.ToString(CI))), 0, ProbeVolumen(Index - 1), 0}
+                        End If
+                    Case 4, 5, 6
+                        dlg.TextBox1.Text = (Wartezeit(Index - 4) / 60000).ToString(CI)
+                    Case 7
+                        dlg.TextBox1.Text = df1.ToString(CI)
+                    Case 8
+                        dlg.TextBox1.Text = df2.ToString(CI)
+                End Select
+                dlg.ShowDialog()
+            End Using
+
+            ' Nothing was handed back when the dialog was closed without OK.
+            If Index > 0 And Index < 4 Then
+                If InputBox2 Is Nothing Then Exit Sub
+                Select Case Index
+                    Case 1
+                        F1 = InputBox2(5) / 10
+                        lblF1.Text = Format(10 * F1, "#0.00##")
+                    Case 2
+                        F2 = InputBox2(5) / 10
+                        lblF2.Text = Format(10 * F2, "#0.00##")
+                    Case 3
+                        F3 = InputBox2(5) / 10
+                        lblF3.Text = Format(10 * F3, "#0.00##")
+                End Select
+            Else
+                If InputBox = String.Empty Then Exit Sub
+                Select Case Index
+                    Case 0
+                        Epsilon = Val(InputBox)
+                        lblEcoeff.Text = InputBox
+                    Case 4, 5, 6
+                        Wartezeit(Index - 4) = CInt(Val(InputBox) * 60 * 1000)
+                        Werte(Index).Text = InputBox & " min"
+                    Case 7
+                        df1 = Val(InputBox)
+                        lbldf11.Text = InputBox
+                    Case 8
+                        df2 = Val(InputBox)
+                        lbldf22.Text = InputBox
+                End Select
+            End If
+            If IsCalculated Then Calculate()
+        Catch ex As Exception
+            WriteError("Sub lblWert_DoubleClick, Index = " & Index.ToString(CI), ex)
+        End Try
+    End Sub
+
     Private Sub frmEnzyme_KeyDown(ByVal sender As Object, ByVal e1 As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         If MessungLäuft Then
             ' Enter sets Abbrechen only while a measurement runs and chkKennung is checked.
@@ -667,6 +844,57 @@ Partial Friend Class frmEnzyme
         Catch ex As Exception
             WriteError("Sub CheckBackground", ex)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Colours the rows of the FillGrid layouts: blank rows (one per parameter block, two with
+    ''' chkDoppel) and the empty rows between the blocks in Grau, sample rows in white. Mode 0
+    ''' (manual entry) shows the readings E1 to E3 white to type in, mode 1 (measurement) grey.
+    ''' </summary>
+    Private Sub SetBackground(ByVal Mode As Integer)
+        Try
+            For intRow As Integer = 0 To Grid1.Rows.Count - 1
+                Dim IsBlank As Boolean = False
+                For Parameter As Integer = 0 To AnzahlParameter - 1
+                    If intRow = GetEmptyRowIndex(Parameter) Or (chkDoppel.Checked And intRow = GetEmptyRowIndex(Parameter) + 1) Then IsBlank = True
+                Next
+                SetRowBackground(intRow, IsBlank, Mode)
+            Next
+        Catch ex As Exception
+            WriteError("Sub SetBackground, Mode = " & Mode.ToString(CI), ex)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Same colours for the starch layouts of FillGridStärke and FillGridStärkeDouble, where every
+    ''' even row is a blank and the row after it its sample.
+    ''' </summary>
+    Private Sub SetBackgroundStärke(ByVal Mode As Integer)
+        Try
+            For intRow As Integer = 0 To Grid1.Rows.Count - 1
+                SetRowBackground(intRow, intRow Mod 2 = 0, Mode)
+            Next
+        Catch ex As Exception
+            WriteError("Sub SetBackgroundStärke, Mode = " & Mode.ToString(CI), ex)
+        End Try
+    End Sub
+
+    Private Sub SetRowBackground(ByVal intRow As Integer, ByVal IsBlank As Boolean, ByVal Mode As Integer)
+        With Grid1.Rows(intRow)
+            If IsBlank Or .Cells(1).Value.ToString.Trim = String.Empty Then
+                .DefaultCellStyle.BackColor = Grau
+            Else
+                .DefaultCellStyle.BackColor = Color.White
+            End If
+            If .Cells(1).Value.ToString.Trim = String.Empty Then Exit Sub
+            For intCol As Integer = 5 To 7
+                If Mode = 0 Then
+                    .Cells(intCol).Style.BackColor = Color.White
+                Else
+                    .Cells(intCol).Style.BackColor = Grau
+                End If
+            Next
+        End With
     End Sub
 
     Private Sub ClearGrid()

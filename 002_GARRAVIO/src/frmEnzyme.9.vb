@@ -225,7 +225,7 @@ Partial Friend Class frmEnzyme
             Seite = 0
 
             Dim IsArchive As Boolean = False
-            ' Holding Ctrl prints as an archive copy.
+            ' Holding Ctrl shows the print preview first.
             If Control.ModifierKeys = Keys.Control Then IsArchive = True
 
             IsPrinted = PrintDocumentSub(PrintDocument3, IsArchive, False)
@@ -342,7 +342,7 @@ Partial Friend Class frmEnzyme
 
             ' Over connections other than Bluetooth, wavelengths below 340 are refused. A
             ' non-numeric Wellenlänge makes CInt throw, which ends in the Catch below.
-            If MyParent._Geraet.ConnectionType <> ConnectionTypes.Bluetooth Then
+            If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.Bluetooth Then
                 If CInt(Wellenlänge) < 340 Then
 
                     Msg = MyParent._lang.GetLangVal("frmEnzyme", "NoUVVIS")
@@ -756,6 +756,100 @@ Partial Friend Class frmEnzyme
 #End Region
 
 #Region " Methods "
+
+    ''' <summary>
+    ''' Shows the printer dialog for one of the three print documents, or the preview when the
+    ''' caller passes True (Ctrl held), and prints it. Returns True when the document went to the
+    ''' printer, False when the dialog was cancelled or printing failed.
+    ''' </summary>
+    Private Function PrintDocumentSub(ByVal Doc As PrintDocument, ByVal Vorschau As Boolean, ByVal Querformat As Boolean) As Boolean
+        Try
+            Using dlg As New clsPrintDialog(Querformat, MyParent._lang.GetLangVal("General", "Enzyme"), Vorschau)
+                dlg.SetMyParent = MyParent
+                dlg.Print_Document = Doc
+                Select Case dlg.Print_Result
+                    Case DialogResult.Cancel, DialogResult.Abort
+                        Return False
+                End Select
+                ' The page handlers draw only while Seite counts from 1.
+                Seite = 0
+                Doc.Print()
+            End Using
+            Return True
+        Catch ex As Exception
+            WriteError("Function PrintDocumentSub, Vorschau = " & Vorschau.ToString, ex)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Builds dsInfo for the office export: a table with the report head (operator, computer,
+    ''' photometer, date, test, order number, wavelength, factors, sample description) and a copy
+    ''' of the visible grid columns. Returns False on any error, so nothing is exported.
+    ''' </summary>
+    Private Function MakeDataSet() As Boolean
+        Dim dr As DataRow = Nothing
+        Try
+            If dsInfo IsNot Nothing Then dsInfo.Dispose()
+            dsInfo = New DataSet
+            dsInfo.Locale = CI
+
+            dtInfo = New DataTable(MyParent.CheckTabname("Enzyme_Information"))
+            dtInfo.Locale = CI
+            dtInfo.Columns.Add("_1", GetType(System.String))
+            dtInfo.Columns.Add("_2", GetType(System.String))
+            Dim Kopf(,) As String = {{MyParent._lang.GetLangVal("General", "Enzyme"), String.Empty}, _
+                {MyParent._lang.GetLangVal("General", "Anwender"), MyParent._MN_User.User_Name}, _
+                {MyParent._lang.GetLangVal("General", "Computer"), MyParent._MN_User.Computer_Name}, _
+                {MyParent._lang.GetLangVal("frmMethodCenter", "GroupBox2"), MyParent._Geraet.Seriennummer}, _
+                {MyParent._lang.GetLangVal("General", "Datum"), MyParent.Get_Date_String & ", " & TimeString}, _
+                {"Test", lstTest.Text}, _
+                {MyParent._lang.GetLangVal("frmEnzyme", "Bestellnummer"), Bestellnummer}, _
+                {MyParent._lang.GetLangVal("frmCreateMethod", "WL"), Label10.Text}, _
+                {MyParent._lang.GetLangVal("General", "Faktor") & " 1", lblF1.Text}, _
+                {MyParent._lang.GetLangVal("General", "Faktor") & " 2", lblF2.Text}, _
+                {MyParent._lang.GetLangVal("General", "Faktor") & " 3", lblF3.Text}, _
+                {MyParent._lang.GetLangVal("General", "ProbenBez"), txtInfo.Text}}
+            For i As Integer = 0 To Kopf.GetUpperBound(0)
+                dr = dtInfo.NewRow
+                dr(0) = Kopf(i, 0)
+                dr(1) = Kopf(i, 1)
+                dtInfo.Rows.Add(dr)
+            Next
+            If MyParent._Printer.UseGUID Then
+                dr = dtInfo.NewRow
+                dr(0) = "Document ID"
+                dr(1) = MyParent.WriteGUID("MultiEncymaticTestToOffice", txtInfo.Text)
+                dtInfo.Rows.Add(dr)
+            End If
+            dsInfo.Tables.Add(dtInfo)
+
+            ' Only visible columns are exported.
+            Dim dtDaten As New DataTable(MyParent.CheckTabname("Enzyme_Data"))
+            dtDaten.Locale = CI
+            For Each Spalte As DataGridViewColumn In Grid1.Columns
+                If Spalte.Visible Then dtDaten.Columns.Add(MyParent.CheckTabname(Spalte.Name), Spalte.ValueType)
+            Next
+            For Each Zeile As DataGridViewRow In Grid1.Rows
+                dr = dtDaten.NewRow
+                Dim k As Integer = 0
+                For Each Spalte As DataGridViewColumn In Grid1.Columns
+                    If Spalte.Visible Then
+                        dr(k) = Zeile.Cells(Spalte.Index).Value
+                        k += 1
+                    End If
+                Next
+                dtDaten.Rows.Add(dr)
+            Next
+            dsInfo.Tables.Add(dtDaten)
+            Return True
+        Catch ex As Exception
+            WriteError("Function MakeDataSet", ex)
+            Return False
+        Finally
+            dr = Nothing
+        End Try
+    End Function
 
     Private Sub PrepareGrid()
 
