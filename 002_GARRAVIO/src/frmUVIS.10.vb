@@ -512,7 +512,7 @@ Partial Friend Class frmUVIS
 		OpenWindow(True, "frmKennlinien", 1, -99, _Wartungs_Fenster)
 	End Sub
 
-	Private Sub mnScanEinstellungen_Click(sender As Object, e As EventArgs) Handles mnScanEinstellungen.Click, btnScanSettings.Click
+	Private Sub mnScanEinstellungen_Click(sender As Object, e As EventArgs) Handles mnScanEinstellungen.Click, btnScanSettings.Click, mnScanEinstellungen2.Click
 		OpenWindow(True, "frmScanEinstellungen", 21, -99, ScanEinstellungenFenster)
 	End Sub
 
@@ -547,7 +547,7 @@ Partial Friend Class frmUVIS
 	End Sub
 
 	Private Sub mnLIMS2_Click(sender As Object, e As EventArgs) Handles mnLIMS2.Click
-		OpenWindow(True, "frmLIMS", 27, -99, LIMSFenster)
+		OpenWindow(True, "frmDBLIMS", 27, -99, LIMSFenster)
 	End Sub
 
 	Private Sub mnAdressen2_Click(sender As Object, e As EventArgs) Handles mnAdressen2.Click

@@ -773,10 +773,9 @@ Partial Friend Class frmUVIS
                         ' already be in _Scans.
                         .CDF_Close()
 
-                        ' Split LoadPath at its last backslash into file name and folder. A path
-                        ' without a backslash gives -1 here, and Substring(0, -1) then throws into
-                        ' the Catch below.
-                        Dim lenght As Integer = LoadPath.LastIndexOf("\", StringComparison.Ordinal)
+                        ' Split LoadPath at its last backslash (or slash, as the file dialog gives
+                        ' it under Mono) into file name and folder.
+                        Dim lenght As Integer = LoadPath.LastIndexOfAny(New Char() {"\"c, "/"c})
 
                         LetzteDatei = LoadPath.Substring(lenght + 1)
 

@@ -9,7 +9,7 @@ Imports GARRAVIO.STARTER
 Partial Friend Class frmUVIS
     Inherits System.Windows.Forms.Form
 #Region "Variables"
-    Private WithEvents Timer1 As System.Windows.Forms.Timer
+    Private WithEvents Timer1 As New System.Windows.Forms.Timer With {.Interval = 1000}
     Private WithEvents Timer3 As System.Windows.Forms.Timer
 #End Region
 #Region "Properties"

@@ -33,7 +33,7 @@ Partial Class frmUVIS
     Friend WithEvents mnAdressen2 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnCompanyName As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents mnLIMS2 As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents mnCocaCola As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnCocaCola As New System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents btnCieLab As System.Windows.Forms.ToolStripButton
     Friend WithEvents btnReadFromStick As System.Windows.Forms.ToolStripButton
     Friend WithEvents btnScanSettings As System.Windows.Forms.ToolStripButton

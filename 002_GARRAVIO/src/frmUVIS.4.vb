@@ -197,7 +197,7 @@ Partial Friend Class frmUVIS
             ' This path uses Data_Path.Trim, while the folder paths above use Data_Path unchanged.
             _DB_Connection.ConnectionString = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" & Data_Path.Trim & "\database\quariria_uvvis.accdb"
             ' The connection type has to agree with the provider in the connection string above.
-            _DB_Connection.ConnectionType = DB_Types.Access
+            _DB_Connection.ConnectionType = ConnectionType.MSAccess
             _DB_Connection.PWD = "myPassword"
             _DB_Connection.UserName = "myUserName"
             _Messungen.EnzymeDoppel = False

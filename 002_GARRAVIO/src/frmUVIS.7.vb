@@ -18,7 +18,7 @@ Partial Friend Class frmUVIS
     ''' Startup runs as a chain of blocks, each with its own Try. A failure is logged and the
     ''' next block still runs, so later steps can meet partly initialized state.
     ''' </summary>
-    Private Sub frmUVIS_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmUVIS_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim COCAColaPath As String = String.Empty
         Dim IsAuthenticated As Boolean = False
         Dim message As String = String.Empty
@@ -93,6 +93,7 @@ Partial Friend Class frmUVIS
             ' Write rights are checked here, but the warning waits until _lang exists, because
             ' its text comes from the language files.
             IsAuthenticated = HasWriteRight()
+            Initialize_Pathes()
             CheckPathes()
 
             If File.Exists(KeyPath) Then
@@ -148,6 +149,7 @@ Partial Friend Class frmUVIS
             Initialize_LIMS()
             ReadLIMSSettings()
             ReadSettings()
+            SetDatabasePath()
             ' The language is applied only after ReadSettings, so Set_Text and the unit lookup
             ' below use the saved language.
             _lang.Sprache = _Software.Sprache
@@ -194,6 +196,8 @@ Partial Friend Class frmUVIS
                 _Geraet.InitialerCOMName = _Writer.ReadText(InitialerCOMPfad, FileMode.Open, Encoding.GetEncoding("windows-1252")).Trim
             End If
 
+            _MNMessage = New frmMNMessage
+            _MNMessage.SetMyParent = Me
             _MNMessage.MdiParent = Me
             _MNMessage.StartPosition = FormStartPosition.CenterScreen
 
@@ -311,7 +315,7 @@ Partial Friend Class frmUVIS
     ''' Applies the window size, checks screen scaling, asks for a missing company name, opens a
     ''' scan passed on the command line and runs a pending update.
     ''' </summary>
-    Private Sub frmUVIS_Shown(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmUVIS_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Dim sUpdaterFile As String
         Dim dpixy As Single
         Dim dpiy As Single
@@ -451,7 +455,7 @@ Partial Friend Class frmUVIS
     ''' <summary>
     ''' Keeps the window at a usable size and records state and size for the next start.
     ''' </summary>
-    Private Sub frmUVIS_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmUVIS_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Try
             ' A non-minimized window under 200 pixels in either direction is reset to Normal
             ' at 1024 x 750. This keeps an unusable size from being stored below.

@@ -212,6 +212,10 @@ JP:
     ''' </summary>
     Friend Sub InitializeAddress()
         Try
+            If dsAdresse Is Nothing Then
+                dsAdresse = New DataSet
+                dsAdresse.Locale = CI
+            End If
             dsAdresse.Clear()
             Using DT As New DataTable("Adresses")
                 DT.Locale = CI

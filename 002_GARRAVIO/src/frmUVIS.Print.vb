@@ -175,7 +175,7 @@ Partial Friend Class frmUVIS
                         Exit Sub
                 End Select
 
-                ' PrintDocument1 has no EndPrint handler, so every job starts from here.
+                ' The dialog's preview may have run the pages; the job starts again at page 1.
                 ResetScanDruck()
                 PrintDocument1.Print()
             End Using

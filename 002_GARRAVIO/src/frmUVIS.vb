@@ -268,7 +268,7 @@ Partial Friend Class frmUVIS
 
     ' Statusbar-(E)
 
-    Friend WithEvents _Timer2 As System.Windows.Forms.Timer
+    Friend WithEvents _Timer2 As New System.Windows.Forms.Timer With {.Interval = 1000}
     ''' <summary>
     ''' This label reference is Nothing until assigned. Setting its Text before then throws.
     ''' </summary>
@@ -280,11 +280,11 @@ Partial Friend Class frmUVIS
     '==============================
     Private MyBackgroundImage As Bitmap    ' Banner
     ''' <summary>
-    ''' This array is Nothing until assigned. An index past its upper bound throws
-    ''' IndexOutOfRangeException, so every index used to pick a colour must stay within the array's
-    ''' length.
+    ''' The 21 scan colours (0 to 20) that Start_SetScanColor fills. An index past its upper bound
+    ''' throws IndexOutOfRangeException, so every index used to pick a colour must stay within the
+    ''' array's length.
     ''' </summary>
-    Private Scancolor() As System.Drawing.Color
+    Private Scancolor(20) As System.Drawing.Color
 
     ''' <summary>
     ''' A Visual Basic Collection is indexed from 1, not 0. A loop from 0 or up to Count - 1 misses
@@ -298,13 +298,13 @@ Partial Friend Class frmUVIS
     ''' </summary>
     Private StopUhr As clsStopwatch2
     ''' <summary>
-    ''' This field is Nothing until assigned. Passing Nothing where an encoding is expected makes
-    ''' the callee fall back to its own default or reject the argument, depending on the call.
+    ''' Code page of the ini file: SaveSettings writes it with this one and ReadSettings reads it
+    ''' as windows-1252.
     ''' </summary>
-    Private IniCodepage As System.Text.Encoding
+    Private IniCodepage As System.Text.Encoding = System.Text.Encoding.GetEncoding("windows-1252")
     Private FontChecker As clsChangeFormFontsSize
 
-    Private CI As System.Globalization.CultureInfo
+    Private CI As System.Globalization.CultureInfo = System.Globalization.CultureInfo.InvariantCulture
 
     Friend _Is_Customer_Mode As Integer ' 1 = Quariria Mode, 0 = customer mode
     Friend _Verbinden_Counter As Integer
