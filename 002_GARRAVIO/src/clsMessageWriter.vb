@@ -856,13 +856,13 @@ Friend Class clsMessageWriter
                         DialogResult.Path = String.Empty
                         DialogResult.Result = System.Windows.Forms.DialogResult.Cancel
                     Else
-                        LastPath = DialogResult.Path.Substring(0, DialogResult.Path.LastIndexOf("\", StringComparison.Ordinal))
-                        LastFile = DialogResult.Path.Substring(DialogResult.Path.LastIndexOf("\", StringComparison.Ordinal) + 1)
+                        LastPath = DialogResult.Path.Substring(0, DialogResult.Path.LastIndexOfAny("\/".ToCharArray))
+                        LastFile = DialogResult.Path.Substring(DialogResult.Path.LastIndexOfAny("\/".ToCharArray) + 1)
                     End If
                 Else
                     ErrPos = 10
-                    LastPath = DialogResult.Path.Substring(0, DialogResult.Path.LastIndexOf("\", StringComparison.Ordinal))
-                    LastFile = DialogResult.Path.Substring(DialogResult.Path.LastIndexOf("\", StringComparison.Ordinal) + 1)
+                    LastPath = DialogResult.Path.Substring(0, DialogResult.Path.LastIndexOfAny("\/".ToCharArray))
+                    LastFile = DialogResult.Path.Substring(DialogResult.Path.LastIndexOfAny("\/".ToCharArray) + 1)
                     ErrPos = 11
                 End If
             End If

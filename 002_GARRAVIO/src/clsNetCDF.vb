@@ -305,8 +305,8 @@ Friend Class clsNetCDF
         '%PARAM: id ist eine VAR_ID
         '%PARAM: Length bestimmt die Kapazität der Rückgabevariablen
         '%RETURN: Gelesener Wert als Float-Wert
-        Dim myValue(Length) As Single
-        Dim myValue2(Length) As Double
+        Dim myValue(Length - 1) As Single
+        Dim myValue2(Length - 1) As Double
         Dim i As Integer
         Try
             error_status = NativeMethods.nc_Get_Var_Float(cdfid, id, myValue(0))
@@ -317,7 +317,7 @@ Friend Class clsNetCDF
                 ErrorText = ErrorText + CDF_Get_Error_Text(error_status) + Chr(13) + Chr(10)
                 MyParent._Writer.SaveNetCDFLog(PresentPath, ErrorText)
             End If
-            For i = 0 To Length
+            For i = 0 To Length - 1
                 myValue2(i) = myValue(i)
             Next
 

@@ -397,7 +397,7 @@ JP:
                 _Software.TimeFormat = _lang.GetLangVal("General", "TimeFormat")
                 ToolStripStatusLabel2.Text = Get_Time_String
                 _Software.DateFormat = _lang.GetLangVal("General", "DateFormat")
-                ToolStripStatusLabel3.Text = _Com1.LeerString.Substring(1, 1) & "0 " & _lang.GetLangVal("frmUVIS", "StatusLabel4")
+                ToolStripStatusLabel3.Text = _Com1.LeerString(0).Substring(1, 1) & "0 " & _lang.GetLangVal("frmUVIS", "StatusLabel4")
                 ToolStripStatusLabel5.Text = _lang.GetLangVal("frmUVIS", "StatusLabel5")
                 ToolStripStatusLabel6.Text = _lang.GetLangVal("frmUVIS", "StatusLabel6")
                 ToolStripStatusLabel7.Text = _lang.GetLangVal("frmUVIS", "StatusLabel7")

@@ -169,7 +169,6 @@ Partial Friend Class frmUVIS
 
     Friend _MNMessage As frmMNMessage
     Friend _Nano_Anzeige_Fenster As frmNanocheck_2
-    Friend _Scandaten_Fenster As frmScandaten
     Friend _Warten_Fenster As frmWarten
     Friend _Nano_Fenster As frmNanocheck
     Friend _Wechsler_Fenster As frmProbenwechsler
@@ -213,7 +212,6 @@ Partial Friend Class frmUVIS
     Private ColaFaktorFenster As frmCola_Faktor
     Private ColaMessenFenster As frmCola_Messen
     Private PumpenFenster As frmFP100
-    Private TestDatenFenster As frmMethodenFile
 
 
     '=== Scanwerte =
