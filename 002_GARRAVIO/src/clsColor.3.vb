@@ -10,8 +10,6 @@ Partial Friend Class clsColor
 
 #Region "Variables"
 
-    Private MBrad()() As Double
-    Private MKries()() As Double
 
 #End Region
 

@@ -34,8 +34,6 @@ Partial Friend Class clsColor
     ' G =     -0.9692660 X +      1.8760108 Y +      0.0415560 Z
     ' B =      0.0556434 X -      0.2040259 Y +      1.0572252 Z
 
-    Private MA()() As Double
-    Private InvMA()() As Double
 
 #End Region
 

@@ -671,7 +671,7 @@ Partial Friend Class clsColor
         Dim mydH As Double = -99
         Try
             mydH = 2 * (C0 * C1) ^ 0.5
-            mydH = mydH * Math.Sin(dh / 2 * PI / 360)
+            mydH = mydH * Math.Sin(dh / 2 * PI / 180)
             mydH = Math.Round(mydH, 1)
         Catch myException As Exception
             WriteError("Function Get_Delta_H, " & "C0 = " & C0.ToString(CI) & ", " & "C1 = " & C1.ToString(CI) & ", " & "dh = " & dh.ToString(CI), myException)

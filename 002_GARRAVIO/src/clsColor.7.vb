@@ -6,11 +6,6 @@ Imports System.Globalization
 Partial Class clsColor
     Implements IDisposable
 
-    ''' <summary>
-    ''' These are the reference shades per zone. Each row holds L, a, b in that order.
-    ''' </summary>
-    Dim Red()(), Brown()(), BrownYellow()(), Yellow()(), GreenYellow()() As Double
-
     Friend Function Calculate_PtCo_New(ByVal X As Double, ByVal Y As Double, ByVal Z As Double, ByVal dX As Double, ByVal dY As Double, ByVal dZ As Double, ByVal Weg As Integer) As Double()
         Dim DB(1) As Double
         Try

@@ -1,8 +1,4 @@
 Partial Friend Class clsColor : Implements IDisposable
-    ''' <summary>
-    ''' Equals 25^7, so hs^7 / (hs^7 + H257) is exactly 0.5 when the mean chroma hs is 25.
-    ''' </summary>
-    Private Const H257 As Double = 6103515625 '6103.515.625
 
 #Region "DeltaE CIE 76 reference function"
     Friend Function Delta_E_CIE1976(ByVal L1 As Double, ByVal a1 As Double, ByVal b1 As Double, ByVal L2 As Double, ByVal a2 As Double, ByVal b2 As Double) As Double
@@ -53,7 +49,7 @@ Partial Friend Class clsColor : Implements IDisposable
             ' Wraps the hue difference into -180..180 so that 350 against 10 counts as 20 degrees.
             If tmpH > 180 Then tmpH = tmpH - 360
             If tmpH < -180 Then tmpH = tmpH + 360
-            tmpH = 2 * tmpC1 * Math.Sin(tmpH / 2 * Math.PI / 360) / SH
+            tmpH = 2 * tmpC1 * Math.Sin(tmpH / 2 * Math.PI / 180) / SH
             RV = Math.Sqrt((tmpL ^ 2) + (tmpC ^ 2) + (tmpH ^ 2))
             RV = Math.Round(RV, 2)
         Catch ex As Exception
@@ -107,11 +103,11 @@ Partial Friend Class clsColor : Implements IDisposable
             If h1 <= 345 And h1 >= 164 Then
                 Fs = 0.56 + Math.Abs(0.2 * Math.Cos((h1 + 168) * Math.PI / 180)) 'CMC F factor
             Else
-                Fs = 0.36 + Math.Abs(0.2 * Math.Cos((h1 + 35) * Math.PI / 180)) 'CMC F factor
+                Fs = 0.36 + Math.Abs(0.4 * Math.Cos((h1 + 35) * Math.PI / 180)) 'CMC F factor
             End If
             SH = SC * (F1 * Fs + 1 - F1)
-            ' Lightness weight l is fixed at 1; CMCl divides only the chroma term.
-            DeltaE = Math.Sqrt(((dL / (l * SL)) ^ 2) + ((S / (CMCl * SC)) ^ 2) + ((dH / SH) ^ 2))
+            ' CMCl is the lightness weight l of CMC(l:c); the chroma weight c is fixed at 1 (local l).
+            DeltaE = Math.Sqrt(((dL / (CMCl * SL)) ^ 2) + ((S / (l * SC)) ^ 2) + ((dH / SH) ^ 2))
             RV = Math.Round(DeltaE, 2)
         Catch ex As Exception
             WriteError("Function Delta_E_CMC, L1 = " & L1.ToString(CI) & _
@@ -144,7 +140,7 @@ Partial Friend Class clsColor : Implements IDisposable
             h2 = Get_H(a2s, b2)
             p = 0.0!
             ' Mean hue of the two samples; the +360 branch handles pairs lying across 0 degrees.
-            If (h1 - h2) <= 180 Then : p = (h1 + h2) / 2
+            If Math.Abs(h1 - h2) <= 180 Then : p = (h1 + h2) / 2
             Else : p = (h1 + h2 + 360) / 2
             End If
             t = 1 - (0.17 * Math.Cos((p - 30) * Math.PI / 180))
@@ -154,7 +150,6 @@ Partial Friend Class clsColor : Implements IDisposable
             dH = h2 - h1
             If dH > 180 Then dH = dH - 360
             If dH < -180 Then dH = dH + 360
-            dH = 2 * Math.Sqrt(c1 * c2) * Math.Sin((dH / 2) * Math.PI / 360)
             l = L2 - L1
             dC = c2 - c1
             dH = 2 * Math.Sqrt(c1 * c2) * Math.Sin((dH / 2) * Math.PI / 180)

@@ -9,6 +9,9 @@ Partial Friend Class clsColor
 
     Private MyParent As frmUVIS = Nothing
     Private disposed As Boolean = False
+    ''' <summary>
+    ''' Equals 25^7, so hs^7 / (hs^7 + H257) is exactly 0.5 when the mean chroma hs is 25.
+    ''' </summary>
     Private Const H257 As Double = 6103515625.0
 
     Private MBrad(2)() As Double
@@ -22,6 +25,9 @@ Partial Friend Class clsColor
     Private CalibrationPoint()() As Double
     Private Gardner()() As Double = Nothing
     Private USP()() As Double = Nothing
+    ''' <summary>
+    ''' These are the reference shades per zone. Each row holds L, a, b in that order.
+    ''' </summary>
     Private Red()() As Double = Nothing
     Private Brown()() As Double = Nothing
     Private BrownYellow()() As Double = Nothing
@@ -252,13 +258,11 @@ Partial Friend Class clsColor
     End Property
 
     ''' <summary>
-    ''' Default property, so indexing an instance with (xn, zn, Cell) reads this iodine table. The
-    ''' result is built through the property name and returned at End Get.
+    ''' Iodine table for the chromaticity diagram: rows of iodine number, x, y.
     ''' </summary>
-    Default Friend ReadOnly Property [Get_Iod_Table](ByVal xn As Double, ByVal zn As Double, ByVal Cell As String) As Double()()
-        Get
+    Friend Function Iodine(ByVal xn As Double, ByVal zn As Double, ByVal Cell As String) As Double()()
             Dim I As Integer
-            Dim MyIOD(), MyMatrix()() As Double
+            Dim MyIOD(), MyMatrix()(), Get_Iod_Table()() As Double
             MyMatrix = Nothing
             Select Case Cell
                 Case "10" : MyMatrix = GetIod10Table()
@@ -288,11 +292,10 @@ Partial Friend Class clsColor
                 Next
 
             Catch ex As Exception
-                WriteError("Property Get_Iod_Table, xn = " & xn.ToString(CI) & ", zn = " & zn.ToString(CI) & ", Cell = " & Cell, ex)
+                WriteError("Function Iodine, xn = " & xn.ToString(CI) & ", zn = " & zn.ToString(CI) & ", Cell = " & Cell, ex)
             End Try
-
-        End Get
-    End Property
+            Return Get_Iod_Table
+    End Function
 
     ''' <summary>
     ''' Shared and rebuilt on every read, so each caller gets a new array and changing it does not

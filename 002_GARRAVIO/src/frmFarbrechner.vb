@@ -253,9 +253,9 @@ Friend Class frmFarbrechner
             If o.Equals(txtL1) = True Then Lab(0) = Val(o.Text)
             If o.Equals(txtas) = True Then Lab(1) = Val(o.Text)
             If o.Equals(txtbs) = True Then Lab(2) = Val(o.Text)
-            If o.Equals(txtL2) = True Then Lab(0) = Val(o.Text)
-            If o.Equals(txtus) = True Then Lab(1) = Val(o.Text)
-            If o.Equals(txtvs) = True Then Lab(2) = Val(o.Text)
+            If o.Equals(txtL2) = True Then Luv(0) = Val(o.Text)
+            If o.Equals(txtus) = True Then Luv(1) = Val(o.Text)
+            If o.Equals(txtvs) = True Then Luv(2) = Val(o.Text)
             If o.Equals(txtkx) = True Then kxyz(0) = Val(o.Text)
             If o.Equals(txtky) = True Then kxyz(1) = Val(o.Text)
             If o.Equals(txtkz) = True Then kxyz(2) = Val(o.Text)
@@ -794,6 +794,12 @@ Friend Class frmFarbrechner
     Private Sub Set_Value(ByVal j As Integer)
         Try
             IsSystem = True
+            ' The changed system is first turned back into XYZ, from which the others are set.
+            If j = 1 Then XYZ = Rechner.Lab_To_XYZ(Lab(0), Lab(1), Lab(2), XYZn(0), XYZn(2))
+            If j = 2 Then XYZ = Rechner.Luv_To_XYZ(Luv, XYZn(0), XYZn(2))
+            If j = 3 Then XYZ = New Double() {kxyz(0) * GSumme, kxyz(1) * GSumme, kxyz(2) * GSumme}
+            If j = 4 Then XYZ_From_RGB(RGB)
+            If j = 5 Then XYZ_From_RGB(RGB_From_CMYK())
             If j = 0 Then
                 Setkxyz()
                 setLab()
@@ -961,6 +967,9 @@ Friend Class frmFarbrechner
     End Function
 #End Region
 
+    Private Sub cmdBeenden_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdBeenden.Click
+        Me.Close()
+    End Sub
     Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' Re-applies the slider maxima set at load.
         SetMax()

@@ -75,9 +75,12 @@ Friend Class frmFarbspektrum
 
     Friend WriteOnly Property Light_Source() As Integer
         Set(ByVal Value As Integer)
-            ' Must be 0 to 8. The same index is passed to Farbfenster.Licht, so the item order in
-            ' New has to match Licht's numbering.
+            ' Must be 0 to 8. The same index is passed to Farbfenster.Get_Light, so the item order in
+            ' New has to match Get_Light's numbering.
             Me.lstLicht.SelectedIndex = Value
+            ' FirstIndex keeps the illuminant of the measurement. GetFunctions, SetGraph and the
+            ' printout use it as an index into lstLicht.
+            Me.FirstIndex = Value
         End Set
     End Property
 
@@ -93,9 +96,6 @@ Friend Class frmFarbspektrum
             ' Must be 0 to 5 for the six cuvette items. The value is also used unchanged as the
             ' Trans column.
             Me.lstKuevette.SelectedIndex = Me.Kuevettenindex
-            ' FirstIndex is set only here. GetFunctions, SetGraph and the printout use it as an
-            ' index into lstLicht.
-            Me.FirstIndex = Me.Kuevettenindex
         End Set
     End Property
 
@@ -523,7 +523,7 @@ Friend Class frmFarbspektrum
 
     ''' <summary>
     ''' Fills Punkte from Trans and Farbfenster and tracks the largest value of every column for
-    ''' Ymax. Each Licht and Get_XYZ result must hold at least 471 values.
+    ''' Ymax. Each Get_Light and Get_XYZ result must hold at least 471 values.
     ''' </summary>
     Private Sub GetFunctions()
         Try
@@ -542,7 +542,7 @@ Friend Class frmFarbspektrum
                 If Me.Punkte(i)(0) > GroßerWert Then GroßerWert = Me.Punkte(i)(0)
             Next i
 
-            FunktionFarbe = Me.Farbfenster.Licht(Me.lstLicht.SelectedIndex)
+            FunktionFarbe = Me.Farbfenster.Get_Light(Me.lstLicht.SelectedIndex)
             For i = 0 To 470
                 Punkte(i)(1) = FunktionFarbe(i)
                 If Me.Punkte(i)(1) > GroßerWert Then
@@ -553,7 +553,7 @@ Friend Class frmFarbspektrum
             ' Column 11 is only written here. Otherwise it keeps earlier contents, and SetGraph
             ' skips it under the same condition.
             If Me.lstLicht.SelectedIndex <> Me.FirstIndex Then
-                FunktionFarbe = Me.Farbfenster.Licht(Me.FirstIndex)
+                FunktionFarbe = Me.Farbfenster.Get_Light(Me.FirstIndex)
                 For i = 0 To 470
                     Me.Punkte(i)(11) = FunktionFarbe(i)
                     If Me.Punkte(i)(11) > GroßerWert Then

@@ -543,15 +543,15 @@ Friend Class frmFarbstandard
         Try
             If rbt2Grad.Checked = True Then
                 If lstQuelle.SelectedIndex = 0 Then NXYZ(0) = 109.85 : NXYZ(1) = 100.0 : NXYZ(2) = 35.58
-                If lstQuelle.SelectedIndex = 1 Then NXYZ(0) = 98.07 : NXYZ(1) = 100.0 : NXYZ(2) = 118.22
-                If lstQuelle.SelectedIndex = 2 Then NXYZ(0) = 95.04 : NXYZ(1) = 100.0 : NXYZ(2) = 108.88
+                If lstQuelle.SelectedIndex = 2 Then NXYZ(0) = 98.07 : NXYZ(1) = 100.0 : NXYZ(2) = 118.22
+                If lstQuelle.SelectedIndex = 1 Then NXYZ(0) = 95.04 : NXYZ(1) = 100.0 : NXYZ(2) = 108.88
                 If lstQuelle.SelectedIndex = 3 Then NXYZ(0) = 96.42 : NXYZ(1) = 100.0 : NXYZ(2) = 82.51
                 If lstQuelle.SelectedIndex = 4 Then NXYZ(0) = 95.68 : NXYZ(1) = 100.0 : NXYZ(2) = 92.14
                 If lstQuelle.SelectedIndex = 5 Then NXYZ(0) = 94.97 : NXYZ(1) = 100.0 : NXYZ(2) = 122.61
             Else
                 If lstQuelle.SelectedIndex = 0 Then NXYZ(0) = 111.14 : NXYZ(1) = 100.0 : NXYZ(2) = 35.2
-                If lstQuelle.SelectedIndex = 1 Then NXYZ(0) = 97.29 : NXYZ(1) = 100.0 : NXYZ(2) = 116.14
-                If lstQuelle.SelectedIndex = 2 Then NXYZ(0) = 94.81 : NXYZ(1) = 100.0 : NXYZ(2) = 107.32
+                If lstQuelle.SelectedIndex = 2 Then NXYZ(0) = 97.29 : NXYZ(1) = 100.0 : NXYZ(2) = 116.14
+                If lstQuelle.SelectedIndex = 1 Then NXYZ(0) = 94.81 : NXYZ(1) = 100.0 : NXYZ(2) = 107.32
                 If lstQuelle.SelectedIndex = 3 Then NXYZ(0) = 96.72 : NXYZ(1) = 100.0 : NXYZ(2) = 81.43
                 If lstQuelle.SelectedIndex = 4 Then NXYZ(0) = 95.8 : NXYZ(1) = 100.0 : NXYZ(2) = 90.93
                 If lstQuelle.SelectedIndex = 5 Then NXYZ(0) = 94.42 : NXYZ(1) = 100.0 : NXYZ(2) = 120.64
@@ -778,7 +778,7 @@ Friend Class frmFarbstandard
             ' set, so a result between 0.2 and 30 also rewrites the name suffix.
             Select Case lstDE.SelectedIndex
                 Case 0 : txtDE.Text = MyParent2.Farbrechner.Delta_E_CIE1976(Werte(0)(0), Werte(1)(0), Werte(2)(0), Werte(0)(1), Werte(1)(1), Werte(2)(1)).ToString(CI)
-                Case 1 : txtDE.Text = MyParent2.Farbrechner.Delta_E_CIE1994(Werte(0)(0), Werte(1)(0), Werte(2)(0), Werte(0)(1), Werte(1)(1), Werte(2)(1)).ToString(CI)
+                Case 1 : txtDE.Text = MyParent2.Farbrechner.Delta_E_CIE1994(Werte(0)(0), clsColor.Get_C_Stern(Werte(1)(0), Werte(2)(0)), MyParent2.Farbrechner.Get_H(Werte(1)(0), Werte(2)(0)), Werte(0)(1), clsColor.Get_C_Stern(Werte(1)(1), Werte(2)(1)), MyParent2.Farbrechner.Get_H(Werte(1)(1), Werte(2)(1))).ToString(CI)
                 Case 2 : txtDE.Text = MyParent2.Farbrechner.Delta_E_CIE2000(Werte(0)(0), Werte(1)(0), Werte(2)(0), Werte(0)(1), Werte(1)(1), Werte(2)(1)).ToString(CI)
                 Case 3
                 Case 4 : txtDE.Text = MyParent2.Farbrechner.Delta_E_CMC(Werte(0)(0), Werte(1)(0), Werte(2)(0), Werte(0)(1), Werte(1)(1), Werte(2)(1), 1).ToString(CI)

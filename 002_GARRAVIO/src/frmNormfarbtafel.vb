@@ -94,7 +94,7 @@ Friend Class frmNormfarbtafel
     Private Ergebnis2 As String = String.Empty
     Private ScaleName As String = String.Empty
     ''' <summary>
-    ''' -99 until Scale_Values is set. It selects the marking in DrawWavelength.
+    ''' -99 until Norm_Color_Table is set. It selects the marking in DrawWavelength.
     ''' </summary>
     Private ScaleIsSet As Integer = -99
     Private ImgWidth As Integer = 600
@@ -386,7 +386,7 @@ Friend Class frmNormfarbtafel
     ''' ScaleIsSet and selects how DrawWavelength marks the rows. The UCS copy keeps the label and
     ''' converts x, y as in Spectrum.
     ''' </summary>
-    Default Friend WriteOnly Property Scale_Values(ByVal Scale As Integer) As Double()()
+    Default Friend WriteOnly Property Norm_Color_Table(ByVal Scale As Integer) As Double()()
         Set(ByVal value As Double()())
             ScaleValues = value
             ScaleIsSet = Scale
@@ -403,7 +403,7 @@ Friend Class frmNormfarbtafel
                     ScaleValuesUCS(I)(2) = 9 * ScaleValues(I)(2) / (-2 * ScaleValues(I)(1) + 12 * ScaleValues(I)(2) + 3)
                 Next
             Catch ex As Exception
-                WriteError("Property Scale_Values", ex)
+                WriteError("Property Norm_Color_Table", ex)
             End Try
         End Set
     End Property

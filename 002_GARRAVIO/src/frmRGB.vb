@@ -438,7 +438,7 @@ Friend Class frmRGB
         End If
     End Sub
 
-    Private Sub chkAllIndices_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkAllIndices.CheckedChanged
+    Private Sub chkAllIndices_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkAllIndices.CheckedChanged, chkMeta.CheckedChanged, chkFlowCellMode.CheckedChanged
         If Not IsActivated Then Exit Sub
         If Not IsSystem Then
             HasChanged = True
