@@ -43,6 +43,27 @@ Partial Friend Class frmUVIS
         Return String.Empty
     End Function
 
+    ''' <summary>
+    ''' Check sum of the data arrays of a colour measurement: each array's values
+    ''' (culture-independent, all digits) separated by ";", one array per line, then hashed as text.
+    ''' </summary>
+    Friend Function CreateHash(ByVal Werte()() As Double) As String
+        Try
+            Dim Inv As Globalization.CultureInfo = Globalization.CultureInfo.InvariantCulture
+            Dim Zeilen As New System.Text.StringBuilder
+            If Werte IsNot Nothing Then
+                For Each Reihe As Double() In Werte
+                    If Reihe IsNot Nothing Then Zeilen.Append(String.Join(";", Reihe.Select(Function(w) w.ToString("G17", Inv))))
+                    Zeilen.Append(ChrW(10))
+                Next
+            End If
+            Return CreateHash(Zeilen.ToString)
+        Catch ex As Exception
+            WriteError("Function CreateHash(Werte)", ex)
+        End Try
+        Return String.Empty
+    End Function
+
 #End Region
 
 #Region " *** GUID-Datenbank *** "
