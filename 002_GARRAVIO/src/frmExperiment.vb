@@ -1117,7 +1117,7 @@ Friend Class frmExperiment
                 ' Produces year, month, day, hour, minute and second digits followed by the
                 ' offset, for example "20240115093012+0100".
                 TimeString = Format(Date.Now, "yyyy") & Format(Date.Now, "MM") & Format(Date.Now, "dd") & _
-                Format(Date.Now, "hh") & Format(Date.Now, "mm") & Format(Date.Now, "ss") & HashTime
+                Format(Date.Now, "HH") & Format(Date.Now, "mm") & Format(Date.Now, "ss") & HashTime
 
                 cdf.VAR_ID = -1
                 cdf.CDF_PutTextATT(DateString, "administrative_comments")
@@ -1230,7 +1230,7 @@ Friend Class frmExperiment
                 cdf.CDF_PutTextATT("not applicable", "peak_processing_results_comments")
                 cdf.CDF_PutTextATT("automatic integration", "peak_processing_method_name")
 
-                TimeString = Format(Date.Now, "yyyy") & Format(Date.Now, "MM") & Format(Date.Now, "dd") & Format(Date.Now, "hh") & Format(Date.Now, "mm") & Format(Date.Now, "ss") & HashTime
+                TimeString = Format(Date.Now, "yyyy") & Format(Date.Now, "MM") & Format(Date.Now, "dd") & Format(Date.Now, "HH") & Format(Date.Now, "mm") & Format(Date.Now, "ss") & HashTime
 
                 cdf.CDF_PutTextATT(TimeString, "peak_processing_date_time_stamp")
                 cdf.DIM_ID = Counter(8)
@@ -1466,7 +1466,7 @@ Friend Class frmExperiment
 
                 LastIndex = Path.LastIndexOf("\", StringComparison.Ordinal)
                 MyParent.Last_File_Name = Path.Substring(LastIndex + 1)
-                MyParent.Last_File_Path = Path.Substring(0, LastIndex - 1)
+                MyParent.Last_File_Path = Path.Substring(0, LastIndex)
 
             End Using
 
@@ -1741,7 +1741,7 @@ Friend Class frmExperiment
 
                 LastIndex = Path.LastIndexOf("\", StringComparison.Ordinal)
                 MyParent.Last_File_Name = Path.Substring(LastIndex + 1)
-                MyParent.Last_File_Path = Path.Substring(0, LastIndex - 1)
+                MyParent.Last_File_Path = Path.Substring(0, LastIndex)
 
                 For i As Integer = 0 To MyParent._Scans.GetUpperBound(0)
                     PresentScan = MyParent._Scans(i)

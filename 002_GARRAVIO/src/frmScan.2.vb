@@ -41,7 +41,7 @@ Partial Friend Class frmScan
 
 #Region "Variablen"
 
-    Private _ScanKinetic As Boolean = False
+    Friend _ScanKinetic As Boolean = False
     Private _FontsAreSet As Boolean = False
 
     Private CI As System.Globalization.CultureInfo = System.Globalization.CultureInfo.InvariantCulture 'Variable um mit "." zu runden
@@ -348,10 +348,10 @@ Partial Friend Class frmScan
     End Sub
 
     ''' <summary>
-    ''' Shadows rather than Overrides, so this runs only when called through a frmScan reference;
-    ''' through Form or IDisposable the base Dispose runs instead. Any exception is swallowed.
+    ''' Overloads Form.Dispose() and runs Dispose(True), which calls CleanUp. Any exception is
+    ''' swallowed.
     ''' </summary>
-    Public Shadows Sub Dispose()
+    Public Overloads Sub Dispose()
         Try
             Dispose(True)
             GC.SuppressFinalize(Me)

@@ -299,6 +299,49 @@ Partial Friend Class frmScan
             WriteError("Sub MouseUpIsNotInLabelMode, X = " & X.ToString(CI) & ", Y = " & Y.ToString(CI), ex)
         End Try
     End Sub
+    ''' <summary>
+    ''' Looks for the label under the pressed point (MouseA1/MouseA2, through Is_In_Range). A hit
+    ''' keeps the label in Result and the distance from its top left corner in MouseDifX/MouseDify,
+    ''' which PictureBox1_MouseUp uses to drop the label where the mouse is released.
+    ''' </summary>
+    Private Sub MouseDownLabelMode(ByVal X As Integer, ByVal Y As Integer)
+        Try
+            Result = Array.Find(MyParent._Scans(prscan).Labels, pred)
+            ' Array.Find gives an empty label (Text Nothing) when no label is hit.
+            If IsNothing(Result.Text) Then
+                LabelIsHit = False
+                Exit Sub
+            End If
+            LabelIsHit = True
+            P1.X = Calc_Inv_X(Result.posX)
+            P1.Y = Calc_Inv_Y(Result.posY)
+            MouseDifX = X - P1.X
+            MouseDify = Y - P1.Y
+            P1.X += KorX
+            P1.Y += KorY
+        Catch ex As Exception
+            LabelIsHit = False
+            WriteError("Sub MouseDownLabelMode, X = " & X.ToString(CI) & ", Y = " & Y.ToString(CI), ex)
+        End Try
+    End Sub
+    ''' <summary>
+    ''' While a hit label is dragged with the left button, a dashed frame of the label's size shows
+    ''' where it will be dropped. MouseMove refreshes the picture box first, which wipes the last
+    ''' frame.
+    ''' </summary>
+    Private Sub MouseMoveLabelMode(ByVal Button As MouseButtons, ByVal X As Integer, ByVal Y As Integer)
+        Try
+            If Button <> MouseButtons.Left Or LabelIsHit = False Then Exit Sub
+            Dim sz As SizeF = grO.MeasureString(Result.Text, Result.Font)
+            ' A vertical label runs downwards, so its text width is the frame height.
+            If Result.Vertical Then sz = New SizeF(sz.Height, sz.Width)
+            P1.X = X - MouseDifX + KorX
+            P1.Y = Y - MouseDify + KorY
+            ControlPaint.DrawReversibleFrame(New Rectangle(Me.PointToScreen(P1), Size.Ceiling(sz)), Color.Transparent, FrameStyle.Dashed)
+        Catch ex As Exception
+            WriteError("Sub MouseMoveLabelMode, Button = " & Button.ToString & ", X = " & X.ToString(CI) & ", Y = " & Y.ToString(CI), ex)
+        End Try
+    End Sub
     Private Sub MouseUpSetZeroLIne()
         Try
             prscan = MyParent._Scan_Values.PresentScan

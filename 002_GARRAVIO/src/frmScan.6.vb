@@ -69,7 +69,7 @@ Partial Friend Class frmScan
                            ByVal LFont As Font, ByVal FColor As Color, _
                            ByVal Vertical As Boolean, _
                            ByVal PeakIndex As Integer, _
-                           ByVal FixX As Double, ByVal FixY As Double)
+                           Optional ByVal FixX As Double = -99, Optional ByVal FixY As Double = -99)
         Dim idx As Integer = -99
         Try
             With MyParent._Scans(Scan)
@@ -451,18 +451,19 @@ Partial Friend Class frmScan
     Private Function OpenMethodWindow(ByVal WL As Integer, ByVal IstAufsteigend As Boolean) As Boolean
         Dim Abs() As Double
         Try
-            ' A result above -99 means the dialog is already open.
+            ' A result above -99 means the method window is already open.
             If MyParent.CheckOpenWindow("frmStatistik") > -99 Then
                 System.Media.SystemSounds.Exclamation.Play()
                 Return False
             Else
-                Using f As New frmStatistik()
+                ' A child window of the main window is shown modeless and stays open.
+                Dim f As New frmStatistik()
                     With f
                         .SetMyParent = MyParent
                         .MdiParent = MyParent
                         .StartPosition = FormStartPosition.Manual
                         .Location = New Point(0, 0)
-                        .ShowDialog()
+                        .Show()
                         .BringToFront()
 
                         ' Five scans select item 0 and four select -1 (no selection); fewer than
@@ -501,7 +502,6 @@ Partial Friend Class frmScan
                         .lstEinheit.Enabled = True
                         .ShowHint()
                     End With
-                End Using
             End If
         Catch ex As Exception
             WriteError("Sub OpenMethodWindow, WL = " & WL.ToString(CI) & _
@@ -598,7 +598,7 @@ Partial Friend Class frmScan
     End Sub
 
 #Region "SetTexts"
-    Private Sub frmScan_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmScan_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseEnter, GroupBox1.MouseEnter, GroupBox2.MouseEnter, GroupBox3.MouseEnter, GroupBox4.MouseEnter
         ShowCursor()
     End Sub
 
@@ -621,7 +621,7 @@ Partial Friend Class frmScan
 
 #Region "Context Menu"
 
-    Private Sub txtWL_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub txtWL_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtWL.KeyUp
 
         Dim w As Double
         Dim p As Point
@@ -647,27 +647,27 @@ Partial Friend Class frmScan
         End Try
     End Sub
 
-    Private Sub toolmnExtinktion_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub toolmnExtinktion_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles toolmnExtinktion.Click
         MyParent._Draw_Settings.ShowExtinction = True
         DrawNew()
     End Sub
 
-    Private Sub toolmnTransmission_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub toolmnTransmission_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles toolmnTransmission.Click
         MyParent._Draw_Settings.ShowExtinction = False
         DrawNew()
     End Sub
 
-    Private Sub toolmnGRFadenkreuz_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub toolmnGRFadenkreuz_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles toolmnGRFadenkreuz.Click
         MyParent._Draw_Settings.UseCross = True
         DrawNew()
     End Sub
 
-    Private Sub toolmnKLFadenkreuz_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub toolmnKLFadenkreuz_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles toolmnKLFadenkreuz.Click
         MyParent._Draw_Settings.UseCross = False
         DrawNew()
     End Sub
 
-    Private Sub toolmnZeiger_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub toolmnZeiger_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles toolmnZeiger.Click
         ' Only the setting is toggled; nothing is redrawn.
         If MyParent._Draw_Settings.UseCursorInfo Then
             MyParent._Draw_Settings.UseCursorInfo = False
@@ -676,15 +676,15 @@ Partial Friend Class frmScan
         End If
     End Sub
 
-    Private Sub toolmnEinstellungen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub toolmnEinstellungen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles toolmnEinstellungen.Click
         OpenSettings()
     End Sub
 
-    Private Sub toolmnBeschriften_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub toolmnBeschriften_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles toolmnBeschriften.Click
         OpenLabelDialog(String.Empty)
     End Sub
 
-    Private Sub ScanContextMenu_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub ScanContextMenu_Opening(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles ScanContextMenu.Opening
         ' Check marks are synchronized with the settings each time the menu opens.
         If (MyParent._Draw_Settings.UseCross) Then
             toolmnGRFadenkreuz.Checked = True
@@ -707,7 +707,7 @@ Partial Friend Class frmScan
         End If
     End Sub
 
-    Private Sub txtWL_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txtWL_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtWL.MouseEnter
         txtWL.Text = String.Empty
     End Sub
 

@@ -155,7 +155,7 @@ Partial Friend Class frmScan
             ElseIf MyParent._Scans(prscan).ExperimentTitle <> "not_set" Then
                 txtSampleName.Text = MyParent._Scans(prscan).ExperimentTitle
             Else
-                txtSampleName.Text = "Scan No. #" & prscan.ToString(CI)
+                txtSampleName.Text = "Scan No. #" & (prscan + 1).ToString(CI)
             End If
             AlterTitel = txtSampleName.Text.Trim
             If MyParent._Scans(prscan).ScalingFactor <> 1 Then
@@ -448,7 +448,6 @@ Partial Friend Class frmScan
     Private Sub OpenSettings()
         Using frm As New frmScanEinstellungen
             frm.SetMyParent = MyParent
-            frm.MdiParent = MyParent
             frm.StartPosition = FormStartPosition.Manual
             frm.Location = New Point(0, 0)
             frm.ShowDialog()
