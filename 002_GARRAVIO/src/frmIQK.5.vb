@@ -343,12 +343,6 @@ Partial Friend Class frmIQK
             WriteError("Sub FillTestLists", ex)
         End Try
     End Sub
-    Private Structure Sollwert1
-        Dim von As Single
-        Dim bis As Single
-        Dim Stellen As Integer
-        Dim Einheit As String
-    End Structure
 
     Private Function GetSollwert(ByVal myMethodennummer As String) As Boolean
         Dim Sollwert As Sollwert1 = Nothing

@@ -43,7 +43,7 @@ Partial Friend Class frmStandard
 
 #Region "UVIS Messung"
 
-    Private Sub cmdTrübung_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdTrübung_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdTrübung.Click
         Try
             Dim XY As String = String.Empty
             Dim PError As String = String.Empty
@@ -279,11 +279,11 @@ Partial Friend Class frmStandard
         End If
     End Sub
 
-    Private Sub cmdLöschen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdLöschen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLöschen.Click
         TextLöschen()
     End Sub
 
-    Private Sub cmdCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCopy.Click
         Try
             If MyParent._Printer.UseGUID = True Then
                 Dim GUID As String = String.Empty
@@ -304,7 +304,7 @@ Partial Friend Class frmStandard
 
 #Region "Private Methoden"
 
-    Private Sub cmdStop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmdStop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdStop.Click
         chkUseList.Checked = False
     End Sub
 

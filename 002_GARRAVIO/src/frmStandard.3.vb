@@ -631,7 +631,7 @@ Partial Friend Class frmStandard
         End Try
     End Sub
 
-    Private Sub PrintDocument1_EndPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs)
+    Private Sub PrintDocument1_EndPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PrintDocument1.EndPrint
         ' Resets the page counter so the next print starts on page one.
         Seite = 0
     End Sub

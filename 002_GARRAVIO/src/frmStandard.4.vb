@@ -460,7 +460,7 @@ Partial Friend Class frmStandard
 
         If Not IsActivated Then Exit Sub
 
-        If lstWellenlänge.Text.Length < 0 Then
+        If lstWellenlänge.Text.Length > 0 Then
             MyParent.SetControlWindow(lstWellenlänge)
         End If
 
@@ -667,7 +667,7 @@ Partial Friend Class frmStandard
 
     End Sub
 
-    Private Sub lblCal10_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub lblCal10_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lblCal10.DoubleClick
 
         ' A double-click only counts while cuvette detection is checked. SetGrey runs first so
         ' that only this label carries the selection green.
@@ -680,7 +680,7 @@ Partial Friend Class frmStandard
 
     End Sub
 
-    Private Sub lblCal14_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub lblCal14_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lblCal14.DoubleClick
 
         If chkKüvettenkennung.Checked = True Then
             Call SetGrey()
@@ -691,7 +691,7 @@ Partial Friend Class frmStandard
 
     End Sub
 
-    Private Sub lblCal20_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub lblCal20_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lblCal20.DoubleClick
 
         If chkKüvettenkennung.Checked = True Then
             Call SetGrey()
@@ -702,7 +702,7 @@ Partial Friend Class frmStandard
 
     End Sub
 
-    Private Sub lblCal40_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub lblCal40_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lblCal40.DoubleClick
 
         If chkKüvettenkennung.Checked = True Then
             Call SetGrey()
@@ -713,7 +713,7 @@ Partial Friend Class frmStandard
 
     End Sub
 
-    Private Sub lblCal50_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub lblCal50_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles lblCal50.DoubleClick
 
         If chkKüvettenkennung.Checked = True Then
             Call SetGrey()
