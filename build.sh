@@ -5,9 +5,15 @@ cd "$(dirname "$0")"
 # The modem-line library that lets Mono's SerialPort open the stand-in devices' pseudo-terminals.
 mkdir -p stubs/ptyfix/bin && cc -shared -fPIC -O2 -o stubs/ptyfix/bin/libptyfix.so stubs/ptyfix/ptyfix.c -ldl
 dotnet build All.sln -c Release -nologo -v q
-RUNNER=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
+RUNNER=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48
+PTYFIX=$PWD/stubs/ptyfix/bin/libptyfix.so
 status=0
 for t in */tests/*/bin/Release/net48/*.Tests.dll; do
-  (cd "$(dirname "$t")" && MONO_IOMAP=all xvfb-run -a mono "$RUNNER" "$(basename "$t")" -noshadow) || status=1
+  d=$(dirname "$t")
+  # The runner is started from the test's folder, so that Application.StartupPath (the programs'
+  # data folder) is that folder.
+  cp -n "$RUNNER"/xunit.console.exe "$RUNNER"/xunit.console.exe.config "$RUNNER"/*.dll "$d"/
+  (cd "$d" && LD_PRELOAD="$PTYFIX" MONO_IOMAP=all \
+    xvfb-run -a mono xunit.console.exe "$(basename "$t")" -noshadow) || status=1
 done
 exit $status

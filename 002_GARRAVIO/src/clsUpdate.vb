@@ -351,9 +351,9 @@ Friend Class clsUpdate
             objShell.CopyHere(objZip, Nothing)
             ULog.Append(" - copy successfull" & ControlChars.NewLine)
 
-            Runtime.InteropServices.Marshal.FinalReleaseComObject(objZip)
-            Runtime.InteropServices.Marshal.FinalReleaseComObject(fileZip)
-            Runtime.InteropServices.Marshal.FinalReleaseComObject(objShell)
+            If Runtime.InteropServices.Marshal.IsComObject(objZip) Then Runtime.InteropServices.Marshal.FinalReleaseComObject(objZip)
+            If Runtime.InteropServices.Marshal.IsComObject(fileZip) Then Runtime.InteropServices.Marshal.FinalReleaseComObject(fileZip)
+            If Runtime.InteropServices.Marshal.IsComObject(objShell) Then Runtime.InteropServices.Marshal.FinalReleaseComObject(objShell)
             ULog.Append(" - shell resources released" & ControlChars.NewLine)
 
         Catch ex As Exception
@@ -560,7 +560,7 @@ Friend Class clsUpdate
                     Application.DoEvents()
 
                     ULog.Append(" - looking for process dataexport_webupdater" & ControlChars.NewLine)
-                    If System.Diagnostics.Process.GetProcessesByName("uvvis_webupdater").Length > 0 Then
+                    If System.Diagnostics.Process.GetProcessesByName("uvvis_webupdater").Length > 0 OrElse Not objExePro.HasExited Then
                         ULog.Append(" -  process found, webupdater started, close application" & ControlChars.NewLine)
                         MyParent.Close()
                     Else

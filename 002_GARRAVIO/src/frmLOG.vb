@@ -357,6 +357,28 @@ Friend Class frmLOG
             paths(2) = MyParent._Writer.Environment_Log_Path
             paths(3) = MyParent.netCDF_LOG_Path
 
+            ' The log files go to the manufacturer's address (app.config, appSettings
+            ' MailToManufacturer) through the SMTP server of app.config (system.net/mailSettings).
+            Application.UseWaitCursor = True
+            ProgressBar1.Visible = True
+            Timer1.Enabled = True
+            Application.DoEvents()
+
+            Using Mail As New System.Net.Mail.MailMessage()
+                Mail.To.Add(System.Configuration.ConfigurationManager.AppSettings("MailToManufacturer"))
+                Mail.Subject = Application.ProductName & " " & Application.ProductVersion & " LOG, " & Environment.MachineName
+                Mail.Body = "Name : " & Email.Name & vbCrLf & "Telefon : " & Email.Telefon & vbCrLf & "E-Mail : " & Email.MailAdress & vbCrLf & vbCrLf & Email.ErrorMessage
+                If Email.MailAdress <> String.Empty Then Mail.ReplyToList.Add(Email.MailAdress)
+                For Each path As String In paths
+                    If IO.File.Exists(path) Then Mail.Attachments.Add(New System.Net.Mail.Attachment(path))
+                Next
+
+                Using Smtp As New System.Net.Mail.SmtpClient()
+                    Smtp.Send(Mail)
+                End Using
+                MyParent._Writer.Save_Message = " --- log files sent by mail to " & Mail.To.ToString
+            End Using
+
             Timer1.Enabled = False
 
         Catch ex As Exception

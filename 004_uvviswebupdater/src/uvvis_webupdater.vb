@@ -35,7 +35,7 @@ Public Class uvvis_webupdater
 
             Dim t0 As Long = Environment.TickCount
             Do
-                found = (Process.GetProcessesByName("GARRAVIO").Length > 0)
+                found = (Process.GetProcessesByName("GARRAVIO").Length > 0) OrElse RunsUnderMono("GARRAVIO.exe")
                 txt = "- found GARRAVIO.exe.EXE" & vbNewLine
                 StrWr.Write(txt)
                 Label1.Text = txt
@@ -160,6 +160,16 @@ Public Class uvvis_webupdater
         Catch ex As Exception
         End Try
     End Sub
+    ' Under Mono a program shows as process "mono-sgen" or "mono"; one whose command line names Exe is it.
+    Private Function RunsUnderMono(ByVal Exe As String) As Boolean
+        For Each p As Process In Process.GetProcessesByName("mono-sgen").Concat(Process.GetProcessesByName("mono"))
+            Try
+                If IO.File.ReadAllText("/proc/" & p.Id & "/cmdline").Contains(Exe & ChrW(0)) Then Return True
+            Catch ex As Exception
+            End Try
+        Next
+        Return False
+    End Function
     Private Sub Wait(ByVal sekunden As Double)
         Try
             Dim time As Double = Environment.TickCount
