@@ -268,7 +268,7 @@ Partial Friend Class clsColor
             Encoder = Encoding.GetEncoding("windows-1252")
             OldText = MyParent._Writer.ReadText(Path, IO.FileMode.Open, Encoder)
 
-            CheckString = ""
+            CheckString = ChrW(1) & ChrW(1) & ChrW(1)
             StartPosition = OldText.IndexOf(CheckString, StringComparison.CurrentCulture)
             If StartPosition < 0 Then
                 System.Media.SystemSounds.Hand.Play() : Return Nothing

@@ -391,7 +391,7 @@ Partial Friend Class clsColor
 
             myEncoding = Text.Encoding.GetEncoding("windows-1252")
             strFile = MyParent._Writer.ReadText(strName, FileMode.Open, myEncoding)
-            strCheck = ""
+            strCheck = ChrW(1) & ChrW(1) & ChrW(1)
             Dim Pos As Integer = strFile.IndexOf(strCheck, StringComparison.CurrentCulture)
             If Pos < 0 Then
                 System.Media.SystemSounds.Hand.Play()

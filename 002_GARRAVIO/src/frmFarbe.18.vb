@@ -235,7 +235,7 @@ Partial Friend Class frmFarbe
 
             myxmlPath = frmUVIS.Data_Path & "\cielab\cielab.xml"
             myText = MyParent._Writer.ReadText(myxmlPath, FileMode.Open, myReadEncodingFolge)
-            myString = ""
+            myString = ChrW(1) & ChrW(1) & ChrW(1)
             myIndex = myText.IndexOf(myString, StringComparison.Ordinal)
             If myIndex < 0 Then
                 System.Media.SystemSounds.Exclamation.Play()

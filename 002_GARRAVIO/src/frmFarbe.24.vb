@@ -367,7 +367,7 @@ Partial Friend Class frmFarbe
         Try
             If IsNewRow Then
                 dtRef.Rows.Add(myrow)
-                Me.lstRef.Items.Add(RefName)
+                Me.lstRef.Items.Add(myRefName)
                 ReDim Preserve RefNames(RefNames.GetUpperBound(0) + 1)
                 RefNames(RefNames.GetUpperBound(0)) = myRefName
                 Me.Intern = True
@@ -448,7 +448,7 @@ Partial Friend Class frmFarbe
             Dim KeyPosition As Integer
 
             'Code-Hashwert lesen...
-            myKey = ""
+            myKey = ChrW(1) & ChrW(1) & ChrW(1)
             KeyPosition = myXML.IndexOf(myKey, System.StringComparison.Ordinal)
             If KeyPosition < 0 Then
                 System.Media.SystemSounds.Hand.Play()

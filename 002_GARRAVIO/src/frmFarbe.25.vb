@@ -268,7 +268,7 @@ Partial Friend Class frmFarbe
 
             CieLabRefText = MyParent._Encryptor.Get_Data
 
-            MyVersion = ""
+            MyVersion = ChrW(1) & ChrW(1) & ChrW(1)
 
             MD5Hash = MyParent.CreateHash(CieLabRefText)
 

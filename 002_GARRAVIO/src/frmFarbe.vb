@@ -9,6 +9,20 @@ Partial Friend Class frmFarbe
     'Wird vom Windows Form-Designer benötigt.
     Private components As System.ComponentModel.IContainer
 
+    'Das Formular überschreibt den Löschvorgang, um die Komponentenliste zu bereinigen.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            ' Cleanup saves the references and favourites and gives mnBier back.
+            If disposing AndAlso components IsNot Nothing Then
+                Cleanup()
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
     Public WithEvents lblErgebnis2 As System.Windows.Forms.Label
 
     Friend Farbrechner As clsColor

@@ -1614,7 +1614,7 @@ Friend Class frmNormfarbtafel
         Try
             'Koordinaten umrechnen
             If Not IsCorrected Then
-                tmpKoord = From_xyz_To_XYZ(kxyz)
+                tmpKoord = From_xyz_To_XYZ(xyz)
                 tmpKoord = CorrectPointValues(tmpKoord)
                 xyz = From_gXYZ_To_xyz(tmpKoord)
             End If
