@@ -910,6 +910,7 @@ Friend Class frmAnisidin
                 FillExRow()
                 SaveExportDataset()
             Else
+                Abs(1) = PresentAbsorption
                 PresentResult = CalculateResult()
                 ' Math.Round defaults to rounding midpoints to the even digit.
                 PresentResult = Math.Round(PresentResult, 1)

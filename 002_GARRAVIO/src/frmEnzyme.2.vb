@@ -463,7 +463,10 @@ Partial Friend Class frmEnzyme
     ''' <summary>
     ''' Reads the test kits of uvtest.xml (EnzymPfad(0)) into dsTestDaten. Each row is one test, in
     ''' the order of lstTest, so lstTest.SelectedIndex picks its row in lstTest_SelectedIndexChanged.
-    ''' The list shows the German or English test name by the program language.
+    ''' The list shows the test's first name, Name_1_DE or Name_1_EN by the program language, the
+    ''' columns the test's names are read from everywhere else. The rest of the form reads the row
+    ''' by name and by position (3 BestNr, 6 cuv, 7 WL, 8 to 10 F1 to F3, 11 to 13 Min1 to Min3,
+    ''' 15 to 17 the names of parameters 1 to 3), so the file keeps its column order.
     ''' </summary>
     Private Sub LoadDataSet()
         Try
@@ -474,9 +477,9 @@ Partial Friend Class frmEnzyme
             lstTest.Items.Clear()
             For Each drTest As DataRow In dtTestDaten.Rows
                 If MyParent.Language = "Deutsch" Then
-                    lstTest.Items.Add(drTest("Name_DE").ToString)
+                    lstTest.Items.Add(drTest("Name_1_DE").ToString)
                 Else
-                    lstTest.Items.Add(drTest("Name_EN").ToString)
+                    lstTest.Items.Add(drTest("Name_1_EN").ToString)
                 End If
             Next
 

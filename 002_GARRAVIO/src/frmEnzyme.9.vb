@@ -835,7 +835,13 @@ Partial Friend Class frmEnzyme
                 Dim k As Integer = 0
                 For Each Spalte As DataGridViewColumn In Grid1.Columns
                     If Spalte.Visible Then
-                        dr(k) = Zeile.Cells(Spalte.Index).Value
+                        ' An empty number goes out as -999999, the mark of a missing value that
+                        ' the office exports leave as an empty cell.
+                        If Zeile.Cells(Spalte.Index).Value Is DBNull.Value AndAlso Spalte.ValueType Is GetType(System.Double) Then
+                            dr(k) = -999999
+                        Else
+                            dr(k) = Zeile.Cells(Spalte.Index).Value
+                        End If
                         k += 1
                     End If
                 Next
