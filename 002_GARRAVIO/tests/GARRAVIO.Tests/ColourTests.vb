@@ -3,58 +3,6 @@
 <Collection("Programm")>
 Public Class ColourTests
 
-    Private Const Von As Integer = 360
-    Private Const Bis As Integer = 830
-
-    ' Colour matching functions of the test tables: smooth curves, so a hand computation can check
-    ' the program's integration.
-    Private Shared Function G(ByVal nm As Double, ByVal Mitte As Double, ByVal Breite As Double) As Double
-        Return Math.Exp(-((nm - Mitte) / Breite) ^ 2)
-    End Function
-    Private Shared Function XQuer(ByVal nm As Double) As Double
-        Return 1.06 * G(nm, 600, 38) + 0.36 * G(nm, 446, 19)
-    End Function
-    Private Shared Function YQuer(ByVal nm As Double) As Double
-        Return G(nm, 556, 46)
-    End Function
-    Private Shared Function ZQuer(ByVal nm As Double) As Double
-        Return 1.78 * G(nm, 449, 22)
-    End Function
-
-    ''' <summary>
-    ''' Writes the colour tables that the colour window reads when it opens (Data_Path\cielab:
-    ''' cielab.xml with Grad and SF2, fl11_ext.xml, devobs_ext.xml; 360-830 nm) the way the
-    ''' program keeps its colour files: XML with schema, encrypted, marker, hash. D65 is 100.
-    ''' </summary>
-    Private Shared Sub Farbtabellen(ByVal f As frmUVIS)
-        Dim Ordner As String = Path.Combine(Application.StartupPath, "cielab")
-        Directory.CreateDirectory(Ordner)
-        Dim Grad As New DataTable("Grad"), SF2 As New DataTable("SF2"), FL11 As New DataTable("FL11"), Dev As New DataTable("devobs")
-        For Each c As String In {"X2", "Y2", "Z2", "X10", "Y10", "Z10"} : Grad.Columns.Add(c, GetType(Double)) : Next
-        For Each c As String In {"SA", "SD65", "SC", "SD50", "SD55", "SD75"} : SF2.Columns.Add(c, GetType(Double)) : Next
-        FL11.Columns.Add("Int", GetType(Double))
-        For Each c As String In {"dx", "dy", "dz"} : Dev.Columns.Add(c, GetType(Double)) : Next
-        For nm As Integer = Von To Bis
-            Grad.Rows.Add(XQuer(nm), YQuer(nm), ZQuer(nm), XQuer(nm), YQuer(nm), ZQuer(nm))
-            SF2.Rows.Add(nm / 5.6, 100, 100, 100, 100, 100)
-            FL11.Rows.Add(100)
-            Dev.Rows.Add(0, 0, 0)
-        Next
-        Dim Enc As System.Text.Encoding = System.Text.Encoding.GetEncoding("windows-1252")
-        For Each Datei In {({"cielab.xml"}, {Grad, SF2}), ({"fl11_ext.xml"}, {FL11}), ({"devobs_ext.xml"}, {Dev})}
-            Using ds As New DataSet
-                For Each t As DataTable In Datei.Item2 : ds.Tables.Add(t) : Next
-                Dim Tmp As String = Path.Combine(Ordner, "tab.tmp")
-                f._Writer.DS_Save_XML(Tmp, ds, Enc)
-                f._Encryptor.Set_Data = f._Writer.ReadText(Tmp, FileMode.Open, Enc)
-                File.Delete(Tmp)
-                f._Encryptor.Encrypt()
-                Dim Text As String = f._Encryptor.Get_Data
-                f._Writer.SaveText(Text & ChrW(1) & ChrW(1) & ChrW(1) & f.CreateHash(Text), Path.Combine(Ordner, Datei.Item1(0)), FileMode.Create, Enc)
-            End Using
-        Next
-    End Sub
-
     ''' <summary>
     ''' Opens the colour window from its menu item, connected to the photometer and with an empty
     ''' cell holder; Texte collects the message boxes until Schliessen.
@@ -62,7 +10,6 @@ Public Class ColourTests
     Private Shared Function Oeffnen(ByVal f As frmUVIS, ByVal Texte As List(Of String), ByRef Boxen As System.Windows.Forms.Timer) As frmFarbe
         Probe("cell=0", "absorbance=0")
         If String.IsNullOrEmpty(f._Geraet.Seriennummer) Then Auf(Sub() f.mnVerbinden_Click(Nothing, EventArgs.Empty))
-        Auf(Sub() Farbtabellen(f))
         Boxen = Auf(Function() Meldungen(Texte))
         Auf(Sub() f.mnFarbe.PerformClick())
         Return f._Farben_Fenster
@@ -124,6 +71,10 @@ Public Class ColourTests
         Assert.Equal(100, Farbe.LStern(0)(0), 2)
         Assert.Equal(0, Farbe.aStern(0)(0), 2)
         Assert.Equal(0, Farbe.bStern(0)(0), 2)
+        ' X and Z from the shipped CIE tables (D65, 2 degrees) are the white point the program names for them.
+        Dim Weiss() As Double = Auf(Function() Farbe.Get_XYZnull(1))
+        Assert.InRange(Farbe.FF(0)(0)(0), Weiss(0) - 0.05, Weiss(0) + 0.05)
+        Assert.InRange(Farbe.FF(2)(0)(0), Weiss(2) - 0.05, Weiss(2) + 0.05)
         Assert.Contains("L*= 100.00; a*= 0.0; b*= 0.0", Auf(Function() Farbe.lblErgebnis1.Text))
         Assert.Contains("Wasser", Zeilen())
         Assert.Matches("L\*a\*b\*;\[100\.0+/0\.0+/0\.0+\]", Zeilen())
@@ -140,14 +91,17 @@ Public Class ColourTests
         Dim Farbe As frmFarbe = Oeffnen(f, Texte, Boxen)
         File.WriteAllText(Path.Combine(Geraeteordner, "gelb.txt"), "450;1" & vbLf & "550;0" & vbLf)
         Messen(f, Farbe, "Gelb", "cell=10", "spectrum=gelb.txt")
-        ' By hand: X = 100 * Sum(x S T) / Sum(y S) with S = 100 (D65 of the test tables); T of
-        ' neighbouring nm averaged (the half step) and times the lamp compensation, at most 1.
+        ' By hand with the tables the window read (D65, 2 degrees, one row per nm from 360):
+        ' X = 100 * Sum(x S T) / Sum(y S); T of neighbouring nm averaged (the half step) and times the
+        ' lamp compensation, at most 1.
+        Dim S() As Double = Auf(Function() CType(Farbe.Get_Light(1).Clone, Double()))
+        Dim Quer()() As Double = Auf(Function() {0, 1, 2}.Select(Function(k) CType(Farbe.Get_XYZ(k, True, False).Clone, Double())).ToArray)
         Dim Sx, Sy, Sz, Sw As Double
-        For nm As Integer = Von To Bis
-            Dim w As Double = nm + 0.5
+        For i As Integer = 0 To S.Length - 1
+            Dim w As Double = 360 + i + 0.5
             Dim A As Double = If(w <= 450, 1, If(w >= 550, 0, (550 - w) / 100))
-            Dim T As Double = Math.Min(1, 10 ^ -A * (1.0039893926 - 0.0000016626 * (nm - Von)))
-            Sx += XQuer(nm) * T : Sy += YQuer(nm) * T : Sz += ZQuer(nm) * T : Sw += YQuer(nm)
+            Dim T As Double = Math.Min(1, 10 ^ -A * (1.0039893926 - 0.0000016626 * i))
+            Sx += Quer(0)(i) * S(i) * T : Sy += Quer(1)(i) * S(i) * T : Sz += Quer(2)(i) * S(i) * T : Sw += Quer(1)(i) * S(i)
         Next
         Assert.Equal(100 * Sx / Sw, Farbe.FF(0)(0)(0), 1)
         Assert.Equal(100 * Sy / Sw, Farbe.FF(1)(0)(0), 1)
