@@ -578,6 +578,9 @@ Friend Class clsDB
 
     Friend Function ConnectOLEServer() As Boolean
         Try
+            ' Mono has no OLE DB: its OleDbConnection throws in New and again when the collector
+            ' finalizes the half-made object, which ends the program.
+            If Type.GetType("Mono.Runtime") IsNot Nothing Then Throw New PlatformNotSupportedException("OLE DB")
             ole_connection = New OleDbConnection(MyParent._DB_Connection.ConnectionString.Trim)
             Return True
         Catch ex As Exception

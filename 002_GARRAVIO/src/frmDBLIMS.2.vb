@@ -335,8 +335,9 @@ Partial Friend Class frmDBLIMS
                     bChecked = True
                 End If
 
+                ' Only cells that change are set: each set counts once in CellValueChanged.
                 For i = 0 To Me.GridLIMS1.Rows.Count - 1
-                    Me.GridLIMS1.Rows(i).Cells(1).Value = bChecked
+                    If CBool(Me.GridLIMS1.Rows(i).Cells(1).Value) <> bChecked Then Me.GridLIMS1.Rows(i).Cells(1).Value = bChecked
                 Next i
 
                 Me.GridLIMS1.Invalidate()

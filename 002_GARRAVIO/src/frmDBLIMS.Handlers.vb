@@ -148,6 +148,8 @@ Partial Friend Class frmDBLIMS
             WriteError("Sub frmDBLIMS_Load", ex)
         Finally
             IsSystem = False
+            ' The designer's initial Checked values have already raised the handlers.
+            HasChanged = False
         End Try
     End Sub
 
@@ -327,6 +329,13 @@ Partial Friend Class frmDBLIMS
         GridDB1.DataSource = dtDB1
         GridDB2.DataSource = dtDB2
         GridDB3.DataSource = dtDB3
+    End Sub
+
+    ''' <summary>
+    ''' The grids on the other pages make their columns only when they are first shown.
+    ''' </summary>
+    Private Sub GridLIMS_DataBindingComplete(ByVal sender As Object, ByVal e As DataGridViewBindingCompleteEventArgs) Handles GridLIMS1.DataBindingComplete, GridLIMS2.DataBindingComplete
+        SetGridColumns()
     End Sub
 
     Private Sub SetGridColumns()
@@ -580,6 +589,17 @@ Partial Friend Class frmDBLIMS
     End Sub
 
     ''' <summary>
+    ''' Lists the standard fields in the order of their positions in the record.
+    ''' </summary>
+    Private Sub cmdSort_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSort.Click
+        Try
+            GridLIMS1.Sort(GridLIMS1.Columns("Pos"), System.ComponentModel.ListSortDirection.Ascending)
+        Catch ex As Exception
+            WriteError("Sub cmdSort_Click", ex)
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Sets the send flag of every standard field through the grid, so CellValueChanged keeps
     ''' the field count and positions in step, as for a single click.
     ''' </summary>
@@ -616,6 +636,8 @@ Partial Friend Class frmDBLIMS
                     sqlconnection.Open()
                     sqlconnection.Close()
                 Case ConnectionType.MSAccess
+                    ' Mono has no OLE DB; its half-made OleDbConnection ends the program (clsDB).
+                    If Type.GetType("Mono.Runtime") IsNot Nothing Then Throw New PlatformNotSupportedException("OLE DB")
                     oleconnection = New OleDb.OleDbConnection(ConStr)
                     oleconnection.Open()
                     oleconnection.Close()
@@ -666,6 +688,7 @@ Partial Friend Class frmDBLIMS
                             da.Fill(dt)
                         End Using
                     Case ConnectionType.MSAccess
+                        If Type.GetType("Mono.Runtime") IsNot Nothing Then Throw New PlatformNotSupportedException("OLE DB")
                         oleconnection = New OleDb.OleDbConnection(ConStr)
                         olecommand = New OleDb.OleDbCommand(SQL_String, oleconnection)
                         Using da As New OleDb.OleDbDataAdapter(olecommand)

@@ -365,8 +365,9 @@ Partial Friend Class frmDBLIMS
                 lstHandshake.SelectedIndex = fParent._LIMS.HandShake
 
                 ' The position limit in the grid handler and the numbering of extra fields both
-                ' start from this value.
-                AnzahlFelder = fParent._LIMS.FieldCount
+                ' start from this value: the standard fields that are sent (FieldCount also counts
+                ' the extra fields).
+                AnzahlFelder = Array.FindAll(fParent._LIMS.StandardFieldsSendTo, Function(Senden) Senden).Length
 
                 ' The checksum position can be chosen only when a checksum is enabled.
                 If MyParent._LIMS.CheckSum = True Then
