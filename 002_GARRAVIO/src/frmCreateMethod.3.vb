@@ -338,8 +338,8 @@ Partial Friend Class frmCreateMethod
                     lstCuvette.Focus()
                     Exit Sub
                 End If
-                ' A blank barcode is treated as 0, and that value is then checked for duplicates
-                ' like any other.
+                ' A blank barcode is treated as 0, no barcode, which is not checked for duplicates
+                ' (as in frmSaveMethod).
                 If txtBarCode.Text.Trim() = String.Empty Then txtBarCode.Text = "0"
                 Select Case lstTyp.SelectedIndex
                     Case 0
@@ -348,15 +348,15 @@ Partial Friend Class frmCreateMethod
                             Dim BarCodeNumber As Integer
                             Dim BarCode As Integer = CInt(Val(txtBarCode.Text.Trim()))
                             ' The 0 to 99 range is checked before the device's method list is
-                            ' queried. A duplicate found there also marks the box red and stops
-                            ' the save.
+                            ' queried for a barcode above 0. A duplicate found there also marks
+                            ' the box red and stops the save.
                             If BarCode < 0 Or BarCode > 99 Then
                                 Media.SystemSounds.Exclamation.Play()
                                 MyParent.SetControlRed(txtBarCode, String.Empty, False)
                                 Exit Sub
                             Else
                                 BarCodeNumber = CInt(Val(txtBarCode.Text.Trim()))
-                                If CheckBarCode(BarCodeNumber) = False Then
+                                If BarCodeNumber > 0 AndAlso CheckBarCode(BarCodeNumber) = False Then
                                     Media.SystemSounds.Exclamation.Play()
                                     MyParent.SetControlRed(txtBarCode, String.Empty, False)
                                     Exit Sub

@@ -565,7 +565,9 @@ Partial Friend Class frmMethodCenter
 				' methods.
 				dt1.Rows.Clear()
 				' The copy handler is invoked with every right-hand row selected, so the export
-				' covers all methods read from the photometer.
+				' covers all methods read from the photometer. SelectAll fills SelectedRows only in
+				' full-row mode, which Load sets only after this export.
+				DataGrid2.SelectionMode = DataGridViewSelectionMode.FullRowSelect
 				DataGrid2.SelectAll()
 				cmdCopyToDatabase_Click(New Object, New EventArgs)
 

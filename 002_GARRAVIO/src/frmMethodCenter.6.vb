@@ -170,7 +170,7 @@ Partial Friend Class frmMethodCenter
                 WorkRow = DataGrid2.SelectedRows(I)
                 If Not WorkRow Is Nothing Then
                     DeleteFromPhotometer(WorkRow)
-                    DataGrid2.Rows.Remove(WorkRow)
+                    RemoveFromRightTable(WorkRow.Cells(0).Value.ToString)
                     DataGrid2.Refresh()
                     Message = "   --- method " & RightMethod.MethodNumber & " deleted from photometer by user " & MyParent._MN_User.User_Name
                     MyParent._Writer.Save_Message = Message

@@ -650,9 +650,7 @@ Friend Class frmSaveMethod
             System.Windows.Forms.MessageBox.Show(MsgString, MsgCaption, _
                                                  System.Windows.Forms.MessageBoxButtons.OK, _
                                                  System.Windows.Forms.MessageBoxIcon.Information)
-            ' This flag is set before the protocol is built. If Caller was never assigned, the
-            ' exception is logged at that point, the log entry is skipped, and the flag remains
-            ' True.
+            ' This flag is set before the protocol is built.
             Me.MyParent.New_Method_Is_Saved = True
 
             Dim Protocol As New System.Text.StringBuilder(1000)
@@ -666,9 +664,9 @@ Friend Class frmSaveMethod
             Protocol.Append(Me.lblReaktionszeit2.Text & " " & Me.lstMinuten.Text.Trim & ControlChars.CrLf)
             Protocol.Append(Me.lblBarCode.Text & " " & Me.txtBarCode.Text.Trim & ControlChars.CrLf)
             Protocol.Append("Saved in photometer as number " & Me.lstNummer.Text & ControlChars.CrLf)
-            ' Caller must be set before the form saves to the instrument, because the protocol
-            ' text is handed to that frmStatistik.
-            Me.Aufrufer.Save_Method_Result = Protocol.ToString
+            ' The protocol text is handed to the calibration window that called; the phosphate
+            ' factor window sets no Caller.
+            If Me.Aufrufer IsNot Nothing Then Me.Aufrufer.Save_Method_Result = Protocol.ToString
 
             Dim LogString As String = " --- user " & Me.MyParent._MN_User.User_Name & " saved QUARIRIA® method " & Me.txtTitel.Text & _
                 " into photometer " & Me.MyParent._Geraet.Seriennummer

@@ -477,10 +477,10 @@ Partial Friend Class frmStatistik
             ' mode.
             If File.Exists(FileName) Then OpenXMLMethod(FileName)
 
-            ' The folder is the text before the last backslash, so "C:\Data\cal.xml" gives
-            ' "C:\Data". A name without a backslash makes Substring throw, and the Catch handles
-            ' it.
-            Dim I As Int32 = FileName.LastIndexOf("\", StringComparison.Ordinal)
+            ' The folder is the text before the last backslash (slash under Mono), so
+            ' "C:\Data\cal.xml" gives "C:\Data". A name without either makes Substring throw, and
+            ' the Catch handles it.
+            Dim I As Int32 = FileName.LastIndexOfAny("\/".ToCharArray)
 
             MyParent.Statistik_Open_Path = FileName.Substring(0, I)
 

@@ -382,7 +382,7 @@ Partial Friend Class frmStatistik
             R2Stift = New Pen(Color.Red, 2)
             GreyStift = New Pen(Color.FromArgb(165, 165, 165), 1)
 
-            Terminator = ""
+            Terminator = ChrW(1) & ChrW(1) & ChrW(1)
             FirstCuvette = "0"
 
             Dezimalzeichen = CType(Application.CurrentCulture.NumberFormat.NumberDecimalSeparator, Char)

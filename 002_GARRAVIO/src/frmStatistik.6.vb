@@ -606,8 +606,9 @@ Partial Friend Class frmStatistik
             Grid1.Columns(1).Width = 90
             Grid1.Columns(2).Width = 90
             Grid1.Columns(3).Width = 50
-            ' Column 4 stays in the grid but is hidden; a width of 1 keeps it out of the layout.
-            Grid1.Columns(4).Width = 1
+            ' Column 4 stays in the grid but is hidden; the smallest width a column takes (5)
+            ' keeps it out of the layout.
+            Grid1.Columns(4).Width = 5
             Grid1.Columns(4).Visible = False
 
         Catch ex As Exception
