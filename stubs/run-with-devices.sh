@@ -4,7 +4,8 @@
 # them on one end, links the other ends into GARRAVIO's build folder as COM3, COM4 and COM5 (Mono
 # opens a port name relative to the working folder; GARRAVIO lists the COMn entries of its working
 # folder), and starts GARRAVIO there with stubs/ptyfix preloaded, so that Mono's SerialPort opens a
-# pseudo-terminal. Build first: bash build.sh
+# pseudo-terminal, and with Mono's machine registry at stubs/Office/registry, whose uninstall entry
+# announces the LibreOffice stand-in as installed. Build first: bash build.sh
 #
 #   bash stubs/run-with-devices.sh [--vis] [--devices-only] [GARRAVIO arguments]
 #
@@ -76,7 +77,7 @@ if [ $ONLY = 1 ]; then
   wait
 else
   cd "$APP_DIR"
-  RUN=(env LD_PRELOAD="$LIB" MONO_IOMAP="${MONO_IOMAP-all}" mono GARRAVIO.exe "$@")
+  RUN=(env LD_PRELOAD="$LIB" MONO_IOMAP="${MONO_IOMAP-all}" MONO_REGISTRY_PATH="${MONO_REGISTRY_PATH-$ROOT/stubs/Office/registry}" mono GARRAVIO.exe "$@")
   if [ -z "$DISPLAY" ]; then RUN=(xvfb-run -a "${RUN[@]}"); fi
   "${RUN[@]}"
 fi

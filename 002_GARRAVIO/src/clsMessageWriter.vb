@@ -384,58 +384,63 @@ Friend Class clsMessageWriter
             EnvironmentBuilder.Append(ControlChars.CrLf)
             EnvironmentBuilder.Append("WMI-Info:" & ControlChars.CrLf)
 
-            Using s As New ManagementObjectSearcher("select * from Win32_OperatingSystem")
-                Using Managementobj As ManagementObjectCollection = s.Get
-                    For Each mObj As ManagementObject In Managementobj
-                        EnvironmentBuilder.Append("osVersion = " & mObj.GetPropertyValue("Caption").ToString & ControlChars.CrLf)
-                        EnvironmentBuilder.Append("osServicePack = " & mObj.GetPropertyValue("ServicePackMajorVersion").ToString & "." & mObj.GetPropertyValue("ServicePackMinorVersion").ToString & ControlChars.CrLf)
-                        Try
-                            Dim strArc As String = mObj.GetPropertyValue("OSArchitecture").ToString
-                            EnvironmentBuilder.Append("osArchitecture = " & strArc & ControlChars.CrLf)
-                            If strArc.IndexOf("64", StringComparison.Ordinal) > -1 Then
-                                MyParent._Software.Is64BitSystem = True
-                            Else
+            ' Without WMI (Mono) the environment log is saved without the operating system part.
+            Try
+                Using s As New ManagementObjectSearcher("select * from Win32_OperatingSystem")
+                    Using Managementobj As ManagementObjectCollection = s.Get
+                        For Each mObj As ManagementObject In Managementobj
+                            EnvironmentBuilder.Append("osVersion = " & mObj.GetPropertyValue("Caption").ToString & ControlChars.CrLf)
+                            EnvironmentBuilder.Append("osServicePack = " & mObj.GetPropertyValue("ServicePackMajorVersion").ToString & "." & mObj.GetPropertyValue("ServicePackMinorVersion").ToString & ControlChars.CrLf)
+                            Try
+                                Dim strArc As String = mObj.GetPropertyValue("OSArchitecture").ToString
+                                EnvironmentBuilder.Append("osArchitecture = " & strArc & ControlChars.CrLf)
+                                If strArc.IndexOf("64", StringComparison.Ordinal) > -1 Then
+                                    MyParent._Software.Is64BitSystem = True
+                                Else
+                                    MyParent._Software.Is64BitSystem = False
+                                End If
+                            Catch ex As Exception
+                                EnvironmentBuilder.Append("osArchitecture = not found" & ControlChars.CrLf)
                                 MyParent._Software.Is64BitSystem = False
-                            End If
-                        Catch ex As Exception
-                            EnvironmentBuilder.Append("osArchitecture = not found" & ControlChars.CrLf)
-                            MyParent._Software.Is64BitSystem = False
-                        End Try
-                    Next
-                    If IntPtr.Size = 8 Then
-                        MyParent._Software.Is32BitProcess = False
-                        EnvironmentBuilder.Append("Is 32-bit application : false" & ControlChars.CrLf & ControlChars.CrLf)
-                    Else
-                        MyParent._Software.Is32BitProcess = True
-                        EnvironmentBuilder.Append("Is 32-bit application : true" & ControlChars.CrLf & ControlChars.CrLf)
-                    End If
-
-                    EnvironmentBuilder.Append("Ofiice Applications:" & ControlChars.CrLf)
-                    With MyParent
-                        If ._Office_Applications.HasExcelOffice Then
-                            EnvironmentBuilder.Append("Valid MS EXCEL version found : V" & ._Office_Applications.ExcelOfficeVersion & " = " & ._Office_Applications.ExcelOfficeVersionName & ControlChars.CrLf)
-                        Else
-                            If ._Office_Applications.ExcelOfficeVersionName.Trim.Length > 0 Then
-                                EnvironmentBuilder.Append("Unvalid MS EXCEL version found : V" & ._Office_Applications.ExcelOfficeVersion & " = " & ._Office_Applications.ExcelOfficeVersionName & ControlChars.CrLf)
-                            End If
-                        End If
-                        If ._Office_Applications.HasOpenOffice Then
-                            EnvironmentBuilder.Append("Found OpenOffice V " & ._Office_Applications.OpenOfficeVersion & ControlChars.CrLf)
-                        Else
-                            EnvironmentBuilder.Append("No OpenOffice found." & ControlChars.CrLf)
-                        End If
-                        If ._Office_Applications.HasLibreOffice Then
-                            EnvironmentBuilder.Append("Found LibreOffice V " & ._Office_Applications.LibreOfficeVersion & ControlChars.CrLf)
-                        Else
-                            EnvironmentBuilder.Append("No LibreOffice found." & ControlChars.CrLf)
-                        End If
-                    End With
-
-                    If File.Exists(UmgebungPfad) Then File.Delete(UmgebungPfad)
-                    Call Me.SaveText(EnvironmentBuilder.ToString, UmgebungPfad, FileMode.Create, Encoding.GetEncoding("windows-1252"))
-                    Call Me.EncryptLog(UmgebungPfad, UmgebungPfad2, False)
+                            End Try
+                        Next
+                    End Using
                 End Using
-            End Using
+            Catch ex As Exception
+                EnvironmentBuilder.Append("not available : " & ex.Message & ControlChars.CrLf)
+            End Try
+            If IntPtr.Size = 8 Then
+                MyParent._Software.Is32BitProcess = False
+                EnvironmentBuilder.Append("Is 32-bit application : false" & ControlChars.CrLf & ControlChars.CrLf)
+            Else
+                MyParent._Software.Is32BitProcess = True
+                EnvironmentBuilder.Append("Is 32-bit application : true" & ControlChars.CrLf & ControlChars.CrLf)
+            End If
+
+            EnvironmentBuilder.Append("Ofiice Applications:" & ControlChars.CrLf)
+            With MyParent
+                If ._Office_Applications.HasExcelOffice Then
+                    EnvironmentBuilder.Append("Valid MS EXCEL version found : V" & ._Office_Applications.ExcelOfficeVersion & " = " & ._Office_Applications.ExcelOfficeVersionName & ControlChars.CrLf)
+                Else
+                    If ._Office_Applications.ExcelOfficeVersionName.Trim.Length > 0 Then
+                        EnvironmentBuilder.Append("Unvalid MS EXCEL version found : V" & ._Office_Applications.ExcelOfficeVersion & " = " & ._Office_Applications.ExcelOfficeVersionName & ControlChars.CrLf)
+                    End If
+                End If
+                If ._Office_Applications.HasOpenOffice Then
+                    EnvironmentBuilder.Append("Found OpenOffice V " & ._Office_Applications.OpenOfficeVersion & ControlChars.CrLf)
+                Else
+                    EnvironmentBuilder.Append("No OpenOffice found." & ControlChars.CrLf)
+                End If
+                If ._Office_Applications.HasLibreOffice Then
+                    EnvironmentBuilder.Append("Found LibreOffice V " & ._Office_Applications.LibreOfficeVersion & ControlChars.CrLf)
+                Else
+                    EnvironmentBuilder.Append("No LibreOffice found." & ControlChars.CrLf)
+                End If
+            End With
+
+            If File.Exists(UmgebungPfad) Then File.Delete(UmgebungPfad)
+            Call Me.SaveText(EnvironmentBuilder.ToString, UmgebungPfad, FileMode.Create, Encoding.GetEncoding("windows-1252"))
+            Call Me.EncryptLog(UmgebungPfad, UmgebungPfad2, False)
 
         Catch ex As Exception
             Dim Temp As String = "clsMessageWriter, Sub SaveEnvironment" & ControlChars.CrLf

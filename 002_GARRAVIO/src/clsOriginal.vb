@@ -334,7 +334,8 @@ Friend Class clsOriginal
             Using MyCDF As New clsNetCDF
                 MyCDF.SetMyParent = MyParent
                 Dim netCDFDllVersion As String = MyCDF.DLL_Version
-                MyCDF.CDF_Create(Pfad2, 0)
+                ' The netCDF library takes the path as it is; under Mono "\" is no separator.
+                MyCDF.CDF_Create(Pfad2.Replace("\"c, Path.DirectorySeparatorChar), 0)
                 Inhalt = Inhalt.Trim
                 If Inhalt.Substring(Inhalt.Length - 2, 2) <> vbCrLf Then
                     Inhalt += vbCrLf
@@ -476,7 +477,7 @@ Friend Class clsOriginal
             Dim original_file_guid As String = String.Empty
             Using MyCDF As New clsNetCDF
                 MyCDF.SetMyParent = MyParent
-                MyCDF.CDF_Open(Pfad2, 0)                    ' CDF file open
+                MyCDF.CDF_Open(Pfad2.Replace("\"c, Path.DirectorySeparatorChar), 0)                    ' CDF file open
                 Dim dims(1) As Int32
                 dims(0) = CInt(MyCDF.CDF_GetDimID("_line_count"))
                 If dims(0) < 0 Then

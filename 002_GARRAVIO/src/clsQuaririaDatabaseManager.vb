@@ -154,8 +154,7 @@ Friend Class clsQuaririaDatabaseManager
     Friend ReadOnly Property Get_Data_Table() As DataTable
         Get
             ' Each read builds a new empty dataset and table and replaces dt0, so Get_Data_Table
-            ' and Get_Data_Set give separate objects. Add_To_Quariria_Database reads only the
-            ' latest dt0.
+            ' and Get_Data_Set give separate objects.
             CreateTable()
             Return dt0
         End Get
@@ -831,10 +830,10 @@ Friend Class clsQuaririaDatabaseManager
     End Sub
 
     ''' <summary>
-    ''' Merges the rows of dt0, the table last handed out by Get_Data_Table or Get_Data_Set, into
-    ''' the stored table. Rows whose key is already present are skipped.
+    ''' Merges the rows of dt0, the result window's table, into the stored table. Rows whose key
+    ''' is already present are skipped.
     ''' </summary>
-    Friend Sub Add_To_Quariria_Database()
+    Friend Sub Add_To_Quariria_Database(ByVal dt0 As DataTable)
         Dim PrimaryKeys(6) As DataColumn
         Dim objArray(6) As Object
         Try

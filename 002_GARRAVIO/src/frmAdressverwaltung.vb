@@ -213,7 +213,8 @@ Friend Class frmAdressverwaltung
         Dim i As Integer, SelectedIndex As Integer = -99
         Try
             ' Combo items are added in table order, so a combo index is also a row index
-            ' everywhere in this form.
+            ' everywhere in this form; after a deletion the list is filled anew.
+            lstZ1L.Items.Clear()
             For i = 0 To dt.Rows.Count - 1
 
                 dr = dt.Rows(i)

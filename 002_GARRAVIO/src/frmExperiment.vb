@@ -135,7 +135,7 @@ Friend Class frmExperiment
             CriticalRow = Nothing
             SetExportIntervalIndex = Nothing
             IsSaved = Nothing
-            MyParent = Nothing
+            ' MyParent stays: cmdOK_Disposed, which runs after CleanUp, keeps the company name.
             CI = Nothing
             ' Resetting here covers a dispose that happens while a save still shows the wait
             ' cursor.
@@ -146,8 +146,8 @@ Friend Class frmExperiment
 
     End Sub
     ''' <summary>
-    ''' Errors go to the parent's log. If that fails, for example after CleanUp has cleared
-    ''' MyParent, the error is dropped rather than thrown from a Catch block.
+    ''' Errors go to the parent's log. If that fails, the error is dropped rather than thrown
+    ''' from a Catch block.
     ''' </summary>
     Private Sub WriteError(ByVal Caller As String, ByVal e As Exception)
 
@@ -305,10 +305,10 @@ Friend Class frmExperiment
                 MyParent._Scans(0).SampleName = txtSampleName.Text
             End If
             ' With no stored file name, the part of Path after the last backslash is used. For
-            ' example, "C:\data\run1.txt" gives "run1.txt"; a Path without a backslash is used
+            ' example, "C:\data\run1.txt" gives "run1.txt"; a Path without a (back)slash is used
             ' whole.
             If txtDatei.Text = String.Empty Then
-                Dim LastIndex As Integer = Path.LastIndexOf("\", StringComparison.Ordinal)
+                Dim LastIndex As Integer = Path.LastIndexOfAny(New Char() {"\"c, "/"c})
 
                 If LastIndex > -1 Then
                     txtDatei.Text = Path.Substring(LastIndex + 1)
@@ -1464,7 +1464,7 @@ Friend Class frmExperiment
                 MyParent._Scans(PresentScan).IsSaved = True
                 Dim LastIndex As Int32 = 0
 
-                LastIndex = Path.LastIndexOf("\", StringComparison.Ordinal)
+                LastIndex = Path.LastIndexOfAny(New Char() {"\"c, "/"c})
                 MyParent.Last_File_Name = Path.Substring(LastIndex + 1)
                 MyParent.Last_File_Path = Path.Substring(0, LastIndex)
 
@@ -1739,7 +1739,7 @@ Friend Class frmExperiment
 
                 cdf.CDF_Close()
 
-                LastIndex = Path.LastIndexOf("\", StringComparison.Ordinal)
+                LastIndex = Path.LastIndexOfAny(New Char() {"\"c, "/"c})
                 MyParent.Last_File_Name = Path.Substring(LastIndex + 1)
                 MyParent.Last_File_Path = Path.Substring(0, LastIndex)
 
@@ -2592,9 +2592,14 @@ Friend Class frmExperiment
         End Try
 
         Windows.Forms.Application.UseWaitCursor = False
-        ' The dialog ends through Dispose rather than Close. FormClosing refuses a normal close
-        ' until IsSaved is set.
-        If Close Then Dispose()
+        ' The dialog ends after OK, saved or not. FormClosing refuses a normal close until
+        ' IsSaved is set; it is set here, as Mono leaves the windows behind a modal dialog
+        ' disabled when the dialog disposes itself without closing.
+        If Close Then
+            IsSaved = True
+            Me.Close()
+            Dispose()
+        End If
     End Sub
     Private Sub txtTitel_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtTitle.TextChanged
         If IsActivated = False Then Exit Sub

@@ -1199,7 +1199,7 @@ Friend Class frmKinetik
                 End If
 
                 SaveTxt(Result.Path)
-                Pos = Result.Path.LastIndexOf("\", StringComparison.Ordinal)
+                Pos = Result.Path.LastIndexOfAny(New Char() {"\"c, "/"c})
                 ' The folder of the saved file becomes the next default save path.
                 MyParent.Kinetik_Save_Path = Result.Path.Substring(0, Pos)
             End If

@@ -373,9 +373,17 @@ Friend Class frmLOG
                     If IO.File.Exists(path) Then Mail.Attachments.Add(New System.Net.Mail.Attachment(path))
                 Next
 
-                Using Smtp As New System.Net.Mail.SmtpClient()
-                    Smtp.Send(Mail)
-                End Using
+                Try
+                    Using Smtp As New System.Net.Mail.SmtpClient()
+                        Smtp.Send(Mail)
+                    End Using
+                Finally
+                    ' Mono's MailMessage.Dispose leaves the log files of the attachments open, and
+                    ' the logs are written to next.
+                    For Each Anhang As System.Net.Mail.Attachment In Mail.Attachments
+                        Anhang.Dispose()
+                    Next
+                End Try
                 MyParent._Writer.Save_Message = " --- log files sent by mail to " & Mail.To.ToString
             End Using
 

@@ -237,7 +237,8 @@ Partial Friend Class frmNanocheck
 
     End Sub
 
-    Private Sub lstMonth_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstMonth.TextChanged
+    ' SelectedIndexChanged as well: Mono's ComboBox raises no TextChanged when an item is chosen.
+    Private Sub lstMonth_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstMonth.TextChanged, lstMonth.SelectedIndexChanged
 
         If Not IsActivated Then
             Exit Sub
@@ -246,7 +247,7 @@ Partial Friend Class frmNanocheck
         txtDate.Text = Me.lstMonth.Text.ToString.Trim & "/" & Me.lstYear.Text.ToString.Trim
     End Sub
 
-    Private Sub lstYear_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstYear.TextChanged
+    Private Sub lstYear_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lstYear.TextChanged, lstYear.SelectedIndexChanged
 
         If Not IsActivated Then
             Exit Sub

@@ -202,8 +202,8 @@ Friend Class frmNanocheck_2
     End Sub
     Private Sub cmdPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPrint.Click
         Try
-            ' Printing is refused with the Hand sound when this check returns -99.
-            If MyParent.CheckOpenWindow("frmEinstellungen") = -99 Then
+            ' Printing is refused with the Hand sound when the device test window is not open.
+            If MyParent.CheckOpenWindow("frmKennlinien") = -99 Then
                 System.Media.SystemSounds.Hand.Play()
                 Exit Sub
             End If

@@ -661,6 +661,8 @@ Friend Class frmOnline
     Private Sub SetUhr()
         Try
             Uhr = New Timers.Timer
+            ' The ticks run on the window's thread, where the export opens its windows and timers.
+            Uhr.SynchronizingObject = Me
             ' System.Timers interval in milliseconds, taken from the LIMS settings.
             Uhr.Interval = MyParent._LIMS.TimerInterval
             Uhr.Enabled = True
@@ -2759,7 +2761,7 @@ naechstesElement:
                     Exit Sub
                 End If
                 Application.UseWaitCursor = True
-                If dt.Rows.Count > 0 Then MyParent._Quariria_DB_Manager.Add_To_Quariria_Database()
+                If dt.Rows.Count > 0 Then MyParent._Quariria_DB_Manager.Add_To_Quariria_Database(dt)
                 Application.UseWaitCursor = False
             End If
 

@@ -514,6 +514,8 @@ Partial Friend Class frmProbenwechsler
             LeftMethod.Form = String.Empty
             ' -99 means no standard failed, so a stop asks for confirmation first.
             StandardFailedPos = -99
+            ' The flush button shows the flush image, so its first press starts flushing.
+            IsFlushButton = True
             NullPos = -1
 
             IniPath = frmUVIS.Data_Path & "\ini\autosampler.ini"
@@ -571,6 +573,8 @@ Partial Friend Class frmProbenwechsler
             ' Standard methods are the default mode; the handler loads the method list and the
             ' result table.
             chkLoadStandardMethods.Checked = True
+            ' Factors of a typed method (F1 = 1: the result is the absorbance), no method chosen.
+            ResetMethod()
 
             ' The defaults are shown first; a settings file then overrides them. Without a file
             ' one is created, so SaveSettings has a row to write to.

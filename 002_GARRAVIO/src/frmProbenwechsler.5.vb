@@ -1448,7 +1448,8 @@ Partial Friend Class frmProbenwechsler
     Private Sub FillPortList()
         Try
             lstCOM.Items.Clear()
-            Dim Ports() As String = IO.Ports.SerialPort.GetPortNames()
+            ' With the COMn links of the working folder, which Mono opens under these names.
+            Dim Ports() As String = IO.Ports.SerialPort.GetPortNames().Union(From f In IO.Directory.GetFiles(".", "COM*") Select IO.Path.GetFileName(f)).ToArray()
             Array.Sort(Ports)
             For Each Port As String In Ports
                 ' The photometer's port and ports held by another program instance are left out.

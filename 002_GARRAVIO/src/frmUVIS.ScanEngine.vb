@@ -43,8 +43,10 @@ Partial Friend Class frmUVIS
                 Next
 
                 ' One empty label (Height 0) marks a scan that has no labels yet
-                ' (WriteLabelExtern, WriteLabel).
+                ' (WriteLabelExtern, WriteLabel); saving writes its font, and it is no peak label.
                 ReDim .Labels(0)
+                .Labels(0).Font = New Font("Arial", 7, FontStyle.Regular, GraphicsUnit.Point)
+                .Labels(0).PeakIndex = -99
                 ReDim .ZeroLinePoints.X(1), .ZeroLinePoints.Y(1)
 
                 .ExperimentTitle = If(Titel, String.Empty)
@@ -697,9 +699,31 @@ Partial Friend Class frmUVIS
 
             tmpStartTime = DateTime.Now
             Dim Minuten As Double = Math.Round((Anzahl - 1) * Intervall / 60.0, 2)
-            ZeigeMeldung(_lang.GetLangVal("General", "Wartenfenster"))
+            ' The photometer measures on its own and answers at the end; meanwhile the kinetics
+            ' window counts the readings that are due and the seconds left. Its cancel button
+            ' drops the values.
+            Dim Anzeige As New frmShowKinetic
+            Anzeige.SetMyParent = Me
+            Anzeige.StartPosition = FormStartPosition.CenterScreen
+            Anzeige.Show()
+            Anzeige.Label1.Text = Wellenlaenge.Trim & " nm"
+            Anzeige.Label4.Text = Anzahl.ToString(CI)
+            Anzeige.ProgressBar1.Maximum = Anzahl
+            Dim Uhr As New System.Windows.Forms.Timer With {.Interval = 1000}
+            AddHandler Uhr.Tick, Sub()
+                                     Dim Sekunden As Integer = CInt((DateTime.Now - tmpStartTime).TotalSeconds)
+                                     Anzeige.Label2.Text = Math.Min(Anzahl, Sekunden \ Intervall + 1).ToString(CI)
+                                     Anzeige.ProgressBar1.Value = Math.Min(Anzahl, Sekunden \ Intervall + 1)
+                                     Anzeige.Set_Time = CInt(Minuten * 60) - Sekunden
+                                 End Sub
+            Uhr.Start()
             Dim Antwort As String = _Com1.GetKin(Intervall.ToString(CI), Minuten.ToString(CI))
-            _MNMessage.Hide()
+            Uhr.Dispose()
+            Anzeige.CloseWindow()
+            If _Software.Abbrechen Then
+                HaltMeasurement(True)
+                Exit Sub
+            End If
             If Not _Com1.Status Then
                 ShowPhotometerError()
                 HaltMeasurement(True)

@@ -3,12 +3,14 @@
 ' "Autosampler-Befehle" of frmProbenwechsler.5.vb): text lines ended by CR, one reply line each.
 '
 '   ID -> AS53;<version>      IN -> OK, busy ~3 s (reference run, ends needle up over the right
-'   ST -> ST;<busy>;<error>         rinse vessel)
+'   ST -> ST;<busy>;<error>         rinse vessel; the device also makes it when switched on, the
+'                                   program sends IN only from its Init button and after a pause)
 '   SP -> OK (stops movement and hose pump)
 '   GP;<n> tray to position n, PP arm over the sample, SL / SR arm over the left / right rinse
 '   vessel, TA;<steps> needle depth in 0.125 mm steps (0 = up), PE / PA hose pump on / off:
-'   OK once the movement is done, or ER;<n>: 1 not initialised, 2 needle down while the tray or
-'   the arm should move, 3 value out of range, 4 busy, 9 unknown command; ST then reports the
+'   OK once the movement is done (the arm lifts a dipped needle first: the program parks it in
+'   the right rinse vessel), or ER;<n>: 1 not initialised, 2 needle down in a sample while the
+'   tray should turn, 3 value out of range, 4 busy, 9 unknown command; ST then reports the
 '   error until SP or IN.
 ' A frame of the photometer protocol (STX ... ETX) is refused with STX ? ETX.
 '
@@ -24,7 +26,7 @@ Friend Class Autosampler
     Private ReadOnly SampleFile As String
     Private ReadOnly Settings As KeyFile
 
-    Private Initialised As Boolean = False
+    Private Initialised As Boolean = True
     Private BusyUntil As DateTime = DateTime.MinValue
     Private ErrorState As Boolean = False
     Private Position As Integer = 1
@@ -113,9 +115,10 @@ Friend Class Autosampler
                 Me.Position = n
                 Return Me.Move(100 * Steps)
             Case "PP", "SL", "SR"
-                If Me.Depth > 0 Then Return Me.Fail(2)
+                Dim Up As Integer = Me.Depth
+                Me.Depth = 0
                 Me.Arm = If(F(0) = "PP", "sample", If(F(0) = "SL", "left", "right"))
-                Return Me.Move(300)
+                Return Me.Move(300 + Up)
             Case "TA"
                 Dim s As Integer = CInt(F(1))
                 If s < 0 Or s > CInt(Me.Settings.Number("max_steps", 800)) Then Return Me.Fail(3)

@@ -288,11 +288,12 @@ Friend Class Photometer
                 Return Frame(C, String.Join(vbCrLf, Records.ToArray))
             Case "k"
                 ' k;<interval s>;<minutes>: absorbance at the current wavelength against its blank,
-                ' lines "<seconds>;<absorbance>" after a "count " header.
+                ' lines "<seconds>;<absorbance>" after a "count " header. The program gives the
+                ' minutes to two decimals, so the count of intervals is rounded, not cut.
                 Dim Interval As Double = Math.Max(1, Num(Arg))
                 Dim Minutes As Double = Num(F(2))
                 Dim Lines As New StringBuilder
-                Dim n As Integer = CInt(Math.Floor(Minutes * 60 / Interval)) + 1
+                Dim n As Integer = CInt(Math.Round(Minutes * 60 / Interval)) + 1
                 Lines.Append(n.ToString(CI) & " ")
                 For i As Integer = 0 To n - 1
                     Dim t As Double = i * Interval

@@ -6,6 +6,7 @@
 '   STX H;<p>;<r> ETX    -> STX h;<p>;<r> ETX                 (pump and rinse time set)
 '   binfo CR             -> 16 lines ended by CR LF, laid out for the fixed offsets that
 '                           clsFP100.SeperatePumpInfo cuts the values at
+'                           (the settings' first values lie in the ranges frmFP100 saves)
 '   sri|srl|pwm <n> CR   -> REQ_INTERVAL|REQ_LIMIT|PUMP_SPEED;<n> CR LF
 ' Any other frame gets STX ? ETX, any other line "?" CR LF, so a program probing the line for
 ' another device is answered at once.
@@ -90,8 +91,8 @@ Friend Class Pump
             Me.Settings.Text("board_sn", "99329-192"), _
             Me.Settings.Text("board_app", "SCC-010620-1"), _
             Me.Settings.Text("board_rev", "1-06"), _
-            "Request interval: " & Me.Value("req_interval", 60).ToString(CI) & " s", _
-            "Request limit: " & Me.Value("req_limit", 1440).ToString(CI), _
+            "Request interval: " & Me.Value("req_interval", 5).ToString(CI) & " s", _
+            "Request limit: " & Me.Value("req_limit", 10).ToString(CI), _
             "Supply extern:" & Me.Value("ps_extern_mv", 9000).ToString(CI).PadLeft(5) & " mV", _
             "Supply intern:" & Me.Value("ps_intern_mv", 5000).ToString(CI).PadLeft(5) & " mV", _
             "Pump voltage:" & Me.Value("pump_voltage_mv", 12000).ToString(CI).PadLeft(5) & " mV", _

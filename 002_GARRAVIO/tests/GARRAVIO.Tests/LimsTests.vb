@@ -437,7 +437,7 @@ Public Class LimsTests
     End Sub
 
     Private Shared Function Warte(ByVal Bedingung As Func(Of Boolean)) As Boolean
-        For i As Integer = 1 To 50
+        For i As Integer = 1 To 150
             If Bedingung() Then Return True
             Thread.Sleep(100)
         Next

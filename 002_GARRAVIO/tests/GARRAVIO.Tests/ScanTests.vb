@@ -1,0 +1,577 @@
+' Scans and kinetics: the scan menu and the scan window against the stand-in photometer.
+<Collection("Programm")>
+Public Class ScanTests
+
+    ''' <summary>
+    ''' Does what the user does while a measurement waits for a cuvette: reads the request in the
+    ''' message window and puts the blank in, takes the cuvette out or puts the sample in (the
+    ''' photometer's sample file), until the returned flag is set.
+    ''' </summary>
+    Private Function Nutzer(ByVal ParamArray Probenwerte() As String) As ManualResetEvent
+        Dim f As frmUVIS = Main()
+        Dim Ende As New ManualResetEvent(False)
+        Dim Texte() As String = Auf(Function() New String() {
+            f._lang.GetLangVal("frmUVIS", "MessageBox NullKuvette"),
+            f._lang.GetLangVal("General", "ProbeEntfernen"),
+            f._lang.GetLangVal("frmUVIS", "MessageBox SampleKuvette")})
+        Dim Lauf As New Thread(Sub()
+                                   Dim Letzte As Integer = -1
+                                   Do Until Ende.WaitOne(300)
+                                       Dim Text As String = String.Empty
+                                       f.Invoke(Sub() If f._MNMessage.Visible Then Text = f._MNMessage.txtLabel.Text)
+                                       Dim k As Integer = Array.FindIndex(Texte, Function(t) Text.StartsWith(t))
+                                       If k < 0 OrElse k = Letzte Then Continue Do
+                                       Letzte = k
+                                       Select Case k
+                                           Case 0 : Probe("cell=10", "absorbance=0")
+                                           Case 1 : Probe("cell=0")
+                                           Case 2 : Probe({"cell=10"}.Concat(Probenwerte).ToArray)
+                                       End Select
+                                   Loop
+                               End Sub)
+        Lauf.IsBackground = True
+        Lauf.Start()
+        Return Ende
+    End Function
+
+    Private Shared Function Spektrum() As String
+        File.WriteAllText(Path.Combine(Geraeteordner, "spectrum.txt"), "400;0.2" & vbLf & "500;0.8" & vbLf & "600;0.4" & vbLf)
+        Return "spectrum=spectrum.txt"
+    End Function
+
+    <Fact>
+    Public Sub ScanGivesTheSampleAbsorbances()
+        Probe("cell=0", "absorbance=0")
+        Dim f As frmUVIS = Main()
+        Dim Ende As ManualResetEvent = Nutzer(Spektrum())
+        Try
+            Auf(Sub()
+                    f._Scan_Settings.Start_Value_X = 400
+                    f._Scan_Settings.End_Value_X = 600
+                    f.mnScannen.PerformClick()
+                End Sub)
+        Finally
+            Ende.Set()
+        End Try
+        Dim S As frmUVIS.Scan = Auf(Function() f._Scans(f._Scan_Values.PresentScan))
+        For Each P As Double() In {New Double() {400, 0.2}, New Double() {450, 0.5}, New Double() {500, 0.8}, New Double() {550.5, 0.6}, New Double() {600, 0.4}}
+            Dim i As Integer = Array.IndexOf(S.XPoint, P(0))
+            Assert.True(i >= 0, "no point at " & P(0))
+            Assert.Equal(P(1), S.EPoint(i), 2)
+        Next
+        Auf(Sub()
+                f._Software.IsSystem = True
+                f.mnAlleScansLoeschen_Click(Nothing, EventArgs.Empty)
+                f._Software.IsSystem = False
+                f._Scan_Fenster.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub KineticsShowsTheAbsorbanceOverTime()
+        Probe("cell=0", "absorbance=0")
+        Dim f As frmUVIS = Main()
+        Dim Ende As ManualResetEvent = Nutzer("absorbance=0.3", "rate=0.6")
+        Try
+            Auf(Sub()
+                    Beantworte(Of frmSimpleKinetik)(Sub(d)
+                                                        d.lstWellenlaenge.Text = "546"
+                                                        d.lstInterval.SelectedIndex = 0
+                                                        d.lstZeit.SelectedIndex = 0
+                                                        d.lstKuevette.SelectedIndex = 1
+                                                        d.txtProbe.Text = "Kinetik"
+                                                        d.cmdOK.PerformClick()
+                                                    End Sub)
+                    f.mnKinetik2.PerformClick()
+                End Sub)
+        Finally
+            Ende.Set()
+            Probe("rate=0")
+        End Try
+        Auf(Sub()
+                Dim k As frmKinetik = Application.OpenForms.OfType(Of frmKinetik).Single
+                Dim t As DataTable = CType(k.DataGrid.DataSource, DataTable)
+                Assert.Equal(41, t.Rows.Count)
+                Assert.Equal(0, CDbl(t.Rows(0)(0)), 1)
+                Assert.Equal(0.3, CDbl(t.Rows(0)(1)), 3)
+                Assert.Equal(120, CDbl(t.Rows(40)(0)), 1)
+                Assert.Equal(1.5, CDbl(t.Rows(40)(1)), 3)
+                k.Close()
+            End Sub)
+    End Sub
+
+
+    Private Shared ReadOnly Ordner As String = Path.Combine(Application.StartupPath, "scantests")
+
+    ''' <summary>Answers the next file dialog (Save/Open) with the file name Name (full path).</summary>
+    Private Shared Sub Datei(ByVal Name As String)
+        Dim t As New System.Windows.Forms.Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each d As Form In Application.OpenForms.Cast(Of Form).ToList
+                                   If Not d.Visible OrElse d.GetType.Name <> "DialogForm" Then Continue For
+                                   Dim Knopf As Button = d.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text = "Save" Or b.Text = "Open")
+                                   If Knopf Is Nothing Then Continue For
+                                   t.Stop()
+                                   d.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Name
+                                   Knopf.PerformClick()
+                                   Exit For
+                               Next
+                           End Sub
+        t.Start()
+    End Sub
+
+    ''' <summary>Answers the next frmExperiment (sample data before saving, exporting, printing) with OK.</summary>
+    Private Shared Sub Experiment()
+        Beantworte(Of frmExperiment)(Sub(d) d.cmdOK.PerformClick())
+    End Sub
+
+    ''' <summary>A simulated scan (Scan menu, staff), the present scan afterwards.</summary>
+    Private Shared Function Simuliert() As frmUVIS.Scan
+        Dim f As frmUVIS = Main()
+        Return Auf(Function()
+                       f.mnSimulateScan.PerformClick()
+                       Return f._Scans(f._Scan_Values.PresentScan)
+                   End Function)
+    End Function
+
+    ''' <summary>Deletes all scans without a question and closes the scan window.</summary>
+    Private Shared Sub Aufraeumen()
+        Dim f As frmUVIS = Main()
+        Auf(Sub()
+                f._Software.IsSystem = True
+                f.mnAlleScansLoeschen_Click(Nothing, EventArgs.Empty)
+                f._Software.IsSystem = False
+                If f._Scan_Fenster IsNot Nothing AndAlso Not f._Scan_Fenster.IsDisposed Then f._Scan_Fenster.Close()
+            End Sub)
+    End Sub
+
+    Private Shared Function NcDump(ByVal Name As String) As String
+        Dim Start As New ProcessStartInfo("ncdump", "-h """ & Name & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Using Lauf As Process = Process.Start(Start)
+            Dim Text As String = Lauf.StandardOutput.ReadToEnd()
+            Lauf.WaitForExit()
+            Assert.Equal(0, Lauf.ExitCode)
+            Return Text
+        End Using
+    End Function
+
+    Private Shared Function NeueDatei(ByVal Name As String) As String
+        Directory.CreateDirectory(Ordner)
+        Dim Pfad As String = Path.Combine(Ordner, Name)
+        If File.Exists(Pfad) Then File.Delete(Pfad)
+        Return Pfad
+    End Function
+
+    <Fact>
+    Public Sub SimulateMakesAStraightLineThrough380nm()
+        Dim S As frmUVIS.Scan = Simuliert()
+        Try
+            Assert.Equal(401, S.Count)
+            Assert.Equal(360, S.XPoint(0), 3)
+            Assert.Equal(0, S.EPoint(200), 3)
+            Assert.True(S.EPoint(0) > 0 And S.EPoint(400) < 0)
+        Finally
+            Aufraeumen()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SaveWritesNetCdfThatOpenGivesBack()
+        Dim f As frmUVIS = Main()
+        Dim Pfad As String = NeueDatei("scan.nc")
+        Dim S As frmUVIS.Scan = Simuliert()
+        Try
+            Auf(Sub()
+                    Datei(Pfad)
+                    Experiment()
+                    f.mnCDFspeichernAls.PerformClick()
+                End Sub)
+            Dim Kopf As String = NcDump(Pfad)
+            Assert.Contains("number_of_scans", Kopf)
+            Aufraeumen()
+            Auf(Sub()
+                    Datei(Pfad)
+                    f.mnScanoeffnen.PerformClick()
+                End Sub)
+            Dim G As frmUVIS.Scan = Auf(Function() f._Scans(f._Scan_Values.PresentScan))
+            Assert.Equal(S.Count, G.Count)
+            Assert.Equal(S.XPoint(10), G.XPoint(10), 3)
+            Assert.Equal(S.EPoint(10), G.EPoint(10), 3)
+            Assert.Equal(S.EPoint(390), G.EPoint(390), 3)
+        Finally
+            Aufraeumen()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AndiSaveWritesCdfThatImportGivesBack()
+        Dim f As frmUVIS = Main()
+        Dim Pfad As String = NeueDatei("scan.cdf")
+        Dim S As frmUVIS.Scan = Simuliert()
+        Try
+            Auf(Sub()
+                    Datei(Pfad)
+                    Experiment()
+                    f.mnSaveANDI.PerformClick()
+                End Sub)
+            Dim Kopf As String = NcDump(Pfad)
+            Assert.Contains("ordinate_values", Kopf)
+            Aufraeumen()
+            Auf(Sub()
+                    Datei(Pfad)
+                    f.mnImportANDI.PerformClick()
+                End Sub)
+            Dim G As frmUVIS.Scan = Auf(Function() f._Scans(f._Scan_Values.PresentScan))
+            Assert.Equal(S.Count, G.Count)
+            Assert.Equal(S.XPoint(10), G.XPoint(10), 2)
+            Assert.Equal(S.EPoint(10), G.EPoint(10), 3)
+        Finally
+            Aufraeumen()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AsciiExportWritesEveryNthPoint()
+        Dim f As frmUVIS = Main()
+        Dim Pfad As String = NeueDatei("scan.txt")
+        Dim S As frmUVIS.Scan = Simuliert()
+        Try
+            Auf(Sub()
+                    Datei(Pfad)
+                    Experiment()
+                    f.tstlstScanExport1.SelectedIndex = 3
+                End Sub)
+            Dim Zeilen As String() = File.ReadAllLines(Pfad, System.Text.Encoding.GetEncoding("windows-1252"))
+            Dim Daten As String() = Zeilen.Where(Function(z) z.Split(";"c).Length >= 6 AndAlso IsNumeric(z.Split(";"c)(0))).ToArray
+            Assert.Equal(41, Daten.Length)
+            Assert.Equal("11;361;" & S.EPoint(10).ToString(Globalization.CultureInfo.InvariantCulture), String.Join(";", Daten(1).Split(";"c).Take(3)))
+        Finally
+            Aufraeumen()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ExcelExportWritesTheScanTable()
+        Dim f As frmUVIS = Main()
+        Dim Pfad As String = NeueDatei("scan.xls")
+        Simuliert()
+        Try
+            Auf(Sub()
+                    Datei(Pfad)
+                    Experiment()
+                    f.tstlstScanExport2.SelectedIndex = 3
+                End Sub)
+            Dim Erzeugt As String() = Directory.GetFiles(Ordner, "scan.*").Where(Function(d) Not d.EndsWith(".nc") And Not d.EndsWith(".cdf") And Not d.EndsWith(".txt")).ToArray
+            Assert.NotEmpty(Erzeugt)
+            Assert.Contains("361", File.ReadAllText(Erzeugt(0)))
+        Finally
+            Aufraeumen()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PrintPrintsTheScanPagesToAFile()
+        Dim f As frmUVIS = Main()
+        Dim Pfad As String = NeueDatei("scan.ps")
+        Simuliert()
+        Try
+            Auf(Sub()
+                    Experiment()
+                    Beantworte(Of Form)(Sub(d)
+                                            Dim Alle As List(Of Control) = d.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(c.Controls.Cast(Of Control))).ToList
+                                            Alle.OfType(Of CheckBox).First(Function(c) c.Text.Contains("fil")).Checked = True
+                                            Datei(Pfad)
+                                            Alle.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
+                                        End Sub, "DialogForm")
+                    f.mnScandrucken.PerformClick()
+                End Sub)
+            Assert.True(File.Exists(Pfad))
+            Assert.True(New FileInfo(Pfad).Length > 1000)
+        Finally
+            Aufraeumen()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SecomamImportReadsTheScnFile()
+        Dim f As frmUVIS = Main()
+        Dim Pfad As String = NeueDatei("probe.SCN")
+        Dim Daten(13700) As Byte
+        Daten(0) = 1
+        For i As Integer = 0 To 100
+            BitConverter.GetBytes(400.0 + i).CopyTo(Daten, 2 + 16 * i)
+            BitConverter.GetBytes(0.5 + i / 1000).CopyTo(Daten, 10 + 16 * i)
+        Next
+        System.Text.Encoding.ASCII.GetBytes("SECOMAM Probe       ").CopyTo(Daten, 13603)
+        File.WriteAllBytes(Pfad, Daten)
+        Try
+            Auf(Sub()
+                    Datei(Pfad)
+                    f.SECOMAMSCNFileToolStripMenuItem.PerformClick()
+                End Sub)
+            Dim G As frmUVIS.Scan = Auf(Function() f._Scans(f._Scan_Values.PresentScan))
+            Assert.Equal("SECOMAM Probe", G.SampleName.Trim)
+            Assert.Equal(400, G.XPoint(0), 2)
+            Assert.Equal(0.55, G.EPoint(Array.IndexOf(G.XPoint, 450.0)), 3)
+        Finally
+            Aufraeumen()
+        End Try
+    End Sub
+
+    ''' <summary>Presses, moves and releases a mouse button on a control, as the user does.</summary>
+    Private Shared Sub Maus(ByVal c As Control, ByVal Knopf As MouseButtons, ByVal X1 As Integer, ByVal Y1 As Integer, ByVal X2 As Integer, ByVal Y2 As Integer)
+        Dim Ereignis As Func(Of String, Reflection.MethodInfo) = Function(n) GetType(Control).GetMethod(n, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Ereignis("OnMouseDown").Invoke(c, {New MouseEventArgs(Knopf, 1, X1, Y1, 0)})
+        Ereignis("OnMouseMove").Invoke(c, {New MouseEventArgs(Knopf, 0, X2, Y2, 0)})
+        Ereignis("OnMouseUp").Invoke(c, {New MouseEventArgs(Knopf, 1, X2, Y2, 0)})
+    End Sub
+
+    ''' <summary>A photometer scan 400-600 nm of a sample with peaks at 450 and 540 nm.</summary>
+    Private Function ScanMitPeaks() As frmUVIS.Scan
+        Dim f As frmUVIS = Main()
+        File.WriteAllLines(Path.Combine(Geraeteordner, "peaks.txt"), Enumerable.Range(0, 101).Select(Function(i)
+                                                                                                        Dim nm As Double = 400 + 2 * i
+                                                                                                        Dim A As Double = 0.1 + 0.8 * Math.Exp(-((nm - 450) / 8) ^ 2) + 0.5 * Math.Exp(-((nm - 540) / 10) ^ 2)
+                                                                                                        Return nm.ToString(Globalization.CultureInfo.InvariantCulture) & ";" & A.ToString("0.0000", Globalization.CultureInfo.InvariantCulture)
+                                                                                                    End Function).ToArray)
+        Probe("cell=0", "absorbance=0")
+        Dim Ende As ManualResetEvent = Nutzer("spectrum=peaks.txt")
+        Try
+            Auf(Sub()
+                    f._Scan_Settings.Start_Value_X = 400
+                    f._Scan_Settings.End_Value_X = 600
+                    f.mnScannen.PerformClick()
+                End Sub)
+        Finally
+            Ende.Set()
+        End Try
+        Return Auf(Function() f._Scans(f._Scan_Values.PresentScan))
+    End Function
+
+    <Fact>
+    Public Sub NewZeroAndNewScanMeasureTheNextSample()
+        Dim f As frmUVIS = Main()
+        Probe("cell=0", "absorbance=0")
+        Dim Ende As ManualResetEvent = Nutzer("absorbance=0.7")
+        Dim Log As String = Path.Combine(Geraeteordner, "devices.log")
+        Dim Vorher As Integer = File.ReadAllLines(Log).Length
+        Try
+            Auf(Sub()
+                    f._Scan_Settings.Start_Value_X = 500
+                    f._Scan_Settings.End_Value_X = 520
+                    f.mnScannen.PerformClick()
+                    f.mnNeuNull.PerformClick()
+                    f.mnNeuScannen.PerformClick()
+                End Sub)
+        Finally
+            Ende.Set()
+        End Try
+        Try
+            Assert.Equal(2, Auf(Function() f.Get_Scans_Length))
+            Dim S As frmUVIS.Scan = Auf(Function() f._Scans(1))
+            Assert.Equal(0.7, S.EPoint(Array.IndexOf(S.XPoint, 510.0)), 2)
+            ' The first scan and the new zero each scan the blank, the two sample scans the sample.
+            Dim Befehle As String() = File.ReadAllLines(Log).Skip(Vorher).Where(Function(z) z.Contains("photometer < ")).ToArray
+            Assert.Equal(2, Befehle.Count(Function(z) z.Contains("z;500;520")))
+            Assert.Equal(2, Befehle.Count(Function(z) z.Contains("s;a")))
+        Finally
+            Aufraeumen()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AnalysisFindsThePeaksAndTheReportShowsThem()
+        Dim f As frmUVIS = Main()
+        ScanMitPeaks()
+        Try
+            Dim S As frmUVIS.Scan = Auf(Function()
+                                            f._Scan_Fenster.cmdAnalyse.PerformClick()
+                                            f.mnBerichtOeffnen.PerformClick()
+                                            Return f._Scans(f._Scan_Values.PresentScan)
+                                        End Function)
+            Assert.Equal(2, S.PeakCount)
+            Assert.Equal(450, S.Peaks(0).MaximumXValue, 0)
+            Assert.Equal(540, S.Peaks(1).MaximumXValue, 0)
+            Dim Bericht As String = Auf(Function() Application.OpenForms.OfType(Of frmBericht).Single.txtBericht.Text)
+            Assert.Contains("Peak 1, 450.0 nm", Bericht)
+            Auf(Sub() Application.OpenForms.OfType(Of frmBericht).Single.Close())
+        Finally
+            Aufraeumen()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DraggingZoomsAndZoomOutRestores()
+        Dim f As frmUVIS = Main()
+        Simuliert()
+        Try
+            Auf(Sub()
+                    Maus(f._Scan_Fenster.PictureBox1, MouseButtons.Left, 100, 100, 300, 250)
+                    Assert.Equal(1, f._Scan_Settings.Zoom_Level)
+                    Assert.True(f._Scan_Settings.End_Zoom_Value_X < 400)
+                    f._Scan_Fenster.cmdAusZoomen.PerformClick()
+                    Assert.Equal(0, f._Scan_Settings.Zoom_Level)
+                End Sub)
+        Finally
+            Aufraeumen()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LabelModePutsTheTextOfTheLabelDialogOnTheScan()
+        Dim f As frmUVIS = Main()
+        Simuliert()
+        Try
+            Dim S As frmUVIS.Scan = Auf(Function()
+                                            f._Scan_Fenster.cmdLabel.PerformClick()
+                                            Beantworte(Of frmScanLabel)(Sub(d)
+                                                                            d.txtBeschriftung.Text = "Marke"
+                                                                            d.cmdOK.PerformClick()
+                                                                        End Sub)
+                                            Maus(f._Scan_Fenster.PictureBox1, MouseButtons.Left, 200, 150, 200, 150)
+                                            Maus(f._Scan_Fenster.PictureBox1, MouseButtons.Right, 200, 150, 200, 150)
+                                            f._Scan_Fenster.cmdLabel.PerformClick()
+                                            Return f._Scans(0)
+                                        End Function)
+            Assert.Contains("Marke", S.Labels.Select(Function(l) l.Text))
+            Auf(Sub() f.mnDeleteAllLabels.PerformClick())
+            Assert.DoesNotContain("Marke", Auf(Function() f._Scans(0).Labels.Select(Function(l) l.Text).ToArray))
+        Finally
+            Aufraeumen()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DerivativeOfTheSimulatedLineIsItsSlope()
+        Dim f As frmUVIS = Main()
+        Dim S As frmUVIS.Scan = Simuliert()
+        Try
+            Dim A As frmUVIS.Scan = Auf(Function()
+                                            f.mnAbleitung.PerformClick()
+                                            Return f._Scans(f._Scan_Values.PresentScan)
+                                        End Function)
+            Dim Steigung As Double = (S.EPoint(400) - S.EPoint(0)) / (S.XPoint(400) - S.XPoint(0))
+            Assert.Equal(2, Auf(Function() f.Get_Scans_Length))
+            Assert.Equal(1, A.Derivation)
+            Assert.Equal(Steigung, A.EPoint.Average, 3)
+        Finally
+            Aufraeumen()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub RatioDividesThePresentScanByThePreviousOne()
+        Dim f As frmUVIS = Main()
+        Dim S As frmUVIS.Scan = ScanMitPeaks()
+        Try
+            Dim V As frmUVIS.Scan = Auf(Function()
+                                            f.mnAbleitung.PerformClick()
+                                            f.mnScanDivision.PerformClick()
+                                            Return f._Scans(f._Scan_Values.PresentScan)
+                                        End Function)
+            Dim D As frmUVIS.Scan = Auf(Function() f._Scans(1))
+            Dim i As Integer = Array.IndexOf(V.XPoint, 430.0)
+            Assert.Equal(3, Auf(Function() f.Get_Scans_Length))
+            Assert.Equal(Math.Round(D.EPoint(i) / S.EPoint(i), 3), V.EPoint(i), 3)
+        Finally
+            Aufraeumen()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DeletePresentScanLeavesTheOtherOne()
+        Dim f As frmUVIS = Main()
+        Simuliert()
+        Simuliert()
+        Try
+            Auf(Sub() f.mnPrScanLoeschen.PerformClick())
+            Assert.True(Auf(Function() f._Scans(1).IsDeleted))
+            Assert.Equal(0, Auf(Function() f._Scan_Values.PresentScan))
+            Auf(Sub() f.mnDeletePresentLine.PerformClick())
+            Assert.False(Auf(Function() f._Scans(0).Null_Is_Calculated))
+        Finally
+            Aufraeumen()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub DeleteAllScansAsksAndClosesTheScanWindow()
+        Dim f As frmUVIS = Main()
+        Simuliert()
+        Dim Texte As New List(Of String)
+        Dim m As System.Windows.Forms.Timer = Auf(Function() Meldungen(Texte))
+        Try
+            Auf(Sub() f.mnAlleScansLoeschen.PerformClick())
+        Finally
+            Auf(Sub() m.Stop())
+            Aufraeumen()
+        End Try
+        Assert.NotEmpty(Texte)
+        Assert.Equal(0, Auf(Function() f.Get_Scans_Length))
+        Assert.True(Auf(Function() f._Scan_Fenster Is Nothing OrElse f._Scan_Fenster.IsDisposed))
+    End Sub
+
+    <Fact>
+    Public Sub SaveGraphicWritesThePictureOfTheScanWindow()
+        Dim f As frmUVIS = Main()
+        Dim Pfad As String = NeueDatei("scan.png")
+        Simuliert()
+        Try
+            Auf(Sub()
+                    f._Scan_Fenster.Activate()
+                    Datei(Pfad)
+                    f.mnSaveGraphic.PerformClick()
+                End Sub)
+            Using Bild As Drawing.Image = Drawing.Image.FromFile(Pfad)
+                Assert.Equal(Auf(Function() f._Scan_Fenster.PictureBox1.Width), Bild.Width)
+            End Using
+        Finally
+            Aufraeumen()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ScanSettingsSetTheScanRange()
+        Dim f As frmUVIS = Main()
+        Dim Texte As New List(Of String)
+        Auf(Sub() f.mnScanEinstellungen2.PerformClick())
+        Auf(Sub()
+                Dim d As frmScanEinstellungen = Application.OpenForms.OfType(Of frmScanEinstellungen).Single
+                d.txtStartX.Text = "420"
+                d.txtEndX.Text = "580"
+                Dim m As System.Windows.Forms.Timer = Meldungen(Texte)
+                d.cmdOK.PerformClick()
+                m.Stop()
+                d.Close()
+            End Sub)
+        Assert.Single(Texte)
+        Assert.Equal(420.0, Auf(Function() f._Scan_Settings.Start_Value_X))
+        Assert.Equal(580.0, Auf(Function() f._Scan_Settings.End_Value_X))
+        Assert.Empty(Auf(Function() Application.OpenForms.OfType(Of frmScanEinstellungen).ToArray))
+    End Sub
+
+    <Fact>
+    Public Sub BioAndWineWindowsOpenFromTheirMenus()
+        Dim f As frmUVIS = Main()
+        Simuliert()
+        Try
+            Auf(Sub()
+                    f.mnBio.PerformClick()
+                    f.mnBioScan.PerformClick()
+                    f.mnWeinScan.PerformClick()
+                End Sub)
+            Dim Offen As String() = Auf(Function() Application.OpenForms.Cast(Of Form).Select(Function(o) o.GetType.Name).ToArray)
+            Assert.Contains("frmBioanalytik", Offen)
+            Assert.Contains("frmBioScan", Offen)
+            Assert.Contains("frmWeinscan", Offen)
+            Auf(Sub()
+                    For Each o As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) TypeOf x Is frmBioanalytik Or TypeOf x Is frmBioScan Or TypeOf x Is frmWeinscan).ToList
+                        o.Close()
+                    Next
+                End Sub)
+        Finally
+            Aufraeumen()
+        End Try
+    End Sub
+
+End Class
