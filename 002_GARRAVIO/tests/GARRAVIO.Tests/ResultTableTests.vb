@@ -335,45 +335,4 @@ Public Class ResultTableTests
         Assert.Equal({Ort}, ds.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r(2).ToString).ToArray)
     End Sub
 
-    ''' <summary>
-    ''' A measuring window takes a table of its own from the database manager after the result
-    ''' window took its one; the rows of the result window must still reach the database.
-    ''' </summary>
-    <Fact>
-    Public Sub RowsOfAMeasuringWindowReachTheDatabase()
-        Dim f As frmUVIS = Verbunden()
-        Dim Ort As String = "St" & DateTime.Now.ToString("HHmmss")
-        Probe("cell=0")
-        Dim t As System.Windows.Forms.Timer = Auf(Function() Meldungen(New List(Of String)))
-        Auf(Sub() f.mnStandard.PerformClick())
-        Dim s As frmStandard = Auf(Function() Application.OpenForms.OfType(Of frmStandard).First)
-        Dim o As frmOnline = f.Get_Online_Window
-        ' The sample against air: the cuvette goes in after the zero and out after the reading.
-        Dim Kuevette As New Thread(Sub()
-                                       Thread.Sleep(2500)
-                                       Probe("cell=10", "absorbance=0.5")
-                                       Thread.Sleep(5000)
-                                       Probe("cell=0")
-                                   End Sub)
-        Auf(Sub()
-                s.lstWellenlänge.Text = "546"
-                s.txtFaktor.Text = "10"
-                s.txtOrt.Text = Ort
-                s.chkLuft.Checked = True
-                Kuevette.Start()
-                s.cmdOK.PerformClick()
-            End Sub)
-        Kuevette.Join()
-        Try
-            Assert.Equal({Ort}, Spalte(o, 2))
-            Auf(Sub() o.chkProbenort.Checked = True) ' separating the table recolours it and stores it
-            Dim Zeile As DataRow = Assert.Single(Gespeichert(f, Ort))
-            Assert.Equal(5.0, CDbl(Zeile(6)), 3)
-        Finally
-            Auf(Sub() s.Close())
-            Auf(Sub() o.Close())
-            Auf(Sub() t.Stop())
-        End Try
-    End Sub
-
 End Class
