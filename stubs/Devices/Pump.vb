@@ -50,7 +50,7 @@ Friend Class Pump
             Dim F As String() = Command.Substring(1, Command.Length - 2).Split(";"c)
             If F(0) = "Y" And F.Length = 2 AndAlso F(1) = "a" Then Return STX & "y;a" & ETX
             If F(0) = "H" And F.Length = 2 AndAlso F(1) = "a" Then
-                Return STX & "h;" & Me.Value("pump_time", 507).ToString("00000", CI) & ";" & _
+                Return STX & "h;" & Me.Value("pump_time", 50).ToString("00000", CI) & ";" & _
                     Me.Value("rinse_time", 10).ToString("00000", CI) & ETX
             End If
             If F(0) = "H" And F.Length = 3 Then

@@ -1,0 +1,167 @@
+' The instrument self-test (System > Prüfmittelkontrolle, frmKennlinien) with its stray-light
+' test and NANOCHECK (frmNanocheck lot data, frmNanocheck_2 results) on the stand-in photometer
+' (COM3), and the FP 100 pump settings (Settings > FP 100, frmFP100) on the stand-in pump (COM5).
+<Collection("Programm")>
+Public Class DeviceTests
+
+    <Fact>
+    Public Sub StrayLightTestWithTheNitriteCellPasses()
+        Dim f As frmUVIS = Verbunden()
+        Dim k As frmKennlinien = Nothing
+        Try
+            k = Selbsttest(f)
+            Dim Vorher As Integer = Befehle("photometer").Length
+            ' The nitrite cell (absorbance 3, 0.1 %T) goes in when asked for and out when asked.
+            Fuehren(f, Sub() k.cmdStreulicht.PerformClick(), Nothing,
+                    {"frmEinstellungen", "Nitritmessung", "cell=10", "absorbance=3"},
+                    {"General", "ProbeEntfernen", "cell=0", "absorbance=0"})
+            ' Air, then the cell, at 340 and 370 nm: light on the reference and measuring detector.
+            Dim Messung As String() = {"g;340", "c;r", "c;m", "g;370", "c;r", "c;m"}
+            Assert.Equal(Messung.Concat(Messung).Select(Function(b) "<STX>" & b & "<ETX>").ToArray,
+                         Befehle("photometer").Skip(Vorher).Where(Function(b) b.StartsWith("<STX>g;") Or b.StartsWith("<STX>c;")).ToArray)
+            ' The protocol the window keeps (saved as original file, printed): both stray-light
+            ' values below 1 %T, passed.
+            Dim Protokoll As String = Auf(Function() k.GetType.GetField("OriginalData", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(k).ToString)
+            Assert.Contains(f._lang.GetLangVal("frmEinstellungen", "Streulicht Zeile1") & " 0.10 [% T]", Protokoll)
+            Assert.Contains(f._lang.GetLangVal("PR", "AllOK") & " " & f._lang.GetLangVal("PR", "JaBestanden"), Protokoll)
+            Assert.True(Auf(Function() k.cmdDrucken.Enabled))
+        Finally
+            Probe("cell=0", "absorbance=0")
+            If k IsNot Nothing Then Auf(Sub() k.Close())
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub NanocheckFromThePackageInsertShowsTheMeasuredAbsorbancesAgainstTheLot()
+        Dim f As frmUVIS = Verbunden()
+        Dim Lot As String = "T" & DateTime.Now.Ticks.ToString
+        Dim k As frmKennlinien = Nothing
+        Dim Anzeige As New List(Of String)
+        Try
+            k = Selbsttest(f)
+            ' The lot as typed from the package insert: reference 1 at 0.5, reference 2 at 1.0.
+            Auf(Sub() Beantworte(Of frmNanocheck)(Sub(d)
+                                                     d.cmdBeipackzettel.PerformClick()
+                                                     d.txtLOT2.Text = Lot
+                                                     d.txtDate.Text = "12/2030"
+                                                     For Each t As TextBox In {d.txtSample1_1, d.txtSample1_2, d.txtSample1_3, d.txtSample1_4, d.txtSample1_5, d.txtSample1_6, d.txtSample1_7}
+                                                         t.Text = "0.5"
+                                                     Next
+                                                     For Each t As TextBox In {d.txtSample2_1, d.txtSample2_2, d.txtSample2_3, d.txtSample2_4, d.txtSample2_5, d.txtSample2_6, d.txtSample2_7}
+                                                         t.Text = "1.0"
+                                                     Next
+                                                     d.cmdOK.PerformClick()
+                                                 End Sub))
+            ' The empty NANOCHECK cell, then reference 1 (0.5) and reference 2 (1.2, out of its
+            ' tolerance); at the print question the result window shows the measured values.
+            Fuehren(f, Sub() k.cmdNano.PerformClick(),
+                    Sub()
+                        Dim w As frmNanocheck_2 = f._Nano_Anzeige_Fenster
+                        For Each l As Label In {w.lblM11, w.lblM17, w.lblM21, w.lblM27}
+                            Anzeige.Add(l.Text & If(l.ForeColor = Drawing.Color.Red, " red", ""))
+                        Next
+                    End Sub,
+                    {"frmUVIS", "MessageBox NullKuvette", "cell=14", "absorbance=0"},
+                    {"frmEinstellungen", "SetNano1", "cell=14", "absorbance=0.5"},
+                    {"frmEinstellungen", "SetNano2", "cell=14", "absorbance=1.2"},
+                    {"General", "ProbeEntfernen", "cell=0", "absorbance=0"})
+            Assert.Equal({"0.500", "0.500", "1.200 red", "1.200 red"}, Anzeige.ToArray)
+        Finally
+            Probe("cell=0", "absorbance=0")
+            Auf(Sub()
+                    If f._Nano_Anzeige_Fenster IsNot Nothing AndAlso Not f._Nano_Anzeige_Fenster.IsDisposed Then f._Nano_Anzeige_Fenster.Close()
+                    If k IsNot Nothing Then k.Close()
+                End Sub)
+            For Each d As String In Directory.GetFiles(f.NanoCheck_Path, "*" & Lot & "*")
+                File.Delete(d)
+            Next
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PumpWindowShowsThePumpInfoAndSavesTheSettingsToThePump()
+        Dim f As frmUVIS = Main()
+        Probe("cell=0")
+        Dim Texte As New List(Of String)
+        Dim p As frmFP100 = Nothing
+        Dim t As System.Windows.Forms.Timer = Auf(Function() Meldungen(Texte))
+        Try
+            Auf(Sub() f.mnFP100.PerformClick())
+            p = Auf(Function() Application.OpenForms.OfType(Of frmFP100).First)
+            ' The pump's boot info: software version, board serial number, application, revision.
+            Assert.Equal("1.0, 99329-192, SCC-010620-1, 1-06", Auf(Function() p.GroupBox1.Text))
+            Assert.Equal("PS (9v) extern : 9000 mV", Auf(Function() p.lblExtern.Text))
+            Assert.True(Auf(Function() p.cmdSave.Enabled))
+            Dim Vorher As Integer = Befehle("pump").Length
+            Auf(Sub()
+                    p.txtPumpSpeed.Text = "200"
+                    p.txtPumpTime.Text = "100"
+                    p.txtRinseTime.Text = "10"
+                    p.txtRequestInterval.Text = "2"
+                    p.txtRequestLimit.Text = "3"
+                    p.cmdSave.PerformClick()
+                End Sub)
+            Assert.Equal({"pwm 200", "<STX>H;100;010<ETX>", "sri 2", "srl 3"}, Befehle("pump").Skip(Vorher).ToArray)
+        Finally
+            Auf(Sub()
+                    t.Stop()
+                    If p IsNot Nothing Then p.Close()
+                End Sub)
+        End Try
+    End Sub
+
+    Private Shared Function Verbunden() As frmUVIS
+        Dim f As frmUVIS = Main()
+        Probe("cell=0", "absorbance=0")
+        If Not Auf(Function() f.btnTrennen.Enabled) Then Auf(Sub() f.mnVerbinden_Click(Nothing, EventArgs.Empty))
+        Return f
+    End Function
+
+    ''' <summary>The self-test window from its menu item.</summary>
+    Private Shared Function Selbsttest(ByVal f As frmUVIS) As frmKennlinien
+        Dim t As System.Windows.Forms.Timer = Auf(Function() Meldungen(New List(Of String)))
+        Auf(Sub() f.mnWartung.PerformClick())
+        Auf(Sub() t.Stop())
+        Return Auf(Function() Application.OpenForms.OfType(Of frmKennlinien).First)
+    End Function
+
+    ''' <summary>
+    ''' Runs a self-test step as the operator does: each time the message window asks with the
+    ''' language text (section, key) of a Zellen entry, the sample is set to its values; a message
+    ''' box (the print question) is answered No after Frage has looked at the screen.
+    ''' </summary>
+    Private Shared Sub Fuehren(ByVal f As frmUVIS, ByVal Schritt As Action, ByVal Frage As Action, ByVal ParamArray Zellen()() As String)
+        Auf(Sub()
+                Dim Zuletzt As String = String.Empty
+                Dim Zelle As New System.Windows.Forms.Timer With {.Interval = 200}
+                AddHandler Zelle.Tick, Sub()
+                                           For Each d As Form In Application.OpenForms.Cast(Of Form).ToList
+                                               If d.GetType.Name = "MessageBoxForm" AndAlso d.Visible Then
+                                                   If Frage IsNot Nothing Then Frage()
+                                                   d.Close()
+                                               End If
+                                           Next
+                                           If Not f._MNMessage.Visible OrElse f._MNMessage.txtLabel.Text = Zuletzt Then Return
+                                           Zuletzt = f._MNMessage.txtLabel.Text
+                                           For Each z As String() In Zellen
+                                               If Zuletzt = f._lang.GetLangVal(z(0), z(1)) Then Probe(z.Skip(2).ToArray)
+                                           Next
+                                       End Sub
+                Zelle.Start()
+                Try
+                    Schritt()
+                Finally
+                    Zelle.Stop()
+                End Try
+            End Sub)
+    End Sub
+
+    ''' <summary>The frames a stand-in device got so far (devices.log).</summary>
+    Private Shared Function Befehle(ByVal Geraet As String) As String()
+        Using Log As New FileStream(Path.Combine(Geraeteordner, "devices.log"), FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+            Return New StreamReader(Log).ReadToEnd.Split({vbLf}, StringSplitOptions.None).
+                Where(Function(z) z.IndexOf(" " & Geraet & " ") = 12 And z.Contains(" < ")).Select(Function(z) z.Substring(z.IndexOf(" < ") + 3).Trim).ToArray
+        End Using
+    End Function
+
+End Class
