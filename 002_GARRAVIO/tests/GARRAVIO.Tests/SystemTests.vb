@@ -1,0 +1,175 @@
+' The system dialogs of the main window: settings, log files, hash, GUID list, addresses
+' (letter heads of the printouts) and the info window.
+<Collection("Programm")>
+Public Class SystemTests
+
+    ''' <summary>The open window of type F (a child window of the main window).</summary>
+    Private Shared Function Fenster(Of F As Form)() As F
+        Return Auf(Function() Application.OpenForms.OfType(Of F).Single)
+    End Function
+
+    ''' <summary>Closes the window; a question (changes not saved ...) is answered as closing does.</summary>
+    Private Shared Sub Schliessen(ByVal o As Form)
+        Dim t As System.Windows.Forms.Timer = Auf(Function() Meldungen(New List(Of String)))
+        Auf(Sub() o.Close())
+        Auf(Sub() t.Stop())
+        Assert.True(o.IsDisposed Or Not o.Visible)
+    End Sub
+
+    ''' <summary>Answers the next message box with the button Knopf ("Yes", "OK" ...).</summary>
+    Private Shared Sub Antworte(ByVal Knopf As String)
+        Beantworte(Of Form)(Sub(d) d.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = Knopf).PerformClick(), "MessageBoxForm")
+    End Sub
+
+    ''' <summary>Runs Schritt with the GUID applications (Hash, GUID menu) shown, as the settings do.</summary>
+    Private Shared Sub MitGUIDAnwendungen(ByVal f As frmUVIS, ByVal Schritt As Action)
+        Dim Vorher As Boolean = f._Software.ShowGUIDAnwendungen
+        Auf(Sub()
+                f._Software.ShowGUIDAnwendungen = True
+                f.SetMenu()
+            End Sub)
+        Try
+            Schritt()
+        Finally
+            Auf(Sub()
+                    f._Software.ShowGUIDAnwendungen = Vorher
+                    f.SetMenu()
+                End Sub)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SettingsSwitchTheGUIDApplicationsAndShowThemAgain()
+        Dim f As frmUVIS = Main()
+        Dim Vorher As Boolean = f._Software.ShowGUIDAnwendungen
+        For Each Wert As Boolean In {Not Vorher, Vorher}
+            Auf(Sub() f.mnAllgemeinEinstellungen.PerformClick())
+            Dim d As frmEinstellungen = Fenster(Of frmEinstellungen)()
+            Dim Texte As New List(Of String)
+            Dim t As System.Windows.Forms.Timer = Auf(Function() Meldungen(Texte))
+            Auf(Sub()
+                    d.chkGUID_Anwendungen.Checked = Wert
+                    d.cmdOK.PerformClick()
+                End Sub)
+            Auf(Sub() t.Stop())
+            ' "Settings saved", and the menu is rebuilt from the new choice.
+            Assert.NotEmpty(Texte)
+            Assert.Equal(Wert, f._Software.ShowGUIDAnwendungen)
+            Assert.Equal(Wert, Auf(Function() f.mnHash.Enabled And f.mnGUID.Enabled))
+            Schliessen(d)
+            ' Shown again when the window opens anew.
+            Auf(Sub() f.mnAllgemeinEinstellungen.PerformClick())
+            d = Fenster(Of frmEinstellungen)()
+            Assert.Equal(Wert, Auf(Function() d.chkGUID_Anwendungen.Checked))
+            Schliessen(d)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub LogWindowShowsTheSystemLog()
+        Dim f As frmUVIS = Main()
+        Auf(Sub() f.mnLOGFiles.PerformClick())
+        Dim d As frmLOG = Fenster(Of frmLOG)()
+        Auf(Sub() d.cmdSYS.PerformClick())
+        Dim Text As String = Auf(Function() d.txtLOG.Text)
+        ' The log the program writes as it runs: the start line of this run is in it.
+        Assert.Matches(" V \d+(\.\d+)+ startup", Text)
+        Assert.True(File.Exists(f._Writer.Sys_Log_Path))
+        ' The environment log with the user's rights (clsWindowsSecurity) after it.
+        Auf(Sub() d.cmdEnv.PerformClick())
+        Text = Auf(Function() d.txtLOG.Text)
+        Assert.Contains("App runs as Admin : ", Text)
+        Schliessen(d)
+    End Sub
+
+    <Fact>
+    Public Sub HashWindowShowsTheHashOfTheText()
+        Dim f As frmUVIS = Main()
+        MitGUIDAnwendungen(f, Sub()
+                                  Auf(Sub() f.mnHash.PerformClick())
+                                  Dim d As frmHash = Fenster(Of frmHash)()
+                                  Auf(Sub()
+                                          d.txtEingabe.Text = "abc"
+                                          d.cmdOK.PerformClick()
+                                      End Sub)
+                                  Assert.Equal("BA7816BF8F01CFEA414140DE5DAE2223B00361A396177A9CB410FF61F20015AD", Auf(Function() d.txtHash.Text))
+                                  Schliessen(d)
+                              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub GUIDWindowFindsADocumentId()
+        Dim f As frmUVIS = Main()
+        Dim Id As String = Auf(Function() f.WriteGUID("ReportWindowToClipboard", "SystemTests"))
+        MitGUIDAnwendungen(f, Sub()
+                                  Auf(Sub() f.mnGUID.PerformClick())
+                                  Dim d As frmGUID = Fenster(Of frmGUID)()
+                                  Auf(Sub()
+                                          d.txtGUID.Text = Id
+                                          d.cmdOK.PerformClick()
+                                      End Sub)
+                                  Assert.Equal(Id, Auf(Function() d.DataGrid2.SelectedRows(0).Cells(6).Value.ToString))
+                                  Schliessen(d)
+                              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AddressIsAddedSavedAndDeleted()
+        Dim f As frmUVIS = Main()
+        Dim Name As String = "Testlabor " & DateTime.Now.Ticks.ToString
+        Auf(Sub() f.mnAdressen2.PerformClick())
+        Dim d As frmAdressverwaltung = Fenster(Of frmAdressverwaltung)()
+        Auf(Sub()
+                d.cmdNewAddress.PerformClick()
+                d.lstZ1L.Text = Name
+                d.txtZ2.Text = "Probenweg 1"
+                d.txtZ3.Text = "12345 Teststadt"
+                d.chkNoLogo.Checked = True
+                d.cmdSaveAddress.PerformClick()
+            End Sub)
+        Assert.Equal(Name, Auf(Function() d.lstZ1L.Text))
+        Assert.Contains(Name, File.ReadAllText(f.Address_Path, System.Text.Encoding.GetEncoding("windows-1252")))
+        Auf(Sub()
+                Antworte("Yes")
+                d.cmdDeleteAddress.PerformClick()
+            End Sub)
+        Assert.DoesNotContain(Name, Auf(Function() d.lstZ1L.Items.Cast(Of Object).Select(Function(o) o.ToString).ToArray))
+        Assert.DoesNotContain(Name, File.ReadAllText(f.Address_Path, System.Text.Encoding.GetEncoding("windows-1252")))
+        Schliessen(d)
+    End Sub
+
+    <Fact>
+    Public Sub CompanyNameIsChanged()
+        Dim f As frmUVIS = Main()
+        Dim Vorher As String = f._MN_User.Company_Name
+        For Each Name As String In {"Testlabor GmbH", Vorher}
+            Auf(Sub() f.mnCompanyName.PerformClick())
+            Dim d As frmCompany = Fenster(Of frmCompany)()
+            Auf(Sub()
+                    d.txtName.Text = Name
+                    d.cmdGo.PerformClick()
+                End Sub)
+            Assert.True(d.IsDisposed)
+            Assert.Equal(Name.Trim, f._MN_User.Company_Name)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub InfoWindowShowsTheVersion()
+        Dim f As frmUVIS = Main()
+        Dim Version As String = Nothing, Build As String = Nothing
+        Auf(Sub()
+                Beantworte(Of frmInfo)(Sub(d)
+                                           Version = d.Label9.Text
+                                           Build = d.lbldatum.Text
+                                           d.cmdOK.PerformClick()
+                                       End Sub)
+                f.mnInfo2.PerformClick()
+            End Sub)
+        Assert.Matches("^" & System.Text.RegularExpressions.Regex.Escape(f._lang.GetLangVal("frmInfo", "Label9")) & " \d+(\.\d+)+$", Version)
+        Assert.DoesNotContain("NV", Version)
+        Assert.StartsWith("build ", Build)
+        Assert.Empty(Auf(Function() Application.OpenForms.OfType(Of frmInfo).ToArray))
+    End Sub
+
+End Class
