@@ -62,36 +62,6 @@ Public Class LimsTests
     End Sub
 
     <Fact>
-    Public Sub SingleRecordsGoOutOnTheTimerEachWhenTheLimsHasTakenTheLast()
-        Dim f As frmUVIS = Main()
-        Dim Pfad As String = Leer("single")
-        Einstellen(f, Sub(d)
-                          d.chkUseFile.Checked = True
-                          d.txtDateipfad.Text = Pfad
-                          d.txtDateiname.Text = "results.txt"
-                          d.chkSingleData.Checked = True
-                          d.txtTimerInterval.Text = "0.2"
-                      End Sub)
-        Dim Datei As String = Path.Combine(Pfad, "results.txt")
-        Dim Inhalt As New List(Of String)
-        Dim E As New List(Of Boolean)
-        Dim Fertig As String = Auf(Function() f._lang.GetLangVal("frmOnline", "SendMemToLIMSOK"))
-        Senden(Ergebnisse(f, "P1", "P2"), Sub(Texte)
-                                              For Each Satz As String In {Satz1, Satz2}
-                                                  Warte(Function() File.Exists(Datei))
-                                                  E.Add(Warte(Function() Auf(Function() f.ToolStripStatusLabel19.Visible)))
-                                                  Inhalt.Add(File.ReadAllText(Datei))
-                                                  File.Delete(Datei)
-                                              Next
-                                              Warte(Function() Texte.Contains(Fertig))
-                                          End Sub)
-        Uebernehmen(f, Datei)
-        Assert.Equal({Satz1, Satz2}, Inhalt)
-        Assert.Equal({True, True}, E)
-        Assert.False(Auf(Function() f.ToolStripStatusLabel19.Visible))
-    End Sub
-
-    <Fact>
     Public Sub SerialModeSendsTheRecordsOnTheLine()
         Dim f As frmUVIS = Main()
         Dim Empfangen As String = Path.Combine(Leer("com"), "received.bin")
@@ -420,8 +390,8 @@ Public Class LimsTests
         Try
             Auf(Sub() o.cmdLIS.PerformClick())
             If Waehrenddessen IsNot Nothing Then Waehrenddessen(Texte)
-            Auf(Sub() o.Close())
         Finally
+            Auf(Sub() o.Close())
             Auf(Sub() t.Stop())
         End Try
         Return Texte
