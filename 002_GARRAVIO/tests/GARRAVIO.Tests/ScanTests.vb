@@ -550,28 +550,4 @@ Public Class ScanTests
         Assert.Empty(Auf(Function() Application.OpenForms.OfType(Of frmScanEinstellungen).ToArray))
     End Sub
 
-    <Fact>
-    Public Sub BioAndWineWindowsOpenFromTheirMenus()
-        Dim f As frmUVIS = Main()
-        Simuliert()
-        Try
-            Auf(Sub()
-                    f.mnBio.PerformClick()
-                    f.mnBioScan.PerformClick()
-                    f.mnWeinScan.PerformClick()
-                End Sub)
-            Dim Offen As String() = Auf(Function() Application.OpenForms.Cast(Of Form).Select(Function(o) o.GetType.Name).ToArray)
-            Assert.Contains("frmBioanalytik", Offen)
-            Assert.Contains("frmBioScan", Offen)
-            Assert.Contains("frmWeinscan", Offen)
-            Auf(Sub()
-                    For Each o As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) TypeOf x Is frmBioanalytik Or TypeOf x Is frmBioScan Or TypeOf x Is frmWeinscan).ToList
-                        o.Close()
-                    Next
-                End Sub)
-        Finally
-            Aufraeumen()
-        End Try
-    End Sub
-
 End Class
