@@ -591,3 +591,73 @@ Friend Class clsUpdate
 
 #End Region
 End Class
+
+Friend Class Shell32ZipOnly
+#Region " DECLARES "
+
+    'MODE: https://support.microsoft.com/en-us/kb/q225129
+
+#Region " .Net Stuff "
+
+    Private Sub New()
+        Try
+
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    <System.Runtime.InteropServices.ComImport(), _
+     System.Runtime.InteropServices.Guid("BBCBDE60-C3FF-11CE-8350-444553540000"), _
+     System.Runtime.InteropServices.TypeLibType(System.Runtime.InteropServices.TypeLibTypeFlags.FDual Or System.Runtime.InteropServices.TypeLibTypeFlags.FDispatchable), _
+     System.Runtime.InteropServices.InterfaceType(System.Runtime.InteropServices.ComInterfaceType.InterfaceIsIDispatch)> _
+     Friend Interface ShellFolder
+
+        <System.Runtime.InteropServices.DispId(&H60020001)> _
+        ReadOnly Property Dummi1() As Object
+
+        <System.Runtime.InteropServices.DispId(&H60020002)> _
+        ReadOnly Property Dummi2() As Object
+
+        <System.Runtime.InteropServices.DispId(&H60020003)> _
+        ReadOnly Property ParentFolder() As ShellFolder
+
+        <System.Runtime.InteropServices.DispId(&H0)> _
+        ReadOnly Property Title() As String
+
+        <System.Runtime.InteropServices.DispId(&H60020008)> _
+        Sub CopyHere(<System.Runtime.InteropServices.[In]()> ByVal vItem As Object, <System.Runtime.InteropServices.[In]()> Optional ByVal vOptions As Object = Nothing)
+
+        <System.Runtime.InteropServices.DispId(&H60020009)> _
+        Function Dummi3(ByVal vItem As Object, ByVal iColumn As Integer) As String
+
+        <System.Runtime.InteropServices.DispId(&H60020007)> _
+        Sub MoveHere(ByVal vItem As Object, ByVal vOptions As Object)
+
+        <System.Runtime.InteropServices.DispId(&H60020006)> _
+        Sub Dummi4(ByVal bName As String, ByVal vOptions As Object)
+
+        <System.Runtime.InteropServices.DispId(&H60020004)> _
+        Function Items() As Object
+
+    End Interface
+
+    <System.Runtime.InteropServices.ComImport(), _
+     System.Runtime.InteropServices.Guid("D8F015C0-C278-11CE-A49E-444553540000"), _
+     System.Runtime.InteropServices.InterfaceType(System.Runtime.InteropServices.ComInterfaceType.InterfaceIsDual), _
+     System.Runtime.InteropServices.TypeLibType(System.Runtime.InteropServices.TypeLibTypeFlags.FOleAutomation)> _
+     Friend Interface IShellDispatch
+
+        ReadOnly Property Dummi1() As Object
+
+        ReadOnly Property Dummi2() As Object
+
+        Function [NameSpace](ByVal vDir As Object) As ShellFolder
+
+    End Interface
+
+
+#End Region
+
+#End Region
+
+End Class

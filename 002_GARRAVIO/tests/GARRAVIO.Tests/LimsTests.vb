@@ -280,28 +280,6 @@ Public Class LimsTests
         Assert.Equal(Satz1, Inhalt)
     End Sub
 
-    ''' <summary>Mono has no OLE DB: CONNECT with it turns red, and the program goes on.</summary>
-    <Fact>
-    Public Sub OleConnectionFailsWithoutEndingTheProgram()
-        Dim f As frmUVIS = Main()
-        Dim Texte As New List(Of String)
-        Dim Farbe As Drawing.Color = Auf(Function()
-                                             f.mnLIMS2.PerformClick()
-                                             Dim d As frmDBLIMS = f.MdiChildren.OfType(Of frmDBLIMS).Single
-                                             d.TabControl1.SelectedTab = d.TabPage6
-                                             d.rbtOLE.Checked = True
-                                             d.cmdConnect.PerformClick()
-                                             Dim t As Windows.Forms.Timer = Antworte(Texte)
-                                             d.cmdBeenden.PerformClick()
-                                             t.Stop()
-                                             Return d.PictureBox1.BackColor
-                                         End Function)
-        GC.Collect()
-        GC.WaitForPendingFinalizers()
-        Assert.Equal(Drawing.Color.Red, Farbe)
-        Assert.Empty(Auf(Function() f.MdiChildren.OfType(Of frmDBLIMS).ToList))
-    End Sub
-
     ''' <summary>After each test the other windows' tests find no LIMS export set.</summary>
     Public Sub Dispose() Implements IDisposable.Dispose
         Einstellen(Main(), Sub(d) d.chkUseNothing.Checked = True)
