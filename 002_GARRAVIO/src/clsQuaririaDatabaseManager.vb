@@ -446,9 +446,8 @@ Friend Class clsQuaririaDatabaseManager
         Try
             If dt_SpecialMethods Is Nothing Then LoadSpecialMethods()
 
-            ' Tables(0) is read on each call, so after Get_Customer_Methods_Data_Set the customer
-            ' table is returned. If loading left ds_SpecialMethods as Nothing, the access throws
-            ' and Nothing is returned.
+            ' Tables(0) is read on each call. If loading left ds_SpecialMethods as Nothing, the
+            ' access throws and Nothing is returned.
             dt_SpecialMethods = ds_SpecialMethods.Tables(0)
             Return dt_SpecialMethods
         Catch ex As Exception
@@ -468,14 +467,12 @@ Friend Class clsQuaririaDatabaseManager
     End Function
     Friend Function Get_Customer_Methods_Data_Set(ByVal Pfad As String) As DataSet
         Try
-            ' Replaces the shared special-methods dataset. Get_Special_Methods_Data_Table does not
-            ' reload while dt_SpecialMethods is set, so it then returns the customer data.
-            If Not ds_SpecialMethods Is Nothing Then
-                ds_SpecialMethods.Dispose()
-                ds_SpecialMethods = Nothing
-            End If
+            ' The file is read into a dataset of its own; the shared special methods are kept.
+            Dim Lokal As DataSet = ds_SpecialMethods, LokalTabelle As DataTable = dt_SpecialMethods
             LoadCustomerMethods(Pfad)
-            Return ds_SpecialMethods
+            Dim Kunde As DataSet = ds_SpecialMethods
+            ds_SpecialMethods = Lokal : dt_SpecialMethods = LokalTabelle
+            Return Kunde
         Catch ex As Exception
             WriteError("Function Get_Special_Methods_Data_Set, Pfad = " & Pfad, ex)
         End Try

@@ -560,10 +560,10 @@ Partial Friend Class frmMethodCenter
 					Filename = Ergebnis.Path
 				End If
 
-				' dt1 is ds1's first table, so clearing it empties what gets saved below; the
-				' export then holds only the rows the copy handler adds, not the local database
-				' methods.
-				dt1.Rows.Clear()
+				' The export is built in an empty copy of ds1, so it holds only the rows the copy
+				' handler adds; the local database methods are taken back after the save.
+				Dim Lokal As DataSet = ds1
+				ds1 = ds1.Clone : dt1 = ds1.Tables(0)
 				' The copy handler is invoked with every right-hand row selected, so the export
 				' covers all methods read from the photometer. SelectAll fills SelectedRows only in
 				' full-row mode, which Load sets only after this export.
@@ -574,8 +574,10 @@ Partial Friend Class frmMethodCenter
 				' The file is written with code page windows-1252, so any reader must decode with
 				' the same encoding.
 				MyParent._Writer.DS_Save_XML(Filename, ds1, System.Text.Encoding.GetEncoding("windows-1252")) ' save the current xml file
+				ds1 = Lokal : dt1 = ds1.Tables(0)
 
-				Dim EncryptAsanswer As Boolean = MyParent.EncryptIni(Filename, False)
+				' Encrypted, as the import (LoadCustomerMethods) decrypts it.
+				Dim EncryptAsanswer As Boolean = MyParent.EncryptIni(Filename, True)
 				' The success message appears only when EncryptIni returns True; a False result
 				' ends silently.
 				If EncryptAsanswer Then

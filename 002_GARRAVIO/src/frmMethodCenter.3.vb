@@ -90,22 +90,21 @@ Partial Friend Class frmMethodCenter
                     MyParent._Encryptor.Set_Data = TT
                     MyParent._Encryptor.Decrypt()
                     TT = MyParent._Encryptor.Get_Data
-                    ' The name is appended without a separator, so FI.Path must already end with
-                    ' one. The copy keeps the database's file name and encoding.
-                    MyParent._Writer.SaveText(TT, Path & Filename, IO.FileMode.Create, System.Text.Encoding.GetEncoding("windows-1252"))
+                    ' The copy keeps the database's file name and encoding.
+                    MyParent._Writer.SaveText(TT, IO.Path.Combine(Path, Filename), IO.FileMode.Create, System.Text.Encoding.GetEncoding("windows-1252"))
                 Else
                     Path = FI.Path
                     ' File.Copy without overwrite throws when the target exists. The exception is
                     ' logged and no backup message is written.
-                    IO.File.Copy(Methodenpfad, Path & Filename)
+                    IO.File.Copy(Methodenpfad, IO.Path.Combine(Path, Filename))
                 End If
             End If
             Dim T As String = String.Empty
             If Decrypt = False Then
-                T = "  - backup copy of method database created by " & MyParent._MN_User.User_Name & " at " & Path & Filename
+                T = "  - backup copy of method database created by " & MyParent._MN_User.User_Name & " at " & IO.Path.Combine(Path, Filename)
                 MyParent._Writer.Save_Message = T
             Else
-                T = "  - decrypted text copy of method database created by " & MyParent._MN_User.User_Name & " at " & Path & Filename
+                T = "  - decrypted text copy of method database created by " & MyParent._MN_User.User_Name & " at " & IO.Path.Combine(Path, Filename)
                 MyParent._Writer.Save_Message = T
             End If
 
@@ -185,6 +184,9 @@ Partial Friend Class frmMethodCenter
                 End If
                 OpenDataFile()
             Else
+                ' The recovered file is reread into the shared methods, which OpenDataFile shows.
+                Dim Gelesen As DataTable = MyParent._Quariria_DB_Manager.Get_Customer_Methods_Data_Set(Methodenpfad).Tables(0)
+                dt1.Rows.Clear() : dt1.Merge(Gelesen)
                 OpenDataFile()
             End If
         Catch W As Exception

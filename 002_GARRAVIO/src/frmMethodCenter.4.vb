@@ -41,19 +41,17 @@ Partial Friend Class frmMethodCenter
             RightMethod.Form = ary(9)
             RightMethod.Cuvette = ary(10)
 
+            ' The factors are kept as the photometer holds them; a zero factor becomes "0".
             DoubleTemp = Val(ary(11).Trim)
-            ' Field 18 holds the decimal count for all five factors. Non-numeric text there
-            ' throws, the error is logged, and RightMethod keeps only fields 0 to 10 from this
-            ' call.
-            RightMethod.F0 = Format(DoubleTemp, frmUVIS.GetDecimalFormat(CInt(ary(18).Trim)))
+            RightMethod.F0 = DoubleTemp.ToString(CI)
             DoubleTemp = Val(ary(12).Trim)
-            RightMethod.F1 = Format(DoubleTemp, frmUVIS.GetDecimalFormat(CInt(ary(18).Trim)))
+            RightMethod.F1 = DoubleTemp.ToString(CI)
             DoubleTemp = Val(ary(13).Trim)
-            RightMethod.F2 = Format(DoubleTemp, frmUVIS.GetDecimalFormat(CInt(ary(18).Trim)))
+            RightMethod.F2 = DoubleTemp.ToString(CI)
             DoubleTemp = Val(ary(14).Trim)
-            RightMethod.F3 = Format(DoubleTemp, frmUVIS.GetDecimalFormat(CInt(ary(18).Trim)))
+            RightMethod.F3 = DoubleTemp.ToString(CI)
             DoubleTemp = Val(ary(15).Trim)
-            RightMethod.F4 = Format(DoubleTemp, frmUVIS.GetDecimalFormat(CInt(ary(18).Trim)))
+            RightMethod.F4 = DoubleTemp.ToString(CI)
 
             RightMethod.Range1 = ary(16)
             RightMethod.Range2 = ary(17)

@@ -323,14 +323,31 @@ Public Class MethodTests
     End Sub
 
     ''' <summary>
-    ''' Staff: the customer's photometer methods are exported into a file, which the import lists.
+    ''' Staff: the customer's photometer methods are exported into an encrypted file, with a
+    ''' confirmation, and imported with their factors; the local method database stays as it was.
     ''' </summary>
     <Fact>
     Public Sub CustomerMethodsAreExportedFromThePhotometerAndImported()
         Dim f As frmUVIS = Verbinden()
-        Dim Nr As String = FreieNummer()
-        Auf(Sub() f._Com1.SetMet(Methode(Nr, "Kunde", "0", "4")))
+        Dim Nr1 As String = FreieNummer()
+        Auf(Sub() f._Com1.SetMet(Methode(Nr1, "NO3cal", "0", "4")))
+        Dim Nr2 As String = FreieNummer()
+        Dim Phosphat As frmUVIS.MethodParameter = Methode(Nr2, "PO4man", "0.05", "2.5")
+        Phosphat.Decimals = "1"
+        Auf(Sub() f._Com1.SetMet(Phosphat))
+        ' A method only the database holds, stored as the calibration window stores its methods.
+        Auf(Sub()
+                Using Datenbank As New frmMethodCenter(False)
+                    Datenbank.SetMyParent = f
+                    Datenbank.New_Save_Left = Methode("210", "VisScan", "0", "1")
+                End Using
+            End Sub)
+        Dim Lokal As Func(Of List(Of String)) = Function() Auf(Function() f._Quariria_DB_Manager.Get_Special_Methods_Data_Table.Rows.Cast(Of DataRow).
+                                                                   Select(Function(r) r("Method_NUMBER").ToString & " " & r("Method_NAME").ToString).ToList)
+        Dim Vorher As List(Of String) = Lokal()
         Dim Name As String = "kunde" & DateTime.Now.Ticks.ToString(CI) & ".xml"
+        Dim Texte As New List(Of String)
+        Dim t As System.Windows.Forms.Timer = Auf(Function() Meldungen(Texte))
         Try
             ' The staff sees both menu items.
             Auf(Sub()
@@ -340,17 +357,64 @@ Public Class MethodTests
                     f.mnExportMethods.PerformClick()
                 End Sub)
             Aufraeumen()
-            Assert.True(Directory.GetFiles(Application.StartupPath, Name, SearchOption.AllDirectories).Length = 1)
+            Assert.Contains(Texte, Function(x) x.Contains("Kunden-Methoden"))
+            Assert.DoesNotContain("<?xml", File.ReadAllText(Directory.GetFiles(Application.StartupPath, Name, SearchOption.AllDirectories).Single))
+            Assert.Equal(Vorher, Lokal())
 
             Auf(Sub()
                     Datei(Name)
                     f.mnImportMethods.PerformClick()
                 End Sub)
             Dim m As frmMethodCenter = Offen(Of frmMethodCenter)()
-            Assert.Contains(Nr & " Kunde", Auf(Function() m.DataGrid1.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(1).Value.ToString & " " & r.Cells(2).Value.ToString).ToList))
+            Dim Zeilen As List(Of String) = Auf(Function() m.DataGrid1.Rows.Cast(Of DataGridViewRow).Select(Function(r) String.Join(" ",
+                {"Method_NUMBER", "Method_NAME", "F0", "F1", "CALCULATION_TYPE"}.Select(Function(c) Convert.ToString(r.Cells(c).Value, CI)))).ToList)
+            Assert.Contains(Nr1 & " NO3cal 0 4 0", Zeilen)
+            Assert.Contains(Nr2 & " PO4man 0.05 2.5 0", Zeilen)
+            Assert.Equal(Vorher, Lokal())
+        Finally
+            Auf(Sub() t.Stop())
+            Aufraeumen()
+            Auf(Sub()
+                    f._Com1.DelMet(Nr1)
+                    f._Com1.DelMet(Nr2)
+                End Sub)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The method database is copied into a folder; a method saved afterwards is gone again when
+    ''' the copy is recovered.
+    ''' </summary>
+    <Fact>
+    Public Sub MethodDatabaseIsCopiedAndRecovered()
+        Dim f As frmUVIS = Main()
+        Dim Ordner As String = Path.Combine(Application.StartupPath, "out", "dbcopy" & DateTime.Now.Ticks.ToString(CI))
+        Directory.CreateDirectory(Ordner)
+        Dim Name As String = "R" & (DateTime.Now.Ticks Mod 1000000).ToString(CI)
+        Try
+            Auf(Sub() f.mnSondermethoden.PerformClick())
+            Dim m As frmMethodCenter = Offen(Of frmMethodCenter)()
+            Auf(Sub()
+                    ' The folder dialog: its path is set on the dialog, then OK.
+                    Beantworte(Of Form)(Sub(d)
+                                            Dim Feld = d.GetType.GetField("owner", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                                            DirectCast(Feld.GetValue(d), FolderBrowserDialog).SelectedPath = Ordner
+                                            d.Controls.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
+                                        End Sub, "DialogForm")
+                    m.cmCopyDatabaseTo.PerformClick()
+                End Sub)
+            Dim Kopie As String = Path.Combine(Ordner, "special_methods.xml")
+            Assert.True(File.Exists(Kopie))
+
+            Auf(Sub() m.New_Save_Left = Methode("251", Name, "0", "1"))
+            Auf(Sub()
+                    Datei(Kopie)
+                    m.cmRecover.PerformClick()
+                End Sub)
+            Assert.DoesNotContain(Name, Auf(Function() m.DataGrid1.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(2).Value.ToString).ToList))
+            Assert.DoesNotContain(Name, Auf(Function() f._Quariria_DB_Manager.Get_Special_Methods_Data_Table.Rows.Cast(Of DataRow).Select(Function(r) r("Method_NAME").ToString).ToList))
         Finally
             Aufraeumen()
-            Auf(Sub() f._Com1.DelMet(Nr))
         End Try
     End Sub
 
