@@ -464,8 +464,8 @@ Partial Class frmFarbe
             txtReport.ScrollToCaret()
             Reports(1).Append(vbNewLine & Reports(0).ToString)
             If MyParent._Color_Settings.Farbmodus < 2 Then Reports(2).Append(vbNewLine & GetReport(2, False))
-            ' Export runs only while ExportRowIsSet is False.
-            If Not ExportRowIsSet Then ExportMeasurement(Dif)
+            ' One export row per measurement (GetReport has already set ExportRowIsSet for the result window).
+            ExportMeasurement(Dif)
 
 
             AlterName = txtProbe.Text

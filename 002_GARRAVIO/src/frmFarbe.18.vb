@@ -191,6 +191,8 @@ Partial Friend Class frmFarbe
             lstLicht.Items.Add("Custom")
             lstLicht.Items.Add("FL11")
             lstLicht.SelectedIndex = 1
+            ' The handler does not run before IsActivated: D65 is set here as it would set it.
+            AktuellesLicht = 2
 
             lstDE.Items.Add("CIE-76")
             lstDE.Items.Add("CIE-94")

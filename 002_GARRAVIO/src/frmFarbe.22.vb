@@ -26,9 +26,9 @@ Partial Friend Class frmFarbe
             ' dvFavoriten must be in the same order as the lstFavoriten entries.
             rowFav = dvFavoriten(lstFavoriten.SelectedIndex).Row
 
-            lstIntegration.SelectedIndex = CInt(row.Item("lst_integration"))
-            lstKlettFilter.SelectedIndex = CInt(row.Item("lst_klett"))
-            lstFarbmessung.SelectedIndex = CInt(row.Item("lst_color"))
+            lstIntegration.SelectedIndex = CInt(rowFav.Item("lst_integration"))
+            lstKlettFilter.SelectedIndex = CInt(rowFav.Item("lst_klett"))
+            lstFarbmessung.SelectedIndex = CInt(rowFav.Item("lst_color"))
 
             chkPresentReport.Checked = CBool(rowFav.Item("only_present_protocol"))
             chkUseList.Checked = CBool(rowFav.Item("use_sample_list"))

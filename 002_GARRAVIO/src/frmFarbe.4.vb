@@ -228,6 +228,9 @@ Partial Friend Class frmFarbe
             ' When L99(0) is at or below -99, the whole section, header included, is skipped and
             ' an empty string is returned.
             If L99(0) > -99.0 Then      'Grenzwert unbekannt (vorher 1000.0)
+                lblErgebnis1.Text = "DIN99 L = " & Math.Round(L99(ActPos), 1).ToString(CI) _
+                                    & ", a = " & Math.Round(a99(ActPos), 1).ToString(CI) _
+                                    & ", b = " & Math.Round(b99(ActPos), 1).ToString(CI)
                 If Not HeaderIsWritten(14)(ColorMode) Then
                     MyParent.SetProtocolLanguage()
                     stb.Append("DIN99 (L99 a99 b99) Color Space " & MyParent._lang.GetLangVal("frmFarbe", "CIE According") & " DIN 6176" & vbNewLine)
@@ -346,6 +349,9 @@ Partial Friend Class frmFarbe
             ' When DX of sample 0 is at or below -99, the whole section, header included, is
             ' skipped.
             If DXYZ(0)(0) > -99.0 Then      'Grenzwert unbekannt (vorher 1000.0)
+                lblErgebnis1.Text = "DX = " & Math.Round(DXYZ(0)(ActPos), 3).ToString(CI) _
+                                    & ", DY = " & Math.Round(DXYZ(1)(ActPos), 3).ToString(CI) _
+                                    & ", DZ = " & Math.Round(DXYZ(2)(ActPos), 3).ToString(CI)
                 Titel = MyParent._lang.GetLangVal("frmFarbe", "KolorimetrischeDichte")
                 If Not HeaderIsWritten(15)(ColorMode) Then
                     MyParent.SetProtocolLanguage()

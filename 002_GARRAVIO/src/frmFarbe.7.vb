@@ -535,7 +535,7 @@ Partial Friend Class frmFarbe
         Fehlertext = String.Empty
         ' This text is fetched before SetProtocolLanguage, so it comes in whatever language is
         ' active on entry.
-        Dim NO As String = MyParent._lang.GetLangVal("frmMethodCenter", "NoRights2")
+        Dim NO As String = MyParent._lang.GetLangVal("frmMultiWL", "Methode")
 
         Try
             MyParent.SetProtocolLanguage()

@@ -62,6 +62,17 @@ Public Class ColourTests
         Return If(File.Exists(Log), File.ReadAllText(Log), String.Empty)
     End Function
 
+    ''' <summary>The numbers of a result label ("L* = 86.04, a* = -1.0, b* = 66.0" gives 86.04, -1, 66).</summary>
+    Private Shared Function Zahlen(ByVal Text As String) As Double()
+        Return System.Text.RegularExpressions.Regex.Matches(Text, "-?\d+(\.\d+)?").Cast(Of System.Text.RegularExpressions.Match).Select(
+            Function(m) Double.Parse(m.Value, Globalization.CultureInfo.InvariantCulture)).ToArray
+    End Function
+
+    Private Shared Sub Gelb(ByVal f As frmUVIS, ByVal Farbe As frmFarbe, ByVal Name As String)
+        File.WriteAllText(Path.Combine(Geraeteordner, "gelb.txt"), "450;1" & vbLf & "550;0" & vbLf)
+        Messen(f, Farbe, Name, "cell=10", "spectrum=gelb.txt")
+    End Sub
+
     <Fact>
     Public Sub MeasuringAClearSampleGivesWhiteAndARowInTheResultWindow()
         Dim f As frmUVIS = Main()
@@ -89,8 +100,7 @@ Public Class ColourTests
         Dim f As frmUVIS = Main()
         Dim Texte As New List(Of String), Boxen As System.Windows.Forms.Timer = Nothing
         Dim Farbe As frmFarbe = Oeffnen(f, Texte, Boxen)
-        File.WriteAllText(Path.Combine(Geraeteordner, "gelb.txt"), "450;1" & vbLf & "550;0" & vbLf)
-        Messen(f, Farbe, "Gelb", "cell=10", "spectrum=gelb.txt")
+        Gelb(f, Farbe, "Gelb")
         ' By hand with the tables the window read (D65, 2 degrees, one row per nm from 360):
         ' X = 100 * Sum(x S T) / Sum(y S); T of neighbouring nm averaged (the half step) and times the
         ' lamp compensation, at most 1.
@@ -149,6 +159,125 @@ Public Class ColourTests
         Assert.DoesNotContain("frmNormfarbtafel", Fehlerlog.Substring(Vorher))
         Schliessen(Farbe, Boxen)
         Assert.Empty(Auf(Function() Application.OpenForms.Cast(Of Form).Where(Function(o) TypeOf o Is frmNormfarbtafel Or TypeOf o Is frmFarbspektrum).ToList))
+    End Sub
+
+    <Fact>
+    Public Sub AnotherIlluminantAfterTheMeasurementShowsTheConvertedValues()
+        Dim f As frmUVIS = Main()
+        Dim Texte As New List(Of String), Boxen As System.Windows.Forms.Timer = Nothing
+        Dim Farbe As frmFarbe = Oeffnen(f, Texte, Boxen)
+        Gelb(f, Farbe, "Gelb D65")
+        Dim Gemessen() As Double = Zahlen(Auf(Function() Farbe.lblErgebnis1.Text))
+        Dim UnterA() As Double = Zahlen(Auf(Function()
+                                                Farbe.lstLicht.SelectedIndex = 0
+                                                Return Farbe.lblErgebnis1.Text
+                                            End Function))
+        Dim UnterD65() As Double = Zahlen(Auf(Function()
+                                                  Farbe.lstLicht.SelectedIndex = 1
+                                                  Return Farbe.lblErgebnis1.Text
+                                              End Function))
+        ' Adapted to A the lightness stays within a few units and the yellow turns redder; back to D65 gives the measured values.
+        Assert.InRange(UnterA(0), Gemessen(0) - 3, Gemessen(0) + 3)
+        Assert.True(UnterA(1) > Gemessen(1) + 1, String.Join(" ", UnterA))
+        For i As Integer = 0 To 2
+            Assert.InRange(UnterD65(i), Gemessen(i) - 0.5, Gemessen(i) + 0.5)
+        Next
+        Schliessen(Farbe, Boxen)
+    End Sub
+
+    <Fact>
+    Public Sub APickedFavouriteRestoresItsSettings()
+        Dim f As frmUVIS = Main()
+        Dim Texte As New List(Of String), Boxen As System.Windows.Forms.Timer = Nothing
+        Dim Farbe As frmFarbe = Oeffnen(f, Texte, Boxen)
+        Dim Name As String = "Fav " & DateTime.Now.Ticks.ToString
+        ' The name, then the path length if the window asks for it.
+        Dim Antworten As New Queue(Of String)({Name, "10"})
+        Dim t As New System.Windows.Forms.Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each d As frmTopInputBox In Application.OpenForms.OfType(Of frmTopInputBox).Where(Function(o) o.Visible).ToList
+                                   d.TextBox1.Text = If(Antworten.Count > 0, Antworten.Dequeue, "10")
+                                   d.cmdAusführen.PerformClick()
+                               Next
+                           End Sub
+        Auf(Sub()
+                Farbe.lstLicht.SelectedIndex = 3
+                Farbe.rbt10Grad.Checked = True
+                Dim Vorher As Integer = Farbe.lstFavoriten.Items.Count
+                t.Start()
+                Farbe.cmdAddToList.PerformClick()
+                t.Stop()
+                Assert.Equal(Vorher + 1, Farbe.lstFavoriten.Items.Count)
+                Farbe.lstLicht.SelectedIndex = 1
+                Farbe.rbt2Grad.Checked = True
+                Farbe.lstFavoriten.SelectedIndex = Vorher
+            End Sub)
+        Assert.Equal("D50", Auf(Function() Farbe.lstLicht.Text))
+        Assert.True(Auf(Function() Farbe.rbt10Grad.Checked))
+        Assert.DoesNotContain("lst_integration", Fehlerlog())
+        Schliessen(Farbe, Boxen)
+    End Sub
+
+    <Fact>
+    Public Sub TheExcelExportHoldsOneRowPerMeasurement()
+        Dim f As frmUVIS = Main()
+        Dim Texte As New List(Of String), Boxen As System.Windows.Forms.Timer = Nothing
+        Dim Farbe As frmFarbe = Oeffnen(f, Texte, Boxen)
+        Messen(f, Farbe, "Export eins", "cell=10", "absorbance=0.1")
+        Messen(f, Farbe, "Export zwei", "cell=10", "absorbance=0.2")
+        Dim Datei As String = Path.Combine(Application.StartupPath, "exports", "colour_export_test.xls")
+        If File.Exists(Datei) Then File.Delete(Datei)
+        Auf(Sub()
+                Beantworte(Of Form)(Sub(d)
+                                        d.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Datei
+                                        d.Controls.OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick()
+                                    End Sub, "DialogForm")
+                Farbe.cmdExcel.PerformClick()
+            End Sub)
+        Dim Inhalt As String = File.ReadAllText(Datei)
+        Assert.Contains("Export eins", Inhalt)
+        Assert.Contains("Export zwei", Inhalt)
+        Schliessen(Farbe, Boxen)
+    End Sub
+
+    <Fact>
+    Public Sub HazenIodineAndPhEurScalesWorkWithTheirDataFiles()
+        Dim f As frmUVIS = Main()
+        Dim Texte As New List(Of String), Boxen As System.Windows.Forms.Timer = Nothing
+        Dim Farbe As frmFarbe = Oeffnen(f, Texte, Boxen)
+        Auf(Sub() Farbe.lstFarbmessung.SelectedIndex = 5)
+        Assert.Equal(5, Auf(Function() Farbe.lstFarbmessung.SelectedIndex))
+        File.WriteAllText(Path.Combine(Geraeteordner, "hell.txt"), "380;0.1" & vbLf & "450;0.03" & vbLf & "500;0" & vbLf)
+        Messen(f, Farbe, "Hazen", "cell=10", "spectrum=hell.txt")
+        Assert.StartsWith("Pt-Co = ", Auf(Function() Farbe.lblErgebnis1.Text))
+        ' The iodine number comes from the same measurement.
+        Auf(Sub() Farbe.lstFarbmessung.SelectedIndex = 8)
+        Assert.Matches("^I2 DIN 6162-A = \d+ mg/100ml$", Auf(Function() Farbe.lblErgebnis1.Text))
+        ' Ph. Eur. asks for the reference series on the next measurement (frmSelectColor).
+        Auf(Sub()
+                Farbe.lstFarbmessung.SelectedIndex = 16
+                Farbe.chkNeu1.Checked = True
+                Beantworte(Of frmSelectColor)(Sub(d)
+                                                  d.rbtGelb.Checked = True
+                                                  d.cmdOK.PerformClick()
+                                              End Sub)
+            End Sub)
+        Messen(f, Farbe, "Ph. Eur.", "cell=10", "spectrum=hell.txt")
+        Assert.Equal(16, Auf(Function() Farbe.lstFarbmessung.SelectedIndex))
+        Assert.Equal(5, f._Color_Settings.PhEurColor)
+        Assert.Matches("^Ph\.Eur\. = .*yellow", Auf(Function() Farbe.lblErgebnis1.Text))
+        Schliessen(Farbe, Boxen)
+    End Sub
+
+    <Fact>
+    Public Sub TheRgbReportNamesTheMunsellColourFromTheShippedTables()
+        Dim f As frmUVIS = Main()
+        Dim Texte As New List(Of String), Boxen As System.Windows.Forms.Timer = Nothing
+        Dim Farbe As frmFarbe = Oeffnen(f, Texte, Boxen)
+        Auf(Sub() Farbe.chkRGB.Checked = True)
+        Gelb(f, Farbe, "Gelb RGB")
+        Assert.Matches("Munsell colour \d+(\.\d)?[A-Z]+\d/\d+", Auf(Function() Farbe.txtReport.Text))
+        Schliessen(Farbe, Boxen)
     End Sub
 
     <Fact>
