@@ -1264,9 +1264,18 @@ Friend Class clsMessageWriter
             DirRules = Nothing
 
         Catch ex As Exception
-            SchreibRecht.Index = 11
-            SchreibRecht.Result = "error"
-            SchreibRecht.Right = "error in function"
+            ' Where the access rules cannot be read (GetAccessControl under Mono), opening the file
+            ' for writing tells, as the write test does for the folders.
+            Try
+                IO.File.Open(FileName, IO.FileMode.Open, IO.FileAccess.Write, IO.FileShare.ReadWrite).Close()
+                SchreibRecht.Index = 2
+                SchreibRecht.Result = "write"
+                SchreibRecht.Right = "write test"
+            Catch
+                SchreibRecht.Index = 10
+                SchreibRecht.Result = "write denied"
+                SchreibRecht.Right = "write test"
+            End Try
             SchreibRecht.RightValue = -1
         End Try
 

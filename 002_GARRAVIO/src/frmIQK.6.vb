@@ -171,9 +171,9 @@ Partial Friend Class frmIQK
                 End If
                 lbltxtTestLOT.Text = String.Empty
                 lbltxtStandardLOT.Text = String.Empty
-                ' The placeholder has five characters, so it passes the length check in
-                ' PrintButton.
-                txtAnlage.Text = "XXXXX"
+                ' The company name entered at the first start; PrintButton asks for at least two
+                ' characters.
+                txtAnlage.Text = MyParent._MN_User.Company_Name
             End If
         Catch ex As Exception
             WriteError("Sub lstStandard2_SelectedIndexChanged", ex)

@@ -57,6 +57,7 @@ Partial Friend Class frmIQK
             Next
             SelectedAnwender = String.Empty
             Methodennummer = String.Empty
+            txtAnlage.Text = MyParent._MN_User.Company_Name
 
             ' Equal minimum and maximum sizes keep the window from being resized.
             MinimumSize = Size

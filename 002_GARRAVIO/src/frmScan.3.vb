@@ -284,6 +284,7 @@ Partial Friend Class frmScan
 
             MyParent.mnCopyGraphic.Enabled = True
             MyParent.mnSaveGraphic.Enabled = True
+            MyParent.mnFensterAnordnen.Enabled = True
 
             MyParent._Software.IsSystem = False
 

@@ -404,7 +404,7 @@ JP:
                 ToolStripStatusLabel8.Text = _lang.GetLangVal("General", "ZScan") & " : - "
                 ToolStripStatusLabel9.Text = _lang.GetLangVal("General", "AScan") & " : - "
                 ToolStripStatusLabel10.Text = "OK"
-                ToolStripStatusLabel11.Text = _lang.GetLangVal("frmScan", "RadioButton2")
+                ToolStripStatusLabel11.Text = _lang.GetLangVal("frmScan", If(_Scan_Settings.Overwrite_Scans, "RadioButton2", "RadioButton1"))
                 ToolStripStatusLabel13.Text = String.Empty
                 ToolStripStatusLabel1.ToolTipText = _lang.GetLangVal("Photometer", "SN")
                 ToolStripStatusLabel2.ToolTipText = _lang.GetLangVal("frmUVIS", "ToolTipLabel2")

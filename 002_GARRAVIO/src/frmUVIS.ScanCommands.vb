@@ -582,6 +582,7 @@ Partial Friend Class frmUVIS
                 Exit Sub
             End If
             DrawScan(1, -99)
+            If _Scan_Fenster.WindowState = FormWindowState.Minimized Then _Scan_Fenster.WindowState = FormWindowState.Normal
             _Scan_Fenster.BringToFront()
         Catch ex As Exception
             WriteError("Sub mnFensterOeffnen_Click", ex)

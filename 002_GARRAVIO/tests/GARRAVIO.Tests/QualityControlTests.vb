@@ -22,4 +22,22 @@ Public Class QualityControlTests
         End Try
     End Sub
 
+    ''' <summary>The plant / company field holds the company name entered at the first start.</summary>
+    <Fact>
+    Public Sub QualityControlShowsTheCompanyName()
+        Dim f As frmUVIS = Main()
+        Auf(Sub() f.mnIQK.PerformClick())
+        Dim q As frmIQK = Auf(Function() Application.OpenForms.OfType(Of frmIQK).First)
+        Try
+            Assert.Equal(f._MN_User.Company_Name, Auf(Function() q.txtAnlage.Text))
+            Auf(Sub()
+                    q.lstTest2.SelectedIndex = 0
+                    q.lstStandard2.SelectedIndex = 0
+                End Sub)
+            Assert.Equal(f._MN_User.Company_Name, Auf(Function() q.txtAnlage.Text))
+        Finally
+            Auf(Sub() q.Close())
+        End Try
+    End Sub
+
 End Class

@@ -1,5 +1,5 @@
 ' The system dialogs of the main window: settings, log files, hash, GUID list, addresses
-' (letter heads of the printouts) and the info window.
+' (letter heads of the printouts), rights report, window arrangement and the info window.
 <Collection("Programm")>
 Public Class SystemTests
 
@@ -152,6 +152,40 @@ Public Class SystemTests
             Assert.True(d.IsDisposed)
             Assert.Equal(Name.Trim, f._MN_User.Company_Name)
         Next
+    End Sub
+
+    <Fact>
+    Public Sub RightsReportTestsTheFilesByWriting()
+        Dim f As frmUVIS = Main()
+        Auf(Sub() f.mnRightsReport.PerformClick())
+        Dim d As frmAnzeige = Fenster(Of frmAnzeige)()
+        Dim Text As String = Auf(Function() d.txtAnzeige.Text)
+        Schliessen(d)
+        Assert.Contains(" : write (write test)", Text)
+        Assert.DoesNotContain("(error in function)", Text)
+    End Sub
+
+    <Fact>
+    Public Sub ArrangeCascadesTheScanWindowAndItsReport()
+        Dim f As frmUVIS = Main()
+        Auf(Sub()
+                f.mnSimulateScan.PerformClick()
+                f.mnBerichtOeffnen.PerformClick()
+            End Sub)
+        Dim b As frmBericht = Fenster(Of frmBericht)()
+        Try
+            Assert.True(Auf(Function() f.mnFensterAnordnen.Enabled))
+            Auf(Sub() f.mnFensterAnordnen.PerformClick())
+            Assert.NotEqual(Auf(Function() f._Scan_Fenster.Location), Auf(Function() b.Location))
+        Finally
+            Auf(Sub()
+                    b.Close()
+                    f._Software.IsSystem = True
+                    f.mnAlleScansLoeschen_Click(Nothing, EventArgs.Empty)
+                    f._Software.IsSystem = False
+                    If Not f._Scan_Fenster.IsDisposed Then f._Scan_Fenster.Close()
+                End Sub)
+        End Try
     End Sub
 
     <Fact>
