@@ -386,11 +386,14 @@ Partial Friend Class frmKennlinien
 
             MyParent.Nanocheck_Is_Expired = False
 
-            Dim Messung As Boolean = NanoCheck()
-
-            ' Runs on both success and abort. It zeroes only the first element, so U stays the
-            ' same on the next click.
+            ' Every run asks for the lot again. It zeroes only the first element, so U stays the
+            ' same on the next click, and the lot's values stay for the original and the print.
             MyParent._Ref_Test_Values.NanoExt1(0) = 0
+            MyParent.SetProtocolLanguage()
+            Überschrift2 = MyParent._lang.GetLangVal("frmEinstellungen", "ToolTip cmdNano")
+            MyParent.SetFormLanguage()
+
+            Dim Messung As Boolean = NanoCheck()
 
             If Messung = True Then
 
@@ -647,6 +650,7 @@ Partial Friend Class frmKennlinien
                     ' series.
                     Dim messung As Boolean = Lampenlinie(2, False, -99, True)
                     If messung = True Then
+                        Zeile1 = WLZeile(0) : Zeile2 = WLZeile(1) : Zeile3 = WLZeile(2)
                         Dim meld As String = MyParent._lang.GetLangVal("General", "LampTestReady")
                         Dim result As Integer = MessageBox.Show(meld, MyParent._lang.GetLangVal("General", "MessageBox Hinweis"), MessageBoxButtons.YesNo, MessageBoxIcon.Information)
                         If result = vbYes Then

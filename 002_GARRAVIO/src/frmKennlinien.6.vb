@@ -92,6 +92,14 @@ Partial Friend Class frmKennlinien
         End Try
     End Function
 
+    ''' <summary>
+    ''' Result line of a single wavelength check: reference k and the wavelength found for it
+    ''' (Reproduzierbarkeit, from the scan), e.g. "Ref. WL 1 (486.0 nm) : 486.0 nm".
+    ''' </summary>
+    Private Function WLZeile(ByVal k As Integer) As String
+        Return "Ref. WL " & (k + 1).ToString(CI) & " (" & Format(Reproduzierbarkeit(k)(0), "###0.0") & " nm) : " & Format(Reproduzierbarkeit(k)(1), "###0.0") & " nm"
+    End Function
+
     Private Sub SaveOriginalFile()
         MyParent.SaveOriginal(OriginalData.ToString(), 9)
     End Sub

@@ -534,6 +534,7 @@ Partial Friend Class frmKennlinien
                 MyParent._Perform_Scan = True
                 Dim ErfolgreichGewesen As Boolean = Lampenlinie(4, False, -99, False)
                 If ErfolgreichGewesen Then
+                    Zeile1 = WLZeile(0) : Zeile2 = WLZeile(1) : Zeile3 = WLZeile(2) : Zeile4 = WLZeile(3)
                     Dim TheMsg As String = MyParent._lang.GetLangVal("General", "LampTestReady")
                     Dim TheAns As Integer = MessageBox.Show(TheMsg, MyParent._lang.GetLangVal("General", "MessageBox Hinweis"), MessageBoxButtons.YesNo, MessageBoxIcon.Information)
                     If TheAns = DialogResult.Yes Then

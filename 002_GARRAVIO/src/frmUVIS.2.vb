@@ -412,12 +412,10 @@ Partial Friend Class frmUVIS
 
         Try
 
-            ' Size in inches from pixels and resolution, scaled so the width equals rect.Width
-            ' while keeping the aspect ratio. The height is not limited to rect.Height. Example:
-            ' 600 × 300 px at 300 dpi is 2 × 1 in; with rect.Width 400 the factor is 200 and the
-            ' image is drawn 400 × 200.
-            imageSize = New SizeF(img.Width / img.HorizontalResolution, _
-            img.Height / img.VerticalResolution)
+            ' Size in pixels (a new Bitmap has resolution 0 under Mono), scaled so the width
+            ' equals rect.Width while keeping the aspect ratio. The height is not limited to
+            ' rect.Height. Example: 600 × 300 px with rect.Width 400 is drawn 400 × 200.
+            imageSize = New SizeF(img.Width, img.Height)
 
             Dim percentage As Single = rect.Width / imageSize.Width
             imageSize.Width = imageSize.Width * percentage

@@ -39,6 +39,14 @@ Partial Friend Class frmUVIS
         Dim Position() As Double = New Double() {Links, KopfHoehe}
 
         Try
+            ' Mono's printer (not its preview) places text in points whatever the page unit, but
+            ' lines, images and the clip of text in a rectangle in 1/100 in: all in points, scaled
+            ' to the 1/100 in the pages are laid out in (fonts print at 72 %). Set once, it stays
+            ' for the page and the following pages.
+            If Type.GetType("Mono.Runtime") IsNot Nothing AndAlso Not Dokument.PrintController.IsPreview AndAlso e.Graphics.PageUnit <> GraphicsUnit.Point Then
+                e.Graphics.PageUnit = GraphicsUnit.Point
+                e.Graphics.ScaleTransform(0.72F, 0.72F)
+            End If
             Dim H16 As Single = e.Graphics.MeasureString("TEST", _Printer.Font16Bold).Height
             Dim H12 As Single = e.Graphics.MeasureString("TEST", _Printer.Font12BoldIT).Height
             Dim H9 As Single = e.Graphics.MeasureString("TEST", _Printer.Font9Normal).Height

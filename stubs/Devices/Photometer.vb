@@ -6,9 +6,10 @@
 ' clsRemoteControl: i;* -> B, H -> O, lh;1 -> LH1 ...); the program drops the code. u;a is
 ' answered without a code: STX <serial>;<firmware> ETX. An unknown command gets <code>;ERROR.
 '
-' Answers are computed from the sample (Sample.vb): a lamp curve (halogen, plus deuterium on a UV
-' device) gives the light; the measuring detector sees lamp x 10^-A of the sample in the holder,
-' the reference detector the lamp alone. z;a keeps the blank at the current wavelength, e;a gives
+' Answers are computed from the sample (Sample.vb): a lamp curve (halogen, plus deuterium with its
+' lines at 486.0, 581.8 and 656.1 nm on a UV device) gives the light; the measuring detector sees
+' lamp x 10^-A of the sample in the holder (a holmium filter adds bands at the peaks of i;g), the
+' reference detector the lamp alone. z;a keeps the blank at the current wavelength, e;a gives
 ' log10(blank / sample). Scans run in 1 nm steps; their lines are <nm x 10>;<value>.
 ' Methods (p;, t;, l;, f;, d;<nr>) live in methods.txt, the measurement memory (m;, d;a, d;b...)
 ' in memory.txt. A line "measure <method> [place] [user]" written to keypad.txt is a measurement
@@ -19,6 +20,8 @@ Friend Class Photometer
 
     Private Const STX As Char = SerialLine.STX
     Private Const ETX As Char = SerialLine.ETX
+    ''' <summary>The holmium peaks in 0.1 nm that i;g announces (until i;s stores others).</summary>
+    Private Const HolmiumPeaks As String = "3609;4535;5363;6374"
 
     Private ReadOnly Line As SerialLine
     Private ReadOnly Folder As String
@@ -108,14 +111,29 @@ Friend Class Photometer
     Private Function Lamp(ByVal nm As Double) As Double
         Dim L As Double = 0
         If Me.Halogen Then L += 55000 * Math.Exp(-((nm - 700) / 260) ^ 2) / (1 + Math.Exp(-(nm - 360) / 12))
-        If Me.Deuterium And Me.IsUV Then L += 30000 * Math.Exp(-((nm - 240) / 70) ^ 2)
+        If Me.Deuterium And Me.IsUV Then
+            L += 30000 * Math.Exp(-((nm - 240) / 70) ^ 2)
+            ' The emission lines the wavelength check looks for.
+            For Each Emission As Double In {486.0, 581.8, 656.1}
+                L += 1000 * Math.Exp(-(nm - Emission) ^ 2)
+            Next
+        End If
         Return L
     End Function
 
-    ''' <summary>Absorbance in the beam: the sample's (plus a glass cell's), nothing without a cell.</summary>
+    ''' <summary>
+    ''' Absorbance in the beam: the sample's (plus a glass cell's), nothing without a cell; a holmium
+    ''' filter (no cell code) adds bands of absorbance 1 at the holmium peaks.
+    ''' </summary>
     Private Function InBeam(ByVal nm As Double, ByVal Seconds As Double) As Double
-        If Me.Current.Cell = "0" Then Return 0
-        Dim A As Double = Me.Current.AbsorbanceAt(nm) + Me.Current.Rate * Seconds / 60
+        Dim A As Double = 0
+        If Me.Current.Holmium Then
+            For Each Peak As String In Me.Settings.Text("holmium", HolmiumPeaks).Split(";"c)
+                A += Math.Exp(-((nm - Num(Peak) / 10) / 2) ^ 2)
+            Next
+        End If
+        If Me.Current.Cell = "0" Then Return A
+        A += Me.Current.AbsorbanceAt(nm) + Me.Current.Rate * Seconds / 60
         If Me.Current.Glass Then A += 3 / (1 + Math.Exp((nm - 310) / 8))
         Return A
     End Function
@@ -232,12 +250,13 @@ Friend Class Photometer
                     Return Frame(C, ScanText(Me.ScanFrom, A.ToArray))
                 End If
             Case "H"
-                ' Holmium/lamp scan 360-650 nm of what is in the holder: a header line, then raw lines.
-                Dim Light As Double() = Me.Scan(360, 650)
-                Return Frame(C, "Holmium scan 360-650 nm, step 1 nm, raw counts of the measuring detector" & _
-                    vbCrLf & ScanText(360, Light.Select(Function(L) Raw(L).ToString(CI)).ToArray))
+                ' Holmium/lamp scan 340-675 nm of what is in the holder: a header line, then raw lines.
+                ' The program reads 335 nm past its cut at 350 nm (clsScanNormalizer.Holmium).
+                Dim Light As Double() = Me.Scan(340, 675)
+                Return Frame(C, "Holmium scan 340-675 nm, step 1 nm, raw counts of the measuring detector" & _
+                    vbCrLf & ScanText(340, Light.Select(Function(L) Raw(L).ToString(CI)).ToArray))
             Case "i"
-                If Arg = "g" Then Return Frame(C, Me.Settings.Text("holmium", "3609;4535;5363;6374"))
+                If Arg = "g" Then Return Frame(C, Me.Settings.Text("holmium", HolmiumPeaks))
                 If Arg = "s" And F.Length = 6 Then
                     Me.Settings.Store("holmium", String.Join(";", F, 2, 4))
                     Return Frame(C, "TRUE")

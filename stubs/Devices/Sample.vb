@@ -11,6 +11,7 @@
 '   ntu=0              turbidity (scattered light of w;a)
 '   rate=0             absorbance change per minute (kinetics)
 '   material=quartz    cell material; glass absorbs below about 320 nm
+'   filter=holmium     the holmium filter in the holder (no cell code), with its absorption bands
 
 Friend Class Sample
 
@@ -20,6 +21,7 @@ Friend Class Sample
     Friend Ntu As Double = 0
     Friend Rate As Double = 0
     Friend Glass As Boolean = False
+    Friend Holmium As Boolean = False
 
     Private Shared Function IsPoint(ByVal L As String, ByRef X As Double, ByRef Y As Double) As Boolean
         Dim F As String() = L.Split(";"c)
@@ -54,6 +56,7 @@ Friend Class Sample
                     Case "ntu" : S.Ntu = Number(Value)
                     Case "rate" : S.Rate = Number(Value)
                     Case "material" : S.Glass = Value.ToLowerInvariant = "glass"
+                    Case "filter" : S.Holmium = Value.ToLowerInvariant = "holmium"
                     Case "spectrum"
                         Dim Spectrum As String = Path.Combine(Path.GetDirectoryName(FileName), Value)
                         For Each P As String In File.ReadAllLines(Spectrum)

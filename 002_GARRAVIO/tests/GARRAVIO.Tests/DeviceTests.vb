@@ -1,6 +1,7 @@
 ' The instrument self-test (System > Prüfmittelkontrolle, frmKennlinien) with its stray-light
-' test and NANOCHECK (frmNanocheck lot data, frmNanocheck_2 results) on the stand-in photometer
-' (COM3), and the FP 100 pump settings (Settings > FP 100, frmFP100) on the stand-in pump (COM5).
+' test, wavelength check (deuterium lines; holmium filter on a VIS photometer) and NANOCHECK
+' (frmNanocheck lot data, frmNanocheck_2 results) on the stand-in photometer (COM3), and the FP 100
+' pump settings (Settings > FP 100, frmFP100) on the stand-in pump (COM5).
 <Collection("Programm")>
 Public Class DeviceTests
 
@@ -21,13 +22,76 @@ Public Class DeviceTests
                          Befehle("photometer").Skip(Vorher).Where(Function(b) b.StartsWith("<STX>g;") Or b.StartsWith("<STX>c;")).ToArray)
             ' The protocol the window keeps (saved as original file, printed): both stray-light
             ' values below 1 %T, passed.
-            Dim Protokoll As String = Auf(Function() k.GetType.GetField("OriginalData", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(k).ToString)
+            Dim Protokoll As String = Original(k)
             Assert.Contains(f._lang.GetLangVal("frmEinstellungen", "Streulicht Zeile1") & " 0.10 [% T]", Protokoll)
             Assert.Contains(f._lang.GetLangVal("PR", "AllOK") & " " & f._lang.GetLangVal("PR", "JaBestanden"), Protokoll)
             Assert.True(Auf(Function() k.cmdDrucken.Enabled))
         Finally
             Probe("cell=0", "absorbance=0")
             If k IsNot Nothing Then Auf(Sub() k.Close())
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub WavelengthCheckWritesTheReferenceAndFoundWavelengths()
+        Dim f As frmUVIS = Verbunden()
+        Dim k As frmKennlinien = Nothing
+        Try
+            Auf(Sub() f.mnAlleScansLoeschen_Click(Nothing, EventArgs.Empty))
+            k = Selbsttest(f)
+            Fuehren(f, Sub() k.cmdWL.PerformClick(), Nothing)
+            Gefunden(k, {486.0, 581.8, 656.1})
+        Finally
+            If k IsNot Nothing Then Auf(Sub() k.Close())
+            Auf(Sub() f.mnAlleScansLoeschen_Click(Nothing, EventArgs.Empty))
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The same check on a VIS photometer is the holmium scan: a second stand-in (--vis, the
+    ''' holmium filter in the holder) takes the place of the UV photometer on COM3 meanwhile.
+    ''' </summary>
+    <Fact>
+    Public Sub HolmiumCheckOnAVisPhotometerFindsTheFourPeaks()
+        Dim f As frmUVIS = Verbunden()
+        Dim Vis As String = Path.Combine(Application.StartupPath, "devices-vis")
+        Dim Com3 As String = Path.Combine(Application.StartupPath, "COM3")
+        Dim Geraet As Process = Nothing
+        Dim k As frmKennlinien = Nothing
+        Try
+            Auf(Sub()
+                    f.mnAlleScansLoeschen_Click(Nothing, EventArgs.Empty)
+                    f.mnTrennen.PerformClick()
+                End Sub)
+            If Directory.Exists(Vis) Then Directory.Delete(Vis, True)
+            Directory.CreateDirectory(Vis)
+            File.WriteAllText(Path.Combine(Vis, "sample.txt"), "cell=0" & vbLf & "filter=holmium" & vbLf)
+            Dim Start As New ProcessStartInfo("bash", "stubs/run-with-devices.sh --vis --devices-only") With {
+                .WorkingDirectory = Path.GetFullPath(Path.Combine(Application.StartupPath, "../../../../../..")), .UseShellExecute = False}
+            Start.EnvironmentVariables("GARRAVIO_DIR") = Vis
+            Start.EnvironmentVariables("DEVICES_DIR") = Vis
+            Geraet = Process.Start(Start)
+            For i As Integer = 1 To 100
+                If File.Exists(Path.Combine(Vis, "COM3")) Then Exit For
+                Thread.Sleep(100)
+            Next
+            Process.Start("ln", "-sfn " & Path.Combine(Vis, "photometer.pc") & " " & Com3).WaitForExit()
+            Auf(Sub() f.mnVerbinden_Click(Nothing, EventArgs.Empty))
+            k = Selbsttest(f)
+            Fuehren(f, Sub() k.cmdWL.PerformClick(), Nothing)
+            Gefunden(k, {360.9, 453.5, 536.3, 637.4})
+        Finally
+            If k IsNot Nothing Then Auf(Sub() k.Close())
+            Auf(Sub()
+                    f.mnAlleScansLoeschen_Click(Nothing, EventArgs.Empty)
+                    f.mnTrennen.PerformClick()
+                End Sub)
+            If Geraet IsNot Nothing Then
+                Process.Start("kill", "-TERM " & Geraet.Id).WaitForExit()
+                Geraet.WaitForExit(10000)
+            End If
+            Process.Start("ln", "-sfn " & Path.Combine(Geraeteordner, "photometer.pc") & " " & Com3).WaitForExit()
+            Auf(Sub() f.mnVerbinden_Click(Nothing, EventArgs.Empty))
         End Try
     End Sub
 
@@ -55,17 +119,24 @@ Public Class DeviceTests
             ' The empty NANOCHECK cell, then reference 1 (0.5) and reference 2 (1.2, out of its
             ' tolerance); at the print question the result window shows the measured values.
             Fuehren(f, Sub() k.cmdNano.PerformClick(),
-                    Sub()
+                    Sub(d)
                         Dim w As frmNanocheck_2 = f._Nano_Anzeige_Fenster
                         For Each l As Label In {w.lblM11, w.lblM17, w.lblM21, w.lblM27}
                             Anzeige.Add(l.Text & If(l.ForeColor = Drawing.Color.Red, " red", ""))
                         Next
+                        ' Printed (the original is kept only then), the print dialog cancelled.
+                        Beantworte(Of Form)(Sub(p) p.Close(), "DialogForm")
+                        d.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Yes").PerformClick()
                     End Sub,
                     {"frmUVIS", "MessageBox NullKuvette", "cell=14", "absorbance=0"},
                     {"frmEinstellungen", "SetNano1", "cell=14", "absorbance=0.5"},
                     {"frmEinstellungen", "SetNano2", "cell=14", "absorbance=1.2"},
                     {"General", "ProbeEntfernen", "cell=0", "absorbance=0"})
             Assert.Equal({"0.500", "0.500", "1.200 red", "1.200 red"}, Anzeige.ToArray)
+            ' The original: the NANOCHECK heading, and the first wavelength against its lot value.
+            Dim Protokoll As String() = Original(k).Split({vbCrLf}, StringSplitOptions.None)
+            Assert.Equal(f._lang.GetLangVal("frmEinstellungen", "ToolTip cmdNano"), Protokoll(0))
+            Assert.Contains(Protokoll, Function(z) z.StartsWith(f._Ref_Test_Values.NanoWL(0) & ";0.5;"))
         Finally
             Probe("cell=0", "absorbance=0")
             Auf(Sub()
@@ -128,17 +199,16 @@ Public Class DeviceTests
     ''' <summary>
     ''' Runs a self-test step as the operator does: each time the message window asks with the
     ''' language text (section, key) of a Zellen entry, the sample is set to its values; a message
-    ''' box (the print question) is answered No after Frage has looked at the screen.
+    ''' box (the print question) is answered by Frage, or No without one.
     ''' </summary>
-    Private Shared Sub Fuehren(ByVal f As frmUVIS, ByVal Schritt As Action, ByVal Frage As Action, ByVal ParamArray Zellen()() As String)
+    Private Shared Sub Fuehren(ByVal f As frmUVIS, ByVal Schritt As Action, ByVal Frage As Action(Of Form), ByVal ParamArray Zellen()() As String)
         Auf(Sub()
                 Dim Zuletzt As String = String.Empty
                 Dim Zelle As New System.Windows.Forms.Timer With {.Interval = 200}
                 AddHandler Zelle.Tick, Sub()
                                            For Each d As Form In Application.OpenForms.Cast(Of Form).ToList
                                                If d.GetType.Name = "MessageBoxForm" AndAlso d.Visible Then
-                                                   If Frage IsNot Nothing Then Frage()
-                                                   d.Close()
+                                                   If Frage IsNot Nothing Then Frage(d) Else d.Close()
                                                End If
                                            Next
                                            If Not f._MNMessage.Visible OrElse f._MNMessage.txtLabel.Text = Zuletzt Then Return
@@ -154,6 +224,25 @@ Public Class DeviceTests
                     Zelle.Stop()
                 End Try
             End Sub)
+    End Sub
+
+    ''' <summary>The protocol the self-test window keeps (saved as original file, printed).</summary>
+    Private Shared Function Original(ByVal k As frmKennlinien) As String
+        Return Auf(Function() k.GetType.GetField("OriginalData", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(k).ToString)
+    End Function
+
+    ''' <summary>
+    ''' The original of a wavelength check holds a line "Ref. WL n (reference nm) : found nm" for
+    ''' each reference, the wavelength found within 1 nm of it (not at the search window's edge).
+    ''' </summary>
+    Private Shared Sub Gefunden(ByVal k As frmKennlinien, ByVal Referenzen As Double())
+        Dim Zeilen As Text.RegularExpressions.MatchCollection = Text.RegularExpressions.Regex.Matches(Original(k), "Ref\. WL (\d) \(([\d.,]+) nm\) : ([\d.,]+) nm")
+        Assert.Equal(Referenzen.Length, Zeilen.Count)
+        For Each z As Text.RegularExpressions.Match In Zeilen
+            Dim Referenz As Double = Referenzen(CInt(z.Groups(1).Value) - 1)
+            Assert.Equal(Referenz, Double.Parse(z.Groups(2).Value.Replace(",", "."), Globalization.CultureInfo.InvariantCulture), 1)
+            Assert.InRange(Double.Parse(z.Groups(3).Value.Replace(",", "."), Globalization.CultureInfo.InvariantCulture), Referenz - 1, Referenz + 1)
+        Next
     End Sub
 
     ''' <summary>The frames a stand-in device got so far (devices.log).</summary>
