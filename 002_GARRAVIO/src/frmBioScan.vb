@@ -421,13 +421,13 @@ Friend Class frmBioScan
         End Try
     End Sub
     ''' <summary>
-    ''' Turns a wavelength into an index into the scan's point arrays. The index grows by four per
-    ''' nanometre counted from the scan's first wavelength, e.g. start 200 and wert 260 give 4 * 60
-    ''' = 240. Every EPoint/GPoint lookup in this form goes through here, so all of them share this
-    ''' spacing.
+    ''' Turns a wavelength into an index into the scan's point arrays. The index grows by ten per
+    ''' nanometre (the 0.1 nm grid of clsScanNormalizer) counted from the scan's first wavelength,
+    ''' e.g. start 200 and wert 260 give 10 * 60 = 600. Every EPoint/GPoint lookup in this form goes
+    ''' through here, so all of them share this spacing.
     ''' </summary>
     Private Shared Function GetIndex(ByVal start As Integer, ByVal wert As Integer) As Integer
-        Return 4 * (wert - start)
+        Return 10 * (wert - start)
     End Function
     ''' <summary>
     ''' Switches the parent to protocol language while building the text and always switches it back

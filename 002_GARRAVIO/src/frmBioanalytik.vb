@@ -605,10 +605,10 @@ Friend Class frmBioanalytik
                     Konzentration = Math.Round(Ext(0) * Faktor, 2)
                     MessfehlerK = Math.Abs(Math.Round(Messfehler0 * Faktor, 2))
                 Case 3
-                    Konzentration = Math.Round(1.55 * Ext(0) - (0.76 * Ext(1)), 2)
+                    Konzentration = Math.Round(1.55 * Ext(1) - (0.76 * Ext(0)), 2)
                     ' The error is the sum of the absolute weighted errors of both extinctions.
                     ' Faktor is not used for this sample type.
-                    MessfehlerK = Math.Round(Math.Abs(Messfehler0 * 1.55) + Math.Abs(Messfehler1 * 0.76), 2)
+                    MessfehlerK = Math.Round(Math.Abs(Messfehler1 * 1.55) + Math.Abs(Messfehler0 * 0.76), 2)
                 Case Is > 3
                     ' Example for index 4: factor 144 with extinctions 0.8 and 0.5 gives 144 * 0.3
                     ' = 43.2 µg/ml.

@@ -266,43 +266,47 @@ Friend Class frmExperiment
                 Label6.Visible = False
             End If
             ' IsActivated is still False here, so selecting entries does not write back to any
-            ' scan. The fields below are filled from scan 0 by hand.
-            lstEScan.SelectedIndex = 0
+            ' scan. The fields below are filled by hand from the scan shown: the present scan for
+            ' the one-scan exports (ASCII, ANDI), which write these fields with its data, else the
+            ' first scan.
+            Dim Aktiv As Integer = 0
+            If Typus = "ascii" Or Typus = "andi" Then Aktiv = MyParent._Scan_Values.PresentScan
+            lstEScan.SelectedIndex = Aktiv
             lstKüvette.SelectedIndex = 0
 
-            txtExperimentTitle.Text = MyParent._Scans(0).ExperimentTitle
-            txtUhr.Text = Format(MyParent._Scans(0).DateStamp, MyParent._Software.TimeFormat)
-            txtDatum.Text = Format(MyParent._Scans(0).DateStamp, MyParent._Software.DateFormat)
+            txtExperimentTitle.Text = MyParent._Scans(Aktiv).ExperimentTitle
+            txtUhr.Text = Format(MyParent._Scans(Aktiv).DateStamp, MyParent._Software.TimeFormat)
+            txtDatum.Text = Format(MyParent._Scans(Aktiv).DateStamp, MyParent._Software.DateFormat)
             If MyParent._Geraet.ConnectionType = 0 Then txtPhotometer.Text = "QUARIRIA® UV/VIS" Else txtPhotometer.Text = "QUARIRIA® VIS"
 
-            txtSN.Text = MyParent._Scans(0).DetectorName
-            txtFirma.Text = MyParent._Scans(0).Company
+            txtSN.Text = MyParent._Scans(Aktiv).DetectorName
+            txtFirma.Text = MyParent._Scans(Aktiv).Company
             If txtFirma.Text = String.Empty Then txtFirma.Text = MyParent._MN_User.Company_Name
 
-            txtTitle.Text = MyParent._Scans(0).ExperimentTitle
-            txtSampleName.Text = MyParent._Scans(0).SampleName
-            lstKüvette.Text = MyParent._Scans(0).SampleAmount
-            txtSampleComments.Text = MyParent._Scans(0).SampleComments
-            txtSampleID.Text = MyParent._Scans(0).SampleID
-            txtDatei.Text = MyParent._Scans(0).PresentFileName
+            txtTitle.Text = MyParent._Scans(Aktiv).ExperimentTitle
+            txtSampleName.Text = MyParent._Scans(Aktiv).SampleName
+            lstKüvette.Text = MyParent._Scans(Aktiv).SampleAmount
+            txtSampleComments.Text = MyParent._Scans(Aktiv).SampleComments
+            txtSampleID.Text = MyParent._Scans(Aktiv).SampleID
+            txtDatei.Text = MyParent._Scans(Aktiv).PresentFileName
 
-            ' Empty fields get "not_set", both in the box and in scan 0. Other scans are handled
-            ' in cmdOK_Click.
+            ' Empty fields get "not_set", both in the box and in the scan shown. Other scans are
+            ' handled in cmdOK_Click.
             If txtTitle.Text = String.Empty Then
                 txtTitle.Text = "not_set"
-                MyParent._Scans(0).ExperimentTitle = txtTitle.Text
+                MyParent._Scans(Aktiv).ExperimentTitle = txtTitle.Text
             End If
             If txtSampleID.Text = String.Empty Then
                 txtSampleID.Text = "not_set"
-                MyParent._Scans(0).SampleID = txtSampleID.Text
+                MyParent._Scans(Aktiv).SampleID = txtSampleID.Text
             End If
             If txtSampleComments.Text = String.Empty Then
                 txtSampleComments.Text = "not_set"
-                MyParent._Scans(0).SampleComments = txtSampleComments.Text
+                MyParent._Scans(Aktiv).SampleComments = txtSampleComments.Text
             End If
             If txtSampleName.Text = String.Empty Then
                 txtSampleName.Text = "not_set"
-                MyParent._Scans(0).SampleName = txtSampleName.Text
+                MyParent._Scans(Aktiv).SampleName = txtSampleName.Text
             End If
             ' With no stored file name, the part of Path after the last backslash is used. For
             ' example, "C:\data\run1.txt" gives "run1.txt"; a Path without a (back)slash is used
@@ -315,12 +319,12 @@ Friend Class frmExperiment
                 Else
                     txtDatei.Text = Path
                 End If
-                MyParent._Scans(0).PresentFileName = txtDatei.Text
+                MyParent._Scans(Aktiv).PresentFileName = txtDatei.Text
             End If
 
             If txtFirma.Text = String.Empty Then
                 txtFirma.Text = "not_set"
-                MyParent._Scans(0).Company = txtFirma.Text
+                MyParent._Scans(Aktiv).Company = txtFirma.Text
             End If
 
             ' Only the spreadsheet export lets the user edit the file name.

@@ -1806,7 +1806,7 @@ Friend Class frmKinetik
                     End If
 
                     Row.Item(6) = MyParent._tData.CuvetteString & " mm"
-                    Row.Item(7) = MyParent.Get_Date_String(MyZeit)
+                    Row.Item(7) = MyParent.Get_Date_String_From_Start_Time(MyZeit)
                     Row.Item(8) = MyParent.Get_Time_String_From_Start_Time(MyZeit)
                     Row.Item(9) = MyParent._MN_User.User_Name
 

@@ -116,7 +116,7 @@ Partial Friend Class frmUVIS
             Dim newFarbe As System.Drawing.Color = System.Drawing.Color.DeepPink
 
             CreateScan(_Scans(prScan).XPoint, y1, "Resolution Enhancement", _
-            "Resolution Enhancement Scan(" & _tData.ParentScanName & ")", myShaHash, -99, _Scans(prScan).DetectorName, True, newFarbe)
+            "Resolution Enhancement Scan(" & (prScan + 1).ToString(CI) & ")", myShaHash, -99, _Scans(prScan).DetectorName, True, newFarbe)
 
             ' CreateScan appends, so the new scan is taken as the last entry.
             ' RedrawEnhanceResolution later reads its source from the entry just before it.

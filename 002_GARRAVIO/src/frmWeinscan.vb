@@ -664,12 +664,12 @@ Friend Class frmWeinscan
     End Sub
 
     ''' <summary>
-    ''' Maps a wavelength to a point index at four points per nanometre, counted from the scan
-    ''' start. For example, start 200 and wavelength 280 give index 320. This only matches the data
-    ''' if the scan really holds four points per nanometre from Von upwards.
+    ''' Maps a wavelength to a point index at ten points per nanometre (the 0.1 nm grid of
+    ''' clsScanNormalizer), counted from the scan start. For example, start 200 and wavelength 280
+    ''' give index 800.
     ''' </summary>
     Private Shared Function GetIndex(ByVal start As Integer, ByVal wert As Integer) As Integer
-        Dim Multi As Integer = 4
+        Dim Multi As Integer = 10
         Return CInt(Multi * (wert - start))
     End Function
 

@@ -256,6 +256,45 @@ Public Class EnzymeBreweryTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub BioanalyticsProteinA280A260UsesTheShownFormula()
+        Dim f As frmUVIS = Verbunden()
+        File.WriteAllLines(Path.Combine(Geraeteordner, "protein.txt"), {"260;1", "280;0.55"})
+        Auf(Sub() f.mnBio.PerformClick())
+        Dim b As frmBioanalytik = Auf(Function() Application.OpenForms.OfType(Of frmBioanalytik).First)
+        ' Answers Yes when the photometer still holds the bio method (299) of an earlier run.
+        Dim Ja As System.Windows.Forms.Timer = Auf(Function()
+                                                       Dim t As New System.Windows.Forms.Timer With {.Interval = 200}
+                                                       AddHandler t.Tick, Sub()
+                                                                              For Each k As Button In Application.OpenForms.Cast(Of Form).Where(Function(d) d.GetType.Name = "MessageBoxForm" AndAlso d.Visible).SelectMany(Function(d) d.Controls.OfType(Of Button)).ToList
+                                                                                  If k.Text.Replace("&", "") = "Yes" Then k.PerformClick()
+                                                                              Next
+                                                                          End Sub
+                                                       t.Start()
+                                                       Return t
+                                                   End Function)
+        Try
+            Auf(Sub()
+                    b.lstProbe.SelectedIndex = 3
+                    b.txtID.Text = "BSA"
+                End Sub)
+            b.BeginInvoke(Sub() b.cmdOK.PerformClick())
+            Kuevette(f, "zero", "0")
+            Warte(Function() f._MNMessage.Visible AndAlso f._MNMessage.txtLabel.Text.Contains("sample"))
+            Probe("spectrum=protein.txt", "cell=10")
+            Warte(Function() f._MNMessage.Visible AndAlso f._MNMessage.txtLabel.Text.Contains("remove"))
+            Probe("cell=0")
+            Warte(Function() b.lblFormel.Text.EndsWith("mg/ml"))
+            ' 1.55 x A(280) - 0.76 x A(260) = 1.55 x 0.55 - 0.76 x 1.00 = 0.09 mg/ml
+            Assert.Contains("0.76 * A(260) = 0.09", Auf(Function() b.lblFormel.Text))
+        Finally
+            Auf(Sub()
+                    Ja.Stop()
+                    b.Close()
+                End Sub)
+        End Try
+    End Sub
+
     ''' <summary>Connected main window, with an empty cell holder.</summary>
     Private Shared Function Verbunden() As frmUVIS
         Dim f As frmUVIS = Main()

@@ -67,8 +67,8 @@ Public Class ScanTests
             End Sub)
     End Sub
 
-    <Fact>
-    Public Sub KineticsShowsTheAbsorbanceOverTime()
+    ''' <summary>A kinetic at 546 nm, every 3 s for 2 min, of a sample at 0.3 rising 0.6 A/min: its window.</summary>
+    Private Function Kinetik() As frmKinetik
         Probe("cell=0", "absorbance=0")
         Dim f As frmUVIS = Main()
         Dim Ende As ManualResetEvent = Nutzer("absorbance=0.3", "rate=0.6")
@@ -88,8 +88,13 @@ Public Class ScanTests
             Ende.Set()
             Probe("rate=0")
         End Try
+        Return Auf(Function() Application.OpenForms.OfType(Of frmKinetik).Single)
+    End Function
+
+    <Fact>
+    Public Sub KineticsShowsTheAbsorbanceOverTime()
+        Dim k As frmKinetik = Kinetik()
         Auf(Sub()
-                Dim k As frmKinetik = Application.OpenForms.OfType(Of frmKinetik).Single
                 Dim t As DataTable = CType(k.DataGrid.DataSource, DataTable)
                 Assert.Equal(41, t.Rows.Count)
                 Assert.Equal(0, CDbl(t.Rows(0)(0)), 1)
@@ -100,17 +105,42 @@ Public Class ScanTests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub KineticsOpenOfficeExportWritesTheRowsWithTheirDate()
+        Dim f As frmUVIS = Main()
+        Dim Pfad As String = NeueDatei("kinetik.ods")
+        Dim k As frmKinetik = Kinetik()
+        Try
+            Auf(Sub()
+                    k.RadioButton2.Checked = True
+                    Dim Antwort As System.Windows.Forms.Timer = Datei(Pfad)
+                    k.cmdOpenOffice.PerformClick()
+                    Antwort.Stop()
+                End Sub)
+            Assert.Contains(Auf(Function() f.Get_Date_String), File.ReadAllText(Pfad))
+        Finally
+            Auf(Sub() k.Close())
+        End Try
+    End Sub
+
 
     Private Shared ReadOnly Ordner As String = Path.Combine(Application.StartupPath, "scantests")
 
-    ''' <summary>Answers the next file dialog (Save/Open) with the file name Name (full path).</summary>
-    Private Shared Sub Datei(ByVal Name As String)
+    ''' <summary>
+    ''' Answers the next file dialog (Save/Open) with the file name Name (full path), a second after
+    ''' it shows: Mono's dialog makes the thumbnails of the folder's pictures on a thread of its own,
+    ''' and closing it meanwhile deadlocks. The timer is returned, to be stopped when no dialog came.
+    ''' </summary>
+    Private Shared Function Datei(ByVal Name As String) As System.Windows.Forms.Timer
         Dim t As New System.Windows.Forms.Timer With {.Interval = 200}
+        Dim Gesehen As Integer = 0
         AddHandler t.Tick, Sub()
                                For Each d As Form In Application.OpenForms.Cast(Of Form).ToList
                                    If Not d.Visible OrElse d.GetType.Name <> "DialogForm" Then Continue For
                                    Dim Knopf As Button = d.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text = "Save" Or b.Text = "Open")
                                    If Knopf Is Nothing Then Continue For
+                                   Gesehen += 1
+                                   If Gesehen < 5 Then Exit For
                                    t.Stop()
                                    d.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Name
                                    Knopf.PerformClick()
@@ -118,7 +148,8 @@ Public Class ScanTests
                                Next
                            End Sub
         t.Start()
-    End Sub
+        Return t
+    End Function
 
     ''' <summary>Answers the next frmExperiment (sample data before saving, exporting, printing) with OK.</summary>
     Private Shared Sub Experiment()
@@ -548,6 +579,80 @@ Public Class ScanTests
         Assert.Equal(420.0, Auf(Function() f._Scan_Settings.Start_Value_X))
         Assert.Equal(580.0, Auf(Function() f._Scan_Settings.End_Value_X))
         Assert.Empty(Auf(Function() Application.OpenForms.OfType(Of frmScanEinstellungen).ToArray))
+    End Sub
+
+    <Fact>
+    Public Sub BioScanReadsEachAbsorbanceAtItsWavelength()
+        Dim f As frmUVIS = Main()
+        File.WriteAllLines(Path.Combine(Geraeteordner, "bio.txt"), {"220;0.3", "230;0.4", "260;1", "280;0.55", "320;0.05"})
+        Probe("cell=0", "absorbance=0")
+        Dim Ende As ManualResetEvent = Nutzer("spectrum=bio.txt")
+        Try
+            Auf(Sub()
+                    f._Scan_Settings.Start_Value_X = 220
+                    f._Scan_Settings.End_Value_X = 330
+                    f.mnScannen.PerformClick()
+                End Sub)
+        Finally
+            Ende.Set()
+        End Try
+        Try
+            ' A260, A280, A(230), A320 of the scan's row
+            Dim Werte As Double() = Auf(Function()
+                                            f.mnBioScan.PerformClick()
+                                            Dim Zeile As DataGridViewRow = Application.OpenForms.OfType(Of frmBioScan).Single.Grid1.Rows(0)
+                                            Return {6, 7, 12, 13}.Select(Function(i) CDbl(Zeile.Cells(i).Value)).ToArray
+                                        End Function)
+            Assert.Equal({1, 0.55, 0.4, 0.05}, Werte.Select(Function(w) Math.Round(w, 2)).ToArray)
+        Finally
+            Auf(Sub() Application.OpenForms.OfType(Of frmBioScan).ToList.ForEach(Sub(o) o.Close()))
+            Aufraeumen()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AndiSaveOfTheSecondScanGivesBackItsOwnNameAndValues()
+        Dim f As frmUVIS = Main()
+        Dim Pfad As String = NeueDatei("zweiter.cdf")
+        Simuliert()
+        Try
+            Dim A As frmUVIS.Scan = Auf(Function()
+                                            f.mnAbleitung.PerformClick()
+                                            Datei(Pfad)
+                                            Experiment()
+                                            f.mnSaveANDI.PerformClick()
+                                            Return f._Scans(1)
+                                        End Function)
+            Assert.True(File.Exists(Pfad))
+            Aufraeumen()
+            Auf(Sub()
+                    Datei(Pfad)
+                    f.mnImportANDI.PerformClick()
+                End Sub)
+            Dim G As frmUVIS.Scan = Auf(Function() f._Scans(f._Scan_Values.PresentScan))
+            Assert.Equal(A.SampleName, G.SampleName.Trim)
+            Assert.Equal(A.EPoint(10), G.EPoint(10), 3)
+        Finally
+            Aufraeumen()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ResolutionEnhancementIsNamedAfterItsSourceScan()
+        Dim f As frmUVIS = Main()
+        Simuliert()
+        Try
+            ' The derivative of scan 1 is scan 2, whose enhancement is scan 3.
+            Dim S As frmUVIS.Scan = Auf(Function()
+                                            f.mnAbleitung.PerformClick()
+                                            f.mnResolutionEnhancement.PerformClick()
+                                            Return f._Scans(f._Scan_Values.PresentScan)
+                                        End Function)
+            Assert.Equal(3, Auf(Function() f.Get_Scans_Length))
+            Assert.Equal("Resolution Enhancement Scan(2)", S.SampleName)
+        Finally
+            Aufraeumen()
+        End Try
     End Sub
 
 End Class
