@@ -229,14 +229,17 @@ Friend Class clsMemorySeparator
   ''' <summary> As long as Original defined Separator is avid and writable to hear, do append complete lines or sub strings seperated by complete lines, to a string builder object, as soon as a complete line is available write the sub string to the data table </summary>
   ''' <returns>true if successfully separated</returns>
   Friend Function Seperate_Original(ByRef Original As String) As Boolean
-    ' Unlike Seperate_Memory, no field count is checked and every non-empty line is imported from
-    ' the first one on.
+    ' Unlike Seperate_Memory, no field count is checked (but for the raw memory below) and every
+    ' non-empty line is imported from the first one on.
     Dim SR As String = String.Empty
     Dim FL As Integer = 0
     Dim c As String = String.Empty
     Try
       If CopyToClipboard = True Then Clipboard.SetText(Original)
       Dim DF() As String = Original.Split(CType(vbCr, Char))
+      ' The original of the raw memory (26 fields a line, as the device sends them) is read as
+      ' the memory is.
+      If SeperateMemoryLine(DF(0), False) = 25 Then Return Seperate_Memory(Original)
       c = MyParent._lang.GetLangVal("frmOnline", "Me.Text") & " - ORIGINALS"
       c &= " ,  " & MyParent._lang.GetLangVal("frmOnline", "Zeile") & " : "
       MyParentForm.Text = c & DF.Length.ToString(CI)

@@ -101,7 +101,9 @@ Friend Class frmBatchList
     End Property
     Private Sub frmBatchList_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         Try
-            If Not IsActivated Then
+            ' An empty list has only the new row, which Mono's grid adds at once as an empty row
+            ' (refused by the table) when the cursor is put there, so the cursor stays off it.
+            If Not IsActivated And dt.Rows.Count > 0 Then
                 IsActivated = True
 
                 ' Column 0 is hidden, so cell 1 is the first visible cell. IsActivated limits this

@@ -299,7 +299,7 @@ Friend Class frmBericht
                 ' The general title is always taken from scan 0. The other lines use the present
                 ' scan.
                 S.Append(MyParent._lang.GetLangVal("frmExperiment", "GeneralTitle") & " " & ._Scans(0).GeneralExperimentTitle & vbNewLine)
-                S.Append(MyParent._lang.GetLangVal("frmExperiment", "Label12") & " " & i.ToString(CI) & vbNewLine)
+                S.Append(MyParent._lang.GetLangVal("frmExperiment", "Label12") & " " & (i + 1).ToString(CI) & vbNewLine)
 
                 S.Append(MyParent._lang.GetLangVal("frmScandaten", "Label1") & " : " & ._Scans(i).ExperimentTitle & vbNewLine)   ' Scan's Experiment title
                 S.Append(MyParent._lang.GetLangVal("General", "Bezeichnung") & " : " & ._Scans(i).SampleName & vbNewLine)       ' Probe

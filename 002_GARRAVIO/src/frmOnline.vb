@@ -498,11 +498,14 @@ Friend Class frmOnline
                 OriginaldatenStr = ConvertTableToString()
                 If OriginaldatenStr.Length > 0 AndAlso OriginaldatenStr <> String.Empty AndAlso MyParent.CountBreak(OriginaldatenStr) > 0 Then
                     ' The second argument of SaveOriginal depends on the mode: 0 for offline, 10
-                    ' for mode 12, 1 for all others.
+                    ' for mode 12, 2 for standard and 4 for multi-wavelength measurements (the
+                    ' prefixes their viewers read), 1 for all others.
                     If OnlineMessung = 0 Then
                         MyParent.SaveOriginal(OriginaldatenStr, 0)
                     ElseIf OnlineMessung = 12 Then
                         MyParent.SaveOriginal(OriginaldatenStr, 10)
+                    ElseIf OnlineMessung = 2 Or OnlineMessung = 4 Then
+                        MyParent.SaveOriginal(OriginaldatenStr, OnlineMessung)
                     Else
                         MyParent.SaveOriginal(OriginaldatenStr, 1)
                     End If
@@ -993,10 +996,11 @@ Friend Class frmOnline
         Catch ex As Exception
             WriteError("Uhr_Elapsed", ex)
         Finally
-            ' The timer is rearmed only while _LIS_Export_Runs is set. Once GetLimsRow2 has sent
-            ' the last row, the flag is False and the timer stays off.
+            ' The timer is rearmed while _LIS_Export_Runs is set, and in online mode with single
+            ' rows, where each new measurement goes out at the next tick. Once GetLimsRow2 has
+            ' sent the last row of an export run, the flag is False and the timer stays off.
             If MyParent IsNot Nothing Then
-                If MyParent._LIS_Export_Runs Then
+                If MyParent._LIS_Export_Runs Or (OnlineMessung = 1 And MyParent._LIMS.SendSingleDataRows And MyParent._LIMS.Type <> 0) Then
                     Uhr.Enabled = True
                 Else
                     Uhr.Enabled = False

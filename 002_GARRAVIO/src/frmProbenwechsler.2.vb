@@ -573,7 +573,8 @@ Partial Friend Class frmProbenwechsler
             ' Standard methods are the default mode; the handler loads the method list and the
             ' result table.
             chkLoadStandardMethods.Checked = True
-            ' Factors of a typed method (F1 = 1: the result is the absorbance), no method chosen.
+            ' Factors and decimals of a typed method (F1 = 1: the result is the absorbance), no
+            ' method chosen.
             ResetMethod()
 
             ' The defaults are shown first; a settings file then overrides them. Without a file

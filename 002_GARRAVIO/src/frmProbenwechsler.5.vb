@@ -831,6 +831,8 @@ Partial Friend Class frmProbenwechsler
             txtF2.Text = "0"
             txtF3.Text = "0"
             txtF4.Text = "0"
+            ' The decimals OK falls back to (an empty field would round to 0 decimals).
+            txtDezimalen.Text = "2"
             lstEinheit.SelectedIndex = -1
             lstKuevette.SelectedIndex = -1
             lstMethode.SelectedIndex = -1

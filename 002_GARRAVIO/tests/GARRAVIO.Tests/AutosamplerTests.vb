@@ -42,6 +42,26 @@ Public Class AutosamplerTests
         End Try
     End Sub
 
+    ''' <summary>A typed method keeps its decimals when the window is opened anew (vials 2 to 4).</summary>
+    <Fact>
+    Public Sub TypedMethodRoundsToTheDecimalsTheWindowShows()
+        Dim f As frmUVIS = Verbunden()
+        Tray("1;0", "2;0.125", "3;0.25", "4;0.5")
+        Try
+            Dim w As frmProbenwechsler = Wechsler(f)
+            Assert.Equal("2", Auf(Function() w.txtDezimalen.Text))
+            Auf(Sub()
+                    Einrichten(f, w, 2, 4)
+                    If w.lstMethode.DropDownStyle = ComboBoxStyle.DropDown Then w.lstMethode.Text = "Test"
+                    w.lstWellenlänge.Text = "546"
+                End Sub)
+            Starten(f, w)
+            Assert.Equal({"0.12", "0.25", "0.5"}, Spalte(6))
+        Finally
+            Schliessen(f)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub StopEndsTheRunAtTheNextStepAndStopsTheAutosampler()
         Dim f As frmUVIS = Verbunden()
@@ -210,6 +230,39 @@ Public Class AutosamplerTests
         End Try
     End Sub
 
+    ''' <summary>The original of a multi-wavelength measurement is among those its viewer lists.</summary>
+    <Fact>
+    Public Sub MultiWavelengthOriginalOpensInItsViewer()
+        Dim f As frmUVIS = Verbunden()
+        Dim n As Integer = Methode(f, 1, "436", "525")
+        Dim Name As String = "M" & DateTime.Now.ToString("HHmmss")
+        Try
+            Auf(Sub() f.mnMulti.PerformClick())
+            Dim m As frmMultiWL = Auf(Function() Application.OpenForms.OfType(Of frmMultiWL).Single)
+            Dim b As System.Windows.Forms.Timer = Auf(Function() Bediener(f, "spectrum=spektrum.txt"))
+            Auf(Sub()
+                    m.lstMethoden.SelectedIndex = n
+                    m.txtProbe.Text = Name
+                    m.cmdOK.PerformClick()
+                End Sub)
+            Auf(Sub() b.Stop())
+        Finally
+            Schliessen(f)
+        End Try
+        ' The viewer (Open original > multi-wavelength) lists the files by this pattern.
+        Dim Original As String = Directory.GetFiles(f.Original_Save_Path.Replace("\", "/"), "*multi_*.cdf").OrderBy(Function(d) File.GetLastWriteTime(d)).Last
+        Auf(Sub()
+                Datei(Original)
+                f.mn_Omulti.PerformClick()
+            End Sub)
+        Dim a As frmAnzeige = Auf(Function() Application.OpenForms.OfType(Of frmAnzeige).First)
+        Try
+            Assert.Contains("436 nm/" & Name, Auf(Function() a.txtAnzeige.Text))
+        Finally
+            Auf(Sub() a.Close())
+        End Try
+    End Sub
+
     <Fact>
     Public Sub CancelInTheMessageWindowEndsTheWaitForTheZeroWithoutMeasuring()
         Dim f As frmUVIS = Verbunden()
@@ -315,7 +368,8 @@ Public Class AutosamplerTests
 
     ''' <summary>
     ''' A short run from position Von to Bis with the zero at tray position 1, 60 mm deep, pump
-    ''' 1 s, no air, no rinsing, 10 mm cell; one sample list row per position.
+    ''' 1 s, no air, no rinsing, 10 mm cell, the decimals the window shows; one sample list row
+    ''' per position.
     ''' </summary>
     Private Shared Sub Einrichten(ByVal f As frmUVIS, ByVal w As frmProbenwechsler, ByVal Von As Integer, ByVal Bis As Integer)
         Dim l As DataTable = f.Batch_List.Tables(0)
@@ -335,7 +389,6 @@ Public Class AutosamplerTests
         w.chkNach.Checked = False
         w.chkNadelspülen.Checked = False
         w.lstKuevette.SelectedIndex = 0
-        w.txtDezimalen.Text = "3"
         w.txtVonProbe.Text = Von.ToString
         w.txtBisProbe.Text = Bis.ToString
     End Sub
@@ -381,7 +434,7 @@ Public Class AutosamplerTests
     Private Shared Sub Datei(ByVal Name As String)
         Beantworte(Of Form)(Sub(d)
                                 d.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Name
-                                d.Controls.OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick()
+                                d.Controls.OfType(Of Button).First(Function(b) b.Text = "Save" Or b.Text = "Open").PerformClick()
                             End Sub, "DialogForm")
     End Sub
 

@@ -61,6 +61,55 @@ Public Class LimsTests
         Assert.False(Auf(Function() f.ToolStripStatusLabel19.Visible))
     End Sub
 
+    ''' <summary>
+    ''' Online measuring with single rows: each measurement goes out at the next tick of the result
+    ''' window's timer. The ticks are given here on the window's thread while its timer runs (its
+    ''' interval is long, so no other tick comes: the timer's pool thread is not served in the long
+    ''' shared test run).
+    ''' </summary>
+    <Fact>
+    Public Sub OnlineMeasurementsGoOutSinglyAtTheNextTick()
+        Dim f As frmUVIS = Main()
+        Dim Pfad As String = Leer("online")
+        Einstellen(f, Sub(d)
+                          d.chkUseFile.Checked = True
+                          d.txtDateipfad.Text = Pfad
+                          d.txtDateiname.Text = "results.txt"
+                          d.chkSingleData.Checked = True
+                          d.txtTimerInterval.Text = "3600"
+                      End Sub)
+        Messplatz(f)
+        Dim Datei As String = Path.Combine(Pfad, "results.txt")
+        Dim Inhalt As New List(Of String)
+        Dim t As Windows.Forms.Timer = Auf(Function() Antworte(New List(Of String)))
+        Dim o As frmOnline = Auf(Function()
+                                     f.mnOnline.PerformClick()
+                                     Return f.MdiChildren.OfType(Of frmOnline).Single
+                                 End Function)
+        Dim Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Dim Ticken As Action = Sub() Auf(Sub()
+                                              If CType(GetType(frmOnline).GetField("_Uhr", Flags).GetValue(o), Timers.Timer).Enabled Then
+                                                  GetType(frmOnline).GetMethod("Uhr_Elapsed", Flags).Invoke(o, {Nothing, Nothing})
+                                              End If
+                                          End Sub)
+        Try
+            Ticken()
+            For Each Ort As String In {"P1", "P2"}
+                Tastatur(Ort)
+                Warte(Function() Auf(Function() o.Grid1.Rows.Count) > Inhalt.Count)
+                Ticken()
+                Inhalt.Add(If(File.Exists(Datei), File.ReadAllText(Datei), String.Empty))
+                If File.Exists(Datei) Then File.Delete(Datei)
+            Next
+        Finally
+            Auf(Sub() o.cmdAbbrechen.PerformClick())
+            Auf(Sub() o.Close())
+            Auf(Sub() t.Stop())
+        End Try
+        Uebernehmen(f, Datei)
+        Assert.Equal({Satz1, Satz2}, Inhalt)
+    End Sub
+
     <Fact>
     Public Sub SerialModeSendsTheRecordsOnTheLine()
         Dim f As frmUVIS = Main()
@@ -336,6 +385,16 @@ Public Class LimsTests
     ''' 2 x absorbance 0.5 = 1) and reads the memory into a new result table.
     ''' </summary>
     Private Function Ergebnisse(ByVal f As frmUVIS, ByVal ParamArray Orte() As String) As frmOnline
+        Messplatz(f)
+        Tastatur(Orte)
+        Return Auf(Function()
+                       f.mnOffline.PerformClick()
+                       Return f.MdiChildren.OfType(Of frmOnline).Single
+                   End Function)
+    End Function
+
+    ''' <summary>The photometer connected, with method 0121 and an empty memory.</summary>
+    Private Sub Messplatz(ByVal f As frmUVIS)
         Probe("cell=10", "absorbance=0.5")
         Dim M As New frmUVIS.MethodParameter With {.MethodNumber = "0121", .MethodName = "Ammonium", .MethodType = "0",
             .CalculationType = "0", .Unit = "mg/l", .Form = "NH4-N", .Decimals = "2", .Cuvette = "10", .Correction = "0",
@@ -348,15 +407,15 @@ Public Class LimsTests
                 f._Com1.SetMet(M)
                 f._Com1.DelMem()
             End Sub)
+    End Sub
+
+    ''' <summary>A sample per place measured at the keypad.</summary>
+    Private Sub Tastatur(ByVal ParamArray Orte() As String)
         Dim Keypad As String = Path.Combine(Geraeteordner, "keypad.txt")
         File.WriteAllLines(Keypad, Orte.Select(Function(o) "measure 0121 " & o & " Tester").ToArray)
         Warte(Function() Not File.Exists(Keypad))
         Thread.Sleep(300)
-        Return Auf(Function()
-                       f.mnOffline.PerformClick()
-                       Return f.MdiChildren.OfType(Of frmOnline).Single
-                   End Function)
-    End Function
+    End Sub
 
     ''' <summary>
     ''' Clicks the LIS button of the result table, answering Yes, runs Waehrenddessen (with the

@@ -231,10 +231,7 @@ Public Class ResultTableTests
         Schliessen(o)
     End Sub
 
-    ''' <summary>
-    ''' The list of an earlier run is still loaded when the editor opens (with an empty list, Mono's
-    ''' grid adds the new row at once when the editor puts the cursor there, which the table refuses).
-    ''' </summary>
+    ''' <summary>A list loaded in a newly opened editor (no list loaded yet) goes to the main window.</summary>
     <Fact>
     Public Sub SampleListOpensAListAndSetsTheDilutionOfAllSamples()
         Dim f As frmUVIS = Main()
@@ -244,7 +241,7 @@ Public Class ResultTableTests
         Liste.Tables(0).Rows.Add(Nothing, "Probe A", 0, "", False, 0, 0, "")
         Liste.Tables(0).Rows.Add(Nothing, "Probe B", 0, "", False, 0, 0, "")
         Auf(Sub() f._Writer.DS_Save_XML(Name, Liste, System.Text.Encoding.GetEncoding("windows-1252")))
-        Auf(Sub() f.Batch_List.Tables(0).Rows.Add(Nothing, "Vorige", 0, "", False, 0, 0, ""))
+        Auf(Sub() f.Batch_List.Tables(0).Rows.Clear())
         Auf(Sub() f.mnBatchList.PerformClick())
         Dim b As frmBatchList = Auf(Function() Application.OpenForms.OfType(Of frmBatchList).First)
         Try
@@ -267,9 +264,13 @@ Public Class ResultTableTests
 
     ''' <summary>An original written when a result window closes, the newest of its kind.</summary>
     Private Shared Function Original(ByVal Ort As String) As String
-        Dim f As frmUVIS = Main()
         Schliessen(Stick("2026-01-10", Ort))
-        Return Directory.GetFiles(f.Original_Save_Path.Replace("\", "/"), "online_*.cdf").OrderBy(Function(d) File.GetLastWriteTime(d)).ThenBy(Function(d) d.Length).ThenBy(Function(d) d).Last
+        Return Neuestes("online_")
+    End Function
+
+    ''' <summary>The newest original file whose name starts so.</summary>
+    Private Shared Function Neuestes(ByVal Praefix As String) As String
+        Return Directory.GetFiles(Main().Original_Save_Path.Replace("\", "/"), Praefix & "*.cdf").OrderBy(Function(d) File.GetLastWriteTime(d)).ThenBy(Function(d) d.Length).ThenBy(Function(d) d).Last
     End Function
 
     <Fact>
@@ -299,6 +300,25 @@ Public Class ResultTableTests
         Assert.Equal({Ort}, Spalte(o, 2))
         Assert.Equal("4.2", Spalte(o, 6)(0))
         Assert.False(Auf(Function() o.cmdDelete.Enabled))
+        Schliessen(o)
+    End Sub
+
+    ''' <summary>The original of the memory as read from the photometer restores its records.</summary>
+    <Fact>
+    Public Sub RestoreFromTheOriginalOfTheMemoryRebuildsItsRecords()
+        Dim f As frmUVIS = Verbunden()
+        Auf(Sub() f._Com1.DelMem())
+        Tastatur("Mem1", "Mem2")
+        Auf(Sub() f.mnOffline.PerformClick())
+        Dim Name As String = Neuestes("offline_")
+        Schliessen(f.Get_Online_Window)
+        Auf(Sub()
+                Datei(Name)
+                f.mn_O2offline.PerformClick()
+            End Sub)
+        Dim o As frmOnline = f.Get_Online_Window
+        Assert.Equal({"Mem1", "Mem2"}, Spalte(o, 2))
+        Assert.Equal({"5", "5"}, Spalte(o, 6))
         Schliessen(o)
     End Sub
 
