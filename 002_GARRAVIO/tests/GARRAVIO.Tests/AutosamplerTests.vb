@@ -48,7 +48,11 @@ Public Class AutosamplerTests
         Dim f As frmUVIS = Verbunden()
         Tray("1;0", "2;0.125", "3;0.25", "4;0.5")
         Try
+            ' A typed method, kept in the settings when the window closes.
             Dim w As frmProbenwechsler = Wechsler(f)
+            Auf(Sub() w.lstMethode.SelectedIndex = -1)
+            Schliessen(f)
+            w = Wechsler(f)
             Assert.Equal("2", Auf(Function() w.txtDezimalen.Text))
             Auf(Sub()
                     Einrichten(f, w, 2, 4)
