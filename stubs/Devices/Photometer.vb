@@ -378,9 +378,9 @@ Friend Class Photometer
             Dim Fields As String() = {LineStore.Field(M, 0), LineStore.Field(M, 1), _
                 Result.ToString("F" & Math.Max(0, Decimals).ToString(CI), CI), "0", _
                 LineStore.Field(M, 8), LineStore.Field(M, 9), Counter.ToString(CI), If(W.Length > 2, W(2), "-"), _
-                Now.ToString("yyyy-MM-dd", CI), Now.ToString("HH:mm:ss", CI), "0", User, "0", "0", "", "", "0", "0", _
+                Now.ToString("yyyy-MM-dd", CI), Now.ToString("HH:mm", CI), "0", User, "0", "0", "", "", "0", "0", _
                 A.ToString("0.000", CI), If(Me.Current.Cell = "14", CInt(Me.Current.Ntu), 0).ToString(CI), "0", _
-                Now.ToString("yyyy-MM-dd", CI), Now.ToString("HH:mm:ss", CI), User, "", ""}
+                Now.ToString("yyyy-MM-dd", CI), Now.ToString("HH:mm", CI), User, "", ""}
             Record = String.Join(";", Fields)
             Me.Memory.Lines.Add(Record)
             Me.Memory.Save()

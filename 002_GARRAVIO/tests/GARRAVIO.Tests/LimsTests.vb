@@ -240,7 +240,7 @@ Public Class LimsTests
         Dim Datei As String = Directory.GetFiles(Pfad).Single
         Assert.Matches("^NUV0400_\d{4}_\d\d_\d\d_\d\d_\d\d_\d\d\.csv$", Path.GetFileName(Datei))
         Dim Zeilen As String() = File.ReadAllLines(Datei)
-        Assert.Matches("^\d{4}-\d\d-\d\d \d\d:\d\d(:\d\d)?:30;P1_AMMONIUM\.Value;1000$", Zeilen(0))
+        Assert.Matches("^\d{4}-\d\d-\d\d \d\d:\d\d:30;P1_AMMONIUM\.Value;1000$", Zeilen(0))
         Assert.EndsWith(";P1_AMMONIUM.MethodNumber;0121", Zeilen(1))
         Assert.EndsWith(";P1_AMMONIUM.SerialNumber;NUV0400", Zeilen(7))
     End Sub
