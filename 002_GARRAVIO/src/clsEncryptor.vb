@@ -221,6 +221,7 @@ Friend Class clsEncryptor
     Dim Byt As Int32 = 0
 
     Try
+      Ausgang = String.Empty
       '--- set to standard, if empty ---
       If Key = String.Empty Then
         GetStandardKey()
@@ -240,7 +241,6 @@ Friend Class clsEncryptor
       Schlüssel = System.Text.Encoding.Unicode.GetBytes(Key)
       Text = System.Convert.FromBase64String(Eingang)
 
-      Ausgang = String.Empty
       j = 0
       For i = 0 To Text.Length - 1
         If j > Schlüssel.Length - 1 Then j = 0

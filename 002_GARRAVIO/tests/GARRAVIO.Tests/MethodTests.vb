@@ -382,6 +382,28 @@ Public Class MethodTests
     End Sub
 
     ''' <summary>
+    ''' Staff import a plain text file by mistake as customer methods: the file stays as it was.
+    ''' </summary>
+    <Fact>
+    Public Sub ImportingATextFileLeavesItUnchanged()
+        Dim f As frmUVIS = Main()
+        Dim Name As String = Path.Combine(Application.StartupPath, "out", "notiz" & DateTime.Now.Ticks.ToString(CI) & ".txt")
+        Directory.CreateDirectory(Path.GetDirectoryName(Name))
+        File.WriteAllText(Name, "Notiz:" & vbCrLf & "Lampe tauschen." & vbCrLf)
+        Dim Vorher() As Byte = File.ReadAllBytes(Name)
+        Try
+            Auf(Sub()
+                    f.mnImportMethods.Visible = True
+                    Datei(Name)
+                    f.mnImportMethods.PerformClick()
+                End Sub)
+            Assert.Equal(Vorher, File.ReadAllBytes(Name))
+        Finally
+            Aufraeumen()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The method database is copied into a folder; a method saved afterwards is gone again when
     ''' the copy is recovered.
     ''' </summary>
