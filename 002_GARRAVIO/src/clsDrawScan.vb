@@ -79,14 +79,14 @@ Friend Class clsDrawScan
 #End Region
 
     ''' <summary>
-    ''' Releases the bitmap, the picture box referenced by Bld and the shared Graphics; each field
+    ''' Releases the shared Graphics, the bitmap and the picture box referenced by Bld; each field
     ''' is set to Nothing after disposal.
     ''' </summary>
     Private Sub Cleanup()
         Try
+            If btGR IsNot Nothing Then btGR.Dispose() : btGR = Nothing
             If bmp IsNot Nothing Then bmp.Dispose() : bmp = Nothing
             If Bld IsNot Nothing Then Bld.Dispose() : Bld = Nothing
-            If btGR IsNot Nothing Then btGR.Dispose() : btGR = Nothing
 
         Catch ex As Exception
             WriteError("Sub CleanUp", ex)
@@ -607,6 +607,7 @@ Friend Class clsDrawScan
                 ' Each redraw starts on a new white bitmap the size of the picture box; Bld.Width
                 ' and Bld.Height fix the plot area used by CalcValues.
                 bmp = New Bitmap(Bld.Width, Bld.Height)
+                If btGR IsNot Nothing Then btGR.Dispose() ' the Graphics of the image shown so far
                 btGR = Graphics.FromImage(bmp)
 
                 btGR.Clear(Color.White) ' Fill the image white
@@ -634,7 +635,7 @@ Friend Class clsDrawScan
                             Dim df2 As Double
 
                             ' btGR stays open on the displayed image after this method.
-                            ' SetPointGrey draws through it later, and Cleanup disposes it.
+                            ' SetPointGrey draws through it later; the next ClearImage or Cleanup disposes it.
                             btGR = Graphics.FromImage(Bld.Image)
 
                             'parent code values

@@ -638,6 +638,21 @@ Public Class ScanTests
     End Sub
 
     <Fact>
+    Public Sub OpenWindowRestoresTheMinimisedScanWindowToItsSize()
+        Dim f As frmUVIS = Main()
+        Simuliert()
+        Try
+            Dim Groesse As Drawing.Size = Auf(Function() f._Scan_Fenster.Size)
+            Auf(Sub() f._Scan_Fenster.WindowState = FormWindowState.Minimized)
+            Auf(Sub() f.mnFensterÖffnen.PerformClick())
+            Assert.Equal(FormWindowState.Normal, Auf(Function() f._Scan_Fenster.WindowState))
+            Assert.Equal(Groesse, Auf(Function() f._Scan_Fenster.Size))
+        Finally
+            Aufraeumen()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ResolutionEnhancementIsNamedAfterItsSourceScan()
         Dim f As frmUVIS = Main()
         Simuliert()
