@@ -157,6 +157,8 @@ Partial Friend Class frmScan
             If FormBeenden(sender, e) Then
                 e.Cancel = False
                 MyParent._Messungen.LetzterLampentest = -99
+                ' The shown image goes with this window, so its Graphics must not outlive it.
+                If MyParent._PDraw.btGR IsNot Nothing Then MyParent._PDraw.btGR.Dispose() : MyParent._PDraw.btGR = Nothing
                 If Not Me.IsDisposed Then
                     Beendet = True
                     MyParent._Geraet.IstLampentest = False

@@ -582,7 +582,7 @@ Partial Friend Class frmUVIS
                 Exit Sub
             End If
             DrawScan(1, -99)
-            If _Scan_Fenster.WindowState = FormWindowState.Minimized Then _Scan_Fenster.WindowState = FormWindowState.Normal : _Scan_Fenster.Size = _Scan_Fenster.MinimumSize
+            If _Scan_Fenster.WindowState = FormWindowState.Minimized Then _Scan_Fenster.WindowState = FormWindowState.Normal : _Scan_Fenster.Size = _Scan_Fenster.MinimumSize : _Scan_Fenster.Location = New Point(0, 0)
             _Scan_Fenster.BringToFront()
         Catch ex As Exception
             WriteError("Sub mnFensterOeffnen_Click", ex)

@@ -638,7 +638,7 @@ Public Class ScanTests
     End Sub
 
     <Fact>
-    Public Sub OpenWindowRestoresTheMinimisedScanWindowToItsSize()
+    Public Sub OpenWindowRestoresTheMinimisedScanWindowToItsSizeAndPlace()
         Dim f As frmUVIS = Main()
         Simuliert()
         Try
@@ -647,6 +647,7 @@ Public Class ScanTests
             Auf(Sub() f.mnFensterÖffnen.PerformClick())
             Assert.Equal(FormWindowState.Normal, Auf(Function() f._Scan_Fenster.WindowState))
             Assert.Equal(Groesse, Auf(Function() f._Scan_Fenster.Size))
+            Assert.Equal(New Drawing.Point(0, 0), Auf(Function() f._Scan_Fenster.Location))
         Finally
             Aufraeumen()
         End Try
