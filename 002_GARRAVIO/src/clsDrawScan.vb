@@ -635,7 +635,7 @@ Friend Class clsDrawScan
                             Dim df2 As Double
 
                             ' btGR stays open on the displayed image after this method.
-                            ' SetPointGrey draws through it later; the next ClearImage or Cleanup disposes it.
+                            ' SetPointGrey draws through it later; the next ClearImage, Cleanup or the scan window's closing disposes it.
                             btGR = Graphics.FromImage(Bld.Image)
 
                             'parent code values
