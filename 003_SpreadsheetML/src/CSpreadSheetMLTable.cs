@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using XMLTag;
 
 namespace SpreadsheetML
@@ -140,14 +141,14 @@ namespace SpreadsheetML
 
                 if(_DefaultColumnWidth > 0)
                 {
-                    // Uses three decimals, for example 12.5 becomes "12.500". The text follows the
-                    // current culture's decimal separator.
-                    tbl.Attribute.Add(new CXMLTagAttribute("ss:DefaultColumnWidth", _DefaultColumnWidth.ToString("0.000")));
+                    // Uses three decimals, for example 12.5 becomes "12.500". The text always uses
+                    // a period as the decimal separator.
+                    tbl.Attribute.Add(new CXMLTagAttribute("ss:DefaultColumnWidth", _DefaultColumnWidth.ToString("0.000", CultureInfo.InvariantCulture)));
                 }
               
                 if(_DefaultRowHeight > 0)
                 {
-                    tbl.Attribute.Add(new CXMLTagAttribute("ss:DefaultRowHeight", _DefaultRowHeight.ToString("0.000")));
+                    tbl.Attribute.Add(new CXMLTagAttribute("ss:DefaultRowHeight", _DefaultRowHeight.ToString("0.000", CultureInfo.InvariantCulture)));
                 }
  
                 if(_LeftCell > 0)
