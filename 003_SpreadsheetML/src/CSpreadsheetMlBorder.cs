@@ -230,7 +230,7 @@ namespace SpreadsheetML
                             Border.Attribute.Add(new XMLTag.CXMLTagAttribute("ss:Weight", "2"));
                             break;
                         case SpreadsheetMlBorderWeight.Thick:
-                            Border.Attribute.Add(new XMLTag.CXMLTagAttribute("ss:Weight", "4"));
+                            Border.Attribute.Add(new XMLTag.CXMLTagAttribute("ss:Weight", "3"));
                             break;
                         case SpreadsheetMlBorderWeight.Thin:
                             Border.Attribute.Add(new XMLTag.CXMLTagAttribute("ss:Weight", "1"));

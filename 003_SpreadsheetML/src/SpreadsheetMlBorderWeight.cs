@@ -7,8 +7,8 @@ namespace SpreadsheetML
     public enum SpreadsheetMlBorderWeight
     {
         /// <summary>
-        /// The values equal the numbers written to ss:Weight, but SetValues maps each member
-        /// explicitly.
+        /// The values equal the numbers written to ss:Weight, except Thick, which is written as
+        /// 3; SetValues maps each member explicitly.
         /// </summary>
         Hairline = 0,
         Thin = 1,
