@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
+using System.Globalization;
 
 namespace SpreadsheetML
 {
@@ -165,8 +166,8 @@ namespace SpreadsheetML
                 if (_Name != "")
                 {
                     XMLTag.CXMLTag nc = new XMLTag.CXMLTag("ss:NamedCell");
-                    // The name is written as an ss:NamedCell attribute on an ss:NamedCell child.
-                    nc.Attribute.Add(new XMLTag.CXMLTagAttribute("ss:NamedCell", _Name));
+                    // The name is written as an ss:Name attribute on an ss:NamedCell child.
+                    nc.Attribute.Add(new XMLTag.CXMLTagAttribute("ss:Name", _Name));
                     rt.ChildTags.Add(nc);
                 }
                 parentTag.ChildTags.Add(rt);
@@ -348,11 +349,11 @@ namespace SpreadsheetML
                 {
                     rt.Attribute.Add(new XMLTag.CXMLTagAttribute("ss:AutoFitHeight", "1"));
                 }
-                // A height of 0 or less omits the attribute. "0.000" uses the current culture, so
-                // a comma decimal separator may be written.
+                // A height of 0 or less omits the attribute. "0.000" uses the invariant culture, so
+                // a period decimal separator is always written.
                 if (_Height > 0d)
                 {
-                    rt.Attribute.Add(new XMLTag.CXMLTagAttribute("ss:Height", _Height.ToString("0.000")));
+                    rt.Attribute.Add(new XMLTag.CXMLTagAttribute("ss:Height", _Height.ToString("0.000", CultureInfo.InvariantCulture)));
                 }
                 if (_Hidden == true)
                 {
