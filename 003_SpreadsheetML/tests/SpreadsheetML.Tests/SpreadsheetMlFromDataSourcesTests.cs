@@ -1,4 +1,5 @@
 using System.Data;
+using System.Globalization;
 using System.IO;
 using System.Xml;
 using SpreadsheetML;
@@ -39,6 +40,41 @@ public class SpreadsheetMlFromDataSourcesTests
         }
         finally
         {
+            File.Delete(path);
+        }
+    }
+
+    [Fact]
+    public void SizesCellNamesAndThickBordersAreWrittenAsTheFormatReadsThemUnderACommaCulture()
+    {
+        var culture = CultureInfo.CurrentCulture;
+        var doc = new CSpreadsheetMLDocument();
+        var thick = new CSpreadsheetMlStyle("Thick");
+        thick.BorderTop = new CSpreadsheetMlBorder { Weight = SpreadsheetMlBorderWeight.Thick };
+        doc.AddStyle(thick);
+        var sheet = doc.AddWorkSheet("Sizes");
+        sheet.Tbl.DefaultColumnWidth = 12.5;
+        var row = sheet.Tbl.AddRow();
+        row.Height = 20.25;
+        row.AddCell().Name = "Sample";
+        var path = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() + ".xml");
+        try
+        {
+            CultureInfo.CurrentCulture = new CultureInfo("de-DE");
+            doc.WriteDocument(path);
+
+            var xml = new XmlDocument();
+            xml.Load(path);
+            var ns = new XmlNamespaceManager(xml.NameTable);
+            ns.AddNamespace("ss", SS);
+            Assert.Equal("12.500", xml.SelectSingleNode("//ss:Table/@ss:DefaultColumnWidth", ns).Value);
+            Assert.Equal("20.250", xml.SelectSingleNode("//ss:Row/@ss:Height", ns).Value);
+            Assert.Equal("Sample", xml.SelectSingleNode("//ss:Cell/ss:NamedCell/@ss:Name", ns).Value);
+            Assert.Equal("3", xml.SelectSingleNode("//ss:Style[@ss:ID='Thick']//ss:Border/@ss:Weight", ns).Value);
+        }
+        finally
+        {
+            CultureInfo.CurrentCulture = culture;
             File.Delete(path);
         }
     }
