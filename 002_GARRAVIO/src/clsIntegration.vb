@@ -734,18 +734,18 @@ Friend Class clsIntegration
 
         Dim pspx, flsp1, flsp2, flsph1, flsph2, halfhr As Double
         Dim flsp11, flsp12, pneuyer As Double
-        Dim y_8 As Integer
+        Dim leftindex As Integer
         Dim y_0 As Double
         Dim pflach As Double
         Dim sinh, bou As Integer
-        Dim pozzzb As Integer = MyParent._Scan_Values.PresentScan
+        Dim prscan As Integer = MyParent._Scan_Values.PresentScan
         Dim rightindex As Integer
         ' These are zeroed first so that every early exit below leaves defined values.
-        MyParent._Scans(pozzzb).Peaks(prpeak).Asymetry = 0
-        MyParent._Scans(pozzzb).Peaks(prpeak).Efficiency = 0
+        MyParent._Scans(prscan).Peaks(prpeak).Asymetry = 0
+        MyParent._Scans(prscan).Peaks(prpeak).Efficiency = 0
         Try
             pflach = 0.0
-            If MyParent._Scans(pozzzb).Smooth > 0 Then
+            If MyParent._Scans(prscan).Smooth > 0 Then
                 ' Half height lies halfway between the Z baseline and the peak. For example, W2
                 ' 0.1 and W1 0.9 give 0.5.
                 halfhr = W2(m) + (W1(m) - W2(m)) / 2
@@ -761,7 +761,7 @@ Friend Class clsIntegration
                         rightindex = 0 : Exit For
                     End If
                 Next
-                If MyParent._Scans(pozzzb).Null_Is_Calculated Then
+                If MyParent._Scans(prscan).Null_Is_Calculated Then
                     ' With baseline subtraction, the threshold is lowered by how far the baseline
                     ' falls from m to the first crossing, and the search is repeated. For example,
                     ' W2 0.10 at m and 0.05 at the crossing turn 0.5 into 0.45.
@@ -780,20 +780,20 @@ Friend Class clsIntegration
                 halfhr = W2(m) + (W1(m) - W2(m)) / 2
                 For bou = m To Flanke Step -1
                     If W1(bou) <= halfhr And (W0(m) - W0(bou)) < 150.0# Then
-                        y_8 = bou
+                        leftindex = bou
                         Exit For
                     ElseIf W1(bou) > W1(m) Then
-                        y_8 = 0 : Exit For
+                        leftindex = 0 : Exit For
                     End If
                 Next
-                If MyParent._Scans(pozzzb).Null_Is_Calculated Then
-                    halfhr -= W2(m) - W2(y_8)
+                If MyParent._Scans(prscan).Null_Is_Calculated Then
+                    halfhr -= W2(m) - W2(leftindex)
                     For bou = m To Flanke Step -1
                         If W1(bou) <= halfhr And (W0(m) - W0(bou)) < 150.0# Then
-                            y_8 = bou
+                            leftindex = bou
                             Exit For
                         ElseIf W1(bou) > W1(m) Then
-                            y_8 = 0 : Exit For
+                            leftindex = 0 : Exit For
                         End If
                     Next
                 End If
@@ -809,7 +809,7 @@ Friend Class clsIntegration
                         rightindex = 0 : Exit For
                     End If
                 Next
-                If MyParent._Scans(pozzzb).Null_Is_Calculated Then
+                If MyParent._Scans(prscan).Null_Is_Calculated Then
                     halfhr -= W2(m) - W2(rightindex)
                     For bou = m To W3.Length - 1 - Flanke
                         If W1(bou) <= halfhr And (W0(bou) - W0(m)) < 150.0# Then
@@ -824,53 +824,53 @@ Friend Class clsIntegration
                 halfhr = W2(m) + (W3(m) - W2(m)) / 2
                 For bou = m To Flanke Step -1
                     If W3(bou) <= halfhr And (W0(m) - W0(bou)) < 150.0# Then
-                        y_8 = bou
+                        leftindex = bou
                         Exit For
                     ElseIf W3(bou) > W3(m) Then
-                        y_8 = 0 : Exit For
+                        leftindex = 0 : Exit For
                     End If
                 Next
-                If MyParent._Scans(pozzzb).Null_Is_Calculated Then
-                    halfhr -= W2(m) - W2(y_8)
+                If MyParent._Scans(prscan).Null_Is_Calculated Then
+                    halfhr -= W2(m) - W2(leftindex)
                     For bou = m To Flanke Step -1
                         If W3(bou) <= halfhr And (W0(m) - W0(bou)) < 150.0# Then
-                            y_8 = bou
+                            leftindex = bou
                             Exit For
                         ElseIf W3(bou) > W3(m) Then
-                            y_8 = 0 : Exit For
+                            leftindex = 0 : Exit For
                         End If
                     Next
                 End If
             End If
 
             If rightindex > W1.Length - 2 - Flanke Then rightindex = 0
-            If y_8 < Flanke + 1 Then y_8 = 0
+            If leftindex < Flanke + 1 Then leftindex = 0
             ' A peak that leaves here keeps Asymetry and Efficiency at 0 as set above. Width,
             ' HalfHeight and the Gauss values are not written for it.
-            If y_8 <= 0 And rightindex <= 0 Then Exit Sub
+            If leftindex <= 0 And rightindex <= 0 Then Exit Sub
             ' A missing side is mirrored from the other one around m. For example, m 100 and
-            ' rightindex 112 give y_8 88.
-            If y_8 <= 0 Then y_8 = 2 * m - rightindex
-            If rightindex <= 0 Then rightindex = 2 * m - y_8
+            ' rightindex 112 give leftindex 88.
+            If leftindex <= 0 Then leftindex = 2 * m - rightindex
+            If rightindex <= 0 Then rightindex = 2 * m - leftindex
 
-            If y_8 <= 0 Or y_8 < Flanke + 1 Then Exit Sub
+            If leftindex <= 0 Or leftindex < Flanke + 1 Then Exit Sub
             If rightindex <= 0 Or rightindex > W3.GetUpperBound(0) - 2 - Flanke Then Exit Sub
 
 
-            pneuyer = W0(m) - W0(y_8) : pneuyer = System.Math.Round(pneuyer, 1)
+            pneuyer = W0(m) - W0(leftindex) : pneuyer = System.Math.Round(pneuyer, 1)
             pspx = W0(rightindex) - W0(m) : pspx = System.Math.Round(pspx, 1)
 
-            MyParent._Scans(pozzzb).Peaks(prpeak).HWIndexL = y_8
-            MyParent._Scans(pozzzb).Peaks(prpeak).HWIndexR = rightindex
+            MyParent._Scans(prscan).Peaks(prpeak).HWIndexL = leftindex
+            MyParent._Scans(prscan).Peaks(prpeak).HWIndexR = rightindex
             ' Width is the sum of the two half-widths in X units, each rounded to 0.1, and
             ' Asymetry is right over left. For example, 4.0 left and 6.0 right give Width 10.0 and
             ' Asymetry 1.5.
-            MyParent._Scans(pozzzb).Peaks(prpeak).Width = pneuyer + pspx
+            MyParent._Scans(prscan).Peaks(prpeak).Width = pneuyer + pspx
             ' HalfHeight is recomputed from W3 and W2, without the baseline correction used in the
             ' searches above.
             halfhr = W2(m) + (W3(m) - W2(m)) / 2
-            MyParent._Scans(pozzzb).Peaks(prpeak).HalfHeight = halfhr
-            MyParent._Scans(pozzzb).Peaks(prpeak).Asymetry = pspx / pneuyer
+            MyParent._Scans(prscan).Peaks(prpeak).HalfHeight = halfhr
+            MyParent._Scans(prscan).Peaks(prpeak).Asymetry = pspx / pneuyer
             ' This is the variance of a Gaussian with this half-width at half height: sigma
             ' squared = hw squared / (2 ln 2). For example, hw 5 gives 18.03 and sigma 4.25.
             flsph1 = (pneuyer ^ 2) / (2.0 * System.Math.Log(2))
@@ -882,7 +882,7 @@ Friend Class clsIntegration
 
             ' Both halves share one amplitude, the peak height above the baseline; only their
             ' widths differ.
-            If MyParent._Scans(pozzzb).Smooth > 0 Then
+            If MyParent._Scans(prscan).Smooth > 0 Then
                 flsp1 = W1(m) - W2(m)
                 flsp2 = W1(m) - W2(m)
             Else
@@ -890,10 +890,10 @@ Friend Class clsIntegration
                 flsp2 = W3(m) - W2(m)
             End If
 
-            MyParent._Scans(pozzzb).Peaks(prpeak).GaussF1 = flsp1
-            MyParent._Scans(pozzzb).Peaks(prpeak).GaussF2 = flsp2
-            MyParent._Scans(pozzzb).Peaks(prpeak).GaussS1 = flsp11
-            MyParent._Scans(pozzzb).Peaks(prpeak).GaussS2 = flsp12
+            MyParent._Scans(prscan).Peaks(prpeak).GaussF1 = flsp1
+            MyParent._Scans(prscan).Peaks(prpeak).GaussF2 = flsp2
+            MyParent._Scans(prscan).Peaks(prpeak).GaussS1 = flsp11
+            MyParent._Scans(prscan).Peaks(prpeak).GaussS2 = flsp12
 
             'Fläche unter Gaußkurve
             pflach = 0.0
@@ -904,12 +904,12 @@ Friend Class clsIntegration
                 If sinh < m Then pneuyer = flsp1 * Math.Exp(-(W0(sinh) - W0(m)) ^ 2 / (2.0 * flsp11 ^ 2))
                 If sinh >= m Then pneuyer = flsp2 * Math.Exp(-(W0(sinh) - W0(m)) ^ 2 / (2.0 * flsp12 ^ 2))
 
-                If MyParent._Scans(pozzzb).Null_Is_Calculated Then y_0 = W2(sinh) Else y_0 = 0
+                If MyParent._Scans(prscan).Null_Is_Calculated Then y_0 = W2(sinh) Else y_0 = 0
                 If pneuyer > y_0 Then pflach += (pneuyer - y_0)
             Next
 
             If pflach < 0 Then pflach = 0
-            MyParent._Scans(pozzzb).Peaks(prpeak).GaussIntegral = System.Math.Round(pflach, 3)
+            MyParent._Scans(prscan).Peaks(prpeak).GaussIntegral = System.Math.Round(pflach, 3)
         Catch e As Exception
             WriteError("Sub CalculateGauss, l = " & l.ToString(CI) & ", m = " & m.ToString(CI) & ", r = " & r.ToString(CI), e)
         End Try
