@@ -732,8 +732,8 @@ Friend Class clsIntegration
 
     Private Sub CalculateGauss(ByVal l As Integer, ByVal m As Integer, ByVal r As Integer)
 
-        Dim pspx, flsp1, flsp2, flsph1, flsph2, halfhr As Double
-        Dim flsp11, flsp12, pneuyer As Double
+        Dim hwright, flsp1, flsp2, flsph1, flsph2, halfhr As Double
+        Dim flsp11, flsp12, hwleft, gaussval As Double
         Dim leftindex As Integer
         Dim y_0 As Double
         Dim pflach As Double
@@ -857,24 +857,24 @@ Friend Class clsIntegration
             If rightindex <= 0 Or rightindex > W3.GetUpperBound(0) - 2 - Flanke Then Exit Sub
 
 
-            pneuyer = W0(m) - W0(leftindex) : pneuyer = System.Math.Round(pneuyer, 1)
-            pspx = W0(rightindex) - W0(m) : pspx = System.Math.Round(pspx, 1)
+            hwleft = W0(m) - W0(leftindex) : hwleft = System.Math.Round(hwleft, 1)
+            hwright = W0(rightindex) - W0(m) : hwright = System.Math.Round(hwright, 1)
 
             MyParent._Scans(prscan).Peaks(prpeak).HWIndexL = leftindex
             MyParent._Scans(prscan).Peaks(prpeak).HWIndexR = rightindex
             ' Width is the sum of the two half-widths in X units, each rounded to 0.1, and
             ' Asymetry is right over left. For example, 4.0 left and 6.0 right give Width 10.0 and
             ' Asymetry 1.5.
-            MyParent._Scans(prscan).Peaks(prpeak).Width = pneuyer + pspx
+            MyParent._Scans(prscan).Peaks(prpeak).Width = hwleft + hwright
             ' HalfHeight is recomputed from W3 and W2, without the baseline correction used in the
             ' searches above.
             halfhr = W2(m) + (W3(m) - W2(m)) / 2
             MyParent._Scans(prscan).Peaks(prpeak).HalfHeight = halfhr
-            MyParent._Scans(prscan).Peaks(prpeak).Asymetry = pspx / pneuyer
+            MyParent._Scans(prscan).Peaks(prpeak).Asymetry = hwright / hwleft
             ' This is the variance of a Gaussian with this half-width at half height: sigma
             ' squared = hw squared / (2 ln 2). For example, hw 5 gives 18.03 and sigma 4.25.
-            flsph1 = (pneuyer ^ 2) / (2.0 * System.Math.Log(2))
-            flsph2 = (pspx ^ 2) / (2.0 * System.Math.Log(2))
+            flsph1 = (hwleft ^ 2) / (2.0 * System.Math.Log(2))
+            flsph2 = (hwright ^ 2) / (2.0 * System.Math.Log(2))
 
             If flsph1 < 0 Or flsph2 < 0 Then Exit Sub
             flsp11 = Math.Sqrt(flsph1)
@@ -901,11 +901,11 @@ Friend Class clsIntegration
             ' above the baseline, or above 0 without baseline subtraction. The left sigma applies
             ' below m and the right sigma from m on.
             For sinh = Flanke To W1.Length - Flanke
-                If sinh < m Then pneuyer = flsp1 * Math.Exp(-(W0(sinh) - W0(m)) ^ 2 / (2.0 * flsp11 ^ 2))
-                If sinh >= m Then pneuyer = flsp2 * Math.Exp(-(W0(sinh) - W0(m)) ^ 2 / (2.0 * flsp12 ^ 2))
+                If sinh < m Then gaussval = flsp1 * Math.Exp(-(W0(sinh) - W0(m)) ^ 2 / (2.0 * flsp11 ^ 2))
+                If sinh >= m Then gaussval = flsp2 * Math.Exp(-(W0(sinh) - W0(m)) ^ 2 / (2.0 * flsp12 ^ 2))
 
                 If MyParent._Scans(prscan).Null_Is_Calculated Then y_0 = W2(sinh) Else y_0 = 0
-                If pneuyer > y_0 Then pflach += (pneuyer - y_0)
+                If gaussval > y_0 Then pflach += (gaussval - y_0)
             Next
 
             If pflach < 0 Then pflach = 0
