@@ -737,7 +737,7 @@ Friend Class clsIntegration
         Dim leftindex As Integer
         Dim y_0 As Double
         Dim pflach As Double
-        Dim sinh, bou As Integer
+        Dim position, index As Integer
         Dim prscan As Integer = MyParent._Scan_Values.PresentScan
         Dim rightindex As Integer
         ' These are zeroed first so that every early exit below leaves defined values.
@@ -749,15 +749,15 @@ Friend Class clsIntegration
                 ' Half height lies halfway between the Z baseline and the peak. For example, W2
                 ' 0.1 and W1 0.9 give 0.5.
                 halfhr = W2(m) + (W1(m) - W2(m)) / 2
-                For bou = m To W1.Length - 1 - Flanke
+                For index = m To W1.Length - 1 - Flanke
                     ' The crossing is the first point at or below half height within 150 X units
                     ' of the maximum. Meeting a value above the maximum first gives 0, meaning
                     ' this side has no crossing. If the loop ends without either, rightindex stays
                     ' 0.
-                    If W1(bou) <= halfhr And (W0(bou) - W0(m)) < 150.0# Then
-                        rightindex = bou
+                    If W1(index) <= halfhr And (W0(index) - W0(m)) < 150.0# Then
+                        rightindex = index
                         Exit For
-                    ElseIf W1(bou) > W1(m) Then
+                    ElseIf W1(index) > W1(m) Then
                         rightindex = 0 : Exit For
                     End If
                 Next
@@ -766,11 +766,11 @@ Friend Class clsIntegration
                     ' falls from m to the first crossing, and the search is repeated. For example,
                     ' W2 0.10 at m and 0.05 at the crossing turn 0.5 into 0.45.
                     halfhr -= W2(m) - W2(rightindex)
-                    For bou = m To W1.Length - 1 - Flanke
-                        If W1(bou) <= halfhr And (W0(bou) - W0(m)) < 150.0# Then
-                            rightindex = bou
+                    For index = m To W1.Length - 1 - Flanke
+                        If W1(index) <= halfhr And (W0(index) - W0(m)) < 150.0# Then
+                            rightindex = index
                             Exit For
-                        ElseIf W1(bou) > W1(m) Then
+                        ElseIf W1(index) > W1(m) Then
                             rightindex = 0 : Exit For
                         End If
                     Next
@@ -778,21 +778,21 @@ Friend Class clsIntegration
 
 
                 halfhr = W2(m) + (W1(m) - W2(m)) / 2
-                For bou = m To Flanke Step -1
-                    If W1(bou) <= halfhr And (W0(m) - W0(bou)) < 150.0# Then
-                        leftindex = bou
+                For index = m To Flanke Step -1
+                    If W1(index) <= halfhr And (W0(m) - W0(index)) < 150.0# Then
+                        leftindex = index
                         Exit For
-                    ElseIf W1(bou) > W1(m) Then
+                    ElseIf W1(index) > W1(m) Then
                         leftindex = 0 : Exit For
                     End If
                 Next
                 If MyParent._Scans(prscan).Null_Is_Calculated Then
                     halfhr -= W2(m) - W2(leftindex)
-                    For bou = m To Flanke Step -1
-                        If W1(bou) <= halfhr And (W0(m) - W0(bou)) < 150.0# Then
-                            leftindex = bou
+                    For index = m To Flanke Step -1
+                        If W1(index) <= halfhr And (W0(m) - W0(index)) < 150.0# Then
+                            leftindex = index
                             Exit For
-                        ElseIf W1(bou) > W1(m) Then
+                        ElseIf W1(index) > W1(m) Then
                             leftindex = 0 : Exit For
                         End If
                     Next
@@ -801,42 +801,42 @@ Friend Class clsIntegration
             Else
 
                 halfhr = W2(m) + (W3(m) - W2(m)) / 2
-                For bou = m To W3.Length - 1 - Flanke
-                    If W3(bou) <= halfhr And (W0(bou) - W0(m)) < 150.0# Then
-                        rightindex = bou
+                For index = m To W3.Length - 1 - Flanke
+                    If W3(index) <= halfhr And (W0(index) - W0(m)) < 150.0# Then
+                        rightindex = index
                         Exit For
-                    ElseIf W3(bou) > W3(m) Then
+                    ElseIf W3(index) > W3(m) Then
                         rightindex = 0 : Exit For
                     End If
                 Next
                 If MyParent._Scans(prscan).Null_Is_Calculated Then
                     halfhr -= W2(m) - W2(rightindex)
-                    For bou = m To W3.Length - 1 - Flanke
-                        If W1(bou) <= halfhr And (W0(bou) - W0(m)) < 150.0# Then
-                            rightindex = bou
+                    For index = m To W3.Length - 1 - Flanke
+                        If W1(index) <= halfhr And (W0(index) - W0(m)) < 150.0# Then
+                            rightindex = index
                             Exit For
-                        ElseIf W3(bou) > W3(m) Then
+                        ElseIf W3(index) > W3(m) Then
                             rightindex = 0 : Exit For
                         End If
                     Next
                 End If
 
                 halfhr = W2(m) + (W3(m) - W2(m)) / 2
-                For bou = m To Flanke Step -1
-                    If W3(bou) <= halfhr And (W0(m) - W0(bou)) < 150.0# Then
-                        leftindex = bou
+                For index = m To Flanke Step -1
+                    If W3(index) <= halfhr And (W0(m) - W0(index)) < 150.0# Then
+                        leftindex = index
                         Exit For
-                    ElseIf W3(bou) > W3(m) Then
+                    ElseIf W3(index) > W3(m) Then
                         leftindex = 0 : Exit For
                     End If
                 Next
                 If MyParent._Scans(prscan).Null_Is_Calculated Then
                     halfhr -= W2(m) - W2(leftindex)
-                    For bou = m To Flanke Step -1
-                        If W3(bou) <= halfhr And (W0(m) - W0(bou)) < 150.0# Then
-                            leftindex = bou
+                    For index = m To Flanke Step -1
+                        If W3(index) <= halfhr And (W0(m) - W0(index)) < 150.0# Then
+                            leftindex = index
                             Exit For
-                        ElseIf W3(bou) > W3(m) Then
+                        ElseIf W3(index) > W3(m) Then
                             leftindex = 0 : Exit For
                         End If
                     Next
@@ -900,11 +900,11 @@ Friend Class clsIntegration
             ' Sums, point by point like the integral, the part of the two-sided Gaussian that lies
             ' above the baseline, or above 0 without baseline subtraction. The left sigma applies
             ' below m and the right sigma from m on.
-            For sinh = Flanke To W1.Length - Flanke
-                If sinh < m Then gaussval = flsp1 * Math.Exp(-(W0(sinh) - W0(m)) ^ 2 / (2.0 * flsp11 ^ 2))
-                If sinh >= m Then gaussval = flsp2 * Math.Exp(-(W0(sinh) - W0(m)) ^ 2 / (2.0 * flsp12 ^ 2))
+            For position = Flanke To W1.Length - Flanke
+                If position < m Then gaussval = flsp1 * Math.Exp(-(W0(position) - W0(m)) ^ 2 / (2.0 * flsp11 ^ 2))
+                If position >= m Then gaussval = flsp2 * Math.Exp(-(W0(position) - W0(m)) ^ 2 / (2.0 * flsp12 ^ 2))
 
-                If MyParent._Scans(prscan).Null_Is_Calculated Then y_0 = W2(sinh) Else y_0 = 0
+                If MyParent._Scans(prscan).Null_Is_Calculated Then y_0 = W2(position) Else y_0 = 0
                 If gaussval > y_0 Then pflach += (gaussval - y_0)
             Next
 
