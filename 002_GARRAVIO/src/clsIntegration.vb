@@ -346,11 +346,11 @@ Friend Class clsIntegration
     ''' 0 when the peak is rejected or no border is found, and callers treat 0 as rejection.
     ''' </summary>
     Private Function GetPeakBorder(ByVal Mitte As Integer, ByVal Weg As Integer, ByVal scan As Integer) As Integer
-        Dim index, ret As Integer
+        Dim index, offset As Integer
         Dim dif As Double
         index = 0
         Dim Peak As Boolean
-        ret = 0
+        offset = 0
         dif = 0
         Peak = True
 
@@ -364,13 +364,13 @@ Friend Class clsIntegration
                 ' at Count-6 for the same reason.
                 For index = Mitte - 1 To 5 Step -1
                     Peak = True
-                    For ret = 1 To 5
+                    For offset = 1 To 5
                         ' A left foot needs all 5 points beyond it to be strictly higher, so the
                         ' curve must rise again there. A single equal point disqualifies it.
-                        If W(index - ret) - W(index) <= 0 Then
+                        If W(index - offset) - W(index) <= 0 Then
                             Peak = False
                         End If
-                    Next ret
+                    Next offset
                     If Peak Then
                         ' The rise from the point just outside the foot up to the maximum must
                         ' exceed peak_de. Otherwise 0 is returned and the caller drops the peak.
@@ -397,11 +397,11 @@ Friend Class clsIntegration
             Else
                 For index = Mitte + 1 To MyParent._Scans(scan).Count - 6
                     Peak = True
-                    For ret = 1 To 5
-                        If W(index + ret) - W(index) <= 0 Then
+                    For offset = 1 To 5
+                        If W(index + offset) - W(index) <= 0 Then
                             Peak = False
                         End If
-                    Next ret
+                    Next offset
                     dif = W(Mitte) - W(index + 1)
                     If Peak Then
                         If dif > peak_de Then
@@ -623,10 +623,10 @@ Friend Class clsIntegration
     End Sub
 
     Private Function GetValleyBorder(ByVal Mitte As Integer, ByVal Weg As Integer, ByVal scan As Integer) As Integer
-        Dim index, ret As Integer
+        Dim index, offset As Integer
         index = 0
         Dim Peak As Boolean
-        ret = 0
+        offset = 0
         Peak = True
         Dim prscan As Integer = MyParent._Scan_Values.PresentScan
         Dim peak_border As Double = MyParent._Scans(prscan).peak_edge
@@ -634,13 +634,13 @@ Friend Class clsIntegration
             If Weg = 0 Then
                 For index = Mitte - 1 To 5 Step -1
                     Peak = True
-                    For ret = 1 To 5
+                    For offset = 1 To 5
                         ' A left valley foot needs all 5 points beyond it to be strictly lower.
                         ' There is no height check here; depth is tested in chkValley.
-                        If W(index - ret) - W(index) >= 0 Then
+                        If W(index - offset) - W(index) >= 0 Then
                             Peak = False
                         End If
-                    Next ret
+                    Next offset
                     If Peak Then
                         If peak_border <> 0.0# Then
                             Return RunBackDelta(index, Mitte, 0, peak_border)
@@ -657,11 +657,11 @@ Friend Class clsIntegration
             Else
                 For index = Mitte + 1 To MyParent._Scans(scan).Count - 6
                     Peak = True
-                    For ret = 1 To 5
-                        If W(index + ret) - W(index) >= 0 Then
+                    For offset = 1 To 5
+                        If W(index + offset) - W(index) >= 0 Then
                             Peak = False
                         End If
-                    Next ret
+                    Next offset
                     If Peak Then
                         If peak_border <> 0.0# Then
                             Return RunBackDelta(index, Mitte, 1, peak_border)
