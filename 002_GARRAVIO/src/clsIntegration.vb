@@ -266,7 +266,7 @@ Friend Class clsIntegration
     End Sub
 
     Friend Sub SetPeakDescription(ByVal PeakIndex As Integer, ByVal prscan As Integer)
-        Dim pstrpspx As Single, pstrspstr As String
+        Dim LabelWidth As Single, strLabel As String
         Dim Pos2 As New PointF(0.0!, 0.0!)
         Dim col As Color = MyParent._Scans(prscan).DrawColor
         Try
@@ -274,25 +274,25 @@ Friend Class clsIntegration
                 With MyParent._Scans(prscan)
                     ' The text is the wavelength with one decimal, then the value with three
                     ' decimals and Kurz_E. Lamp lines show whole rE values instead.
-                    pstrspstr = Format(.Peaks(PeakIndex).MaximumXValue, "0.0") & " nm, "
+                    strLabel = Format(.Peaks(PeakIndex).MaximumXValue, "0.0") & " nm, "
                     If .IsLampLine Then
-                        pstrspstr &= Format(.Peaks(PeakIndex).MaximumYValue, "0") & " rE"
+                        strLabel &= Format(.Peaks(PeakIndex).MaximumYValue, "0") & " rE"
                     Else
-                        pstrspstr &= Format(.Peaks(PeakIndex).MaximumYValue, "0.000") & Kurz_E
+                        strLabel &= Format(.Peaks(PeakIndex).MaximumYValue, "0.000") & Kurz_E
                     End If
 
-                    pstrpspx = (MyParent._PDraw.btGR.MeasureString(pstrspstr, ScanFont)).Width
+                    LabelWidth = (MyParent._PDraw.btGR.MeasureString(strLabel, ScanFont)).Width
                     Pos2.X = MyParent._PDraw.Xstr(.Peaks(PeakIndex).MaximumXValue, prscan) - 7.0!
                     ' The label is placed above the maximum by its measured text width plus 42
                     ' pixels. If that lands within 10 pixels of the top, it goes the same distance
                     ' below the maximum instead.
-                    Pos2.Y = MyParent._PDraw.Ystr(.Peaks(PeakIndex).MaximumYValue, prscan) - pstrpspx - 42.0!
-                    If Pos2.Y > MyParent._Scan_Fenster.PictureBox1.Height - pstrpspx Then Pos2.Y = Pos2.Y + pstrpspx
-                    If Pos2.Y < 10.0! Then Pos2.Y = MyParent._PDraw.Ystr(.Peaks(PeakIndex).MaximumYValue, prscan) + 42.0! + pstrpspx
+                    Pos2.Y = MyParent._PDraw.Ystr(.Peaks(PeakIndex).MaximumYValue, prscan) - LabelWidth - 42.0!
+                    If Pos2.Y > MyParent._Scan_Fenster.PictureBox1.Height - LabelWidth Then Pos2.Y = Pos2.Y + LabelWidth
+                    If Pos2.Y < 10.0! Then Pos2.Y = MyParent._PDraw.Ystr(.Peaks(PeakIndex).MaximumYValue, prscan) + 42.0! + LabelWidth
                     ' Positions are worked out in pixels and then converted back to scan
                     ' coordinates, which is what WriteLabel takes.
                     Pos2.X = MyParent._PDraw.invXstr(Pos2.X, prscan) : Pos2.Y = MyParent._PDraw.invYstr(Pos2.Y, prscan)
-                    MyParent._Scan_Fenster.WriteLabel(pstrspstr, Pos2.X, Pos2.Y, prscan, Nothing, col, True, PeakIndex, -99, -99)
+                    MyParent._Scan_Fenster.WriteLabel(strLabel, Pos2.X, Pos2.Y, prscan, Nothing, col, True, PeakIndex, -99, -99)
                 End With
             End Using
         Catch e As Exception
