@@ -70,7 +70,7 @@ Friend Class clsMemorySeparator
         ' table, so they show up in the view.
         If MyParentForm.Grid1.DataSource.GetType.Name <> "DataTable" Then
           Dim MyDV As DataView = CType(MyParentForm.Grid1.DataSource, DataView)
-          myDT = CType(MyDV.Table, DataTable)
+          myDT = MyDV.Table
         Else
           myDT = CType(MyParentForm.Grid1.DataSource, DataTable)
         End If
@@ -289,7 +289,7 @@ Friend Class clsMemorySeparator
     Try
       MyParentForm.Table_Is_Filled = False
       ' extract raw data
-      DF = Zeile.Split(CType(SEP, Char))
+      DF = Zeile.Split(SEP)
       ' length is not constant this can poison several measurements, since the error shows up only later in the memory search 
       DFCount = DF.GetUpperBound(0)
       ' DFCount is the upper bound, one less than the field count. A 25-field line (upper bound
@@ -426,7 +426,7 @@ Friend Class clsMemorySeparator
     Dim myDR As DataRow = Nothing
     Try
       MyParentForm.Table_Is_Filled = False
-      DF = Zeile.Split(CType(SEP, Char))
+      DF = Zeile.Split(SEP)
       DFCount = DF.GetUpperBound(0)
       If Not WriteToDB Then Return DFCount
       For x As Integer = 0 To DF.GetUpperBound(0) : DF(x) = DF(x).Trim() : Next
