@@ -722,7 +722,7 @@ Friend Class clsDrawScan
                                         StrichString = Format$(StrichWert, Formatieren)
 
                                         If MyParent._Scans(prscan).IsLampLine = True AndAlso MyParent._Messungen.LetzterLampentest <> 4 Then
-                                            StrichString = Format$(CDbl(StrichWert / 100), "0")
+                                            StrichString = Format$(StrichWert / 100, "0")
 
                                         End If
 
@@ -1934,7 +1934,7 @@ Friend Class clsDrawScan
     Friend Function invXstr(ByVal X As Double, ByVal P As Integer) As Double
 
         Try
-            Return (CType((((X - bX) / FaktorX) - MyParent._Scans(P).X_Shift), Double))
+            Return ((X - bX) / FaktorX) - MyParent._Scans(P).X_Shift
         Catch ex As Exception
             WriteError("Function invXstr, X = " & X.ToString(CI) & ", P = " & P.ToString(CI), ex)
             Return 0
@@ -2084,9 +2084,9 @@ Friend Class clsDrawScan
         Try
             With MyParent._Scans(P)
                 If .Use_Factor = True Then
-                    Return (CType((((Y - bY) / (.ScalingFactor * FaktorY)) - .Y_Shift), Double))
+                    Return ((Y - bY) / (.ScalingFactor * FaktorY)) - .Y_Shift
                 Else
-                    Return (CType((((Y - bY) / (.Y_Multiplicator * FaktorY)) - .Y_Shift), Double))
+                    Return ((Y - bY) / (.Y_Multiplicator * FaktorY)) - .Y_Shift
                 End If
 
             End With
