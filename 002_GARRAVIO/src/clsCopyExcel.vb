@@ -1368,8 +1368,7 @@ skip:
                             Fragen = Fragen.Replace("XXXX", OldValue.ToString(CI).Trim)
                             Fragen = Fragen.Replace("YYYY", NewValue.ToString(CI).Trim)
                             IUse = MessageBox.Show(Fragen, MyParent._lang.GetLangVal("General", "MessageBox Frage"), MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-                            ' 6 is DialogResult.Yes.
-                            If IUse = 6 Then
+                            If IUse = System.Windows.Forms.DialogResult.Yes Then
                                 sh.Range(ZellenName & RowNumber.ToString(CI).Trim()).Value = NewValue
                             End If
                         Else
