@@ -57,7 +57,7 @@ Public NotInheritable Class SplashScreen1
 
                 With objLog
                     .SetMyParent = Nothing
-                    .WriteLog(Message, 1, 9999)
+                    .WriteLog(Message, 1, General.MeasurementRoutines.UVISWriteLogs.Exception)
                 End With
 
             End Using

@@ -268,7 +268,7 @@ Friend Class clsLogWriter : Implements IDisposable
                     If Not MyParent._Writer.Save_Error(Message) Then
                         ' Logbuch is not checked here; if it is Nothing, the outer Catch shows the
                         ' message and retries with the check.
-                        Logbuch.WriteEntry(Message, EventLogEntryType.Error, 9999)
+                        Logbuch.WriteEntry(Message, EventLogEntryType.Error, General.MeasurementRoutines.UVISWriteLogs.Exception)
                     End If
 
                 End If
@@ -286,7 +286,7 @@ Friend Class clsLogWriter : Implements IDisposable
             ' other Catch blocks.
             Try
                 If Logbuch IsNot Nothing Then
-                    Logbuch.WriteEntry(Message, EventLogEntryType.Error, 9999)
+                    Logbuch.WriteEntry(Message, EventLogEntryType.Error, General.MeasurementRoutines.UVISWriteLogs.Exception)
                 End If
             Catch exc As Exception
 
