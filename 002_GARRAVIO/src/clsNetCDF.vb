@@ -41,8 +41,7 @@ Friend Class clsNetCDF
 
     Friend Property DIM_ID() As Integer
         Get
-            Dim retval As Integer = dimid
-            Return retval
+            Return dimid
         End Get
         Set(ByVal Value As Integer)
             dimid = Value
@@ -51,8 +50,7 @@ Friend Class clsNetCDF
 
     Friend Property CDF_ID() As Integer
         Get
-            Dim retval As Integer = cdfid
-            Return retval
+            Return cdfid
         End Get
         Set(ByVal Value As Integer)
             cdfid = Value
@@ -61,8 +59,7 @@ Friend Class clsNetCDF
 
     Friend Property VAR_ID() As Integer
         Get
-            Dim retval As Integer = varid
-            Return retval
+            Return varid
         End Get
         Set(ByVal Value As Integer)
             varid = Value
