@@ -436,13 +436,13 @@ Friend Class clsRemoteControl
                     Me.Beschäftigt = False
                 Else
                     Dim myNames As String = String.Empty
-                    For t = 0 To CType(myStrings.Length - 2, Int32)
+                    For t = 0 To myStrings.Length - 2
                         myNames &= myStrings(t) & "; "
                     Next t
-                    myNames &= myStrings(CType(myStrings.Length - 1, Int32))
+                    myNames &= myStrings(myStrings.Length - 1)
                     Me.MyParent.COM_List = myNames
                     Me.MyParent.ToolStripProgressBar1.Minimum = 0
-                    Me.MyParent.ToolStripProgressBar1.Maximum = CInt(myStrings.GetUpperBound(0))
+                    Me.MyParent.ToolStripProgressBar1.Maximum = myStrings.GetUpperBound(0)
                     Me.MyParent.ToolStripProgressBar1.Value = 0
                     Me.MyParent.ToolStripProgressBar1.Visible = True
                     Dim CopyComName As New StringBuilder(1000)
@@ -497,7 +497,7 @@ Friend Class clsRemoteControl
                     Me.Beschäftigt = False
                 Else
                     Me.MyParent.ToolStripProgressBar1.Minimum = 0
-                    Me.MyParent.ToolStripProgressBar1.Maximum = CInt(myPorts.GetUpperBound(0))
+                    Me.MyParent.ToolStripProgressBar1.Maximum = myPorts.GetUpperBound(0)
                     Me.MyParent.ToolStripProgressBar1.Value = 0
                     Me.MyParent.ToolStripProgressBar1.Visible = True
                     Dim CopyComName As New StringBuilder(1000)
@@ -1079,15 +1079,15 @@ Friend Class clsRemoteControl
             ' The overall wait is 1200000 ms (20 min) with WaitLong and 600000 ms (10 min)
             ' otherwise. It is checked against the start time of the last poll.
             If WaitLong Then
-                StopZeit = Environment.TickCount + CInt(1200000)
+                StopZeit = Environment.TickCount + 1200000
             Else
-                StopZeit = Environment.TickCount + CInt(600000)
+                StopZeit = Environment.TickCount + 600000
             End If
             Do
                 Stop1 = Environment.TickCount
                 Kuevettenstatus = Me.GetCuvette
                 ' A reply whose first character is Chr(8) is treated as cuvette code "40".
-                If Asc(Kuevettenstatus) = CInt(8) Then Kuevettenstatus = "40"
+                If Asc(Kuevettenstatus) = 8 Then Kuevettenstatus = "40"
                 ' Remove waits for "0" (no cell inserted). Otherwise it waits for one of the cell
                 ' codes and pauses one more second before returning "OK". A timeout or a cancel
                 ' through _Software.Abbrechen returns "False".
@@ -1977,7 +1977,7 @@ Friend Class clsRemoteControl
             Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
             Me.ComEingang = "ERROR"
         End Try
-        Return Me.ComEingang.ToString.ToString
+        Return Me.ComEingang.ToString
     End Function
 
     Friend Function GetCuvette() As String
