@@ -116,8 +116,7 @@ Friend Class clsRemoteControl
 
     Friend ReadOnly Property Status() As Boolean
         Get
-            Dim myStatus As Boolean = Me.STAT
-            Return myStatus
+            Return Me.STAT
         End Get
     End Property
 
@@ -149,8 +148,7 @@ Friend Class clsRemoteControl
 
     Friend ReadOnly Property Busy() As Boolean
         Get
-            Dim myBusy As Boolean = Me.Beschäftigt
-            Return myBusy
+            Return Me.Beschäftigt
         End Get
     End Property
 
