@@ -617,9 +617,9 @@ Friend Class clsRemoteControl
     End Function
 
     Private Sub PhotometerAntwortTrue()
-        Dim myComName As String = String.Empty
+        Dim mySerialReply As String = String.Empty
         Try
-            myComName = String.Empty
+            mySerialReply = String.Empty
             Me.STAT = True
 
             If Not Me.MyParent._Methoden_Fenster Is Nothing Then
@@ -627,12 +627,12 @@ Friend Class clsRemoteControl
                     Me.MyParent._Methoden_Fenster.EnableContextMenu()
                 End If
             End If
-            myComName = Me.GetSer
+            mySerialReply = Me.GetSer
             ' The serial-number reply is expected as "serial;firmware", with the ';' at index 3 or
             ' later. Any other reply is stored whole as the serial number, with a placeholder
             ' firmware.
-            If myComName.IndexOf(";", 3, StringComparison.Ordinal) > 1 Then
-                Dim mySerialNumberString() As String = myComName.Split(CChar(";"))
+            If mySerialReply.IndexOf(";", 3, StringComparison.Ordinal) > 1 Then
+                Dim mySerialNumberString() As String = mySerialReply.Split(CChar(";"))
                 Me.mySN = mySerialNumberString(0).Trim
                 Me.myFirmware = mySerialNumberString(1).Trim
 
@@ -671,7 +671,7 @@ Friend Class clsRemoteControl
                 End If
                 Me.MyParent._Turbidimeter.GetAirValue()
             Else
-                Me.mySN = myComName
+                Me.mySN = mySerialReply
                 Me.myFirmware = "-------"
                 Me.MyParent._Geraet.Seriennummer = Me.mySN
                 Me.MyParent._Geraet.PhotometerVersion = Me.myFirmware
