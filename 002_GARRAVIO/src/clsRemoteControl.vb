@@ -2297,9 +2297,9 @@ Friend Class clsRemoteControl
         Try
             ' Logged only once per instance, even after reconnecting to another port.
             If Not Me.VersionMessageIsSend Then
-                Dim myStrings As String = "   --- connected to photometer " & SN & " version " & _
+                Dim myString As String = "   --- connected to photometer " & SN & " version " & _
                     Firmware & " on " & Me.Com1.PortName
-                Me.MyParent._Writer.Save_Message = myStrings
+                Me.MyParent._Writer.Save_Message = myString
                 Me.VersionMessageIsSend = True
             End If
         Catch ex As Exception
