@@ -648,15 +648,15 @@ Friend Class clsRemoteControl
                 ' empty one sets -99, which WaitForCuvette treats as not connected.
                 If Me.mySN <> String.Empty Then
                     If LCase(mySN).IndexOf("uv", StringComparison.Ordinal) > -1 Then
-                        Me.MyParent._Geraet.ConnectionType = 0
+                        Me.MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS
                         If Not Me.MyParent._Standard_Fenster Is Nothing Then
                             Me.MyParent._Standard_Fenster.cmdTrübung.Visible = True
                         End If
                     Else
-                        Me.MyParent._Geraet.ConnectionType = 1
+                        Me.MyParent._Geraet.ConnectionType = CONNECTION_TYPE.VIS
                     End If
                 Else
-                    Me.MyParent._Geraet.ConnectionType = -99
+                    Me.MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE
                 End If
 
                 Me.MyParent._Geraet.BenutzterPortName = Me.Com1.PortName
@@ -707,7 +707,7 @@ Friend Class clsRemoteControl
                 Me.mySN = "--------"
                 Me.MyParent._Geraet.Seriennummer = "--------"
                 Me.STAT = True
-                Me.MyParent._Geraet.ConnectionType = -99
+                Me.MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE
                 If Not Me.Com1 Is Nothing Then
                     Me.ClearCom(False)
                 End If
@@ -739,7 +739,7 @@ Friend Class clsRemoteControl
             ' ComEingang.
             If Me.disposed Or Me.MyParent._Software.EnergieSparModus Then Exit Sub
 
-            If Me.MyParent._Geraet.ConnectionType = 0 Then MaxZeit = 300
+            If Me.MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Then MaxZeit = 300
             ' ComAbr also picks the reply timeout: 160 s by default and 300 s for ConnectionType
             ' 0. "R" (remote and online) and "U" (serial number) get 10 s, and "R" is cut to 3 s
             ' inside the loop.
@@ -1067,7 +1067,7 @@ Friend Class clsRemoteControl
         Me.MyParent._Software.Abbrechen = False
         Me.MyParent._Software.IsBusy = True
         Try
-            If Me.MyParent._Geraet.ConnectionType = -99 Then
+            If Me.MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then
                 Me.MyParent._Software.IsBusy = False
                 Return "NOCONNECTION"
             End If
@@ -2429,7 +2429,7 @@ Friend Class clsRemoteControl
             Me.MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Error)
 
             With Me.MyParent
-                ._Geraet.ConnectionType = -99
+                ._Geraet.ConnectionType = CONNECTION_TYPE.NONE
                 ._Geraet.BenutzterPortName = String.Empty
 
                 .mnTrennen.Enabled = False
