@@ -354,7 +354,7 @@ Friend Class clsScanNormalizer
             Dim Anzahl As Integer
             Dim Startwert As Integer = 0
             Dim WL As Double = 450.0
-            If MyParent._Geraet.ConnectionType = 1 Then WL = 350.0
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.VIS Then WL = 350.0
             For i As Integer = 0 To Values.X.GetUpperBound(0)
                 If Values.X(i) >= WL Then
                     Startwert = i
