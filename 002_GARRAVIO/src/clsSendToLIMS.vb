@@ -53,11 +53,11 @@ Friend Class clsSendToLIMS
                 ' Type 1 (file) needs no setup. Type 4 only creates the database worker, which is
                 ' used by SendToDatabase.
                 Select Case MyParent._LIMS.Type
-                    Case 2
+                    Case GUI_PARA.clsGUILIMS.enumExport.COM
                         Call InitializeSerialPort()
-                    Case 3
+                    Case GUI_PARA.clsGUILIMS.enumExport.TCP_IP
                         Call InitializeTCPConnection()
-                    Case 4
+                    Case GUI_PARA.clsGUILIMS.enumExport.database
                         DBWorker = New clsDB
                         DBWorker.SetMyParent = MyParent
                 End Select
@@ -646,7 +646,7 @@ Friend Class clsSendToLIMS
         Try
             ' Only type 5 filters: a remark with "<", ">" or "~" drops the row. A null or blank
             ' remark passes. An error also drops the row.
-            If MyParent._LIMS.Type = 5 Then
+            If MyParent._LIMS.Type = GUI_PARA.clsGUILIMS.enumExport.Acron Then
                 If Bemerkung Is Nothing Then Return True
                 If Bemerkung.Trim.Length < 1 Then Return True
                 Dim IndexBemerkung As Integer
@@ -675,11 +675,11 @@ Friend Class clsSendToLIMS
         Try
             If Ausgabezeile.Trim.Length > 0 Then
                 Select Case MyParent._LIMS.Type
-                    Case 1
+                    Case GUI_PARA.clsGUILIMS.enumExport.file
                         Return SendToFile(Ausgabezeile, MyParent._LIMS.FilePath, MyParent._LIMS.FileName)
-                    Case 2
+                    Case GUI_PARA.clsGUILIMS.enumExport.COM
                         Return SendToCom(Ausgabezeile)
-                    Case 3
+                    Case GUI_PARA.clsGUILIMS.enumExport.TCP_IP
                         Return SendToTCP(Ausgabezeile)
                     Case Else
                         Return False
@@ -839,13 +839,13 @@ Friend Class clsSendToLIMS
 
             With DBWorker
                 Select Case MyParent._DB_Connection.ConnectionType
-                    Case 0
+                    Case ConnectionType.SQLServer
                         Return .Save_SQL_Server_DataRow(dr)
-                    Case 1
+                    Case ConnectionType.MSAccess
                         Return .Save_OLE_DataRow(dr)
-                    Case 2
+                    Case ConnectionType.Oracle
                         Return .Save_Oracle_DataRow(dr)
-                    Case 3
+                    Case ConnectionType.ODBC
                         Return .Save_ODBC_DataRow(dr)
                     Case Else
                         Return False
@@ -864,13 +864,13 @@ Friend Class clsSendToLIMS
 
             With DBWorker
                 Select Case MyParent._DB_Connection.ConnectionType
-                    Case 0
+                    Case ConnectionType.SQLServer
                         Return .Save_SQL_Server_DataTable(dt)
-                    Case 1
+                    Case ConnectionType.MSAccess
                         Return .Save_OLE_DataTable(dt)
-                    Case 2
+                    Case ConnectionType.Oracle
                         Return .Save_Oracle_DataTable(dt)
-                    Case 3
+                    Case ConnectionType.ODBC
                         Return .Save_ODBC_DataTable(dt)
                     Case Else
                         Return False
@@ -908,7 +908,7 @@ Friend Class clsSendToLIMS
 
             With MyParent
 
-                If ._Geraet.ConnectionType = 0 Or ._Geraet.ConnectionType = 1 Then
+                If ._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Or ._Geraet.ConnectionType = CONNECTION_TYPE.VIS Then
                     Return ._Geraet.Seriennummer
                 End If
                 ' For other connection types, the sample label in column 11 of the first row plus
