@@ -267,7 +267,7 @@ Friend Class clsSprachverwaltung
                     Exit Try
                 End If
                 ' With ConnectionType 1, every "UV/" is removed, so "UV/VIS" becomes "VIS".
-                If MyParent._Geraet.ConnectionType = 1 Then
+                If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.VIS Then
                     rText = rText.Replace("UV/", String.Empty)
                 End If
                 Exit Try
