@@ -316,7 +316,7 @@ Friend Class frmBericht
                 S.Append(MyParent._lang.GetLangVal("frmUVIS", "ToolTipLabel2") & " : " & Format(MyParent._Scans(i).DateStamp, ._Software.TimeFormat) & vbNewLine)
 
                 ' Connection type 0 or -99 is labelled UV/VIS, and every other value VIS.
-                If ._Geraet.ConnectionType = 0 Or ._Geraet.ConnectionType = -99 Then
+                If ._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Or ._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then
                     S.Append(MyParent._lang.GetLangVal("frmMethodCenter", "GroupBox2") & " : QUARIRIA® UV/VIS" & vbNewLine)    ' UV/VIS
                 Else ' VIS
                     S.Append(MyParent._lang.GetLangVal("frmMethodCenter", "GroupBox2") & " : QUARIRIA® VIS" & vbNewLine)       ' VIS
