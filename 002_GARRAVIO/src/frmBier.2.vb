@@ -123,7 +123,7 @@ Partial Friend Class frmBier
                 End If
                 ' CheckCuvette runs only when ConnectionType is not -99. The same condition
                 ' controls the barcode restart further down.
-                If MyParent._Geraet.ConnectionType <> -99 Then
+                If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.NONE Then
                     CheckCuvette()
                 End If
                 iRestore = MyParent.CountBreak(AText)
@@ -135,7 +135,7 @@ Partial Friend Class frmBier
                 AText = String.Empty
                 AText = Nothing
             End If
-            If MyParent._Geraet.ConnectionType <> -99 Then
+            If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.NONE Then
                 MyParent._Com1.StartBarCode()
             End If
 
