@@ -543,7 +543,7 @@ Partial Friend Class frmBier
 					ok = False
 			End Select
 			' They are refused only when ConnectionType is 1; every other connection passes.
-			If Not ok And MyParent._Geraet.ConnectionType = 1 Then
+			If Not ok And MyParent._Geraet.ConnectionType = CONNECTION_TYPE.VIS Then
 				Msg = MyParent._lang.GetLangVal("General", "NoUVMeasurement")
 				MessageBox.Show(Msg, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Error)
 				Return False
