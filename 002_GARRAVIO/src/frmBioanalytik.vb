@@ -403,7 +403,7 @@ Friend Class frmBioanalytik
             Exit Sub
         End If
 
-        If (MyParent._Geraet.ConnectionType <> 0) Then
+        If (MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.UV_VIS) Then
             Media.SystemSounds.Exclamation.Play()
             msg = MyParent._lang.GetLangVal("General", "NoUVMeasurement")
             MessageBox.Show(msg, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -478,7 +478,7 @@ Friend Class frmBioanalytik
             End If
             lblFormel.Text &= " * " & txtFaktor.Text.Trim
 
-            If (MyParent._Geraet.ConnectionType = -99) Then MessageBox.Show(MyParent._lang.GetLangVal("frmUVIS", "MessageBox NoPhotometer"), MyParent._lang.GetLangVal("General", "MessageBox Warnung"), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            If (MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE) Then MessageBox.Show(MyParent._lang.GetLangVal("frmUVIS", "MessageBox NoPhotometer"), MyParent._lang.GetLangVal("General", "MessageBox Warnung"), MessageBoxButtons.OK, MessageBoxIcon.Warning)
 
             ' The wavelengths and the sample type from the form replace the defaults from
             ' Set_Method before the method is sent.
@@ -1034,7 +1034,7 @@ Friend Class frmBioanalytik
 
         Try
             MyParent._Software.IsBusy = True
-            If (MyParent._Geraet.ConnectionType = -99) Then
+            If (MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE) Then
                 MyParent.HaltMeasurement(True)
                 ProgressBar1.Visible = False
                 Exit Sub
