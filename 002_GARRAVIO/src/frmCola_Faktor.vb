@@ -57,7 +57,7 @@ Friend Class frmCola_Faktor
                 ' entry was added.
                 SaveDataset()
                 ' Barcodeleser wieder starten
-                If MyParent._Geraet.ConnectionType <> -99 Then
+                If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.NONE Then
                     S = MyParent._Com1.StartBarCode
                 End If
             End If
@@ -604,7 +604,7 @@ Friend Class frmCola_Faktor
         Dim Result As Integer = 0
         Try
             ' Kuvette einsetzen !
-            If MyParent._Com1 IsNot Nothing And MyParent._Geraet.ConnectionType <> -99 And Me.IsDisposed = False Then
+            If MyParent._Com1 IsNot Nothing And MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.NONE And Me.IsDisposed = False Then
                 Message = MyParent._Com1.GetCuvette
                 If Message = "0" Then
                     Return False
