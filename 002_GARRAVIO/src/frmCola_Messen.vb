@@ -349,7 +349,7 @@ Friend Class frmCola_Messen
 
 
         Try
-            If MyParent._Com1 IsNot Nothing And MyParent._Geraet.ConnectionType <> -99 And Not Me.IsDisposed Then
+            If MyParent._Com1 IsNot Nothing And MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.NONE And Not Me.IsDisposed Then
 
                 ErrMsg = MyParent._Com1.GetCuvette
                 ' Kein Hinweis -> Küvette wurde soeben aus dem Schacht genommen
@@ -1032,7 +1032,7 @@ Friend Class frmCola_Messen
                 Call SaveDataset()
 
 
-                If MyParent._Geraet.ConnectionType <> -99 Then
+                If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.NONE Then
 
                     ' Restarts the barcode reading that Messen stopped, unless the connection type
                     ' is -99.
