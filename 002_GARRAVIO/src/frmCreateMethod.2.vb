@@ -106,7 +106,7 @@ Partial Friend Class frmCreateMethod
 
                         ' When ConnectionType is -99, the barcode box keeps its current state and
                         ' the value loaded from the method.
-                        If Not (MyParent._Geraet.ConnectionType = -99) Then
+                        If Not (MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE) Then
 
                             If Not MyParent._Geraet.AllowSelfCalibration Then
                                 txtBarCode.Enabled = False
