@@ -149,7 +149,7 @@ Friend Class clsWriteXMLSpreadSheet
         Dim row As CSpreadsheetMlTableRow = Nothing
         Dim WorkSheetName As String
         ' Starts at -99 so an error before the table loop is reported with that tab value.
-        Dim intRaw As Integer = -99
+        Dim intTable As Integer = -99
         Try
             Dim p As Integer
             Dim z As Integer
@@ -182,8 +182,8 @@ Friend Class clsWriteXMLSpreadSheet
                 mySpreadsheetDoc.AddStyle(num4Style)
 
                 ' Add worksheets to the document.
-                For intRaw = 0 To ExDataSet.Tables.Count - 1
-                    ExTable2 = ExDataSet.Tables(intRaw)
+                For intTable = 0 To ExDataSet.Tables.Count - 1
+                    ExTable2 = ExDataSet.Tables(intTable)
                     ' Empty tables get no sheet, so sheets can be fewer than tables.
                     If ExTable2.Rows.Count > 0 Then
                         WorkSheetName = MyParent._lang.CorrectChars(ExTable2.TableName)
@@ -191,7 +191,7 @@ Friend Class clsWriteXMLSpreadSheet
                         row = Oworksheet.Tbl.AddRow
                         ' The header rule uses the table index, not the sheet count. If table 0 is
                         ' empty, the first sheet written still gets a header.
-                        If intRaw > 0 Or DisplayFirstHeader Then
+                        If intTable > 0 Or DisplayFirstHeader Then
                             For p = 0 To ExTable2.Columns.Count - 1
                                 cell = row.AddCell
                                 cell.Datentyp = CellDataTypes.String
@@ -322,7 +322,7 @@ Friend Class clsWriteXMLSpreadSheet
                             Next Zelle
                         Next z
                     End If
-                Next intRaw
+                Next intTable
 
                 ' Save the spreadsheet.
                 Try
@@ -350,7 +350,7 @@ Friend Class clsWriteXMLSpreadSheet
                     ' IO Error
                     Dim strI(4) As String
                     strI(0) = "Function CopyToSpreadSheet, Exception 1, present tab = "
-                    strI(1) = intRaw.ToString(CI)
+                    strI(1) = intTable.ToString(CI)
                     strI(2) = ", DisplayFirstHeader = "
                     strI(3) = DisplayFirstHeader.ToString(CI)
                     Dim strThrown As String = String.Concat(strI)
@@ -364,7 +364,7 @@ Friend Class clsWriteXMLSpreadSheet
             Catch einE As Exception
                 Dim strI(4) As String
                 strI(0) = "Function CopyToSpreadSheet, Exception 2, present tab = "
-                strI(1) = intRaw.ToString(CI)
+                strI(1) = intTable.ToString(CI)
                 strI(2) = ", DisplayFirstHeader = "
                 strI(3) = DisplayFirstHeader.ToString(CI)
                 Dim strThrown As String = String.Concat(strI)
