@@ -357,7 +357,7 @@ Partial Friend Class frmDBLIMS
     Private Sub SetDBSettings()
         Try
             With MyParent._DB_Connection
-                Select Case CInt(.ConnectionType)
+                Select Case .ConnectionType
                     Case ConnectionType.SQLServer
                         rbtSQLServer.Checked = True
                     Case ConnectionType.MSAccess
