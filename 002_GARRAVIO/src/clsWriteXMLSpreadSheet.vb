@@ -361,14 +361,14 @@ Friend Class clsWriteXMLSpreadSheet
                 ' the wait cursor instead.
                 MyParent.ToolStripProgressBar1.Visible = False
                 Return numAllCells
-            Catch einE As Exception
+            Catch ex As Exception
                 Dim strI(4) As String
                 strI(0) = "Function CopyToSpreadSheet, Exception 2, present tab = "
                 strI(1) = intTable.ToString(CI)
                 strI(2) = ", DisplayFirstHeader = "
                 strI(3) = DisplayFirstHeader.ToString(CI)
                 Dim strThrown As String = String.Concat(strI)
-                WriteError(strThrown, einE)
+                WriteError(strThrown, ex)
                 Application.UseWaitCursor = False
             End Try
             ' Reached only after the inner handler has logged a failure.
@@ -510,8 +510,8 @@ Friend Class clsWriteXMLSpreadSheet
             inIn.Created = MyParent.Get_Date_String
             inIn.Company = MyParent._MN_User.Company_Name
             inIn.AppName = Application.ProductVersion
-        Catch einINN As Exception
-            WriteError("Function GetDocInfo", einINN)
+        Catch ex As Exception
+            WriteError("Function GetDocInfo", ex)
             Application.UseWaitCursor = False
         End Try
         Return inIn
