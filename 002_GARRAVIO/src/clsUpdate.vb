@@ -213,13 +213,13 @@ Friend Class clsUpdate
             'works with System.Net 1.0
             Using filestrea As New System.IO.FileStream(TmpPath, IO.FileMode.Create)
                 Dim fsInFile As New System.IO.BinaryReader(wResponse.GetResponseStream)
-                Dim fsOutBinaryReader As New System.IO.BinaryWriter(filestrea)
+                Dim fsOutBinaryWriter As New System.IO.BinaryWriter(filestrea)
 
                 Do
                     lngLen = fsInFile.Read(Buff, 0, 1024)
 
 
-                    fsOutBinaryReader.Write(Buff, 0, lngLen)
+                    fsOutBinaryWriter.Write(Buff, 0, lngLen)
 
                     MyParent.ToolStripProgressBar1.Value += lngLen
                 Loop While Not lngLen = 0
