@@ -463,7 +463,7 @@ Friend Class clsUpdate
             'MODEL: copy files
             For Each fi As System.IO.FileInfo In source.GetFiles()
                 strCheckString = LCase(fi.Name)
-                strApplicationPath = LCase(Application.ExecutablePath.Substring(CInt(Application.ExecutablePath.LastIndexOf("\", StringComparison.Ordinal)) + 1))
+                strApplicationPath = LCase(Application.ExecutablePath.Substring(Application.ExecutablePath.LastIndexOf("\", StringComparison.Ordinal) + 1))
                 If strCheckString.Trim <> strApplicationPath Then
                     Try
                         ULog.Append(" - copy file" & fi.Name & ControlChars.NewLine)
