@@ -95,8 +95,7 @@ Friend Class clsTopMostInputBox
         T_InputBox.ShowDialog()
 
         ' The text must be read here, before End Using disposes the form.
-        Dim tstr As String = T_InputBox.TextBox1.Text.Trim
-        Return tstr
+        Return T_InputBox.TextBox1.Text.Trim
       End Using
     Catch ex As Exception
       WriteError("Function ShowBox, Message = " & Message & _
