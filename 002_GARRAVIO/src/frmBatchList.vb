@@ -327,7 +327,7 @@ Friend Class frmBatchList
             End If
 
             Dim b1 As String
-            Dim i1 As Double
+            Dim Verd As Double
 
             Dim i As Integer
 
@@ -347,11 +347,11 @@ Friend Class frmBatchList
 
                 ' Non-numeric or empty values make CDbl throw; the Catch logs it and returns
                 ' False, so the dialog stays open.
-                i1 = CDbl(row.Cells(2).Value) ' faktor diluation
+                Verd = CDbl(row.Cells(2).Value) ' faktor diluation
 
                 ' The allowed dilution range is 0 to 999 inclusive, the same limits cmdAll_Click
                 ' clamps txtAll to.
-                If i1 < 0 Or i1 > 999 Then
+                If Verd < 0 Or Verd > 999 Then
                     row.Cells(2).Selected = True
                     System.Media.SystemSounds.Hand.Play()
                     Return False
