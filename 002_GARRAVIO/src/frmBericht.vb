@@ -447,10 +447,10 @@ Friend Class frmBericht
                     DGV1.CommitEdit(Windows.Forms.DataGridViewDataErrorContexts.Commit)
                     DGV1.EndEdit()
 
-                    Dim I As Boolean = CBool(Row.Item(3))
+                    Dim IsDeleted As Boolean = CBool(Row.Item(3))
                     ' Only setting the mark is handled. A marked row leaves the filtered view at
                     ' once, so it cannot be unchecked; only Undelete brings it back.
-                    If I Then
+                    If IsDeleted Then
                         With MyParent
                             Dim ind As Integer = ._Scan_Values.PresentScan
                             ' Column 0 holds the position in the Peaks or Valleys array, not the
