@@ -339,17 +339,16 @@ Partial Friend Class frmBier
     'Eisen Dithizon
     Private Sub DrawEisen()
         Dim s As String
-        Dim mx, my, my1 As Single
+        Dim mx, my, mx1 As Single
         Try
             btgr.Clear(System.Windows.Forms.Control.DefaultBackColor)
             DrawFrame()
-            ' my1 holds an x position, not a y, despite its name: it is the left edge shared by
-            ' the numerator, the fraction bar and the denominator.
-            mx = 10 : my1 = 0 : my = 30
+            ' mx1 is the left edge shared by the numerator, the fraction bar and the denominator.
+            mx = 10 : mx1 = 0 : my = 30
             s = "c [mg/ml] = "
             btgr.DrawString(s, font10, Brushes.Blue, mx, my)
             mx = mx + btgr.MeasureString(s, font10).Width + 10
-            my1 = mx
+            mx1 = mx
             ' The numerator is raised 15 pixels from the baseline of 30 to 15. The bar is drawn at
             ' 15 + 24 = 39 and the denominator at 15 + 30 = 45, so "c [mg/ml] =" at 30 sits
             ' between them.
@@ -362,9 +361,9 @@ Partial Friend Class frmBier
             mx = mx + btgr.MeasureString(s, font8).Width
             ' The bar runs 90 pixels past the end of the numerator so it also covers the wider
             ' denominator.
-            btgr.DrawLine(Pens.Black, my1, my + 24, mx + 90, my + 24)
-            ' Resetting mx to my1 left-aligns the denominator with the numerator.
-            mx = my1
+            btgr.DrawLine(Pens.Black, mx1, my + 24, mx + 90, my + 24)
+            ' Resetting mx to mx1 left-aligns the denominator with the numerator.
+            mx = mx1
             my = my + 30
             s = "V"
             btgr.DrawString(s, font10, Brushes.Blue, mx, my)
@@ -391,11 +390,11 @@ Partial Friend Class frmBier
     'Anionaktive Detergentien
     Private Sub DrawFAN()
         Dim s As String
-        Dim mx, my, my1 As Single
+        Dim mx, my, mx1 As Single
         Try
             btgr.Clear(System.Windows.Forms.Control.DefaultBackColor)
             DrawFrame()
-            mx = 10 : my1 = 0 : my = 30
+            mx = 10 : mx1 = 0 : my = 30
             s = "c [mg/l] = "
             btgr.DrawString(s, font10, Brushes.Blue, mx, my)
             mx = mx + btgr.MeasureString(s, font10).Width
@@ -403,7 +402,7 @@ Partial Friend Class frmBier
             ' (at 30 + 11 = 41) are placed from the baseline restored further down.
             my = my - 15
             mx = mx + 5
-            my1 = mx
+            mx1 = mx
             s = Estr
             btgr.DrawString(s, font10, Brushes.Blue, mx, my)
             mx = mx + btgr.MeasureString(s, font10).Width - 3
@@ -425,14 +424,14 @@ Partial Friend Class frmBier
             ' This restores my to the baseline of 30 before the bar and the trailing factor are
             ' placed.
             my = my + 15
-            btgr.DrawLine(Pens.Black, my1, my + 5, mx + 10, my + 5)
+            btgr.DrawLine(Pens.Black, mx1, my + 5, mx + 10, my + 5)
             s = " x 2 x F"
             ' The factor is drawn 20 pixels past the numerator's end, clear of the bar's end at mx
             ' + 10.
             btgr.DrawString(s, font10, Brushes.Blue, mx + 20, my)
             ' The denominator starts 55 pixels in from the numerator's left edge. It is shorter,
             ' and this fixed indent stands in for measured centring.
-            mx = my1 + 55
+            mx = mx1 + 55
             my = my + 11
             s = Estr
             btgr.DrawString(s, font10, Brushes.Blue, mx, my)
@@ -584,14 +583,14 @@ Partial Friend Class frmBier
     'Kohlenhydrate (mg/100ml)
     Private Sub DrawKohlenhydrate()
         Dim s As String
-        Dim mx, my, my1 As Single
+        Dim mx, my, mx1 As Single
         Try
             btgr.Clear(System.Windows.Forms.Control.DefaultBackColor)
             DrawFrame()
             ' Three fractions are set side by side. Each one uses the same steps: up 15 for the
             ' numerator, bar at +24, down 30 for the denominator, then up 15 back to the baseline
             ' of 30 for " = ".
-            mx = 10 : my1 = 0 : my = 30
+            mx = 10 : mx1 = 0 : my = 30
             ' The trailing "c" gets the "Std." subscript that follows it.
             s = "c [mg/100ml] = c"
             btgr.DrawString(s, font10, Brushes.Blue, mx, my)
@@ -608,9 +607,9 @@ Partial Friend Class frmBier
             s = " x "
             btgr.DrawString(s, font10, Brushes.Blue, mx, my)
             mx = mx + btgr.MeasureString(s, font10).Width + 5
-            ' my1 marks the left edge of the first fraction; it is taken after the 5 pixel gap
+            ' mx1 marks the left edge of the first fraction; it is taken after the 5 pixel gap
             ' that follows " x ".
-            my1 = mx
+            mx1 = mx
             my = my - 15
             s = Estr
             btgr.DrawString(s, font10, Brushes.Blue, mx, my)
@@ -618,9 +617,9 @@ Partial Friend Class frmBier
             s = "Smp., 625"
             btgr.DrawString(s, font8, Brushes.Blue, mx, my + 5)
             mx = mx + btgr.MeasureString(s, font8).Width
-            ' This bar spans only the numerator's width, from my1 to the current mx.
-            btgr.DrawLine(Pens.Black, my1, my + 24, mx, my + 24)
-            mx = my1
+            ' This bar spans only the numerator's width, from mx1 to the current mx.
+            btgr.DrawLine(Pens.Black, mx1, my + 24, mx, my + 24)
+            mx = mx1
             my = my + 30
             s = Estr
             btgr.DrawString(s, font10, Brushes.Blue, mx, my)
@@ -635,7 +634,7 @@ Partial Friend Class frmBier
             s = " = "
             btgr.DrawString(s, font10, Brushes.Blue, mx, my)
             mx = mx + btgr.MeasureString(s, font10).Width + 5
-            my1 = mx
+            mx1 = mx
             ' The next numerator is raised again from the baseline, to y = 15, so all three
             ' fractions share the same rows.
             my = my - 15
@@ -647,8 +646,8 @@ Partial Friend Class frmBier
             s = "Smp., 625"
             btgr.DrawString(s, font8, Brushes.Blue, mx, my + 5)
             mx = mx + btgr.MeasureString(s, font8).Width
-            btgr.DrawLine(Pens.Black, my1, my + 24, mx, my + 24)
-            mx = my1
+            btgr.DrawLine(Pens.Black, mx1, my + 24, mx, my + 24)
+            mx = mx1
             my = my + 30
             s = "2 x 1000 x " & Estr
             btgr.DrawString(s, font10, Brushes.Blue, mx, my)
@@ -660,9 +659,9 @@ Partial Friend Class frmBier
             s = " = "
             btgr.DrawString(s, font10, Brushes.Blue, mx, my)
             mx = mx + btgr.MeasureString(s, font10).Width + 5
-            ' my1 moves to the start of the third fraction, so that fraction's bar and denominator
+            ' mx1 moves to the start of the third fraction, so that fraction's bar and denominator
             ' align with its own numerator.
-            my1 = mx
+            mx1 = mx
             my = my - 15
             s = Estr
             btgr.DrawString(s, font10, Brushes.Blue, mx, my)
@@ -670,8 +669,8 @@ Partial Friend Class frmBier
             s = "Smp., 625"
             btgr.DrawString(s, font8, Brushes.Blue, mx, my + 5)
             mx = mx + btgr.MeasureString(s, font8).Width
-            btgr.DrawLine(Pens.Black, my1, my + 24, mx, my + 24)
-            mx = my1
+            btgr.DrawLine(Pens.Black, mx1, my + 24, mx, my + 24)
+            mx = mx1
             my = my + 30
             s = Estr
             btgr.DrawString(s, font10, Brushes.Blue, mx, my)
