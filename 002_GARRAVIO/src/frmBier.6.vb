@@ -296,7 +296,7 @@ Partial Friend Class frmBier
 
         Try
 
-            Dim i As Double
+            Dim Gradient As Double
             Dim tmpExt As Double
             Dim tmpExtK As Double
             Dim tmpExtP As Double
@@ -363,7 +363,7 @@ Partial Friend Class frmBier
                 Kupfer(5)(1) = tmpExt
             End If
 
-            i = 0
+            Gradient = 0
             Using MyRegression As New clsRegression
                 With MyRegression
                     .SetMyParent = Me.MyParent
@@ -372,7 +372,7 @@ Partial Friend Class frmBier
                     .Values = Kupfer
                     .Regression = 1
 
-                    i = .F1
+                    Gradient = .F1
                     CalErr0 = .Standard_Abweichung_X0
                     CalErr1 = .Standard_Abweichung_X1
                 End With
@@ -412,24 +412,24 @@ Partial Friend Class frmBier
             'Ergebnisberechnung und Ausgabe:
             Dim Steigung As Double
             ' F1 from the regression is inverted, and the reciprocal converts a net absorbance
-            ' into mg/L Cu. Example: F1 = 0.25 gives i = 4, so a net absorbance of 0.250 reads
+            ' into mg/L Cu. Example: F1 = 0.25 gives Gradient = 4, so a net absorbance of 0.250 reads
             ' 1.00 mg/L.
-            i = 1.0 / i
-            Steigung = i
+            Gradient = 1.0 / Gradient
+            Steigung = Gradient
             CalErr1 = CalErr0 / Steigung ^ 2
 
             ' Sample minus correction minus blank, times the factor from the regression, times the
             ' dilution.
-            Ergebnis = (tmpExtP - tmpExtK - tmpExt) * i * (1 + Verdünnungsfaktor)
+            Ergebnis = (tmpExtP - tmpExtK - tmpExt) * Gradient * (1 + Verdünnungsfaktor)
             ' The error is a fixed 0.009 absorbance uncertainty scaled by the factor, plus the net
             ' absorbance times the calibration deviation CalErr0, then scaled by the dilution.
-            dErgebnis = ((0.009 * i) + (tmpExtP - tmpExtK - tmpExt) * CalErr0) * (1 + Verdünnungsfaktor)
+            dErgebnis = ((0.009 * Gradient) + (tmpExtP - tmpExtK - tmpExt) * CalErr0) * (1 + Verdünnungsfaktor)
 
             Ergebnis = System.Math.Round(Ergebnis, 2)
             dErgebnis = System.Math.Round(dErgebnis, 3)
 
             lblErgebnis.Text = Ergebnis.ToString(CI) & " " & "(" & dErgebnis.ToString(CI) & ")" & " mg/L"
-            FillExRow(tmpExt, 0, 0, 0, Ergebnis, i)
+            FillExRow(tmpExt, 0, 0, 0, Ergebnis, Gradient)
             GetSpecialReport("10", False, "mg/L", 3)
 
             cmdSaveNewStandard.Enabled = True
