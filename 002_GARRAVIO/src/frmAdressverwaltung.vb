@@ -1278,14 +1278,14 @@ Friend Class frmAdressverwaltung
             ' Example: a 600 x 200 px logo at 96 DPI is 6.25 x 2.08 in; for rect.Width 261 the
             ' factor is 41.76, giving 261 x 87. The result differs from the pixel aspect ratio
             ' only if horizontal and vertical DPI differ.
-            Dim MyTextSizeF As SizeF = New SizeF(img.Width / img.HorizontalResolution, img.Height / img.VerticalResolution)
-            Dim factor As Single = rect.Width / MyTextSizeF.Width
+            Dim MyImageSizeF As SizeF = New SizeF(img.Width / img.HorizontalResolution, img.Height / img.VerticalResolution)
+            Dim factor As Single = rect.Width / MyImageSizeF.Width
 
-            MyTextSizeF.Width = MyTextSizeF.Width * factor
-            MyTextSizeF.Height = MyTextSizeF.Height * factor
+            MyImageSizeF.Width = MyImageSizeF.Width * factor
+            MyImageSizeF.Height = MyImageSizeF.Height * factor
 
-            grfx.DrawImage(img, CSng(rect.X), CSng(rect.Y), MyTextSizeF.Width, MyTextSizeF.Height)
-            grfx.DrawImage(img, CSng(rect.X), CSng(rect.Y), MyTextSizeF.Width, MyTextSizeF.Height)
+            grfx.DrawImage(img, CSng(rect.X), CSng(rect.Y), MyImageSizeF.Width, MyImageSizeF.Height)
+            grfx.DrawImage(img, CSng(rect.X), CSng(rect.Y), MyImageSizeF.Width, MyImageSizeF.Height)
 
         Catch ex As Exception
             WriteError("Sub ScaleImage, rect = " + rect.ToString, ex)
