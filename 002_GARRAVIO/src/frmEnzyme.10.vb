@@ -259,7 +259,7 @@ Partial Friend Class frmEnzyme
         Dim ProbenName As String
         Dim Text As String
         Dim MsgString As String
-        Dim Town As String
+        Dim strMsg As String
 
         MsgString = " " & MyParent._lang.GetLangVal("frmEnzyme", "Kontrolle")
         ProbenName = String.Empty
@@ -341,8 +341,8 @@ Partial Friend Class frmEnzyme
                             If chkKennung.Checked = False Then
                                 If Not CheckCuvette2() Then
                                     System.Media.SystemSounds.Hand.Play()
-                                    Town = MyParent._lang.GetLangVal("frmUVIS", "MessageBox FalscheKuevette")
-                                    MessageBox.Show(Town, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Stop)
+                                    strMsg = MyParent._lang.GetLangVal("frmUVIS", "MessageBox FalscheKuevette")
+                                    MessageBox.Show(strMsg, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Stop)
                                     Application.UseWaitCursor = False
                                     Exit Sub
                                 End If
