@@ -479,14 +479,14 @@ Partial Friend Class frmEnzyme
     Private Sub CheckCuvette()
         Try
             If Not (MyParent._Com1 Is Nothing) Then
-                Dim Sensalt As String = MyParent._Com1.GetCuvette       '10mm cuvette has been forgotten
+                Dim Sensor As String = MyParent._Com1.GetCuvette       '10mm cuvette has been forgotten
                 ' Any of these path codes means a cuvette is still in the holder. The user is
                 ' warned and the call blocks until it is removed.
-                If (Sensalt = "10") Or (Sensalt = "14") Or (Sensalt = "20") Or (Sensalt = "40") Or (Sensalt = "50") Then
+                If (Sensor = "10") Or (Sensor = "14") Or (Sensor = "20") Or (Sensor = "40") Or (Sensor = "50") Then
                     System.Media.SystemSounds.Hand.Play()
-                    Sensalt = MyParent._lang.GetLangVal("General", "ProbeEntfernen")
-                    lblMessung.Text = Sensalt
-                    Sensalt = MyParent._Com1.WaitForCuvette(True, False)
+                    Sensor = MyParent._lang.GetLangVal("General", "ProbeEntfernen")
+                    lblMessung.Text = Sensor
+                    Sensor = MyParent._Com1.WaitForCuvette(True, False)
                     lblMessung.Text = String.Empty
                 End If
             End If
@@ -496,12 +496,12 @@ Partial Friend Class frmEnzyme
     End Sub
 
     Private Function CheckCuvette2() As Boolean
-        Dim RetVal As Boolean = False                                       'RückgabeVariable des Sensalts
+        Dim RetVal As Boolean = False                                       'RückgabeVariable des Sensors
 
         Try
-            Dim Sensalt As String = MyParent._Com1.GetCuvette                                'ermittelt den Küvettenpfad
+            Dim Sensor As String = MyParent._Com1.GetCuvette                                'ermittelt den Küvettenpfad
             ' Only a path of exactly "10" counts. Any other value, or an exception, returns False.
-            If Sensalt = "10" Then RetVal = True
+            If Sensor = "10" Then RetVal = True
         Catch ex As Exception
             WriteError("Function CheckCuvette2", ex)
         End Try
@@ -511,10 +511,10 @@ Partial Friend Class frmEnzyme
     Private Sub CheckCuvette3()
         'If cuvette position is below 10, set Abbrechen = True
         Try
-            Dim Sensalt As String = MyParent._Com1.GetCuvette       'ermittelt den Küvettenpfad
+            Dim Sensor As String = MyParent._Com1.GetCuvette       'ermittelt den Küvettenpfad
             ' Val returns 0 for an empty or non-numeric answer, so an unreadable path also counts
             ' as below 10 and aborts the measurement.
-            If Val(Sensalt) < 10 Then Abbrechen = True
+            If Val(Sensor) < 10 Then Abbrechen = True
         Catch ex As Exception
             WriteError("Sub CheckCuvette3", ex)
         End Try
@@ -527,11 +527,11 @@ Partial Friend Class frmEnzyme
         'RetVal=False => Probenwechsler o.K.
 
         Try
-            Dim Sensalt As String = MyParent._Com1.GetCuvette       'ermittelt den Küvettenpfad
+            Dim Sensor As String = MyParent._Com1.GetCuvette       'ermittelt den Küvettenpfad
 
             ' Same below-10 rule as CheckCuvette3, but reported instead of setting Abbrechen. An
             ' exception reports False, which means the holder is treated as OK.
-            If Val(Sensalt) < 10 Then Return True
+            If Val(Sensor) < 10 Then Return True
             Return False
 
         Catch ex As Exception
