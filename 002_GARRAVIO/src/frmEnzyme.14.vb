@@ -14,7 +14,7 @@ Partial Friend Class frmEnzyme
     Private Sub PrintDocument2_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument2.PrintPage
         Dim xTextposition As Double
         Dim yTextposition As Double
-        Dim zyh As Double
+        Dim YDown As Double
         Dim Zeile As String
 
         'Kopfdaten inc. Logo
@@ -33,7 +33,7 @@ Partial Friend Class frmEnzyme
             PrintDocument2.PrinterSettings.DefaultPageSettings.Landscape = False
 
             InitializePrintRows(e, "Test")
-            zyh = 0
+            YDown = 0
             xTextposition = 0
             yTextposition = 0
 
@@ -230,7 +230,7 @@ Partial Friend Class frmEnzyme
                 If TestID = 42 Or TestID = 43 Then breiteSummenformel = 180
 
                 'Rechenformel
-                zyh = yTextposition
+                YDown = yTextposition
                 xTextposition = 60
                 Zeile = "F ="
 
@@ -616,23 +616,23 @@ Partial Friend Class frmEnzyme
                 breiteSummenformel = 160
 
                 'Rechenformel
-                zyh = yTextposition
-                ' zzfc widens the gaps around "=" when the label has two characters. With it,
+                YDown = yTextposition
+                ' Abstand widens the gaps around "=" when the label has two characters. With it,
                 ' "c1" and "c2" move the "=" by 24 instead of 18.
-                Dim zzfc As Double = 0
+                Dim Abstand As Double = 0
 
                 xTextposition = 60
                 Zeile = "c"
                 If TestID = 33 Then
-                    zzfc = 6
+                    Abstand = 6
                     Zeile = "c1"
                 End If
                 e.Graphics.DrawString(Zeile, Font12Bold, Pinsel, xTextposition, yTextposition)
 
-                xTextposition = xTextposition + 18 + zzfc
+                xTextposition = xTextposition + 18 + Abstand
                 Zeile = "="
                 e.Graphics.DrawString(Zeile, Font12Bold, Pinsel, xTextposition, yTextposition)
-                xTextposition = xTextposition + 18 + zzfc
+                xTextposition = xTextposition + 18 + Abstand
 
                 yTextposition = yTextposition + 10
 
@@ -681,24 +681,24 @@ Partial Friend Class frmEnzyme
                 e.Graphics.DrawString(Zeile, Font12Bold, Pinsel, xTextposition, yTextposition)
 
                 ' Test 33 gets a second concentration formula. It is placed 70 units right of
-                ' the first and starts at the same saved top, zyh.
+                ' the first and starts at the same saved top, YDown.
                 If TestID = 33 Then
 
                     xTextposition = xTextposition + 70
 
-                    yTextposition = zyh
+                    yTextposition = YDown
 
-                    zzfc = 6
+                    Abstand = 6
                     Zeile = "c2"
 
                     breiteSummenformel = 160
 
                     e.Graphics.DrawString(Zeile, Font12Bold, Pinsel, xTextposition, yTextposition)
 
-                    xTextposition = xTextposition + 18 + zzfc
+                    xTextposition = xTextposition + 18 + Abstand
                     Zeile = "="
                     e.Graphics.DrawString(Zeile, Font12Bold, Pinsel, xTextposition, yTextposition)
-                    xTextposition = xTextposition + 18 + zzfc
+                    xTextposition = xTextposition + 18 + Abstand
 
                     yTextposition = yTextposition + 10
 
