@@ -1531,14 +1531,14 @@ Friend Class frmExperiment
             End If
 
             Dim DataOwner As String = SystemInformation.ComputerName & "\" & SystemInformation.UserDomainName & "\" & SystemInformation.UserName & "\ Company = " & txtFirma.Text
-            Dim Darts As Integer = MyParent.Get_Scans_Length
-            ReDim DimID(Darts - 1)
-            ReDim ZeroDimID(Darts - 1)
-            ReDim VariablenID_Label_Dimension(Darts - 1)
-            ReDim VariablenID_Int_Dimension(Darts - 1)
+            Dim Number_Of_Scans As Integer = MyParent.Get_Scans_Length
+            ReDim DimID(Number_Of_Scans - 1)
+            ReDim ZeroDimID(Number_Of_Scans - 1)
+            ReDim VariablenID_Label_Dimension(Number_Of_Scans - 1)
+            ReDim VariablenID_Int_Dimension(Number_Of_Scans - 1)
             ReDim VariablenID(8)
-            ReDim VariablenID_Hash(Darts - 1)
-            ReDim VariablenID_ResolutionX(Darts - 1)
+            ReDim VariablenID_Hash(Number_Of_Scans - 1)
+            ReDim VariablenID_ResolutionX(Number_Of_Scans - 1)
             DimID.Initialize()
             ZeroDimID.Initialize()
             VariablenID_Label_Dimension.Initialize()
@@ -1549,28 +1549,28 @@ Friend Class frmExperiment
 
             ReDim VariablenID_Scan(5)
             For i As Integer = 0 To 5
-                VariablenID_Scan(i) = New Int32(Darts - 1) {}
+                VariablenID_Scan(i) = New Int32(Number_Of_Scans - 1) {}
             Next
 
             VariablenID_Scan.Initialize()
 
             ReDim VariablenID_Zero(1)
             For i As Integer = 0 To 1
-                VariablenID_Zero(i) = New Int32(Darts - 1) {}
+                VariablenID_Zero(i) = New Int32(Number_Of_Scans - 1) {}
             Next
 
             VariablenID_Zero.Initialize()
 
             ReDim VariablenID_Settings(2)
             For i As Integer = 0 To 2
-                VariablenID_Settings(i) = New Int32(Darts - 1) {}
+                VariablenID_Settings(i) = New Int32(Number_Of_Scans - 1) {}
             Next
 
             VariablenID_Settings.Initialize()
 
             ReDim VariablenID_Settings_2(12)
             For i As Integer = 0 To 12
-                VariablenID_Settings_2(i) = New Int32(Darts - 1) {}
+                VariablenID_Settings_2(i) = New Int32(Number_Of_Scans - 1) {}
             Next
 
             VariablenID_Settings_2.Initialize()
@@ -1585,7 +1585,7 @@ Friend Class frmExperiment
                 ' LabelCount and IntegralCount become the maximum over all scans, deleted ones
                 ' included. Every scan therefore gets the same number of label and integral slots.
                 ' They start at -99, so with no scans no label or integral dimensions are defined.
-                For i As Integer = 0 To Darts - 1
+                For i As Integer = 0 To Number_Of_Scans - 1
 
                     PresentScan = MyParent._Scans(i)
 
@@ -1614,7 +1614,7 @@ Friend Class frmExperiment
                 ' suffix "_" plus the array index, so a deleted scan leaves a gap in the
                 ' numbering. For example, if scan 1 is deleted, the names run point_number_0,
                 ' point_number_2.
-                For i As Int32 = 0 To Darts - 1
+                For i As Int32 = 0 To Number_Of_Scans - 1
                     If MyParent._Scans(i).IsDeleted = False Then
 
                         tmp = "_" & i.ToString(CI)
@@ -1646,17 +1646,17 @@ Friend Class frmExperiment
 
                             For iL As Integer = 0 To LabelCount - 1
 
-                                VariablenID_lblIDx(iL) = New Int32(Darts - 1) {}
-                                VariablenID_lblIDy(iL) = New Int32(Darts - 1) {}
-                                VariablenID_lblIDfx(iL) = New Int32(Darts - 1) {}
-                                VariablenID_lblIDfy(iL) = New Int32(Darts - 1) {}
-                                VariablenID_lblIDwidth(iL) = New Int32(Darts - 1) {}
-                                VariablenID_lblIDheight(iL) = New Int32(Darts - 1) {}
-                                VariablenID_lblIDfontsize(iL) = New Int32(Darts - 1) {}
-                                VariablenID_lblIDfontstyle(iL) = New Int32(Darts - 1) {}
-                                VariablenID_lblIDfontorientation(iL) = New Int32(Darts - 1) {}
-                                VariablenID_lblIDispeak(iL) = New Int32(Darts - 1) {}
-                                VariablenID_lblIDisabsorption(iL) = New Int32(Darts - 1) {}
+                                VariablenID_lblIDx(iL) = New Int32(Number_Of_Scans - 1) {}
+                                VariablenID_lblIDy(iL) = New Int32(Number_Of_Scans - 1) {}
+                                VariablenID_lblIDfx(iL) = New Int32(Number_Of_Scans - 1) {}
+                                VariablenID_lblIDfy(iL) = New Int32(Number_Of_Scans - 1) {}
+                                VariablenID_lblIDwidth(iL) = New Int32(Number_Of_Scans - 1) {}
+                                VariablenID_lblIDheight(iL) = New Int32(Number_Of_Scans - 1) {}
+                                VariablenID_lblIDfontsize(iL) = New Int32(Number_Of_Scans - 1) {}
+                                VariablenID_lblIDfontstyle(iL) = New Int32(Number_Of_Scans - 1) {}
+                                VariablenID_lblIDfontorientation(iL) = New Int32(Number_Of_Scans - 1) {}
+                                VariablenID_lblIDispeak(iL) = New Int32(Number_Of_Scans - 1) {}
+                                VariablenID_lblIDisabsorption(iL) = New Int32(Number_Of_Scans - 1) {}
 
                             Next
 
@@ -1685,9 +1685,9 @@ Friend Class frmExperiment
                             ReDim VariablenID_Color(IntegralCount - 1)
 
                             For iL As Integer = 0 To IntegralCount - 1
-                                VariablenID_Integral(iL) = New Int32(Darts - 1) {}
-                                VariablenID_Reintegration(iL) = New Int32(Darts - 1) {}
-                                VariablenID_Color(iL) = New Int32(Darts - 1) {}
+                                VariablenID_Integral(iL) = New Int32(Number_Of_Scans - 1) {}
+                                VariablenID_Reintegration(iL) = New Int32(Number_Of_Scans - 1) {}
+                                VariablenID_Color(iL) = New Int32(Number_Of_Scans - 1) {}
                             Next
 
                             VariablenID_Integral.Initialize()
@@ -1729,9 +1729,9 @@ Friend Class frmExperiment
                 Next
 
                 cdf.CDF_EndDef()
-                SaveUVVIS_6(cdf, VariablenID, TransID, Darts)
+                SaveUVVIS_6(cdf, VariablenID, TransID, Number_Of_Scans)
 
-                For i As Integer = 0 To Darts - 1
+                For i As Integer = 0 To Number_Of_Scans - 1
                     PresentScan = MyParent._Scans(i)
                     If PresentScan.IsDeleted = False Then
                         SaveUVVIS_7(cdf, PresentScan, VariablenID_Scan, VariablenID_Zero, VariablenID_Hash, i)
