@@ -11,7 +11,7 @@ Partial Friend Class frmFarbe
             ' Events raised before IsActivated is set are ignored.
             If Not IsActivated Then Exit Sub
 
-            Dim Hitcolor As Integer
+            Dim CellSize As Integer
             Dim rowFav As DataRow
 
             If lstFavoriten.Items.Count < 1 Then Exit Sub
@@ -52,41 +52,41 @@ Partial Friend Class frmFarbe
 
             ' Val gives 0 for text that is not numeric. Only 2, 10, 14, 20, 40 and 50 highlight a
             ' label. Any other size leaves FirstCuvette as it was.
-            Hitcolor = CInt(Val(rowFav.Item("cell_size")))
+            CellSize = CInt(Val(rowFav.Item("cell_size")))
 
             Call SetGrey()
 
-            If Hitcolor = 2 Then
+            If CellSize = 2 Then
                 FirstCuvette = "2"
                 lblCal2.Font = New Font("Arial", 10, FontStyle.Bold)
                 lblCal2.ForeColor = Color.FromArgb(0, 210, 0)
             End If
 
-            If Hitcolor = 10 Then
+            If CellSize = 10 Then
                 FirstCuvette = "10"
                 lblCal10.Font = New Font("Arial", 10, FontStyle.Bold)
                 lblCal10.ForeColor = Color.FromArgb(0, 210, 0)
             End If
 
-            If Hitcolor = 14 Then
+            If CellSize = 14 Then
                 FirstCuvette = "14"
                 lblCal14.Font = New Font("Arial", 10, FontStyle.Bold)
                 lblCal14.ForeColor = Color.FromArgb(0, 210, 0)
             End If
 
-            If Hitcolor = 20 Then
+            If CellSize = 20 Then
                 FirstCuvette = "20"
                 lblCal20.Font = New Font("Arial", 10, FontStyle.Bold)
                 lblCal20.ForeColor = Color.FromArgb(0, 210, 0)
             End If
 
-            If Hitcolor = 40 Then
+            If CellSize = 40 Then
                 FirstCuvette = "40"
                 lblCal40.Font = New Font("Arial", 10, FontStyle.Bold)
                 lblCal40.ForeColor = Color.FromArgb(0, 210, 0)
             End If
 
-            If Hitcolor = 50 Then
+            If CellSize = 50 Then
                 FirstCuvette = "50"
                 lblCal50.Font = New Font("Arial", 10, FontStyle.Bold)
                 lblCal50.ForeColor = Color.FromArgb(0, 210, 0)
