@@ -133,11 +133,11 @@ Partial Friend Class frmFarbe
     ''' </summary>
     Private Function PrepareCieLab() As Boolean
         Try
-            Dim decimals() As Double = Get_XYZnull()
+            Dim XYZ() As Double = Get_XYZnull()
 
-            Xn = decimals(0)
-            Yn = decimals(1)
-            Zn = decimals(2)
+            Xn = XYZ(0)
+            Yn = XYZ(1)
+            Zn = XYZ(2)
 
         Catch ex As Exception
             WriteError("Function PrepareCieLab", ex)
@@ -617,7 +617,7 @@ Partial Friend Class frmFarbe
     Private Sub cmdAddToList_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdAddToList.Click
         Dim FavRow As DataRow = Nothing
         Dim FavoritenName As String
-        Dim SilberString As String
+        Dim CellSize As String
         Dim FavText As String
         Dim outText As String
 
@@ -656,31 +656,31 @@ Partial Friend Class frmFarbe
                 .Item("lab") = chkLAB.Checked
                 .Item("is_two_grad") = rbt2Grad.Checked
 
-                SilberString = String.Empty
+                CellSize = String.Empty
                 If chkKuevettenkennung.Checked = True Then
-                    SilberString = MM_Is_Set()
+                    CellSize = MM_Is_Set()
                     ' A cell value below 10 from MM_Is_Set is not used directly; the size is asked
                     ' for instead. An empty answer or "-99" aborts before the row is added to the
                     ' table.
-                    If Val(SilberString) < 10 Then
+                    If Val(CellSize) < 10 Then
                         'Falls Qualitätsfallen / Woche oder Quali/Flow
-                        SilberString = Get_Cell_Size()
-                        If SilberString <> String.Empty And SilberString <> "-99" Then
-                            .Item("cell_size") = SilberString
+                        CellSize = Get_Cell_Size()
+                        If CellSize <> String.Empty And CellSize <> "-99" Then
+                            .Item("cell_size") = CellSize
                         Else
                             System.Media.SystemSounds.Hand.Play()
                             Exit Sub
                         End If
                     Else
-                        .Item("cell_size") = SilberString
+                        .Item("cell_size") = CellSize
                     End If
                 Else 'KeineKuevettenkennung
                     ' Val of an empty or non-numeric FirstCuvette is 0, so the size is asked for
                     ' in that case too.
                     If Val(FirstCuvette) < 2 Then
-                        SilberString = Get_Cell_Size()
-                        If SilberString <> String.Empty And SilberString <> "-99" Then
-                            .Item("cell_size") = SilberString
+                        CellSize = Get_Cell_Size()
+                        If CellSize <> String.Empty And CellSize <> "-99" Then
+                            .Item("cell_size") = CellSize
                         Else
                             System.Media.SystemSounds.Hand.Play()
                             Exit Sub
