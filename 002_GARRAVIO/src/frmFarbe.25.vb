@@ -477,47 +477,47 @@ Partial Friend Class frmFarbe
 
     Private Function Is_Zero_Measured(ByVal CellSize As Integer) As Boolean
 
-        Dim BlauColor As Color
+        Dim GrunColor As Color
 
         Dim Ergebnis As Integer
 
-        BlauColor = System.Drawing.Color.FromArgb(0, 210, 0)
+        GrunColor = System.Drawing.Color.FromArgb(0, 210, 0)
 
         Select Case CellSize
 
             Case 2
-                Return lblCal2.ForeColor = BlauColor
+                Return lblCal2.ForeColor = GrunColor
 
             Case Trubgrenze
-                Return lblCal10.ForeColor = BlauColor
+                Return lblCal10.ForeColor = GrunColor
 
             Case 14
-                Return lblCal14.ForeColor = BlauColor
+                Return lblCal14.ForeColor = GrunColor
 
             Case 20
-                Return lblCal20.ForeColor = BlauColor
+                Return lblCal20.ForeColor = GrunColor
 
             Case 40
-                Return lblCal40.ForeColor = BlauColor
+                Return lblCal40.ForeColor = GrunColor
 
             Case 50
-                Return lblCal50.ForeColor = BlauColor
+                Return lblCal50.ForeColor = GrunColor
 
             Case -10
                 Ergebnis = 0
-                If lblCal10.ForeColor = BlauColor Then Ergebnis += 1
-                If lblCal20.ForeColor = BlauColor Then Ergebnis += 1
-                If lblCal50.ForeColor = BlauColor Then Ergebnis += 1
+                If lblCal10.ForeColor = GrunColor Then Ergebnis += 1
+                If lblCal20.ForeColor = GrunColor Then Ergebnis += 1
+                If lblCal50.ForeColor = GrunColor Then Ergebnis += 1
                 If Ergebnis > 0 Then Return True Else Return False
 
             Case Else
                 Ergebnis = 0
-                If lblCal2.ForeColor = BlauColor Then Ergebnis += 1
-                If lblCal10.ForeColor = BlauColor Then Ergebnis += 1
-                If lblCal14.ForeColor = BlauColor Then Ergebnis += 1
-                If lblCal20.ForeColor = BlauColor Then Ergebnis += 1
-                If lblCal40.ForeColor = BlauColor Then Ergebnis += 1
-                If lblCal50.ForeColor = BlauColor Then Ergebnis += 1
+                If lblCal2.ForeColor = GrunColor Then Ergebnis += 1
+                If lblCal10.ForeColor = GrunColor Then Ergebnis += 1
+                If lblCal14.ForeColor = GrunColor Then Ergebnis += 1
+                If lblCal20.ForeColor = GrunColor Then Ergebnis += 1
+                If lblCal40.ForeColor = GrunColor Then Ergebnis += 1
+                If lblCal50.ForeColor = GrunColor Then Ergebnis += 1
                 If Ergebnis > 0 Then Return True Else Return False
 
         End Select
@@ -633,9 +633,9 @@ Partial Friend Class frmFarbe
 
             Dim Message As String = MyParent._lang.GetLangVal("General", "RestoreData")
 
-            Dim MyProduct As Int32 = MessageBox.Show(Message, MyParent._lang.GetLangVal("General", "MessageBox Warnung"), MessageBoxButtons.YesNo)
+            Dim iAnswer As Int32 = MessageBox.Show(Message, MyParent._lang.GetLangVal("General", "MessageBox Warnung"), MessageBoxButtons.YesNo)
 
-            If MyProduct = vbNo Then Exit Sub
+            If iAnswer = vbNo Then Exit Sub
 
             For i As Integer = 0 To dtFavoriten.Rows.Count - 1
                 If CType(dtFavoriten.Rows(i)("deleted"), Boolean) Then
@@ -667,9 +667,9 @@ Partial Friend Class frmFarbe
 
             Dim Message As String = MyParent._lang.GetLangVal("General", "RestoreData")
 
-            Dim MyProduct As Int32 = MessageBox.Show(Message, MyParent._lang.GetLangVal("General", "MessageBox Warnung"), MessageBoxButtons.YesNo)
+            Dim iAnswer As Int32 = MessageBox.Show(Message, MyParent._lang.GetLangVal("General", "MessageBox Warnung"), MessageBoxButtons.YesNo)
 
-            If MyProduct = vbNo Then Exit Sub
+            If iAnswer = vbNo Then Exit Sub
 
             For i As Integer = 0 To dtRef.Rows.Count - 1
                 dtRef.Rows(i)("DELETED") = False
