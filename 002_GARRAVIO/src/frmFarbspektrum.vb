@@ -530,10 +530,10 @@ Friend Class frmFarbspektrum
 
             Dim FunktionFarbe() As Double = Nothing
             Dim GroßerWert As Double = -9999
-            Dim D10Grad As Boolean = False
-            ' D10Grad is True when the 2° button is checked. It is passed to Get_XYZ and chooses
+            Dim Grad2 As Boolean = False
+            ' Grad2 is True when the 2° button is checked. It is passed to Get_XYZ and chooses
             ' the columns for the products.
-            If Me.rbt2Grad.Checked Then D10Grad = True
+            If Me.rbt2Grad.Checked Then Grad2 = True
             Dim i As Integer = 0
 
             For i = 0 To 470
@@ -566,7 +566,7 @@ Friend Class frmFarbspektrum
             Dim j As Integer = 0
 
             For k = 0 To 2
-                FunktionFarbe = Me.Farbfenster.Get_XYZ(k, D10Grad, False)
+                FunktionFarbe = Me.Farbfenster.Get_XYZ(k, Grad2, False)
                 For j = 0 To 470
                     Me.Punkte(j)(2 + k) = 100 * FunktionFarbe(j)
                     If Me.Punkte(j)(2 + k) > GroßerWert Then
@@ -576,7 +576,7 @@ Friend Class frmFarbspektrum
             Next k
 
             For k = 0 To 2
-                FunktionFarbe = Me.Farbfenster.Get_XYZ(k, D10Grad, True)
+                FunktionFarbe = Me.Farbfenster.Get_XYZ(k, Grad2, True)
                 For j = 0 To 470
                     Me.Punkte(j)(5 + k) = 100 * FunktionFarbe(j)
                     If Me.Punkte(j)(5 + k) > GroßerWert Then
@@ -587,7 +587,7 @@ Friend Class frmFarbspektrum
 
             For m As Integer = 0 To 470
 
-                If D10Grad Then
+                If Grad2 Then
                     ' The function value is stored times 100, so dividing by 100 undoes that. For
                     ' a column value of 50, T = 0.8 and an illuminant value of 100, the result is
                     ' 0.5 * 0.8 * 100 = 40.
