@@ -19,7 +19,7 @@ Partial Friend Class frmFarbe
 	Private Function GetHunter_Report(ByVal Dif As Integer, ByVal ColorMode As Integer) As String
 		Dim Protocol As New System.Text.StringBuilder(1000)
 		Dim ErrorString As String = String.Empty
-		Dim rings As String = String.Empty
+		Dim DifText As String = String.Empty
 		Dim deltaC As Double = 0
 		Dim deltaH As Double = 0
 		Dim deltaA As Double = 0
@@ -42,27 +42,27 @@ Partial Friend Class frmFarbe
 			' The "(0)" suffix marks the first sample only in a plain two-sample delta run. With a
 			' reference selected the values carry no suffix.
 			If (chkDelta.Checked = True And RefIsSelected = False) Then
-				rings = "(0)"
+				DifText = "(0)"
 			End If
 
 			'{{ L, a, b - Koordinaten
 			ErrorString = MyParent.GetError(fHL(0)) 'Fehlerberechnung L
-			Protocol.Append("L" & rings & " : " & (MyParent.SFN(HunterL(0))) & " " & ErrorString & " ;  ")
+			Protocol.Append("L" & DifText & " : " & (MyParent.SFN(HunterL(0))) & " " & ErrorString & " ;  ")
 
 			ErrorString = MyParent.GetError(fHa(0)) 'Fehlerberechnung a
-			Protocol.Append("a" & rings & " : " & (MyParent.SFN(Huntera(0))) & " " & ErrorString & " ;  ")
+			Protocol.Append("a" & DifText & " : " & (MyParent.SFN(Huntera(0))) & " " & ErrorString & " ;  ")
 
 			ErrorString = MyParent.GetError(fHb(0)) 'Fehlerberechnung b
-			Protocol.Append("b" & rings & " : " & (MyParent.SFN(Hunterb(0))) & " " & ErrorString & vbCrLf)
+			Protocol.Append("b" & DifText & " : " & (MyParent.SFN(Hunterb(0))) & " " & ErrorString & vbCrLf)
 
 			' ColorMode above 0 adds the C and h values. Above 1, the delta sections also print
 			' dC, dh and dH.
 			If (ColorMode > 0) Then
 				ErrorString = MyParent.GetError(fHC(0)) 'Fehlerberechnung C
-				Protocol.Append("C" & rings & " : " & (MyParent.SFN(HunterC(0))) & " " & ErrorString & " ;  ")
+				Protocol.Append("C" & DifText & " : " & (MyParent.SFN(HunterC(0))) & " " & ErrorString & " ;  ")
 
 				ErrorString = MyParent.GetError(fHH(0)) 'Fehlerberechnung h
-				Protocol.Append("h" & rings & " : " & (MyParent.SFN(HunterH(0))) & "° " & ErrorString & vbCrLf)
+				Protocol.Append("h" & DifText & " : " & (MyParent.SFN(HunterH(0))) & "° " & ErrorString & vbCrLf)
 
 				Protocol.Append(vbCrLf)
 			End If
@@ -85,25 +85,25 @@ Partial Friend Class frmFarbe
 				End If
 			End If
 
-			rings = "(1)"
+			DifText = "(1)"
 			' With a reference selected this two-sample block is skipped, and the reference
 			' comparison below runs instead.
 			If (Dif = 1 And RefIsSelected = False) Then
 				ErrorString = MyParent.GetError(fHL(1)) 'Fehlerberechnung L
-				Protocol.Append("L" & rings & " : " & (MyParent.SFN(HunterL(1))) & " " & ErrorString & " ;  ")
+				Protocol.Append("L" & DifText & " : " & (MyParent.SFN(HunterL(1))) & " " & ErrorString & " ;  ")
 
 				ErrorString = MyParent.GetError(fHa(1)) 'Fehlerberechnung a
-				Protocol.Append("a" & rings & " : " & (MyParent.SFN(Huntera(1))) & " " & ErrorString & " ;  ")
+				Protocol.Append("a" & DifText & " : " & (MyParent.SFN(Huntera(1))) & " " & ErrorString & " ;  ")
 
 				ErrorString = MyParent.GetError(fHb(1)) 'Fehlerberechnung b
-				Protocol.Append("b" & rings & " : " & (MyParent.SFN(Hunterb(1))) & " " & ErrorString & vbCrLf)
+				Protocol.Append("b" & DifText & " : " & (MyParent.SFN(Hunterb(1))) & " " & ErrorString & vbCrLf)
 
 				If (ColorMode > 0) Then
 					ErrorString = MyParent.GetError(fHC(1)) 'Fehlerberechnung C
-					Protocol.Append("C" & rings & " : " & (MyParent.SFN(HunterC(1))) & " " & ErrorString & " ;  ")
+					Protocol.Append("C" & DifText & " : " & (MyParent.SFN(HunterC(1))) & " " & ErrorString & " ;  ")
 
 					ErrorString = MyParent.GetError(fHH(1)) 'Fehlerberechnung h
-					Protocol.Append("h" & rings & " : " & (MyParent.SFN(HunterH(1))) & " " & ErrorString & vbCrLf)
+					Protocol.Append("h" & DifText & " : " & (MyParent.SFN(HunterH(1))) & " " & ErrorString & vbCrLf)
 				End If
 
 				Dim szExport99 As String = "[" & MyParent.SFN(L99(1)).ToString
