@@ -126,7 +126,7 @@ Partial Friend Class frmIQK
                     Return "50"
 
 
-                ' For these tests the size depends on the row's own XXMLNames(12) value, so they
+                ' For these tests the size depends on the row's own XMLNames(12) value, so they
                 ' are resolved in GetCellSizeRect.
                 Case "1051" 'Nitrat Soil 10-50
                     Return GetCellSizeRect(row, Nr)
@@ -189,7 +189,7 @@ Partial Friend Class frmIQK
     '***************************************************************
     Private Function GetCellSizeRect(ByRef row As DataGridViewRow, ByVal Test As String) As String
         Try
-            Dim nameCuvetteSize As Integer = CInt((Val(row.Cells(XXMLNames(12)).Value.ToString.Trim)))
+            Dim nameCuvetteSize As Integer = CInt((Val(row.Cells(XMLNames(12)).Value.ToString.Trim)))
 
             If (nameCuvetteSize < 1) Then
                 Select Case Test
@@ -402,22 +402,22 @@ Partial Friend Class frmIQK
 					Datum_Zeit = row.Cells(9).Value.ToString
 					Letztes_Kennwort = row.Cells(10).Value.ToString
 					sKenn = row.Cells(2).Value.ToString()
-					BPF = row.Cells(XXMLNames(8)).Value.ToString
-					Letzter_Anwender = row.Cells(XXMLNames(4)).Value.ToString
-					If row.Cells(XXMLNames(5)).Value Is DBNull.Value Then
+					BPF = row.Cells(XMLNames(8)).Value.ToString
+					Letzter_Anwender = row.Cells(XMLNames(4)).Value.ToString
+					If row.Cells(XMLNames(5)).Value Is DBNull.Value Then
 						Anzahl = 0
 					Else
-						Anzahl = CInt(row.Cells(XXMLNames(5)).Value)
+						Anzahl = CInt(row.Cells(XMLNames(5)).Value)
 					End If
-					If row.Cells(XXMLNames(22)).Value Is DBNull.Value Then
+					If row.Cells(XMLNames(22)).Value Is DBNull.Value Then
 						Letzte_Aenderung_Anwender_Code = 0
 					Else
-						Letzte_Aenderung_Anwender_Code = CInt(row.Cells(XXMLNames(22)).Value)
+						Letzte_Aenderung_Anwender_Code = CInt(row.Cells(XMLNames(22)).Value)
 					End If
-					If row.Cells(XXMLNames(23)).Value Is DBNull.Value Then
+					If row.Cells(XMLNames(23)).Value Is DBNull.Value Then
 						Letzte_Aenderung = 0
 					Else
-						Letzte_Aenderung = CInt(row.Cells(XXMLNames(23)).Value)
+						Letzte_Aenderung = CInt(row.Cells(XMLNames(23)).Value)
 					End If
 					' CBool throws on DBNull, so a row without a deleted flag ends the whole
 					' selection through the Catch.
@@ -506,24 +506,24 @@ Partial Friend Class frmIQK
                 'first check row value existing
                 If Grid1.Rows(row) Is Nothing Then Continue For
                 'second check cell existing
-                If Grid1.Rows(row).Cells(XXMLNames(12)) Is Nothing Then Continue For
-                If Grid1.Rows(row).Cells(XXMLNames(12)).Value Is Nothing Then Continue For
+                If Grid1.Rows(row).Cells(XMLNames(12)) Is Nothing Then Continue For
+                If Grid1.Rows(row).Cells(XMLNames(12)).Value Is Nothing Then Continue For
                 'valid Digits?
-                Dim d As Integer = CInt(Val(Grid1.Rows(row).Cells(XXMLNames(12)).Value.ToString))
-                Dim test As String = Grid1.Rows(row).Cells(XXMLNames(0)).Value.ToString
+                Dim d As Integer = CInt(Val(Grid1.Rows(row).Cells(XMLNames(12)).Value.ToString))
+                Dim test As String = Grid1.Rows(row).Cells(XMLNames(0)).Value.ToString
                 ' The cell is written back only when it parsed to 0 and CheckDigits returns True.
                 If d = 0 AndAlso CheckDigits(test, d) Then
-                    Grid1.Rows(row).Cells(XXMLNames(12)).Value = d
+                    Grid1.Rows(row).Cells(XMLNames(12)).Value = d
                 End If
                 Dim cellFormat As String = GetCellFormat(d)
 
                 'sets new cell format of values or results
-                If Grid1.Columns(XXMLNames(6)).Visible Then
-                    Grid1.CurrentCell = Grid1.Rows(row).Cells(XXMLNames(6))
+                If Grid1.Columns(XMLNames(6)).Visible Then
+                    Grid1.CurrentCell = Grid1.Rows(row).Cells(XMLNames(6))
                     Grid1.CurrentCell.Style.Format = cellFormat
                 End If
-                If Grid1.Columns(XXMLNames(14)).Visible Then
-                    Grid1.CurrentCell = Grid1.Rows(row).Cells(XXMLNames(14))
+                If Grid1.Columns(XMLNames(14)).Visible Then
+                    Grid1.CurrentCell = Grid1.Rows(row).Cells(XMLNames(14))
                     Grid1.CurrentCell.Style.Format = cellFormat
                 End If
             Next

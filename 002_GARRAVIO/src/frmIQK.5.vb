@@ -14,12 +14,12 @@ Partial Friend Class frmIQK
                     ' If the row has no decimal count (0), it is read from the test table and
                     ' written back into the row. That way the lookup is not repeated the next time
                     ' the cell is formatted.
-                    If .Rows(e.RowIndex).Cells(XXMLNames(12)) IsNot Nothing Then
-                        Stellen = CInt(.Rows(e.RowIndex).Cells(XXMLNames(12)).Value)
-                        Dim MethodenNr As String = Grid1.Rows(e.RowIndex).Cells(XXMLNames(0)).Value.ToString
+                    If .Rows(e.RowIndex).Cells(XMLNames(12)) IsNot Nothing Then
+                        Stellen = CInt(.Rows(e.RowIndex).Cells(XMLNames(12)).Value)
+                        Dim MethodenNr As String = Grid1.Rows(e.RowIndex).Cells(XMLNames(0)).Value.ToString
                         ' Wenn keine Stellenzahl in der XML enhalten ist machen wir einen Versuch diese aus der Tabelle auszulesen
                         If Stellen = 0 AndAlso CheckDigits(MethodenNr, Stellen) Then
-                            Grid1.Rows(e.RowIndex).Cells(XXMLNames(12)).Value = Stellen
+                            Grid1.Rows(e.RowIndex).Cells(XMLNames(12)).Value = Stellen
                         End If
                     End If
                     Format = GetCellFormat(Stellen)
@@ -41,40 +41,40 @@ Partial Friend Class frmIQK
         Dim aRow As System.Data.DataRow = GTable.NewRow()
         Try
             With aRow
-                .Item(XXMLNames(0)) = Methodennummer
-                .Item(XXMLNames(1)) = Methodenname
+                .Item(XMLNames(0)) = Methodennummer
+                .Item(XMLNames(1)) = Methodenname
 
                 ' In IQK mode the location column always holds "IQK" instead of the location
                 ' passed in.
                 If IsIQK Then
-                    .Item(XXMLNames(2)) = "IQK"
+                    .Item(XMLNames(2)) = "IQK"
                 Else
-                    .Item(XXMLNames(2)) = Ort
+                    .Item(XMLNames(2)) = Ort
                 End If
-                .Item(XXMLNames(3)) = Datum
-                .Item(XXMLNames(6)) = M
-                .Item(XXMLNames(10)) = Anwender
-                .Item(XXMLNames(11)) = NR
-                .Item(XXMLNames(14)) = S
-                .Item(XXMLNames(15)) = D
-                .Item(XXMLNames(16)) = L1
-                .Item(XXMLNames(17)) = L2
-                .Item(XXMLNames(8)) = Bemerkung
+                .Item(XMLNames(3)) = Datum
+                .Item(XMLNames(6)) = M
+                .Item(XMLNames(10)) = Anwender
+                .Item(XMLNames(11)) = NR
+                .Item(XMLNames(14)) = S
+                .Item(XMLNames(15)) = D
+                .Item(XMLNames(16)) = L1
+                .Item(XMLNames(17)) = L2
+                .Item(XMLNames(8)) = Bemerkung
 
-                .Item(XXMLNames(22)) = NTU
-                .Item(XXMLNames(23)) = SetNTU
-                .Item(XXMLNames(4)) = Zeit
-                .Item(XXMLNames(5)) = Zähler
+                .Item(XMLNames(22)) = NTU
+                .Item(XMLNames(23)) = SetNTU
+                .Item(XMLNames(4)) = Zeit
+                .Item(XMLNames(5)) = Zähler
 
                 ' The two flag columns are always set to opposite values. The operator and
-                ' location filters require XXMLNames(13) = True, so rows marked as deleted do not
+                ' location filters require XMLNames(13) = True, so rows marked as deleted do not
                 ' appear in those lists.
                 If deleted Then
-                    .Item(XXMLNames(13)) = False
-                    .Item(XXMLNames(21)) = True
+                    .Item(XMLNames(13)) = False
+                    .Item(XMLNames(21)) = True
                 Else
-                    .Item(XXMLNames(13)) = True
-                    .Item(XXMLNames(21)) = False
+                    .Item(XMLNames(13)) = True
+                    .Item(XMLNames(21)) = False
 
                 End If
 
@@ -639,15 +639,15 @@ Partial Friend Class frmIQK
                         If IsIQK Then
                             ' Single quotes are doubled so the selected text stays inside the
                             ' RowFilter string literal.
-                            nRowFilter = "[deleted]=False AND [" & XXMLNames(10) & "]='" & lstAuswahl.Text.Trim.Replace("'", "''") & "' AND [" & XXMLNames(13) & "]=True"
+                            nRowFilter = "[deleted]=False AND [" & XMLNames(10) & "]='" & lstAuswahl.Text.Trim.Replace("'", "''") & "' AND [" & XMLNames(13) & "]=True"
                         Else
-                            nRowFilter = "[deleted]=False AND [" & Me.XXMLNames(10) & "]='" & lstAuswahl.Text.Trim.Replace("'", "''") & "' AND [" & Me.XXMLNames(13) & "]=True"
+                            nRowFilter = "[deleted]=False AND [" & Me.XMLNames(10) & "]='" & lstAuswahl.Text.Trim.Replace("'", "''") & "' AND [" & Me.XMLNames(13) & "]=True"
                         End If
                     Else
                         If IsIQK Then
-                            nRowFilter = "[deleted]=False AND [" & XXMLNames(2) & "]='" & lstAuswahl.Text.Trim.Replace("'", "''") & "' AND [LOT_TEST] = '' AND [" & XXMLNames(13) & "]=True"
+                            nRowFilter = "[deleted]=False AND [" & XMLNames(2) & "]='" & lstAuswahl.Text.Trim.Replace("'", "''") & "' AND [LOT_TEST] = '' AND [" & XMLNames(13) & "]=True"
                         Else
-                            nRowFilter = "[deleted]=False AND [" & XXMLNames(2) & "]='" & lstAuswahl.Text.Trim.Replace("'", "''") & "' AND [LOT_TEST] = '' AND [" & XXMLNames(13) & "]=True"
+                            nRowFilter = "[deleted]=False AND [" & XMLNames(2) & "]='" & lstAuswahl.Text.Trim.Replace("'", "''") & "' AND [LOT_TEST] = '' AND [" & XMLNames(13) & "]=True"
                         End If
                     End If
                 End If

@@ -324,8 +324,8 @@ Partial Friend Class frmIQK
             dv.Sort = dt.Columns(1).ColumnName + ", " + dt.Columns(3).ColumnName + ", " + dt.Columns(14).ColumnName
 
             ' This filter replaces the one from GetRowFilter. The grid shows only rows that are
-            ' not deleted and whose flag column XXMLNames(13) is True.
-            Dim strFilter As String = "[deleted]=False AND [" + XXMLNames(13) + "]=True"
+            ' not deleted and whose flag column XMLNames(13) is True.
+            Dim strFilter As String = "[deleted]=False AND [" + XMLNames(13) + "]=True"
             dv.RowFilter = strFilter
 
             Grid1.DataSource = dv

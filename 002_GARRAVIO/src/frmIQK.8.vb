@@ -534,9 +534,9 @@ Partial Friend Class frmIQK
 
                                     Dim brushcolor As Brush = brush1
                                     Fstring = String.Empty
-                                    WaveAbsLo = CInt(dv1.Item(k).Row.Item(XXMLNames(22)))
-                                    WaveAbsHi = CInt(dv1.Item(k).Row.Item(XXMLNames(23)))
-                                    Probewählen = dv1.Item(k).Row.Item(XXMLNames(4)).ToString
+                                    WaveAbsLo = CInt(dv1.Item(k).Row.Item(XMLNames(22)))
+                                    WaveAbsHi = CInt(dv1.Item(k).Row.Item(XMLNames(23)))
+                                    Probewählen = dv1.Item(k).Row.Item(XMLNames(4)).ToString
                                     ' When WaveAbsLo is higher than WaveAbsHi the value prints
                                     ' orange with flag T, and the WaveAbsLo reading with "NTU" is
                                     ' added beside it. Any red condition below replaces the orange

@@ -529,12 +529,12 @@ Partial Friend Class frmIQK
         End Try
     End Sub
     ''' <summary>
-    ''' Reads a substitute value from the remark column XXMLNames(8). Otherwise it returns E
+    ''' Reads a substitute value from the remark column XMLNames(8). Otherwise it returns E
     ''' unchanged.
     ''' </summary>
     Private Function GetGW(ByRef R As DataRow, ByVal E As Double) As Double
         Try
-            Dim s As String = R.Item(XXMLNames(8)).ToString.Trim
+            Dim s As String = R.Item(XMLNames(8)).ToString.Trim
             If s.Length > 0 Then
                 ' The text between "~" and the next ")" is taken, e.g. "x~12,5)" gives 12.5. "~"
                 ' at the very start, or no ")" after it, leads to returning E.
@@ -577,7 +577,7 @@ Partial Friend Class frmIQK
     ''' </summary>
     Private Function GetRemark(ByRef R As DataRow) As String
         Try
-            Dim st As String = R.Item(XXMLNames(8)).ToString.Trim
+            Dim st As String = R.Item(XMLNames(8)).ToString.Trim
             If st.Length > 0 Then
                 Dim i As Int32 = st.IndexOf("|", StringComparison.Ordinal)
                 If i > 0 Then

@@ -28,7 +28,7 @@ Partial Friend Class frmIQK
             ToolTip1.ReshowDelay = 100
             ToolTip1.AutoPopDelay = 5000
 
-            XXMLNames = MyParent._Quariria_DB_Manager.Get_XML_Names
+            XMLNames = MyParent._Quariria_DB_Manager.Get_XML_Names
             XMLTypes = MyParent._Quariria_DB_Manager.Get_XML_Types
             NamenSpalte = "Name_" & MyParent._lang.Get_ISO_Code
             IsIQK = MyParent._Software.ShowIQKAnwendungen
@@ -111,7 +111,7 @@ Partial Friend Class frmIQK
             dt_Special_Methods = Nothing
             dv_Special_Methods = Nothing
             ds = Nothing
-            XXMLNames = Nothing
+            XMLNames = Nothing
             XMLTypes = Nothing
             MyParent = Nothing
         Catch ex As Exception
@@ -239,7 +239,7 @@ Partial Friend Class frmIQK
 
             Dim Spalten As New List(Of DataColumn)
             For Each i As Integer In Reihenfolge
-                If i <= XXMLNames.GetUpperBound(0) AndAlso Quelle.Columns.Contains(XXMLNames(i)) Then Spalten.Add(Quelle.Columns(XXMLNames(i)))
+                If i <= XMLNames.GetUpperBound(0) AndAlso Quelle.Columns.Contains(XMLNames(i)) Then Spalten.Add(Quelle.Columns(XMLNames(i)))
             Next
             For Each Spalte As DataColumn In Quelle.Columns
                 If Not Spalten.Contains(Spalte) Then Spalten.Add(Spalte)

@@ -85,7 +85,7 @@ Partial Friend Class frmIQK
     Private Wellenlänge As String
     Private Stellen As Integer
 
-    Private XXMLNames As String()
+    Private XMLNames As String()
     Private XMLTypes As Type()
     Private NamenSpalte As String
 
