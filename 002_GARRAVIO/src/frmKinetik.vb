@@ -1564,7 +1564,6 @@ Friend Class frmKinetik
         Dim Fehler As Boolean = False
         Dim T12 As Double
         Dim Text As String
-        Dim Ausgabe As String
 
         Try
 
@@ -1691,9 +1690,7 @@ Friend Class frmKinetik
                     Text &= "F0 = " & IndexF02.ToString(CI) & ControlChars.NewLine
                     Text &= "F1 = " & Konstante.ToString(CI)
 
-                    Ausgabe = Text
-
-                    txtAusgabe.Text = Ausgabe
+                    txtAusgabe.Text = Text
 
                     ' The export buttons are enabled only after a successful fit and stay enabled
                     ' after that.
