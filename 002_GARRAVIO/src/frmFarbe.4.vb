@@ -16,10 +16,10 @@ Partial Friend Class frmFarbe
     ''' and the difference details.
     ''' </summary>
     Private Function GetCIELuv_Report(ByVal Dif As Integer, ByVal ColorMode As Integer) As String
-        Dim Buffer, Titel, DifText As String, stb As New System.Text.StringBuilder(1000), DummDF, GesErg As Double
+        Dim Buffer, Titel, DifText As String, stb As New System.Text.StringBuilder(1000), dSuv, GesErg As Double
 
 
-        Buffer = String.Empty : DifText = String.Empty : DummDF = 0.0
+        Buffer = String.Empty : DifText = String.Empty : dSuv = 0.0
 
         ' Labels and report text are produced in the protocol language. SetFormLanguage after the
         ' Try restores the form language, and it also runs when an exception was caught.
@@ -110,7 +110,7 @@ Partial Friend Class frmFarbe
                 dv = Round(vstern(1) - vstern(0), 2)
                 dCuv = Round(cuv(1) - cuv(0), 2)
                 dHuv = Round(huv(1) - huv(0), 2)
-                DummDF = Round(Suv(1) - Suv(0), 2)
+                dSuv = Round(Suv(1) - Suv(0), 2)
 
 
                 ' The hue difference is folded into -180..180 degrees so it follows the shorter
@@ -142,7 +142,7 @@ Partial Friend Class frmFarbe
                 ' was computed.
                 If cuv(0) <> 0.0 And cuv(1) <> 0.0 And ColorMode > 1 Then
                     stb.Append("dCuv* : " & dCuv.ToString(CI) & " ;  dhuv : " & dHuv.ToString(CI) & "°" & vbNewLine)
-                    stb.Append("dHuv* : " & dHH.ToString(CI) & " ;  dSu,v : " & DummDF.ToString(CI) & vbNewLine)
+                    stb.Append("dHuv* : " & dHH.ToString(CI) & " ;  dSu,v : " & dSuv.ToString(CI) & vbNewLine)
                     stb.Append("CIE 1976 dEuv* : " & MyParent.SFN(dEuv) & " " & Buffer & vbNewLine)
                     lblErgebnis1.Text = "dEuv= " & MyParent.SFN(dEuv)
                     If RefIsSelected = False Then If ExportRowIsSet = False Then SaveExportDataset(MyParent.SFN(dEuv), "dE(uv) CIE 1976")
@@ -163,7 +163,7 @@ Partial Friend Class frmFarbe
                 dL = Round(LStern(0)(KuevettenIndex) - ColorRefValues(0), 2)
                 du = Round(ustern(0) - ColorRefValues(19), 2)
                 dv = Round(vstern(0) - ColorRefValues(20), 2)
-                DummDF = Round(cuv(0) - ColorRefValues(21), 2)
+                dSuv = Round(cuv(0) - ColorRefValues(21), 2)
                 dCuv = Round(cuv(0) - ColorRefValues(22), 2)
                 dHuv = Round(huv(0) - ColorRefValues(23), 2)
 
@@ -191,7 +191,7 @@ Partial Friend Class frmFarbe
                 stb.Append("dL* : " & MyParent.SFN(dL) & " ; du* : " & MyParent.SFN(du) & " ; dv* : " & MyParent.SFN(dv) & vbNewLine)
                 If cuv(0) <> 0.0 And ColorRefValues(22) <> 0.0 And ColorMode > 1 Then
                     stb.Append("dCuv* : " & MyParent.SFN(dCuv) & " ; dhuv : " & MyParent.SFN(dHuv) & "°" & vbNewLine)
-                    stb.Append("dHuv* : " & MyParent.SFN(dHH) & " ;  dSu,v : " & MyParent.SFN(DummDF) & vbNewLine)
+                    stb.Append("dHuv* : " & MyParent.SFN(dHH) & " ;  dSu,v : " & MyParent.SFN(dSuv) & vbNewLine)
                     Buffer = MyParent.GetError(GesErg)
                     stb.Append("CIE 1976 dEuv* : " & MyParent.SFN(dEuv) & " " & Buffer & vbNewLine)
                     lblErgebnis1.Text = "dEuv*= " & MyParent.SFN(dEuv)
