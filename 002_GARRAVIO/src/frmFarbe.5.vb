@@ -263,7 +263,7 @@ Partial Friend Class frmFarbe
 				If Not ExportRowIsSet Then
 					' A single measurement exports EBC(0). The delta branch exports EBC(1)
 					' instead.
-					SaveExportDataset(CStr(EBC(0).ToString(CI)), "EBC")
+					SaveExportDataset(EBC(0).ToString(CI), "EBC")
 				End If
 				'}}
 				
@@ -280,7 +280,7 @@ Partial Friend Class frmFarbe
 				
 				'{{ Export:
 				If Not ExportRowIsSet Then
-					SaveExportDataset(CStr(EBC(1).ToString(CI)), "EBC")
+					SaveExportDataset(EBC(1).ToString(CI), "EBC")
 				End If
 				'}}
 				
@@ -394,7 +394,7 @@ Partial Friend Class frmFarbe
 							Me.lblErgebnis1.Text = Me.lblErgebnis1.Text & " (±" & GardnerFehler(0).ToString(CI) & ")"
 						End If
 						If Not ExportRowIsSet Then
-							SaveExportDataset(CStr(GardnerFarbzahl(0).ToString(CI)), "Gardner")
+							SaveExportDataset(GardnerFarbzahl(0).ToString(CI), "Gardner")
 						End If
 						If (GardnerRichtungsInfo <> String.Empty) Then lblErgebnis1.Text = lblErgebnis1.Text & GardnerRichtungsInfo
 					End If
@@ -436,7 +436,7 @@ Partial Friend Class frmFarbe
 						Protocol.Append(" (±" & GardnerFehler(1).ToString(CI) & ")")
 					End If
 					If Not ExportRowIsSet Then
-						SaveExportDataset(CStr(GardnerFarbzahl(1).ToString(CI)), "Gardner")
+						SaveExportDataset(GardnerFarbzahl(1).ToString(CI), "Gardner")
 					End If
 				End If
 				' dG is printed only when both numbers lie in 1..18. The combined error is the sum
