@@ -181,7 +181,7 @@ Partial Class frmFarbe
 				' The value is rounded to one decimal before the sign test, so a small negative
 				' like -0.04 counts as 0 and is still reported, while -0.06 becomes -0.1 and is
 				' reported as out of range.
-				If CDbl(Math.Round(CDbl(YI(0)), 1)) >= 0 Then
+				If Math.Round(YI(0), 1) >= 0 Then
 					M.Append("YI : " & MyParent.SFN(YI(0)) & " " & GetYI_Report & vbNewLine)
 					If lstFarbmessung.SelectedIndex = 14 Then lblErgebnis1.Text = "YI= " & MyParent.SFN(YI(0))
 					If ExportRowIsSet = False Then SaveExportDataset(MyParent.SFN(YI(0)), "YI ASTM E313-05")
@@ -192,7 +192,7 @@ Partial Class frmFarbe
 				End If
 			Else
 				GetYI_Report = MyParent.GetError(fYI(0))
-				If CDbl(Math.Round(CDbl(YI(0)), 1)) >= 0 Then
+				If Math.Round(YI(0), 1) >= 0 Then
 					M.Append("YI(0) : " & MyParent.SFN(YI(0)) & " " & GetYI_Report & vbNewLine)
 					M.Append(vbNewLine)
 				Else
@@ -201,7 +201,7 @@ Partial Class frmFarbe
 				End If
 
 				GetYI_Report = MyParent.GetError(fYI(1))
-				If CDbl(Math.Round(CDbl(YI(1)), 1)) >= 0 Then
+				If Math.Round(YI(1), 1) >= 0 Then
 					M.Append("YI(1) : " & MyParent.SFN(YI(1)) & " " & GetYI_Report & vbNewLine)
 					If ExportRowIsSet = False Then SaveExportDataset(MyParent.SFN(YI(1)), "YI ASTM E313-05")
 				Else
@@ -211,7 +211,7 @@ Partial Class frmFarbe
 
 				' dYI is shown only when both rounded values pass. The difference itself uses the
 				' unrounded values.
-				If CDbl(Math.Round(CDbl(YI(0)), 1)) >= 0 And CDbl(Math.Round(CDbl(YI(1)), 1)) >= 0 Then M.Append("dYI : " & MyParent.SFN(YI(1) - YI(0)) & vbNewLine)
+				If Math.Round(YI(0), 1) >= 0 And Math.Round(YI(1), 1) >= 0 Then M.Append("dYI : " & MyParent.SFN(YI(1) - YI(0)) & vbNewLine)
 			End If
 			M.Append(vbNewLine)
 
