@@ -321,15 +321,15 @@ Partial Friend Class frmFarbe
 
             If Me.lstFarbmessung.SelectedIndex = 1 Then
                 L_Stern = 0
-                v_Stern = 0
                 u_Stern = 0
+                v_Stern = 0
                 L_Stern = CDbl(Math.Round(Farbrechner.Get_L_Stern(xyz(1)), 1))
                 ' L* is rounded to one decimal before it is passed on, so u* and v* come from the
                 ' rounded value. Element 0 of the result is shown as u* and element 1 as v*.
                 uv_Stern = Farbrechner.Get_uv_Stern(xyz(0), Nxyz(0), xyz(1), 100, L_Stern, 0, 0, 0)
-                v_Stern = uv_Stern(0)
-                u_Stern = uv_Stern(1)
-                Me.lblErgebnis1.Text = "L* = " + Math.Round(L_Stern, 2).ToString(Me.CI) + ", u* = " + Math.Round(v_Stern, 1).ToString(Me.CI) + ", v* = " + Math.Round(u_Stern, 1).ToString(Me.CI)
+                u_Stern = uv_Stern(0)
+                v_Stern = uv_Stern(1)
+                Me.lblErgebnis1.Text = "L* = " + Math.Round(L_Stern, 2).ToString(Me.CI) + ", u* = " + Math.Round(u_Stern, 1).ToString(Me.CI) + ", v* = " + Math.Round(v_Stern, 1).ToString(Me.CI)
             End If
 
             If Me.lstFarbmessung.SelectedIndex = 4 Then
