@@ -323,7 +323,7 @@ Partial Friend Class frmFarbe
                 L_Stern = 0
                 u_Stern = 0
                 v_Stern = 0
-                L_Stern = CDbl(Math.Round(Farbrechner.Get_L_Stern(xyz(1)), 1))
+                L_Stern = Math.Round(Farbrechner.Get_L_Stern(xyz(1)), 1)
                 ' L* is rounded to one decimal before it is passed on, so u* and v* come from the
                 ' rounded value. Element 0 of the result is shown as u* and element 1 as v*.
                 uv_Stern = Farbrechner.Get_uv_Stern(xyz(0), Nxyz(0), xyz(1), 100, L_Stern, 0, 0, 0)
