@@ -656,10 +656,9 @@ Friend Class frmFarbrechner
             If Not IsSystem Then
                 ' Slider steps are tenths of a percent. For example, 455 gives K = 45.5.
                 CMYK(3) = sbK.Value / 10D
-                ' CMYK goes through RGB to reach XYZ. The converted RGB is kept in a local array,
+                ' CMYK goes through RGB to reach XYZ. The converted RGB is passed on directly,
                 ' and the RGB field is refilled later by SetRGB inside Set_Value(5).
-                Dim int() As Integer = RGB_From_CMYK()
-                XYZ_From_RGB(int)
+                XYZ_From_RGB(RGB_From_CMYK())
                 If CMYK(0) = 100 And CMYK(1) = 100 And CMYK(2) = 100 Then
                     RGB(0) = 0
                     RGB(1) = 0
@@ -684,8 +683,7 @@ Friend Class frmFarbrechner
             If Not IsActivated Then Exit Sub
             If Not IsSystem Then
                 CMYK(2) = sbY.Value / 10D
-                Dim int() As Integer = RGB_From_CMYK()
-                XYZ_From_RGB(int)
+                XYZ_From_RGB(RGB_From_CMYK())
                 If CMYK(0) = 100 And CMYK(1) = 100 And CMYK(2) = 100 Then
                     RGB(0) = 0
                     RGB(1) = 0
@@ -710,8 +708,7 @@ Friend Class frmFarbrechner
             If Not IsActivated Then Exit Sub
             If Not IsSystem Then
                 CMYK(1) = sbM.Value / 10D
-                Dim int() As Integer = RGB_From_CMYK()
-                XYZ_From_RGB(int)
+                XYZ_From_RGB(RGB_From_CMYK())
                 If CMYK(0) = 100 And CMYK(1) = 100 And CMYK(2) = 100 Then
                     RGB(0) = 0
                     RGB(1) = 0
@@ -736,8 +733,7 @@ Friend Class frmFarbrechner
             If Not IsActivated Then Exit Sub
             If Not IsSystem Then
                 CMYK(0) = sbC.Value / 10D
-                Dim int() As Integer = RGB_From_CMYK()
-                XYZ_From_RGB(int)
+                XYZ_From_RGB(RGB_From_CMYK())
                 If CMYK(0) = 100 And CMYK(1) = 100 And CMYK(2) = 100 Then
                     RGB(0) = 0
                     RGB(1) = 0
@@ -962,8 +958,7 @@ Friend Class frmFarbrechner
     End Sub
 
     Private Function RGB_From_CMYK() As Integer()
-        Dim RGB() As Integer = Rechner.CMYK_To_RGB(CMYK)
-        Return RGB
+        Return Rechner.CMYK_To_RGB(CMYK)
     End Function
 #End Region
 
