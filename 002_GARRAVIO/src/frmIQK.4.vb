@@ -363,19 +363,19 @@ Partial Friend Class frmIQK
 			' added in GTable.
 			GTable.Rows.Clear()
 			Dim deleted As Boolean = False
-			Dim BPF As String = String.Empty
+			Dim Bemerkung As String = String.Empty
 			Dim sKenn As String = String.Empty
-			Dim StagNr As Double = 0
-			Dim bemerkung As Double = 0
-			Dim STatsV As Double = 0
+			Dim Wert As Double = 0
+			Dim StConc As Double = 0
+			Dim StConcD As Double = 0
 			Dim Datum_DT As Date = Nothing
 			Dim iCount As Integer = 0
-			Dim Anwender_Code As String = String.Empty
-			Dim Datum_Zeit As String = String.Empty
-			Dim Letztes_Kennwort As String = String.Empty
-			Dim Letzte_Aenderung_Anwender_Code As Integer = 0
-			Dim Letzte_Aenderung As Integer = 0
-			Dim Letzter_Anwender As String = String.Empty
+			Dim SN As String = String.Empty
+			Dim TestLOT As String = String.Empty
+			Dim StandardLOT As String = String.Empty
+			Dim NTU As Integer = 0
+			Dim SetNTU As Integer = 0
+			Dim Zeit As String = String.Empty
 			Dim Anzahl As Integer = 0
 			Dim i As Integer
 			For i = 0 To Grid1.Rows.Count - 1
@@ -384,40 +384,40 @@ Partial Friend Class frmIQK
 				If UseRow(row) Then
 					Datum = row.Cells(3).Value.ToString()
 					Datum_DT = MakeDateFromString(Datum, iFormat)
-					StagNr = CDbl(row.Cells(4).Value)
+					Wert = CDbl(row.Cells(4).Value)
 					Anwender = row.Cells(5).Value.ToString()
-					Anwender_Code = row.Cells(6).Value.ToString()
+					SN = row.Cells(6).Value.ToString()
 					' Empty numeric cells count as 0. Cells 2 to 6, 9 and 10 are read without such
 					' a check.
 					If row.Cells(7).Value Is DBNull.Value Then
-						bemerkung = 0
+						StConc = 0
 					Else
-						bemerkung = CDbl(row.Cells(7).Value)
+						StConc = CDbl(row.Cells(7).Value)
 					End If
 					If row.Cells(8).Value Is DBNull.Value Then
-						STatsV = 0
+						StConcD = 0
 					Else
-						STatsV = CDbl(row.Cells(8).Value)
+						StConcD = CDbl(row.Cells(8).Value)
 					End If
-					Datum_Zeit = row.Cells(9).Value.ToString
-					Letztes_Kennwort = row.Cells(10).Value.ToString
+					TestLOT = row.Cells(9).Value.ToString
+					StandardLOT = row.Cells(10).Value.ToString
 					sKenn = row.Cells(2).Value.ToString()
-					BPF = row.Cells(XMLNames(8)).Value.ToString
-					Letzter_Anwender = row.Cells(XMLNames(4)).Value.ToString
+					Bemerkung = row.Cells(XMLNames(8)).Value.ToString
+					Zeit = row.Cells(XMLNames(4)).Value.ToString
 					If row.Cells(XMLNames(5)).Value Is DBNull.Value Then
 						Anzahl = 0
 					Else
 						Anzahl = CInt(row.Cells(XMLNames(5)).Value)
 					End If
 					If row.Cells(XMLNames(22)).Value Is DBNull.Value Then
-						Letzte_Aenderung_Anwender_Code = 0
+						NTU = 0
 					Else
-						Letzte_Aenderung_Anwender_Code = CInt(row.Cells(XMLNames(22)).Value)
+						NTU = CInt(row.Cells(XMLNames(22)).Value)
 					End If
 					If row.Cells(XMLNames(23)).Value Is DBNull.Value Then
-						Letzte_Aenderung = 0
+						SetNTU = 0
 					Else
-						Letzte_Aenderung = CInt(row.Cells(XMLNames(23)).Value)
+						SetNTU = CInt(row.Cells(XMLNames(23)).Value)
 					End If
 					' CBool throws on DBNull, so a row without a deleted flag ends the whole
 					' selection through the Catch.
@@ -428,24 +428,24 @@ Partial Friend Class frmIQK
 								' Both limits are inclusive, and AbDatum and BisDatum carry no
 								' time of day.
 								If Datum_DT >= AbDatum And Datum_DT <= BisDatum Then
-									CreateGRow(StagNr, bemerkung, STatsV, Anwender_Code, Datum_Zeit, Letztes_Kennwort, sKenn, BPF, Letzte_Aenderung_Anwender_Code, Letzte_Aenderung, Letzter_Anwender, Anzahl, deleted)
+									CreateGRow(Wert, StConc, StConcD, SN, TestLOT, StandardLOT, sKenn, Bemerkung, NTU, SetNTU, Zeit, Anzahl, deleted)
 									iCount += 1
 								End If
 							Else
 								'nur nach selected user
-								CreateGRow(StagNr, bemerkung, STatsV, Anwender_Code, Datum_Zeit, Letztes_Kennwort, sKenn, BPF, Letzte_Aenderung_Anwender_Code, Letzte_Aenderung, Letzter_Anwender, Anzahl, deleted)
+								CreateGRow(Wert, StConc, StConcD, SN, TestLOT, StandardLOT, sKenn, Bemerkung, NTU, SetNTU, Zeit, Anzahl, deleted)
 								iCount += 1
 							End If
 						End If
 					Else
 						If chkDatum.Checked Then ' nur nach datum
 							If Datum_DT >= AbDatum And Datum_DT <= BisDatum Then
-								CreateGRow(StagNr, bemerkung, STatsV, Anwender_Code, Datum_Zeit, Letztes_Kennwort, sKenn, BPF, Letzte_Aenderung_Anwender_Code, Letzte_Aenderung, Letzter_Anwender, Anzahl, deleted)
+								CreateGRow(Wert, StConc, StConcD, SN, TestLOT, StandardLOT, sKenn, Bemerkung, NTU, SetNTU, Zeit, Anzahl, deleted)
 								iCount += 1
 							End If
 						Else
 							'alle Anwender
-							CreateGRow(StagNr, bemerkung, STatsV, Anwender_Code, Datum_Zeit, Letztes_Kennwort, sKenn, BPF, Letzte_Aenderung_Anwender_Code, Letzte_Aenderung, Letzter_Anwender, Anzahl, deleted)
+							CreateGRow(Wert, StConc, StConcD, SN, TestLOT, StandardLOT, sKenn, Bemerkung, NTU, SetNTU, Zeit, Anzahl, deleted)
 							iCount += 1
 						End If
 					End If
