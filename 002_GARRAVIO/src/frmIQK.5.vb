@@ -309,9 +309,7 @@ Partial Friend Class frmIQK
 
         ' ParseExact with the invariant culture throws if the text does not match DatumFormat
         ' exactly.
-        Dim DateValue As DateTime = DateTime.ParseExact(Datum, DatumFormat, cultureJAhr)
-
-        Return DateValue
+        Return DateTime.ParseExact(Datum, DatumFormat, cultureJAhr)
     End Function
 
     Private Sub FillTestLists()
