@@ -397,14 +397,14 @@ Partial Friend Class frmIQK
     ''' </summary>
     Private Function FillComboBox(ByVal Index As Integer) As Boolean
         Try
-            Dim Intervall As String
+            Dim Eintrag As String
             If ds.Tables(1).Rows.Count > 0 Then
                 ' The list is cleared and the all-users entry re-added only when it holds more
                 ' than one item. With one item or none, the existing entries are kept.
                 If lstAuswahl.Items.Count > 1 Then
                     lstAuswahl.Items.Clear()
-                    Intervall = MyParent._lang.GetLangVal("frmIQK", "AlleUser")
-                    lstAuswahl.Items.Add(Intervall)
+                    Eintrag = MyParent._lang.GetLangVal("frmIQK", "AlleUser")
+                    lstAuswahl.Items.Add(Eintrag)
                 End If
                 Dim i As Integer
                 For i = 0 To ds.Tables(1).Rows.Count - 1
@@ -415,11 +415,11 @@ Partial Friend Class frmIQK
                         ds.Tables(1).Rows(i)("deleted") = False
                     End If
                     If CBool(ds.Tables(1).Rows(i)("deleted")) = False Then
-                        Intervall = ds.Tables(1).Rows(i)(Index).ToString.Trim
+                        Eintrag = ds.Tables(1).Rows(i)(Index).ToString.Trim
                         ' Entries are compared exactly after trimming, so values that differ only
                         ' in case are both listed.
-                        If lstAuswahl.Items.Contains(Intervall) = False Then
-                            lstAuswahl.Items.Add(Intervall)
+                        If lstAuswahl.Items.Contains(Eintrag) = False Then
+                            lstAuswahl.Items.Add(Eintrag)
                         End If
                     End If
                 Next i
