@@ -107,15 +107,15 @@ Partial Friend Class frmKennlinien
             ' Ergebnis(0) is the mean rounded to a whole count. The standard deviation below is
             ' taken around this rounded mean, not the exact one.
             Ergebnis(0) = (Math.Round(TheSum / 50, 0))
-            Dim Mini As Double = 0
-            Dim Maxi As Double = 999999999
+            Dim Maxi As Double = 0
+            Dim Mini As Double = 999999999
             For i = 0 To 49
-                ' Mini ends as the largest value and Maxi as the smallest, so Ergebnis(1) is the
+                ' Maxi ends as the largest value and Mini as the smallest, so Ergebnis(1) is the
                 ' peak-to-peak span.
-                If EW(i) > Mini Then Mini = EW(i)
-                If EW(i) < Maxi Then Maxi = EW(i)
+                If EW(i) > Maxi Then Maxi = EW(i)
+                If EW(i) < Mini Then Mini = EW(i)
             Next
-            Ergebnis(1) = (Math.Round(Mini - Maxi, 0))
+            Ergebnis(1) = (Math.Round(Maxi - Mini, 0))
             TheSum = 0
             For i = 0 To 49
                 TheSum += ((Ergebnis(0) - EW(i)) ^ 2)
@@ -178,13 +178,13 @@ Partial Friend Class frmKennlinien
                 TheSum += EW(i)
             Next i
             Ergebnis(0) = (Math.Round(TheSum / 50, 0))
-            Dim Mini As Double = 0
-            Dim Maxi As Double = 999999999
+            Dim Maxi As Double = 0
+            Dim Mini As Double = 999999999
             For i = 0 To 49
-                If EW(i) > Mini Then Mini = EW(i)
-                If EW(i) < Maxi Then Maxi = EW(i)
+                If EW(i) > Maxi Then Maxi = EW(i)
+                If EW(i) < Mini Then Mini = EW(i)
             Next
-            Ergebnis(1) = (Math.Round(Mini - Maxi, 0))
+            Ergebnis(1) = (Math.Round(Maxi - Mini, 0))
             TheSum = 0
             For i = 0 To 49
                 TheSum += ((Ergebnis(0) - EW(i)) ^ 2)
