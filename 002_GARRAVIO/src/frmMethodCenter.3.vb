@@ -68,7 +68,7 @@ Partial Friend Class frmMethodCenter
         Try
             Dim Path As String = String.Empty
             Dim Filename As String = String.Empty
-            Dim Folder__ As String = String.Empty
+            Dim Folder As String = String.Empty
             ' Only the decrypted copy needs rights; a plain backup copy is open to every user.
             If Decrypt = True Then
                 If MyParent.ShowNoRights = True Then Exit Sub
@@ -78,9 +78,9 @@ Partial Friend Class frmMethodCenter
                 ' "Methods.xml" and "C:\Data\". If the database file is missing, both stay empty.
                 Dim i As Integer = Methodenpfad.LastIndexOf("\", StringComparison.Ordinal)
                 Filename = Methodenpfad.Substring(i + 1)
-                Folder__ = Methodenpfad.Replace(Filename, String.Empty)
+                Folder = Methodenpfad.Replace(Filename, String.Empty)
             End If
-            Dim FI As frmUVIS.OpenPathResult = MyParent._Writer.GetFolder(MyParent._lang.GetLangVal("frmMethodCenter", "ContextCopyDatabase"), Folder__, True)
+            Dim FI As frmUVIS.OpenPathResult = MyParent._Writer.GetFolder(MyParent._lang.GetLangVal("frmMethodCenter", "ContextCopyDatabase"), Folder, True)
             If FI.Result = DialogResult.Cancel Or FI.Result = DialogResult.Abort Then
                 Path = String.Empty
             Else
@@ -118,16 +118,16 @@ Partial Friend Class frmMethodCenter
         Dim Result As DialogResult = Windows.Forms.DialogResult.None
         Try
             If MyParent.ShowNoRights = True Then Exit Sub
-            Dim Folder, Filename, T As String
-            Folder = String.Empty
+            Dim Datenbankdatei, Filename, T As String
+            Datenbankdatei = String.Empty
             Filename = String.Empty
             Using dlg As New OpenFileDialog
                 Dim i As Integer = Methodenpfad.LastIndexOf("\", StringComparison.Ordinal)
-                ' Folder holds the file name here. Removing it from Methodenpfad leaves the
+                ' Datenbankdatei holds the file name here. Removing it from Methodenpfad leaves the
                 ' directory used as the dialog's start.
-                Folder = Methodenpfad.Substring(i + 1)
-                Dim CodePath As String = Methodenpfad.Replace(Folder, String.Empty)
-                If IO.Directory.Exists(CodePath) = True Then dlg.InitialDirectory = CodePath Else dlg.InitialDirectory = frmUVIS.Data_Path
+                Datenbankdatei = Methodenpfad.Substring(i + 1)
+                Dim Folder As String = Methodenpfad.Replace(Datenbankdatei, String.Empty)
+                If IO.Directory.Exists(Folder) = True Then dlg.InitialDirectory = Folder Else dlg.InitialDirectory = frmUVIS.Data_Path
                 dlg.CheckFileExists = True
                 dlg.CheckPathExists = True
                 dlg.Multiselect = False
