@@ -219,9 +219,9 @@ Partial Friend Class frmIQK
                                     If PunktY >= SpaceTop And PunktY <= SpaceTop + (352 - iy - 60) Then
                                         Using pensoll As New Pen(Color.ForestGreen, 1)
                                             pensoll.DashPattern = New Single() {4, 2}
-                                            e.Graphics.DrawLine(pensoll, SpaceRand, CType(PunktY, Single), SpaceRand + W, CType(PunktY, Single))
+                                            e.Graphics.DrawLine(pensoll, SpaceRand, PunktY, SpaceRand + W, PunktY)
                                             s = Grenzwert.ToString(CI).Trim & " " & lblEinheit2.Text
-                                            e.Graphics.DrawString(s, GrenzwertFont, myBrush, SpaceRand + 10, CType(PunktY + 3, Single))
+                                            e.Graphics.DrawString(s, GrenzwertFont, myBrush, SpaceRand + 10, PunktY + 3)
                                         End Using
                                     End If
                                     If Toleranz > 0 Then
@@ -233,9 +233,9 @@ Partial Friend Class frmIQK
                                         PunktY += (impX * 2)
                                         If PunktY >= SpaceTop And PunktY <= SpaceTop + (352 - iy - 60) Then
                                             impGrenz1 = PunktY
-                                            e.Graphics.DrawLine(penDash, SpaceRand, CType(PunktY, Single), SpaceRand + W, CType(PunktY, Single))
+                                            e.Graphics.DrawLine(penDash, SpaceRand, PunktY, SpaceRand + W, PunktY)
                                             s = (Grenzwert - Toleranz).ToString(CI).Trim & " " & lblEinheit2.Text
-                                            e.Graphics.DrawString(s, GrenzwertFont, myBrush, SpaceRand + 10, CType(PunktY + 3, Single))
+                                            e.Graphics.DrawString(s, GrenzwertFont, myBrush, SpaceRand + 10, PunktY + 3)
                                         End If
                                         ' Grenzwert + Toleranz
                                         PunktY = Grenzwert + Toleranz
@@ -245,9 +245,9 @@ Partial Friend Class frmIQK
                                         PunktY += (impX * 2)
                                         If PunktY >= SpaceTop And PunktY <= SpaceTop + (352 - iy - 60) Then
                                             impGrenz2 = PunktY
-                                            e.Graphics.DrawLine(penDash, SpaceRand, CType(PunktY, Single), SpaceRand + W, CType(PunktY, Single))
+                                            e.Graphics.DrawLine(penDash, SpaceRand, PunktY, SpaceRand + W, PunktY)
                                             s = (Grenzwert + Toleranz).ToString(CI).Trim & " " & lblEinheit2.Text
-                                            e.Graphics.DrawString(s, GrenzwertFont, myBrush, SpaceRand + 10, CType(PunktY + 3, Single))
+                                            e.Graphics.DrawString(s, GrenzwertFont, myBrush, SpaceRand + 10, PunktY + 3)
                                         End If
                                     End If
                                 End Using
@@ -289,7 +289,7 @@ Partial Friend Class frmIQK
                                 If Messwert = 0.0F Then
                                     Messwert = GetKorrektValue(dv1(Zeile).Row)   ' nicht aendern bitte
                                 End If
-                                PunktY = CType((Messwert * R) + g, Single)
+                                PunktY = (Messwert * R) + g
                                 impX = CType(SpaceTop + ((352 - iy - 60) / 2), Single)
                                 impX -= PunktY
                                 PunktY += (impX * 2)
@@ -314,18 +314,18 @@ Partial Friend Class frmIQK
                                         penPunkt = penRed
                                     End If
                                     ' The cross is 8 × 8 px around the point.
-                                    e.Graphics.DrawLine(penPunkt, M - 4, CType(PunktY - 4, Single), M + 4, CType(PunktY + 4, Single))
-                                    e.Graphics.DrawLine(penPunkt, M - 4, CType(PunktY + 4, Single), M + 4, CType(PunktY - 4, Single))
+                                    e.Graphics.DrawLine(penPunkt, M - 4, PunktY - 4, M + 4, PunktY + 4)
+                                    e.Graphics.DrawLine(penPunkt, M - 4, PunktY + 4, M + 4, PunktY - 4)
 
                                     ' -99 marks that no earlier point exists. Columns start at x
                                     ' 150 or more, so Starty never holds -99 for a real point.
                                     If Starty <> -99 And Y <> -99 Then
                                         If Y >= SpaceTop And Y <= SpaceTop + (352 - iy - 60) Then    ' Punkt 0  X-->Punkt 1
-                                            e.Graphics.DrawLine(penPunkt, Starty, Y, M, CType(PunktY, Single))
+                                            e.Graphics.DrawLine(penPunkt, Starty, Y, M, PunktY)
                                         End If
                                         If Y < SpaceTop Then
-                                            Part = CType(Math.Abs(PunktY - Y), Single)               ' aktueller punkt zum letzten Punkt
-                                            Part0 = CType(Math.Abs(SpaceTop - Y), Single)
+                                            Part = Math.Abs(PunktY - Y)               ' aktueller punkt zum letzten Punkt
+                                            Part0 = Math.Abs(SpaceTop - Y)
                                             ' Linear interpolation: the previous point lay above
                                             ' the plot, and this finds the x where the segment
                                             ' crosses the top edge. Example: previous 20 px above,
@@ -338,20 +338,20 @@ Partial Friend Class frmIQK
                                             If XK >= M Then
                                                 XK = XK - PixProZeile
                                             End If
-                                            e.Graphics.DrawLine(penPunkt, XK, SpaceTop, M, CType(PunktY, Single))
+                                            e.Graphics.DrawLine(penPunkt, XK, SpaceTop, M, PunktY)
                                         End If
                                         If Y > SpaceTop + (352 - iy - 60) Then
-                                            Part = CType(Math.Abs(Y - PunktY), Single)
-                                            Part0 = CType(Math.Abs(Y - SpaceTop - (352 - iy - 60)), Single)
+                                            Part = Math.Abs(Y - PunktY)
+                                            Part0 = Math.Abs(Y - SpaceTop - (352 - iy - 60))
                                             XK = (150 + (PixProZeile * LS)) + ((Part0 * Gesamtlänge) / Part)
                                             If XK >= M Then
                                                 XK = XK - PixProZeile
                                             End If
-                                            e.Graphics.DrawLine(penPunkt, XK, CType(SpaceTop + (352 - iy - 60), Single), M, CType(PunktY, Single))
+                                            e.Graphics.DrawLine(penPunkt, XK, CType(SpaceTop + (352 - iy - 60), Single), M, PunktY)
                                         End If
                                     End If
                                     Starty = M
-                                    Y = CType(PunktY, Single)
+                                    Y = PunktY
                                 ElseIf Starty <> -99 And Y <> -99 Then
                                     ' The pixel y is passed as the fallback. A result equal to it
                                     ' means the remark holds no usable value, and the mirrored
@@ -373,9 +373,9 @@ Partial Friend Class frmIQK
                                         ' segment then enters from there.
                                         If PunktY < SpaceTop Then
                                             Grenze = SpaceTop
-                                            Part = CType(Math.Abs(Y - PunktY), Single)                    ' Differenz letzter punkt zu aktueller
+                                            Part = Math.Abs(Y - PunktY)                    ' Differenz letzter punkt zu aktueller
                                             If Y >= SpaceTop And Y <= SpaceTop + (352 - iy - 60) Then
-                                                Part0 = CType(Math.Abs(Y - SpaceTop), Single)
+                                                Part0 = Math.Abs(Y - SpaceTop)
                                                 XK = (Gesamtlänge * Part0) / Part
                                                 M = CType((150 + (PixProZeile * LS)) + XK, Int32)
                                                 e.Graphics.DrawLine(penDash, Starty, Y, M, Grenze)
@@ -385,8 +385,8 @@ Partial Friend Class frmIQK
                                             ' plot: only the piece crossing the whole plot is
                                             ' drawn.
                                             If Y > SpaceTop + (352 - iy - 60) Then
-                                                PartX = CType(Math.Abs(Y - SpaceTop - (352 - iy - 60)), Single)
-                                                PartMin = CType(Math.Abs(SpaceTop - PunktY), Single)
+                                                PartX = Math.Abs(Y - SpaceTop - (352 - iy - 60))
+                                                PartMin = Math.Abs(SpaceTop - PunktY)
                                                 RemX = (150 + (PixProZeile * LS)) + ((PartX * Gesamtlänge) / Part)    ' X bestimmen
                                                 RemXMin = (150 + (PixProZeile * (LS + 1))) - ((PartMin * Gesamtlänge) / Part)
                                                 e.Graphics.DrawLine(penDash, RemX, Grenze, RemXMin, CType(SpaceTop + (352 - iy - 60), Single))
@@ -395,17 +395,17 @@ Partial Friend Class frmIQK
                                         End If
                                         If PunktY > SpaceTop + (352 - iy - 60) Then
                                             Grenze = SpaceTop + (352 - iy - 60)
-                                            Part = CType(Math.Abs(PunktY - Y), Single)                    ' Differenz letzter punkt zu aktueller
+                                            Part = Math.Abs(PunktY - Y)                    ' Differenz letzter punkt zu aktueller
                                             If Y >= SpaceTop And Y <= SpaceTop + (352 - iy - 60) Then
-                                                Part0 = CType(Math.Abs((SpaceTop + (352 - iy - 60)) - Y), Single)
+                                                Part0 = Math.Abs((SpaceTop + (352 - iy - 60)) - Y)
                                                 XK = (Part0 * Gesamtlänge) / Part
                                                 M = CType((150 + (PixProZeile * LS)) + XK, Int32)
                                                 e.Graphics.DrawLine(penDash, Starty, Y, M, Grenze)
                                                 Starty = CType((150 + (PixProZeile * (LS + 2))) - XK, Int32)
                                             End If
                                             If Y < SpaceTop Then
-                                                PartX = CType(Math.Abs(SpaceTop - Y), Single)
-                                                PartMin = CType(Math.Abs(PunktY - SpaceTop - (352 - iy - 60)), Single)
+                                                PartX = Math.Abs(SpaceTop - Y)
+                                                PartMin = Math.Abs(PunktY - SpaceTop - (352 - iy - 60))
                                                 RemX = (150 + (PixProZeile * LS)) + ((PartX * Gesamtlänge) / Part)    ' X bestimmen
                                                 RemXMin = (150 + (PixProZeile * (LS + 1))) - ((PartMin * Gesamtlänge) / Part)
                                                 e.Graphics.DrawLine(penDash, RemX, Grenze, RemXMin, CType(SpaceTop, Single))
@@ -417,7 +417,7 @@ Partial Friend Class frmIQK
                                     ' in-range point draws its line from the edge crossing. A
                                     ' first point that is out of range leaves Y at -99 and is not
                                     ' connected.
-                                    Y = CType(PunktY, Single)
+                                    Y = PunktY
                                 End If
                                 LetzteZeile = Zeile
                             Next Zeile
