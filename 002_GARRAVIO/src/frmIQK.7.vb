@@ -270,7 +270,7 @@ Partial Friend Class frmIQK
           ' ---------------------------------------------------------------------------
           ' ----------- Drucken der gesamten Parameter -------------------------------
           ' ---------------------------------------------------------------------------
-          PrintY = CType(20, Single)
+          PrintY = 20
           xadd = 150
           PrintX = xadd
           yadd = CInt(PrintY)
@@ -421,7 +421,7 @@ Partial Friend Class frmIQK
       Using p_Brush As New System.Drawing.SolidBrush(Color.Black)
         Using Fontr22 As New System.Drawing.Font("Arial", 14, Drawing.FontStyle.Bold Or Drawing.FontStyle.Italic)
           ' QUARIRIA schreiben
-          e.Graphics.DrawString("QUARIRIA", Fontr22, p_Brush, CSng(X), Y)
+          e.Graphics.DrawString("QUARIRIA", Fontr22, p_Brush, X, Y)
           ' The small negative offsets pull the pieces of the logo together. UV is drawn 5 units
           ' higher and VIS 5 units lower than the base line, so they stand on each side of the
           ' slash.
@@ -430,22 +430,22 @@ Partial Friend Class frmIQK
           Pr_Text = Text.Replace("MN UV/VIS", MyParent._lang.GetLangVal("General", "Spektrometer"))
 
           Using FontR20 As New System.Drawing.Font("Arial", 12, Drawing.FontStyle.Bold Or Drawing.FontStyle.Italic)
-            e.Graphics.DrawString("®  UV", FontR20, p_Brush, CSng(X), Y - 5) ' UV oben
+            e.Graphics.DrawString("®  UV", FontR20, p_Brush, X, Y - 5) ' UV oben
             X = X + e.Graphics.MeasureString("®  UV", FontR20).Width - 7
 
             ' Einzeichnen: "/"
-            e.Graphics.DrawString("/", Fontr22, p_Brush, CSng(X), Y) ' Slash
+            e.Graphics.DrawString("/", Fontr22, p_Brush, X, Y) ' Slash
             Using FontR22B As New System.Drawing.Font("Arial", 14, Drawing.FontStyle.Bold)
               ' The slash is drawn italic but measured with the upright bold font.
               X = X + e.Graphics.MeasureString("/", FontR22B).Width - 2
             End Using
 
             ' Einzeichnen: "VIS"
-            e.Graphics.DrawString("VIS", FontR20, p_Brush, CSng(X), Y + 5)
+            e.Graphics.DrawString("VIS", FontR20, p_Brush, X, Y + 5)
             X = X + e.Graphics.MeasureString("VIS", FontR20).Width + 15
 
             ' SpektraType einzeichnen
-            e.Graphics.DrawString(Pr_Text, Fontr22, p_Brush, CSng(X), Y)
+            e.Graphics.DrawString(Pr_Text, Fontr22, p_Brush, X, Y)
           End Using
         End Using
       End Using
@@ -475,7 +475,7 @@ Partial Friend Class frmIQK
 
         Using FontR14 As New System.Drawing.Font("Arial", 12, Drawing.FontStyle.Bold)
           progText = MyParent._lang.GetLangVal("frmIQK", "Kenngroeße") & " :"
-          e.Graphics.DrawString(progText, FontR14, p_brush, CSng(X), y)
+          e.Graphics.DrawString(progText, FontR14, p_brush, X, y)
 
           y = y + Hoch1
           X = ix
@@ -484,16 +484,16 @@ Partial Friend Class frmIQK
           If Not txtAnlage.Text = "XXXXX" Then
             progText = progText & txtAnlage.Text.Trim
           End If
-          e.Graphics.DrawString(progText, FontR14, p_brush, CSng(X), y)
+          e.Graphics.DrawString(progText, FontR14, p_brush, X, y)
 
           X = 900
           ' The wavelength is added in brackets only when no standard is selected.
           If lstStandard2.SelectedIndex > -1 Then
             progText = lbltxtEinheit.Text & " " & Kenngröße
-            e.Graphics.DrawString(progText, FontR14, p_brush, CSng(X), y)
+            e.Graphics.DrawString(progText, FontR14, p_brush, X, y)
           Else
             progText = lbltxtEinheit.Text & " " & Kenngröße & " (" & Wellenlänge & ")"
-            e.Graphics.DrawString(progText, FontR14, p_brush, CSng(X), y)
+            e.Graphics.DrawString(progText, FontR14, p_brush, X, y)
           End If
         End Using
         X = 20
@@ -506,7 +506,7 @@ Partial Friend Class frmIQK
 
         Using FontR9B As New System.Drawing.Font("Arial", 9, Drawing.FontStyle.Bold)
           ' The label sits 16 units above y, and y has already been moved down two large lines.
-          e.Graphics.DrawString(progText, FontR9B, p_brush, CSng(X), y - 16)
+          e.Graphics.DrawString(progText, FontR9B, p_brush, X, y - 16)
         End Using
 
         y = y + (Hoch2 * 1.3)
@@ -544,11 +544,11 @@ Partial Friend Class frmIQK
           Using FontR9N As New System.Drawing.Font("Arial", 9, Drawing.FontStyle.Regular)
             Hoch2 = e.Graphics.MeasureString("TEST", FontR9N).Height
             If part1 = String.Empty And part2 = String.Empty Then
-              e.Graphics.DrawString(progText, FontR9N, p_brush, CSng(X), CSng(y))
+              e.Graphics.DrawString(progText, FontR9N, p_brush, X, y)
             Else
               ' The two parts go on two lines, starting just above y and one line height lower.
-              e.Graphics.DrawString(part1, FontR9N, p_brush, CSng(X), CSng(y - (0.1 * Hoch2)))
-              e.Graphics.DrawString(part2, FontR9N, p_brush, CSng(X), CSng(y + (0.9 * Hoch2)))
+              e.Graphics.DrawString(part1, FontR9N, p_brush, X, CSng(y - (0.1 * Hoch2)))
+              e.Graphics.DrawString(part2, FontR9N, p_brush, X, CSng(y + (0.9 * Hoch2)))
             End If
           End Using
           ' y advances by only 0.3 of a line whether one or two lines were drawn.
@@ -565,19 +565,19 @@ Partial Friend Class frmIQK
                 If n > 0 Then
                   part1 = lbltxtMethode.Text.Substring(0, n + 1)
                   part2 = lbltxtMethode.Text.Substring(n + 1)
-                  e.Graphics.DrawString(part1, FontR9N, p_brush, CSng(X), CSng(y - (0.1 * Hoch2)))
-                  e.Graphics.DrawString(part2, FontR9N, p_brush, CSng(X), CSng(y + (0.9 * Hoch2)))
+                  e.Graphics.DrawString(part1, FontR9N, p_brush, X, CSng(y - (0.1 * Hoch2)))
+                  e.Graphics.DrawString(part2, FontR9N, p_brush, X, CSng(y + (0.9 * Hoch2)))
                 Else
                   If Not lbltxtMethode.Text.Length < 14 Then
                     progText = lbltxtMethode.Text.Substring(0, 13)
                   Else
                     progText = lbltxtMethode.Text
                   End If
-                  e.Graphics.DrawString(progText, FontR9N, p_brush, CSng(X), CSng(y))
+                  e.Graphics.DrawString(progText, FontR9N, p_brush, X, y)
                 End If
               Else
                 progText = lbltxtMethode.Text
-                e.Graphics.DrawString(progText, FontR9N, p_brush, CSng(X), CSng(y))
+                e.Graphics.DrawString(progText, FontR9N, p_brush, X, y)
               End If
             End Using
           End If
