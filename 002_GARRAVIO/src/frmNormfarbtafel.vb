@@ -988,11 +988,11 @@ Friend Class frmNormfarbtafel
             btgr.Dispose()
             btgr = Nothing
             btgr = System.Drawing.Graphics.FromImage(PictureBox1.Image)
-            btgr.DrawLine(SStift, 5, Höhe + 5, Breite + Margin_X, Höhe + Margin_Y)
-            btgr.DrawLine(SStift, 5, 5, 5, Höhe + Margin_Y)
+            btgr.DrawLine(SStift, Margin_X, Höhe + Margin_Y, Breite + Margin_X, Höhe + Margin_Y)
+            btgr.DrawLine(SStift, Margin_X, Margin_Y, Margin_X, Höhe + Margin_Y)
 
-            For J As Integer = Höhe + 5 To -5 Step -StrichabstandY
-                btgr.DrawLine(GreyStift, 5, J, Breite + Margin_X, J)
+            For J As Integer = Höhe + Margin_Y To -5 Step -StrichabstandY
+                btgr.DrawLine(GreyStift, Margin_X, J, Breite + Margin_X, J)
             Next
 
             For I As Integer = Margin_X To Breite + Margin_X + 10 Step StrichabstandX
@@ -2010,8 +2010,8 @@ Friend Class frmNormfarbtafel
         Dim tmpKoord(2) As Double
         tmpKoord.Initialize()
         Try
-            tmpKoord(0) = Math.Round(0.8 * (CDbl(i) / CDbl(Breite) - 5 / Breite), 4)
-            tmpKoord(1) = Math.Round(0.9 * (1 - CDbl(j) / CDbl(Höhe) + 5 / Höhe), 4)
+            tmpKoord(0) = Math.Round(0.8 * (CDbl(i) / CDbl(Breite) - Margin_X / Breite), 4)
+            tmpKoord(1) = Math.Round(0.9 * (1 - CDbl(j) / CDbl(Höhe) + Margin_Y / Höhe), 4)
             tmpKoord(2) = 1 - tmpKoord(0) - tmpKoord(1)
         Catch ex As Exception
             WriteError("Function GetImagePosition, I = " & i.ToString(CI) & ", J = " & j.ToString(CI), ex)
@@ -2028,8 +2028,8 @@ Friend Class frmNormfarbtafel
         Dim tmpKoord(2) As Double
         tmpKoord.Initialize()
         Try
-            tmpKoord(0) = Math.Round(0.7 * (CDbl(i) / CDbl(Breite) - 5 / Breite), 4)
-            tmpKoord(1) = Math.Round(0.6 * (1 - CDbl(j) / CDbl(Höhe) + 5 / Höhe), 4)
+            tmpKoord(0) = Math.Round(0.7 * (CDbl(i) / CDbl(Breite) - Margin_X / Breite), 4)
+            tmpKoord(1) = Math.Round(0.6 * (1 - CDbl(j) / CDbl(Höhe) + Margin_Y / Höhe), 4)
             tmpKoord(2) = 1 - tmpKoord(0) - tmpKoord(1)
         Catch ex As Exception
             WriteError("Function From_Mouse_Position_To_uvw, I = " & i.ToString(CI) & ", J = " & j.ToString(CI), ex)
