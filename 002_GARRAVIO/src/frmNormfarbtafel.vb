@@ -1372,14 +1372,14 @@ Friend Class frmNormfarbtafel
                                         ' y from the text boxes replace the stored ones, but only
                                         ' if they are positive.
                                         If lblxNull.Text.Length > 0 Then
-                                            myVal = CDbl(Val(txtX.Text.Replace(",", ".").Trim))
+                                            myVal = Val(txtX.Text.Replace(",", ".").Trim)
                                             If myVal > 0 Then
                                                 xy(0) = myVal
                                             End If
                                         End If
 
                                         If lblkyNull.Text.Length > 0 Then
-                                            myVal = CDbl(Val(txtY.Text.Replace(",", ".").Trim))
+                                            myVal = Val(txtY.Text.Replace(",", ".").Trim)
                                             If myVal > 0 Then
                                                 xy(1) = myVal
                                             End If
@@ -1821,11 +1821,11 @@ Friend Class frmNormfarbtafel
 
             '   --> Lab Einstellen 
             Dim myTxt As String = txtL.Text.Trim.Replace(",", ".")
-            Lab(0) = CDbl(Val(myTxt))
+            Lab(0) = Val(myTxt)
             myTxt = txtA.Text.Trim.Replace(",", ".")
-            Lab(1) = CDbl(Val(myTxt))
+            Lab(1) = Val(myTxt)
             myTxt = txtB.Text.Trim.Replace(",", ".")
-            Lab(2) = CDbl(Val(myTxt))
+            Lab(2) = Val(myTxt)
 
             '   --> XYZ
             b = (Lab(0) + 16) / 116
@@ -1912,11 +1912,11 @@ Friend Class frmNormfarbtafel
 
             '   --> Yxy einstellen
             Dim myTxt As String = txtGY.Text.Trim.Replace(",", ".")
-            Yxy(0) = CDbl(Val(myTxt))
+            Yxy(0) = Val(myTxt)
             myTxt = txtX.Text.Trim.Replace(",", ".")
-            Yxy(1) = CDbl(Val(myTxt))
+            Yxy(1) = Val(myTxt)
             myTxt = txtY.Text.Trim.Replace(",", ".")
-            Yxy(2) = CDbl(Val(myTxt))
+            Yxy(2) = Val(myTxt)
 
             If IsParent Then
                 YxyNull(0) = Yxy(0)
@@ -2365,7 +2365,7 @@ Friend Class frmNormfarbtafel
             ' Commas are turned into periods because Val only accepts a period as the decimal
             ' separator. For example "0,3127" would otherwise parse as 0.
             Dim NewValue As String = txtBox.Text.Replace(",", ".")
-            Dim NewVal As Double = CDbl(Val(NewValue))
+            Dim NewVal As Double = Val(NewValue)
 
             ' Writing the clamped text back raises TextChanged again. IsSystem makes that nested
             ' call return at once.
