@@ -27,7 +27,7 @@ Friend Class frmRGB
         Try
             If Not Me.IsDisposed AndAlso HasChanged Then
                 Dim Res As Integer
-                Dim Str As String = CStr(MyParent._lang.GetLangVal("General", "SettingsNotSaved"))
+                Dim Str As String = MyParent._lang.GetLangVal("General", "SettingsNotSaved")
                 Res = MessageBox.Show(Str, _
                     MyParent._lang.GetLangVal("General", "MessageBox Warnung"), _
                     MessageBoxButtons.YesNo, _
@@ -342,7 +342,7 @@ Friend Class frmRGB
                 ' unsaved-changes prompt in FormClosing.
                 HasChanged = False
 
-                Dim Str As String = CStr(._lang.GetLangVal("frmLIMS", "SettingsSaved"))
+                Dim Str As String = ._lang.GetLangVal("frmLIMS", "SettingsSaved")
                 MessageBox.Show(Str, ._lang.GetLangVal("General", "MessageBox Hinweis"), _
                  MessageBoxButtons.OK, _
                  MessageBoxIcon.Information)
