@@ -2687,8 +2687,8 @@ naechstesElement:
                 If WertZ <= 0 Then Wert = "R"
                 ' Empty cells in columns 22/23 are written back into the grid as 0, so the CInt
                 ' calls below cannot fail on DBNull.
-                If RElement.Cells(XMLnames(22)).Value Is System.DBNull.Value Then RElement.Cells(XMLnames(22)).Value = CInt(0)
-                If RElement.Cells(XMLnames(23)).Value Is System.DBNull.Value Then RElement.Cells(XMLnames(23)).Value = CInt(0)
+                If RElement.Cells(XMLnames(22)).Value Is System.DBNull.Value Then RElement.Cells(XMLnames(22)).Value = 0
+                If RElement.Cells(XMLnames(23)).Value Is System.DBNull.Value Then RElement.Cells(XMLnames(23)).Value = 0
                 AktSollwert = Nothing
                 AktSollwert.von = -99.0
                 AktSollwert.bis = -99.0
