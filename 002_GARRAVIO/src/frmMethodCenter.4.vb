@@ -155,7 +155,7 @@ Partial Friend Class frmMethodCenter
 
                 If i > 0 Then
                     For j = 0 To i - 1
-                        r = CType(dv1(j).Row, DataRow)
+                        r = dv1(j).Row
                         ' Column 0 holds Method_ID. A matching row is edited in place; if none
                         ' matches, or the view is empty, a new row is added.
                         If CInt(r(0)) = LastMethodIndex Then
