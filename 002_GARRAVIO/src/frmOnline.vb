@@ -429,9 +429,9 @@ Friend Class frmOnline
                 sMessage = MyParent._lang.GetLangVal("frmOnline", "LIS_Export_Runs")
                 System.Media.SystemSounds.Exclamation.Play()
                 myResult = MessageBox.Show(sMessage, MyParent._lang.GetLangVal("General", "MessageBox Warnung"), MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
-                ' 6 is DialogResult.Yes. Any other answer keeps the form open while a LIS export
+                ' Any other answer than Yes keeps the form open while a LIS export
                 ' is still running.
-                If myResult <> 6 Then
+                If myResult <> System.Windows.Forms.DialogResult.Yes Then
                     e.Cancel = True
                     Exit Sub
                 End If
@@ -485,9 +485,9 @@ Friend Class frmOnline
             If TableIsFilled And Not TableIsSaved Then
                 MyMsg = MyParent._lang.GetLangVal("frmOnline", "TableNotSaved")
                 MyResult = MessageBox.Show(MyMsg, MyParent._lang.GetLangVal("General", "MessageBox Hinweis"), MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation)
-                ' 7 is DialogResult.No, which keeps the form open. The original copy below is
+                ' No keeps the form open. The original copy below is
                 ' still written on that path.
-                If MyResult = 7 Then FormBeenden = False Else FormBeenden = True
+                If MyResult = System.Windows.Forms.DialogResult.No Then FormBeenden = False Else FormBeenden = True
             End If
             If MyParent._Quariria_DB_Manager.Quariria_Database_Has_Changed Then
                 MyParent._Quariria_DB_Manager.Close_Quariria_XML_Database(False)
@@ -1773,9 +1773,9 @@ naechstesElement:
                     MyMsg = ._lang.GetLangVal("frmOnline", "SendMemToLIMS")
                     If ._LIMS.SendSingleDataRows Then MyMsg = MyMsg & vbNewLine & ._lang.GetLangVal("frmOnline", "LIS_Export_Runs2")
                     MyResult = MessageBox.Show(MyMsg, ._lang.GetLangVal("General", "MessageBox Warnung"), MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
-                    ' 7 is DialogResult.No. The wait cursor set here is reset again by the Finally
+                    ' The wait cursor set here is reset again by the Finally
                     ' block.
-                    If MyResult = 7 Then
+                    If MyResult = System.Windows.Forms.DialogResult.No Then
                         Application.UseWaitCursor = True
                         Application.DoEvents()
                         Exit Sub
@@ -2840,8 +2840,8 @@ naechstesElement:
             End If
 
             MyResult = MessageBox.Show(Nachricht, MyParent._lang.GetLangVal("General", "MessageBox Warnung"), MessageBoxButtons.YesNo, MessageBoxIcon.Hand)
-            ' 6 is DialogResult.Yes. Answering No returns False without contacting the instrument.
-            If MyResult = 6 Then
+            ' Answering No returns False without contacting the instrument.
+            If MyResult = System.Windows.Forms.DialogResult.Yes Then
                 If lstFillUserName.SelectedIndex = -1 Then
                     Nachricht = MyParent._Com1.DelMem
                 Else
@@ -3077,7 +3077,7 @@ naechstesElement:
             MyMsg = MyParent._lang.GetLangVal("frmOnline", "DeleteUserData")
             MyMsg = MyMsg.Replace("XXXXXX", lstFillUserName.SelectedItem.ToString)
             Dim Answer As Integer = MessageBox.Show(MyMsg, MyParent._lang.GetLangVal("General", "MessageBox Warnung"), MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
-            If Answer = 6 Then
+            If Answer = System.Windows.Forms.DialogResult.Yes Then
                 Dim dtr As DataRow
                 Dim MyResult As String
                 ' Rows are removed from the end backwards so removing one does not shift the rows
