@@ -24,7 +24,7 @@ Friend Class frmScanEinstellungen
                 Dim Result As Integer
                 Text = MyParent._lang.GetLangVal("General", "SettingsNotSaved")
                 Result = MessageBox.Show(Text, MyParent._lang.GetLangVal("General", "MessageBox Warnung"), MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
-                If Result = 7 Then
+                If Result = System.Windows.Forms.DialogResult.No Then
                     e.Cancel = True
                     Exit Try
                 End If
@@ -433,7 +433,7 @@ Friend Class frmScanEinstellungen
 
             Dim Msg As String = MyParent._lang.GetLangVal("frmFarbe", "Favoriten loeschen")
             Dim Result As Integer = MessageBox.Show(Msg, MyParent._lang.GetLangVal("General", "MessageBox Frage"), MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-            If Result = 7 Then Return  'MsgBox-Value = NO
+            If Result = System.Windows.Forms.DialogResult.No Then Return
 
             ' The combo box index maps one-to-one onto dvFavoriten, because FillList adds the
             ' items in view order.
