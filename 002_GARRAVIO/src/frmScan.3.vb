@@ -489,17 +489,13 @@ Partial Friend Class frmScan
     End Function
 
     Private Function Calc_Inv_Y(ByVal YWert As Double) As Integer
-        Dim YPos As Integer = -99
         ' No check against zero or infinite factors here. CInt throws if the rounded pixel is
         ' outside Integer range.
-        YPos = CInt(Math.Round(YWert * MyParent._Scan_Settings.Faktor_Y + MyParent._Scan_Settings.b_Y, 0))
-        Return YPos
+        Return CInt(Math.Round(YWert * MyParent._Scan_Settings.Faktor_Y + MyParent._Scan_Settings.b_Y, 0))
     End Function
 
     Private Function Calc_Inv_X(ByVal XWert As Double) As Integer
-        Dim XPos As Integer = -99
-        XPos = CInt(Math.Round(XWert * MyParent._Scan_Settings.Faktor_X + MyParent._Scan_Settings.b_X, 0))
-        Return XPos
+        Return CInt(Math.Round(XWert * MyParent._Scan_Settings.Faktor_X + MyParent._Scan_Settings.b_X, 0))
     End Function
 
     Private Sub CalcTrackFactors()
