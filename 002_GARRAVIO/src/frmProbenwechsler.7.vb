@@ -64,7 +64,7 @@ Partial Friend Class frmProbenwechsler
 
                         Message = MyParent._lang.GetLangVal("frmProbenwechsler", "AbbruchMeldung")
 
-                        System.Media.SystemSounds.Exclamation.Play() 'MSR 465 Ton abspielen
+                        System.Media.SystemSounds.Exclamation.Play() 'Ton abspielen
 
                         MessageBox.Show(Message, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Exit Sub
