@@ -341,10 +341,10 @@ Partial Class frmProbenwechsler
                     MyParent.SetControlRed(lstWellenlänge, String.Empty)
                     Exit Sub
                 Else
-                    WE = Val(lstWellenlänge.Text)
+                    StartWL = Val(lstWellenlänge.Text)
                     ' Start wavelength must lie between the instrument minimum and 1100 in
                     ' standard and scan modes. Colour and multi-wavelength modes skip this check.
-                    If ((chkLoadStandardMethods.Checked Or chkLoadScanMethods.Checked) AndAlso ((WE > 1100) Or (WE < MyParent._Geraet.minimaleWellenLaenge))) Then
+                    If ((chkLoadStandardMethods.Checked Or chkLoadScanMethods.Checked) AndAlso ((StartWL > 1100) Or (StartWL < MyParent._Geraet.minimaleWellenLaenge))) Then
                         MyParent.HaltMeasurement(True)
                         Dim msg As String = MyParent._lang.GetLangVal("General", "WrongWL6")
                         msg = msg.Replace("maxWL", (1100).ToString(CI))
@@ -369,7 +369,7 @@ Partial Class frmProbenwechsler
                         ' In scan mode the wavelength from lstWL2 must not exceed the one from
                         ' lstWellenlänge. For example, 800 with 900 is rejected, while 800 with
                         ' 400 is accepted.
-                        If (EndWL > WE) Then
+                        If (EndWL > StartWL) Then
                             MyParent.HaltMeasurement(True)
                             Dim msg As String = MyParent._lang.GetLangVal("General", "WrongWL6")
                             msg = MyParent._lang.GetLangVal("General", "WrongWL3")

@@ -31,7 +31,7 @@ Partial Friend Class frmProbenwechsler
     Private ExportTable As DataTable
     Private ExportRow As DataRow
     Private StandardMeasurement As frmUVIS.StandardMeasurement
-    Private WE As Integer 'Wiederholungen
+    Private StartWL As Integer 'Startwellenlänge
     Private Dezimalen As Integer 'Dezimalstellen
     Private Verdünnungsfaktor As Integer
     Private Tiefe As Integer
