@@ -11,7 +11,7 @@ Partial Friend Class frmStatistik
     End Enum
 
     Private Function Löschen(ByVal Anzeigen As Boolean) As Boolean
-        Dim i, RowNumber As Integer
+        Dim i, Result As Integer
         Dim Message As String
 
         ' During an abort the emptiness check and the confirmation are skipped, so the table is
@@ -24,10 +24,9 @@ Partial Friend Class frmStatistik
 
                 If Anzeigen Then
                     Message = MyParent._lang.GetLangVal("frmStatistik", "Daten Loeschen")
-                    RowNumber = MessageBox.Show(Message, MyParent._lang.GetLangVal("General", "MessageBox Warnung"), MessageBoxButtons.YesNo, MessageBoxIcon.Stop)
-                    ' A value of 7 is DialogResult.No, meaning the user declined and nothing is
-                    ' cleared.
-                    If RowNumber = 7 Then Return False
+                    Result = MessageBox.Show(Message, MyParent._lang.GetLangVal("General", "MessageBox Warnung"), MessageBoxButtons.YesNo, MessageBoxIcon.Stop)
+                    ' No means the user declined and nothing is cleared.
+                    If Result = MsgBoxResult.No Then Return False
                 End If
 
             Else
