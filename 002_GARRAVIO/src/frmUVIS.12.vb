@@ -82,7 +82,7 @@ Partial Friend Class frmUVIS
                         ' The file stores the scan count, and scale becomes the highest scan
                         ' index. A count of 3 gives indices 0 to 2. A count of 0 or less leaves
                         ' scale negative, and the file is rejected below.
-                        scale = .CDF_GetFloat(CInt(numberofscans))
+                        scale = .CDF_GetFloat(numberofscans)
                         scale = scale - 1
                         If scale < 0 Then
 
@@ -163,28 +163,28 @@ Partial Friend Class frmUVIS
 
                         'Interval X und Y Werte abfragen und speichern
                         numberofscans = .CDF_GetVarID("interval_x")
-                        _Scan_Settings.Interval_X = .CDF_GetFloat(CInt(numberofscans))
+                        _Scan_Settings.Interval_X = .CDF_GetFloat(numberofscans)
 
                         numberofscans = .CDF_GetVarID("interval_y")
-                        _Scan_Settings.Interval_Y = .CDF_GetFloat(CInt(numberofscans))
+                        _Scan_Settings.Interval_Y = .CDF_GetFloat(numberofscans)
 
                         'Start_Value_X und Y Werte abfragen und speichern
                         numberofscans = .CDF_GetVarID("start_value_x")
-                        _Scan_Settings.Start_Value_X = .CDF_GetFloat(CInt(numberofscans))
+                        _Scan_Settings.Start_Value_X = .CDF_GetFloat(numberofscans)
 
                         numberofscans = .CDF_GetVarID("start_value_y")
-                        _Scan_Settings.Start_Value_Y = .CDF_GetFloat(CInt(numberofscans))
+                        _Scan_Settings.Start_Value_Y = .CDF_GetFloat(numberofscans)
 
                         'End_Value_X und Y Werte abfragen und speichern
                         numberofscans = .CDF_GetVarID("end_value_x")
-                        _Scan_Settings.End_Value_X = .CDF_GetFloat(CInt(numberofscans))
+                        _Scan_Settings.End_Value_X = .CDF_GetFloat(numberofscans)
 
                         numberofscans = .CDF_GetVarID("end_value_y")
-                        _Scan_Settings.End_Value_Y = .CDF_GetFloat(CInt(numberofscans))
+                        _Scan_Settings.End_Value_Y = .CDF_GetFloat(numberofscans)
 
                         numberofscans = .CDF_GetVarID("auto_scale_x")
                         Dim temp As Double = 99
-                        temp = .CDF_GetFloat(CInt(numberofscans))
+                        temp = .CDF_GetFloat(numberofscans)
                         ' A negative stored auto_scale value turns automatic scaling on. Zero or a
                         ' positive value turns it off.
                         If temp < 0 Then
@@ -199,7 +199,7 @@ Partial Friend Class frmUVIS
 
 
                         numberofscans = .CDF_GetVarID("auto_scale_y")
-                        temp = .CDF_GetFloat(CInt(numberofscans))
+                        temp = .CDF_GetFloat(numberofscans)
                         If temp < 0 Then
 
                             _Scan_Settings.Automatic_Scale_Y = True
@@ -288,13 +288,13 @@ Partial Friend Class frmUVIS
                                 timestampidx = .CDF_GetVarID("time_stamp_" & scanexists.ToString(CI))
 
                                 'Variable 
-                                scantimestamp = .CDF_GetFloat(CInt(timestampidx))
+                                scantimestamp = .CDF_GetFloat(timestampidx)
 
                                 'actual runtime
                                 runsize = .CDF_GetVarID("actual_run_time_length_" & scanexists.ToString(CI))
 
                                 'Variable 
-                                acqtime = .CDF_GetFloat(CInt(runsize))
+                                acqtime = .CDF_GetFloat(runsize)
 
                                 'Variable absvalues-Array
                                 msize = .CDF_GetVarID("abs_values_" & scanexists.ToString(CI))
