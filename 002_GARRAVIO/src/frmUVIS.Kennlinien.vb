@@ -119,14 +119,14 @@ Partial Friend Class frmKennlinien
                         ' margin of 100, the lot goes at 245.4, the expiry label at 390.8 and the
                         ' expiry date at 536.2. The table columns further down use fixed positions
                         ' and do not follow the margin.
-                        X_Pos = CSng(Packungskennungsbreite) + 145.4
+                        X_Pos = Packungskennungsbreite + 145.4
                         .DrawString(MyParent._Ref_Test_Values.NanoLOT, Font12Bold, Draw_String, X_Pos, Y_Pos)
 
-                        X_Pos = CSng(Packungskennungsbreite) + 290.8
+                        X_Pos = Packungskennungsbreite + 290.8
                         Text = _lang.GetLangVal("General", "Haltbar") & " :"
                         .DrawString(Text, Font12Bold, Draw_String, X_Pos, Y_Pos)
 
-                        X_Pos = CSng(Packungskennungsbreite) + 436.2
+                        X_Pos = Packungskennungsbreite + 436.2
                         .DrawString(MyParent._Ref_Test_Values.NanoExp, Font12Bold, Draw_String, X_Pos, Y_Pos)
 
                         'Photometer S/N
@@ -135,7 +135,7 @@ Partial Friend Class frmKennlinien
                         Text = _lang.GetLangVal("General", "PhotometerSN")
                         .DrawString(Text, Font12Normal, Draw_String, X_Pos, Y_Pos)
 
-                        X_Pos = CSng(Packungskennungsbreite) + 145.4
+                        X_Pos = Packungskennungsbreite + 145.4
                         .DrawString(MyParent._Geraet.Seriennummer, Font12Normal, Draw_String, X_Pos, Y_Pos)
 
                         'S1Z5
@@ -144,7 +144,7 @@ Partial Friend Class frmKennlinien
                         Text = _lang.GetLangVal("Print", "S1Z5")
                         .DrawString(Text, Font12Normal, Draw_String, X_Pos, Y_Pos)
 
-                        X_Pos = CSng(Packungskennungsbreite) + 145.4
+                        X_Pos = Packungskennungsbreite + 145.4
                         Dim Text_O As String = String.Empty
                         ' The ordinal match is case-sensitive. A company name containing that
                         ' exact text prints as an empty field, while the label to its left is
