@@ -148,7 +148,7 @@ Partial Friend Class frmStatistik
                             MessageBox.Show(Msg, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Error)
                         End If
 
-                        dt.Rows(I).Item(1) = CStr(Absorption.ToString("#0.000", CI))
+                        dt.Rows(I).Item(1) = Absorption.ToString("#0.000", CI)
                         dt.Rows(I).Item(3) = True
                         ' Accepting and then rejecting leaves the new values in the row and sets
                         ' its state to Unchanged. RejectChanges has nothing left to undo after
