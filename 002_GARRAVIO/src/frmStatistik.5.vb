@@ -378,7 +378,7 @@ Partial Friend Class frmStatistik
     Private Sub GetInvFactors(ByVal Reg As Integer, ByVal ForceZero As Boolean)
         Dim WerteY()() As Double
         Try
-            ReDim WerteY(CInt(Y.GetUpperBound(0)))
+            ReDim WerteY(Y.GetUpperBound(0))
             For i As Integer = 0 To Y.GetUpperBound(0)
                  ReDim WerteY(i)(1)
             Next
