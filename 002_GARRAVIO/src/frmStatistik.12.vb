@@ -178,8 +178,8 @@ Partial Friend Class frmStatistik
                             ' Val always parses with a period as decimal separator, whatever the
                             ' culture. It stops at the first non-numeric character and gives 0 for
                             ' empty text.
-                            tmpXWert = CDbl(Val(tmpRow("X_VALUE").ToString.Trim))
-                            tmpYWert = CDbl(Val(tmpRow("Y_VALUE").ToString.Trim))
+                            tmpXWert = Val(tmpRow("X_VALUE").ToString.Trim)
+                            tmpYWert = Val(tmpRow("Y_VALUE").ToString.Trim)
                             If MyDatatable.Columns.Contains("USED") Then
                                 ' Without a USED column every point counts as used. With it, only
                                 ' values above 0 mark a point as used.
