@@ -1103,7 +1103,7 @@ Friend Class frmWeinscan
         Dim nWidth As Integer = 0
         Dim fTextheight As Single = 0.0F
         Dim fTextheight1 As Single = 0.0F
-        Dim fSingleNumStr As Single = 0.0F
+        Dim fTextheight2 As Single = 0.0F
         Dim DisplayX As Single = 0.0F
         Dim DisplayY As Single = 0.0F
         Dim sText As String = String.Empty
@@ -1129,12 +1129,12 @@ Friend Class frmWeinscan
 
             MyParent.SetProtocolLanguage()
             Using BodyFont1 As New System.Drawing.Font("Arial", 12, FontStyle.Regular)
-                fSingleNumStr = e.Graphics.MeasureString("TEST", BodyFont1).Height
-                fTextheight1 = fSingleNumStr
+                fTextheight2 = e.Graphics.MeasureString("TEST", BodyFont1).Height
+                fTextheight1 = fTextheight2
             End Using
             Dim TextFont As Font = New System.Drawing.Font("Arial", 9, FontStyle.Bold)
             Try
-                fSingleNumStr = e.Graphics.MeasureString("TEST", TextFont).Height
+                fTextheight2 = e.Graphics.MeasureString("TEST", TextFont).Height
             Finally
                 If TextFont IsNot Nothing Then
                     DirectCast(TextFont, IDisposable).Dispose()
@@ -1299,7 +1299,7 @@ Friend Class frmWeinscan
                             If i < 17 Then DisplayX += Cellwidth(i - 1)
                         Next
                     End Using
-                    DisplayY += 1.5 * fSingleNumStr
+                    DisplayY += 1.5 * fTextheight2
 
                     For Z As Integer = StartRow To LastRow
                         DisplayX = 40
@@ -1311,7 +1311,7 @@ Friend Class frmWeinscan
                                 If i < 17 Then DisplayX += Cellwidth(i - 1)
                             Next
                         End Using
-                        DisplayY += 1.5 * fSingleNumStr
+                        DisplayY += 1.5 * fTextheight2
                     Next Z
 
                     'Signatur
@@ -1354,7 +1354,7 @@ Friend Class frmWeinscan
             nWidth = 0
             fTextheight = 0.0F
             fTextheight1 = 0.0F
-            fSingleNumStr = 0.0F
+            fTextheight2 = 0.0F
             DisplayX = 0.0F
             DisplayY = 0.0F
             sText = String.Empty
