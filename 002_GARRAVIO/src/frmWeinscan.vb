@@ -809,9 +809,9 @@ Friend Class frmWeinscan
 
     Private Function CheckFields() As Boolean
         Try
-            Dim IsEmpty As Integer = CheckEmptyFields()
-            If IsEmpty > -1 Then
-                Grid1.Rows(IsEmpty).Cells(1).Selected = True
+            Dim EmptyRow As Integer = CheckEmptyFields()
+            If EmptyRow > -1 Then
+                Grid1.Rows(EmptyRow).Cells(1).Selected = True
                 Return False
             End If
             Return True
