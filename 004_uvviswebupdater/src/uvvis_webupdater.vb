@@ -199,7 +199,7 @@ Public Class uvvis_webupdater
             Dim args() As String = System.Environment.GetCommandLineArgs
             If Not args Is Nothing Then
                 If args.Length > 1 Then
-                    Dim s As String = CStr(args(1))
+                    Dim s As String = args(1)
 
                     If s.Trim.Length <> 0 Then
                         If s.Substring(s.Length - 1, 1) = "\" Then
