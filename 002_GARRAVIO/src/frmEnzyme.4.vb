@@ -715,7 +715,6 @@ Partial Friend Class frmEnzyme
                         If j < dtMessErgebnis.Rows.Count() Then
                             CellErr(0) = j
                             drCurrent = dtMessErgebnis.Rows(j)
-                            ' BUG 222874
                             If drCurrent(1).ToString() = String.Empty Then
                                 CellErr(1) = 1
                                 myReturn = False
@@ -761,7 +760,7 @@ Partial Friend Class frmEnzyme
                                         Exit For
                                     End If
                                 End If ' If j > (h + 1) Then
-                            End If ' end BUG 222874
+                            End If
                         End If 'If j < dtMessErgebnis.Rows.Count() Then
                     Next
                     ' The inner Exit For leaves only the inner loop; this line stops the outer
@@ -777,7 +776,6 @@ Partial Friend Class frmEnzyme
                         If i_ < dtMessErgebnis.Rows.Count() Then
                             CellErr(0) = i_
                             drCurrent = dtMessErgebnis.Rows(i_)
-                            ' BUG 222874
                             If drCurrent(1).ToString() = String.Empty Then
                                 CellErr(1) = 1
                                 myReturn = False
