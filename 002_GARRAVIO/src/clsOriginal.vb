@@ -577,7 +577,7 @@ Friend Class clsOriginal
             If CDFKopf.Length > 0 Then
                 CDFKopf.Remove(0, CDFKopf.Length)
             End If
-            If MyParent._Geraet.ConnectionType = 0 Or MyParent._Geraet.ConnectionType = -99 Then
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Or MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then
                 CDFKopf.Append("QUARIRIA® UV/VIS Data Export (original data file)" & vbCrLf)
             Else
                 CDFKopf.Append("QUARIRIA® VIS Data Export (original data file)" & vbCrLf)

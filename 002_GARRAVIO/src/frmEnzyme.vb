@@ -66,7 +66,7 @@ Partial Friend Class frmEnzyme
             End If
             ' The barcode reader is restarted only when ConnectionType is not -99; CleanUp checks
             ' the cuvette under the same condition.
-            If Not MyParent._Geraet.ConnectionType = -99 Then
+            If Not MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then
                 MyParent._Com1.StartBarCode()
             End If
         Catch ex As Exception
@@ -96,7 +96,7 @@ Partial Friend Class frmEnzyme
                     MyParent.SaveOriginal(Protokoll, 7)
                 End If
             End If
-            If Not MyParent._Geraet.ConnectionType = -99 Then
+            If Not MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then
                 CheckCuvette()
             End If
             ' The wait cursor is an application-wide setting, so it is reset here and not only for

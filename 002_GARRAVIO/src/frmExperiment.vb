@@ -277,7 +277,7 @@ Friend Class frmExperiment
             txtExperimentTitle.Text = MyParent._Scans(Aktiv).ExperimentTitle
             txtUhr.Text = Format(MyParent._Scans(Aktiv).DateStamp, MyParent._Software.TimeFormat)
             txtDatum.Text = Format(MyParent._Scans(Aktiv).DateStamp, MyParent._Software.DateFormat)
-            If MyParent._Geraet.ConnectionType = 0 Then txtPhotometer.Text = "QUARIRIA® UV/VIS" Else txtPhotometer.Text = "QUARIRIA® VIS"
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Then txtPhotometer.Text = "QUARIRIA® UV/VIS" Else txtPhotometer.Text = "QUARIRIA® VIS"
 
             txtSN.Text = MyParent._Scans(Aktiv).DetectorName
             txtFirma.Text = MyParent._Scans(Aktiv).Company
@@ -1062,7 +1062,7 @@ Friend Class frmExperiment
 
                 cdf.SetMyParent = MyParent
                 Serial = String.Empty
-                If MyParent._Geraet.ConnectionType = 0 Then
+                If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Then
                     Serial = "QUARIRIA® UV/VIS " & MyParent.ToolStripStatusLabel1.Text
                 Else
                     Serial = "QUARIRIA® VIS " & MyParent.ToolStripStatusLabel1.Text
@@ -1126,7 +1126,7 @@ Friend Class frmExperiment
                 cdf.VAR_ID = -1
                 cdf.CDF_PutTextATT(DateString, "administrative_comments")
                 cdf.CDF_PutTextATT("UVVIS", "company_method_id")
-                If MyParent._Geraet.ConnectionType = 0 Then
+                If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Then
                     cdf.CDF_PutTextATT("QUARIRIA® UV/VIS", "company_method_name")
                 Else
                     cdf.CDF_PutTextATT("QUARIRIA® VIS", "company_method_name")
@@ -1146,7 +1146,7 @@ Friend Class frmExperiment
                 cdf.CDF_PutTextATT(MyParent._MN_User.User_Name, "operator_name")
                 cdf.CDF_PutTextATT("not applicable", "pre_experiment_program_name")
 
-                If MyParent._Geraet.ConnectionType = 0 Then
+                If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Then
                     cdf.CDF_PutTextATT("MN QUARIRIA® UV/VIS V" & Windows.Forms.Application.ProductVersion, "post_experiment_program_name")
                 Else
                     cdf.CDF_PutTextATT("MN QUARIRIA® VIS V" & Windows.Forms.Application.ProductVersion, "post_experiment_program_name")
@@ -1155,7 +1155,7 @@ Friend Class frmExperiment
 
                 cdf.CDF_PutTextATT("ASTM E 1947 - 98 (2004)", "protocol_template_revision")
 
-                If MyParent._Geraet.ConnectionType = 0 Then
+                If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Then
                     cdf.CDF_PutTextATT("QUARIRIA® UV/VIS Scan", "separation_experiment_type")
                 Else
                     cdf.CDF_PutTextATT("QUARIRIA® VIS Scan", "separation_experiment_type")
@@ -1177,7 +1177,7 @@ Friend Class frmExperiment
                 cdf.CDF_PutTextATT("sample", "sample_type")
                 cdf.CDF_PutTextATT("not applicable", "detection_method_comments")
 
-                If MyParent._Geraet.ConnectionType = 0 Then
+                If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Then
                     cdf.CDF_PutTextATT("uv/vis spectroscopy", "detection_method_name")
                 Else
                     cdf.CDF_PutTextATT("vis spectroscopy", "detection_method_name")
@@ -1524,7 +1524,7 @@ Friend Class frmExperiment
             Dim DataOrigin As String = String.Empty
             Dim TransID As Int32 = 0
 
-            If MyParent._Geraet.ConnectionType = 0 Then
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Then
                 DataOrigin = "QUARIRIA® UV/VIS " & MyParent.ToolStripStatusLabel1.Text
             Else
                 DataOrigin = "QUARIRIA® VIS " & MyParent.ToolStripStatusLabel1.Text

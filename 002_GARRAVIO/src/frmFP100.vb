@@ -91,7 +91,7 @@ Partial Friend Class frmFP100
             Dim PortNumber As String = MyParent._Geraet.UsedAutosamplerPort
             ' For connection type -99 no port name is read from _Com1, so clsFP100 gets an empty
             ' port name.
-            If MyParent._Geraet.ConnectionType = -99 Then
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then
                 PortName = String.Empty
             Else
                 PortName = MyParent._Com1.Com1.PortName

@@ -281,7 +281,7 @@ Partial Friend Class frmFarbe
 
         ' A ConnectionType of -99 leaves without a scan and without touching the progress bar or
         ' the menus.
-        If MyParent._Geraet.ConnectionType = -99 Then
+        If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then
             Exit Sub
         End If
 

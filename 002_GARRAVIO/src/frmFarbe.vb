@@ -205,7 +205,7 @@ Partial Friend Class frmFarbe
             ' the form language.
             Me.MyParent.SetProtocolLanguage()
             ' ConnectionType 0 or -99 gives the UV/VIS title. Any other value gives the VIS title.
-            If Me.MyParent._Geraet.ConnectionType = 0 Or Me.MyParent._Geraet.ConnectionType = -99 Then Text.Append("BRIBEREN QUARIRIA® UV/VIS" & vbCrLf & vbCrLf) Else Text.Append("BRIBEREN QUARIRIA® VIS" & vbCrLf & vbCrLf)
+            If Me.MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Or Me.MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then Text.Append("BRIBEREN QUARIRIA® UV/VIS" & vbCrLf & vbCrLf) Else Text.Append("BRIBEREN QUARIRIA® VIS" & vbCrLf & vbCrLf)
             ' In flow cell mode the setting appears twice: as a prefix to the title line here, and
             ' as a "TRUE" line after the serial number.
             If MyParent._Color_Settings.FlowCellMode Then

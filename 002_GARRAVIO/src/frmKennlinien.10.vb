@@ -381,7 +381,7 @@ Partial Friend Class frmKennlinien
 
                     ' This block compares ConnectionType with 0, while the blocks above compare it
                     ' with CONNECTION_TYPE.NONE.
-                    If MyParent._Geraet.ConnectionType <> 0 Then
+                    If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.UV_VIS Then
                         yPos = yPos + 1.2 * HeightZeile
                         xPos = xPos + e.Graphics.MeasureString(WLS(4) & " nm : ", Font12Normal).Width
 

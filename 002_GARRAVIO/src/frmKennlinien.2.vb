@@ -317,7 +317,7 @@ Partial Friend Class frmKennlinien
     Private Sub frmKennlinien_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Try
-            If MyParent._Geraet.ConnectionType = -99 Then
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then
                 GroupBox9.Enabled = False
             Else
                 GroupBox9.Enabled = True

@@ -21,12 +21,12 @@ Partial Friend Class frmKennlinien
             MyParent._Software.Abbrechen = False
 
             '-- Prüfen der Schnittstelle
-            If MyParent._Geraet.ConnectionType = -99 Then MyParent.Connect()
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then MyParent.Connect()
 
 
             ' After the connect attempt, only connection types 0 and 1 run a test. Any other value
             ' falls through without a message.
-            If MyParent._Geraet.ConnectionType = 0 Or MyParent._Geraet.ConnectionType = 1 Then
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Or MyParent._Geraet.ConnectionType = CONNECTION_TYPE.VIS Then
 
                 Dim DoReproducibilityTest As Boolean = False
 
@@ -76,7 +76,7 @@ Partial Friend Class frmKennlinien
                     MyParent.SetProtocolLanguage()
                     ' Type 0 gets the UV/VIS heading; type 1, the only other type reaching here,
                     ' gets the VIS heading.
-                    If MyParent._Geraet.ConnectionType = 0 Then
+                    If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Then
                         Überschrift2 = "Contoso QUARIRIA® UV/VIS : " & MyParent._lang.GetLangVal("frmKennlinien", "Repro")
                     Else
                         Überschrift2 = "Contoso QUARIRIA® VIS : " & MyParent._lang.GetLangVal("frmKennlinien", "Repro")
@@ -250,11 +250,11 @@ Partial Friend Class frmKennlinien
             MyParent._Software.Abbrechen = False
 
             '-- Prüfen der Schnittstelle
-            If MyParent._Geraet.ConnectionType = -99 Then MyParent.Connect()
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then MyParent.Connect()
 
 
             ' The UV lamp test runs only for connection type 0.
-            If MyParent._Geraet.ConnectionType = 0 Then
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Then
 
                 ' ----- Messung startet ------------------------------------------------------
 
@@ -455,7 +455,7 @@ Partial Friend Class frmKennlinien
                 DoReproducibilityTest = True
             End If
             '-- Prüfen der Schnittstelle
-            If MyParent._Geraet.ConnectionType = -99 Then MyParent.Connect()
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then MyParent.Connect()
 
             '-- Auf registriertes Gerät prüfen
             If Not MyParent.CheckConnection(sender, e) Then
@@ -475,7 +475,7 @@ Partial Friend Class frmKennlinien
             End If
             ' Type 0 runs the wavelength scans here. Type 1 takes the holmium scan below with the
             ' same repetition flag, and other types run neither.
-            If MyParent._Geraet.ConnectionType = 0 Then
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Then
                 If MyParent.btnTrennen.Enabled Then
                     button_disabled = True
                     MyParent.btnTrennen.Enabled = False
@@ -675,7 +675,7 @@ Partial Friend Class frmKennlinien
 
                 End If
             End If
-            If MyParent._Geraet.ConnectionType = 1 Then
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.VIS Then
                 DoHolmiumScan(DoReproducibilityTest)
             End If
 
@@ -746,7 +746,7 @@ Partial Friend Class frmKennlinien
 
         Try
 
-            If MyParent._Geraet.ConnectionType = -99 Then MyParent.Connect()
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then MyParent.Connect()
 
             Dim meld As String = String.Empty
             Dim result As Integer = 0
@@ -754,17 +754,17 @@ Partial Friend Class frmKennlinien
             MyParent._Software.Abbrechen = False
 
 
-            If MyParent._Geraet.ConnectionType = 0 Or MyParent._Geraet.ConnectionType = 1 Then
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Or MyParent._Geraet.ConnectionType = CONNECTION_TYPE.VIS Then
 
                 ' = binds tighter than And, so this reads (modifiers exactly Ctrl) And (type 0).
                 ' UV mode is only chosen on type 0.
-                If Control.ModifierKeys = Keys.Control And MyParent._Geraet.ConnectionType = 0 Then
+                If Control.ModifierKeys = Keys.Control And MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Then
                     IsUVNS = True
                 End If
 
                 ' On type 0, Ctrl+Alt means UV with cuvette. On type 1 neither this test nor the
                 ' Alt-only test below matches, so the run is VIS without cuvette.
-                If Control.ModifierKeys = (Keys.Control Or Keys.Alt) And MyParent._Geraet.ConnectionType = 0 Then
+                If Control.ModifierKeys = (Keys.Control Or Keys.Alt) And MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Then
                     WithCuvette = True
                     IsUVNS = True
                 End If
@@ -892,10 +892,10 @@ Partial Friend Class frmKennlinien
 
 
             '-- Prüfen der Schnittstelle
-            If MyParent._Geraet.ConnectionType = -99 Then MyParent.Connect()
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then MyParent.Connect()
 
 
-            If MyParent._Geraet.ConnectionType = 0 Then
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Then
 
                 MyParent.SetProtocolLanguage()
                 Überschrift2 = MyParent._lang.GetLangVal("frmEinstellungen", "TestAufl")

@@ -160,7 +160,7 @@ Partial Class frmKennlinien
         Try
 
             ' -99 is the value that triggers a connect attempt before the connection check.
-            If MyParent._Geraet.ConnectionType = -99 Then MyParent.Connect()
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then MyParent.Connect()
 
             ' The abort flag is cleared before the run, so an abort left over from earlier cannot
             ' end this run at its first check.
@@ -341,35 +341,35 @@ Partial Class frmKennlinien
             Ergebnis1 = GetNoise(WLS(0))
             ' Reference noise is read only when ConnectionType is not 0. With ConnectionType 0 the
             ' RefErgebnis and RefSN values from an earlier run stay unchanged.
-            If MyParent._Geraet.ConnectionType <> 0 Then
+            If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.UV_VIS Then
                 RefErgebnis1 = GetRefNoise()
             End If
 
             ProgressBar1.Maximum = 8
             ProgressBar1.Value = 3
             Ergebnis2 = GetNoise(WLS(1))
-            If MyParent._Geraet.ConnectionType <> 0 Then
+            If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.UV_VIS Then
                 RefErgebnis2 = GetRefNoise()
             End If
 
             ProgressBar1.Maximum = 8
             ProgressBar1.Value = 4
             Ergebnis3 = GetNoise(WLS(2))
-            If MyParent._Geraet.ConnectionType <> 0 Then
+            If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.UV_VIS Then
                 RefErgebnis3 = GetRefNoise()
             End If
 
             ProgressBar1.Maximum = 8
             ProgressBar1.Value = 5
             Ergebnis4 = GetNoise(WLS(3))
-            If MyParent._Geraet.ConnectionType <> 0 Then
+            If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.UV_VIS Then
                 RefErgebnis4 = GetRefNoise()
             End If
 
             ProgressBar1.Maximum = 8
             ProgressBar1.Value = 6
             Ergebnis5 = GetNoise(WLS(4))
-            If MyParent._Geraet.ConnectionType <> 0 Then
+            If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.UV_VIS Then
                 RefErgebnis5 = GetRefNoise()
             End If
 
@@ -383,7 +383,7 @@ Partial Class frmKennlinien
             SN(2)(0) = Math.Round(Ergebnis3(2) / Ergebnis3(0) * 100, 2)
             SN(3)(0) = Math.Round(Ergebnis4(2) / Ergebnis4(0) * 100, 2)
             SN(4)(0) = Math.Round(Ergebnis5(2) / Ergebnis5(0) * 100, 2)
-            If MyParent._Geraet.ConnectionType <> 0 Then
+            If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.UV_VIS Then
                 RefSN(0)(0) = Math.Round(RefErgebnis1(2) / RefErgebnis1(0) * 100, 2)
                 RefSN(1)(0) = Math.Round(RefErgebnis2(2) / RefErgebnis2(0) * 100, 2)
                 RefSN(2)(0) = Math.Round(RefErgebnis3(2) / RefErgebnis3(0) * 100, 2)
@@ -402,7 +402,7 @@ Partial Class frmKennlinien
             SN(2)(1) = Math.Round(Math.Log10(Ergebnis3(0) / (Faktor2 * Ergebnis3(2))), 3)
             SN(3)(1) = Math.Round(Math.Log10(Ergebnis4(0) / (Faktor2 * Ergebnis4(2))), 3)
             SN(4)(1) = Math.Round(Math.Log10(Ergebnis5(0) / (Faktor2 * Ergebnis5(2))), 3)
-            If MyParent._Geraet.ConnectionType <> 0 Then
+            If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.UV_VIS Then
                 RefSN(0)(1) = Math.Round(Math.Log10(RefErgebnis1(0) / (Faktor2 * RefErgebnis1(2))), 3)
                 RefSN(1)(1) = Math.Round(Math.Log10(RefErgebnis2(0) / (Faktor2 * RefErgebnis2(2))), 3)
                 RefSN(2)(1) = Math.Round(Math.Log10(RefErgebnis3(0) / (Faktor2 * RefErgebnis3(2))), 3)
@@ -495,7 +495,7 @@ Partial Class frmKennlinien
 
             ' immer nur bis 340 testen
             KüvettenWert_340 = 340
-            If MyParent._Geraet.ConnectionType = 0 Then
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Then
                 KüvettenWert_340 = CInt(MyParent._Com1.GetUVBorder().Trim())
             End If
 
@@ -728,7 +728,7 @@ Partial Class frmKennlinien
             ' The lamp label appears only with ConnectionType 0. It compares the device limit with
             ' the measuring wavelength: below 340 gives Halogen for the 340 nm line, and below 370
             ' gives Halogen for the 370 nm line.
-            If MyParent._Geraet.ConnectionType = 0 Then
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Then
                 If KüvettenWert_340 < 340 Then
                     Kueve = " (Halogen)"
                 Else
@@ -751,7 +751,7 @@ Partial Class frmKennlinien
 
 
             Kueve = String.Empty
-            If MyParent._Geraet.ConnectionType = 0 Then
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Then
                 If KüvettenWert_340 < 370 Then
                     Kueve = " (Halogen)"
                 Else

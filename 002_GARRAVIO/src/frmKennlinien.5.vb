@@ -681,9 +681,9 @@ Partial Friend Class frmKennlinien
             Antwort = String.Empty
 
             'Nur weiter, wenn Küvette ist frei
-            If MyParent._Geraet.ConnectionType = -99 Then
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then
                 MyParent.Connect()
-                If MyParent._Geraet.ConnectionType = -99 Then
+                If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then
                     MessageBox.Show(MyParent._lang.GetLangVal("frmUVIS", "MessageBox NoPhotometer"), MyParent._lang.GetLangVal("General", "MessageBox Warnung"), MessageBoxButtons.OK, MessageBoxIcon.Error)
                     MyParent.ToolStripProgressBar1.Visible = False
                     System.Windows.Forms.Application.UseWaitCursor = False

@@ -52,9 +52,9 @@ Partial Friend Class frmKennlinien
             End If
             ' A ConnectionType of -99 means not connected. One reconnect is tried before giving
             ' up.
-            If MyParent._Geraet.ConnectionType = -99 Then
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then
                 MyParent.Connect()
-                If MyParent._Geraet.ConnectionType = -99 Then
+                If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then
                     MessageBox.Show(MyParent._lang.GetLangVal("frmUVIS", "MessageBox NoPhotometer"), MyParent._lang.GetLangVal("General", "MessageBox Warnung"), MessageBoxButtons.OK, MessageBoxIcon.Hand)
                     Return False
                 End If
@@ -170,7 +170,7 @@ Partial Friend Class frmKennlinien
             ' With ConnectionType 0 the two absorbance lines go into Zeile4 and Zeile5 and Zeile6
             ' is not set. Otherwise Zeile4 holds reference wavelength 4 and the absorbances move
             ' to Zeile5 and Zeile6.
-            If MyParent._Geraet.ConnectionType = 0 Then
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Then
                 If VStdAbw(0) = 0.0R Then
                     Zeile4 = ShortExt & " (525 nm) : Median = " & Format(Values(0), FormatExt) & ", 3xs < 0.001 " & vbCrLf
                 Else

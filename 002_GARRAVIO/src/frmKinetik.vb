@@ -1321,7 +1321,7 @@ Friend Class frmKinetik
 
         Try
 
-            If (MyParent._Geraet.ConnectionType = 0) Then
+            If (MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS) Then
                 Report.Append("EXAMPLE-LABS QUARIRIA® UV/VIS" & ControlChars.NewLine)
             Else
                 Report.Append("EXAMPLE-LABS QUARIRIA® VIS" & ControlChars.NewLine)

@@ -277,7 +277,7 @@ Partial Friend Class frmMethodCenter
 		Try
 			' ConnectionType -99 means no device is connected. The reload button is then shown so
 			' the user can connect later, and the photometer-side menu is disabled.
-			If Not MyParent._Geraet.ConnectionType = -99 Then
+			If Not MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then
 				FillPhotometerTable()
 				EnableContextMenu()
 				cmdReload.Enabled = False
@@ -435,12 +435,12 @@ Partial Friend Class frmMethodCenter
 	''' </summary>
 	Private Function ConnectToPhotometer() As Boolean
 		Try
-			If MyParent._Geraet.ConnectionType = -99 Then
+			If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then
 				MyParent.Connect()
 				If Not MyParent._Com1.Status Then
 					Return False
 				End If
-				If Not MyParent._Geraet.ConnectionType = -99 Then
+				If Not MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then
 					FillPhotometerTable()
 				End If
 			End If

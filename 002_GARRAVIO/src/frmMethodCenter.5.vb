@@ -175,7 +175,7 @@ Partial Class frmMethodCenter
         Me.cmdNew_2.Enabled = False
         ' With ConnectionType -99, which cmdReload_Click treats as not connected, cmdNew_2 stays
         ' enabled.
-        If Me.MyParent._Geraet.ConnectionType = -99 Then Me.cmdNew_2.Enabled = True
+        If Me.MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then Me.cmdNew_2.Enabled = True
         Me.cmdEdit_2.Enabled = False
         Me.cmdDeletePhotometerRow.Enabled = False
         Me.cmdAlle2.Enabled = False
@@ -295,8 +295,8 @@ Partial Class frmMethodCenter
 
             ' A connection is tried only when none exists. Success is judged by ConnectionType
             ' afterwards, not by a return value.
-            If MyParent._Geraet.ConnectionType = -99 Then MyParent.Connect()
-            If MyParent._Geraet.ConnectionType <> -99 Then
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then MyParent.Connect()
+            If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.NONE Then
                 Me.FillPhotometerTable()
                 ' The reload button is hidden only after a filled table. On failure it stays
                 ' visible for another try.
@@ -541,7 +541,7 @@ Partial Class frmMethodCenter
         ' The rights check comes before the connection check. With no connection, ConnectionType
         ' -99, the sub only beeps.
         If MyParent.ShowNoRights Then Exit Sub
-        If MyParent._Geraet.ConnectionType = -99 Then System.Media.SystemSounds.Hand.Play() : Exit Sub
+        If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then System.Media.SystemSounds.Hand.Play() : Exit Sub
 
         Dim Meldung As String = String.Empty
         Dim MyRes As Integer = -99
@@ -640,7 +640,7 @@ Partial Class frmMethodCenter
     Private Sub cmdPhotometerLöschen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdPhotometerLöschen.Click
 
         If MyParent.ShowNoRights Then Exit Sub
-        If MyParent._Geraet.ConnectionType = -99 Then System.Media.SystemSounds.Hand.Play() : Exit Sub
+        If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then System.Media.SystemSounds.Hand.Play() : Exit Sub
 
         Dim metlist() As String = Nothing
         Dim NewLine As DataRow = Nothing

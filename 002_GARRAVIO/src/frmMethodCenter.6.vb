@@ -67,7 +67,7 @@ Partial Friend Class frmMethodCenter
         Try
             ' A ConnectionType of -99 means no photometer is connected, so a connection is
             ' attempted first.
-            If MyParent._Geraet.ConnectionType = -99 Then MyParent.Connect()
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then MyParent.Connect()
             If MyParent.Get_Scans_Length > 0 Then
                 Dim Message As String
                 Message = MyParent._lang.GetLangVal("frmMethodCenter", "ScansPresent")
@@ -106,7 +106,7 @@ Partial Friend Class frmMethodCenter
     ''' </summary>
     Private Sub cmdCopyToDatabase_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCopyToDatabase.Click
         Dim Counter As Integer
-        If MyParent._Geraet.ConnectionType = -99 Then
+        If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then
             System.Media.SystemSounds.Hand.Play()
             Exit Sub
         End If
@@ -147,7 +147,7 @@ Partial Friend Class frmMethodCenter
         Button = -99
         Dim WorkRow As DataGridViewRow = Nothing
         If MyParent.ShowNoRights Then Exit Sub
-        If MyParent._Geraet.ConnectionType = -99 Then
+        If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then
             System.Media.SystemSounds.Hand.Play()
             Exit Sub
         End If
@@ -412,7 +412,7 @@ Partial Friend Class frmMethodCenter
 
     Private Sub cmdAlle2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAlle2.Click
         Try
-            If MyParent._Geraet.ConnectionType = -99 Then System.Media.SystemSounds.Hand.Play() : Exit Sub
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then System.Media.SystemSounds.Hand.Play() : Exit Sub
             DataGrid2.SelectionMode = DataGridViewSelectionMode.FullRowSelect
             DataGrid2.SelectAll()
         Catch Ex As Exception
@@ -520,7 +520,7 @@ Partial Friend Class frmMethodCenter
 
     Private Sub DataGrid2_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles DataGrid2.MouseClick, DataGrid2.MouseDoubleClick
         ' Clicks in the photometer grid are ignored while no photometer is connected.
-        If MyParent._Geraet.ConnectionType = -99 Then Exit Sub
+        If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then Exit Sub
         DataGrid2Selected(0)
     End Sub
 

@@ -16,7 +16,7 @@ Partial Friend Class frmNanocheck
         Try
             ' A ConnectionType of -99 starts a connection attempt before the device type is
             ' checked below.
-            If MyParent._Geraet.ConnectionType = -99 Then
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then
                 MyParent.Connect()
             End If
 

@@ -893,7 +893,7 @@ Friend Class frmOnline
             Else
                 ' The −99 connection type ends the read with an error sound before any instrument
                 ' command is sent.
-                If MyParent._Geraet.ConnectionType = -99 Then
+                If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then
                     System.Media.SystemSounds.Hand.Play()
                     MyParent.StopUhrBeenden()
                     If MyParent._Warten_Fenster IsNot Nothing Then

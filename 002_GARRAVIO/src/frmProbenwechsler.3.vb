@@ -836,7 +836,7 @@ Partial Friend Class frmProbenwechsler
                 Exit Sub
             End If
 
-            If MyParent._Geraet.ConnectionType = -99 Then Exit Sub
+            If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then Exit Sub
 
             Dim Mnr As String
             Dim WinStr As String = String.Empty

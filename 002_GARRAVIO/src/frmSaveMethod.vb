@@ -340,7 +340,7 @@ Friend Class frmSaveMethod
             ' The number must be exactly three characters and between 200 and 299. For example,
             ' "199" and "0250" are both rejected. A ConnectionType of -99 also rejects the number.
             If Val(Nummer) > 299 Or Val(Nummer) < 200 Then CheckOK = False
-            If Me.MyParent._Geraet.ConnectionType = -99 Then CheckOK = False
+            If Me.MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then CheckOK = False
 
         Catch ex As System.Exception
             WriteError("Function CheckNumber", ex)
@@ -354,7 +354,7 @@ Friend Class frmSaveMethod
         Try
             ' When ConnectionType is -99 the instrument is not asked, and the user gets an error
             ' box instead.
-            If Me.MyParent._Geraet.ConnectionType = -99 Then
+            If Me.MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE Then
                 System.Media.SystemSounds.Hand.Play()
                 Dim MsgString As String = Me.MyParent._lang.GetLangVal("frmUVupdate", "Error1")
                 Dim MsgCaption As String = Me.MyParent._lang.GetLangVal("General", "MessageBox Fehler")

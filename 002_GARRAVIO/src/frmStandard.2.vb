@@ -636,7 +636,7 @@ Partial Friend Class frmStandard
     Private Function CheckForCuvette(ByVal Probe As Integer) As Integer
         Dim XY As String = String.Empty
         Try
-            If (MyParent._Com1 IsNot Nothing) And (MyParent._Geraet.ConnectionType <> -99) And (IsDisposed = False) Then
+            If (MyParent._Com1 IsNot Nothing) And (MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.NONE) And (IsDisposed = False) Then
                 XY = MyParent._Com1.GetCuvette()
                 If XY = "0" Then Return -99
 

@@ -89,7 +89,7 @@ Partial Friend Class frmStandard
             rdbEBC.Visible = False
             ' The turbidity is measured by the UV photometer; clsRemoteControl shows the button
             ' when one is connected later.
-            cmdTrübung.Visible = (MyParent._Geraet.ConnectionType = 0)
+            cmdTrübung.Visible = (MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS)
             cmdExcel.Enabled = False
             cmdOpenOffice.Enabled = False
             ' The stars mark the fields that must be filled in when measurements are saved.

@@ -266,7 +266,7 @@ Partial Friend Class frmStatistik
 
         cmdLöschen_Click(sender, e)
 
-        If MyParent._Geraet.ConnectionType <> -99 And MyParent.btnTrennen.Enabled = False Then
+        If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.NONE And MyParent.btnTrennen.Enabled = False Then
             MyParent.btnTrennen.Enabled = True
             MyParent.mnTrennen.Enabled = True
         End If

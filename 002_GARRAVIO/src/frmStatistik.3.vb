@@ -135,7 +135,7 @@ Partial Friend Class frmStatistik
 
             dr = Nothing
 
-            If Not MyParent._Geraet.ConnectionType = -99 And Not MyParent.btnTrennen.Enabled Then
+            If Not MyParent._Geraet.ConnectionType = CONNECTION_TYPE.NONE And Not MyParent.btnTrennen.Enabled Then
                 MyParent.btnTrennen.Enabled = True
                 MyParent.mnTrennen.Enabled = True
             End If

@@ -82,7 +82,7 @@ Partial Friend Class frmUVIS
 		Try
 			' Start from -99 (not connected). The value stays -99 if the serial contains a "-" or
 			' contains neither "UV" nor "NVIS", and callers then treat the device as not found.
-			_Geraet.ConnectionType = -99
+			_Geraet.ConnectionType = CONNECTION_TYPE.NONE
 
 			' A 4-character serial without "NUV" gets the "*NUV" prefix so the "UV" checks below
 			' treat it as a UV unit. For example, "1234" becomes "*NUV1234", and GetIntSN then
@@ -228,7 +228,7 @@ Partial Friend Class frmUVIS
 			_Com1.FindPhotometer()
 			Application.DoEvents()
 			' StartBarCode and ClosePhotometer are only sent when FindPhotometer found a device.
-			If _Geraet.ConnectionType <> -99 Then
+			If _Geraet.ConnectionType <> CONNECTION_TYPE.NONE Then
 				_Com1.StartBarCode()
 				Application.DoEvents()
 				_Com1.ClosePhotometer()
@@ -407,7 +407,7 @@ Partial Friend Class frmUVIS
 			_Com1.FindPhotometer()
 			' Checked again because the main form may have closed during the search.
 			If _Software.FormIstGeschlossen Then Return
-			If _Geraet.ConnectionType <> -99 Then
+			If _Geraet.ConnectionType <> CONNECTION_TYPE.NONE Then
 				'Erfolgreich Verbunden
 				CheckPhotometerFirmware()
 				mnVerbinden.Enabled = False
@@ -491,7 +491,7 @@ Partial Friend Class frmUVIS
 				ClosePhotometer()
 			End If
 			' Mark the device as disconnected whatever the device returned.
-			_Geraet.ConnectionType = -99
+			_Geraet.ConnectionType = CONNECTION_TYPE.NONE
 			mnVerbinden.Enabled = True
 			btnConnect.Enabled = True
 			btnTrennen.Enabled = False

@@ -190,7 +190,7 @@ Partial Friend Class frmUVIS
             CheckColor()
             OpenGUIDDB()
             _Geraet.Seriennummer = "-------"
-            _Geraet.ConnectionType = -99
+            _Geraet.ConnectionType = CONNECTION_TYPE.NONE
 
             If File.Exists(InitialerCOMPfad) Then
                 _Geraet.InitialerCOMName = _Writer.ReadText(InitialerCOMPfad, FileMode.Open, Encoding.GetEncoding("windows-1252")).Trim
@@ -719,7 +719,7 @@ Partial Friend Class frmUVIS
         Try
             ' Ten elements, indexes 0 to 9.
             _Geraet.StreyCal = New Integer(9) {}
-            _Geraet.ConnectionType = -99
+            _Geraet.ConnectionType = CONNECTION_TYPE.NONE
             _Geraet.GetNTUBorder = 12
             _Geraet.minimaleWellenLaenge = 190
             _Geraet.UVBorder = 340

@@ -555,7 +555,7 @@ Partial Friend Class frmUVIS
             mnSetMessen.Enabled = False
             mnSetMessen.Visible = False
             'Verbinden enabled/trennen disabled, wenn noch kein Gerät verbunden
-            If _Geraet.ConnectionType <> -99 Then
+            If _Geraet.ConnectionType <> CONNECTION_TYPE.NONE Then
                 btnConnect.Enabled = False
                 btnTrennen.Enabled = True
             Else

@@ -364,8 +364,8 @@ Partial Friend Class frmUVIS
             If _Geraet.IstLampentest Then Exit Sub
             mnScannen.Enabled = True
             btnScan.Enabled = True
-            mnNeuNull.Enabled = (_Geraet.ConnectionType <> -99)
-            mnNeuScannen.Enabled = _Zero_Scan_Performed And (_Geraet.ConnectionType <> -99)
+            mnNeuNull.Enabled = (_Geraet.ConnectionType <> CONNECTION_TYPE.NONE)
+            mnNeuScannen.Enabled = _Zero_Scan_Performed And (_Geraet.ConnectionType <> CONNECTION_TYPE.NONE)
             SetScanCommands(Get_Scans_Length > 0)
             SetScanMenu()
         Catch ex As Exception

@@ -12,7 +12,7 @@ Partial Friend Class frmUVIS
             If _Software.FormIstGeschlossen Then Exit Sub
             _Com1.FindPhotometer()
             If _Software.FormIstGeschlossen Then Exit Sub
-            Dim Verbunden As Boolean = (_Geraet.ConnectionType <> -99)
+            Dim Verbunden As Boolean = (_Geraet.ConnectionType <> CONNECTION_TYPE.NONE)
             If Verbunden Then CheckPhotometerFirmware()
             mnVerbinden.Enabled = Not Verbunden
             btnConnect.Enabled = Not Verbunden
@@ -35,9 +35,9 @@ Partial Friend Class frmUVIS
     ''' </summary>
     Friend Function CheckConnection(ByVal sender As Object, ByVal e As EventArgs) As Boolean
         Try
-            If _Geraet.ConnectionType <> -99 AndAlso _Com1.QuickFind() Then Return True
+            If _Geraet.ConnectionType <> CONNECTION_TYPE.NONE AndAlso _Com1.QuickFind() Then Return True
             mnVerbinden_Click(sender, e)
-            Return _Geraet.ConnectionType <> -99
+            Return _Geraet.ConnectionType <> CONNECTION_TYPE.NONE
         Catch ex As Exception
             WriteError("Function CheckConnection", ex)
         End Try

@@ -139,7 +139,7 @@ Partial Friend Class frmUVIS
 
             ' Photometer: back to barcode mode and closed, as mnTrennen does it.
             If _Com1 IsNot Nothing AndAlso Not _Com1.IsDisposed Then
-                If _Geraet.ConnectionType <> -99 Then
+                If _Geraet.ConnectionType <> CONNECTION_TYPE.NONE Then
                     _Com1.StartBarCode()
                     _Com1.ClosePhotometer()
                 End If
