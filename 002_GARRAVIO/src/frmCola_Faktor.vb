@@ -45,8 +45,7 @@ Friend Class frmCola_Faktor
                     System.Media.SystemSounds.Question.Play()
                     S = MyParent._lang.GetLangVal("frmCola_Faktor", "FactorSaved")
                     Dim Result As Integer = MessageBox.Show(S, MyParent._lang.GetLangVal("General", "MessageBox Warnung"), MessageBoxButtons.YesNo, MessageBoxIcon.Error)
-                    ' Yes = 6, No = 7
-                    If Result = 6 Then
+                    If Result = System.Windows.Forms.DialogResult.Yes Then
                         ' not closing the form
                         e.Cancel = True
                         cmdSave.Focus()
@@ -258,8 +257,7 @@ Friend Class frmCola_Faktor
             If lstLOTs.SelectedIndex > -1 Then
                 Dim ReportMessage As String = MyParent._lang.GetLangVal("frmMethodCenter", "DeleteDatabaseRow")
                 Dim Result As Integer = MessageBox.Show(ReportMessage, MyParent._lang.GetLangVal("General", "MessageBox Warnung"), MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation)
-                ' Yes = 6, No = 7
-                If Result = 6 Then
+                If Result = System.Windows.Forms.DialogResult.Yes Then
                     ' The message is built before the flag is set. With the default filter, the
                     ' view drops the row as soon as deleted becomes True, and the same index then
                     ' points to another row.
@@ -612,9 +610,9 @@ Friend Class frmCola_Faktor
                 If Message = "10" Then
                     Message = MyParent._lang.GetLangVal("General", "MessageBox ProbeVorhanden")
                     Result = MessageBox.Show(Message, MyParent._lang.GetLangVal("General", "MessageBox Hinweis"), MessageBoxButtons.YesNo, MessageBoxIcon.Information)
-                    ' 7 is DialogResult.No. The user is told to remove the sample, and
+                    ' No: the user is told to remove the sample, and
                     ' WaitForCuvette is called before returning False.
-                    If Result = 7 Then
+                    If Result = System.Windows.Forms.DialogResult.No Then
                         Message = MyParent._lang.GetLangVal("General", "ProbeEntfernen")
                         MyParent._MNMessage.txtLabel.Text = Message
                         MyParent._MNMessage.txtLabel.SelectionStart = MyParent._MNMessage.txtLabel.Text.Length
@@ -633,7 +631,7 @@ Friend Class frmCola_Faktor
                 If Message = "14" Or Message = "20" Or Message = "50" Or Message = "40" Then
                     Message = MyParent._lang.GetLangVal("General", "MessageBox ProbeVorhanden")
                     Result = MessageBox.Show(Message, MyParent._lang.GetLangVal("General", "MessageBox Hinweis"), MessageBoxButtons.YesNo, MessageBoxIcon.Information)
-                    If Result = 7 Then
+                    If Result = System.Windows.Forms.DialogResult.No Then
                         Message = MyParent._lang.GetLangVal("General", "ProbeEntfernen")
                         MyParent._MNMessage.txtLabel.Text = Message
                         MyParent._MNMessage.txtLabel.SelectionStart = MyParent._MNMessage.txtLabel.Text.Length
@@ -870,8 +868,7 @@ Friend Class frmCola_Faktor
             SaveExportDataset(NullExtinktion, Faktor, Mittelwert)
             ReportMessage = MyParent._lang.GetLangVal("frmCola_Faktor", "Messprotokoll")
             Dim Result As Integer = MessageBox.Show(ReportMessage, MyParent._lang.GetLangVal("General", "MessageBox Hinweis"), MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-            ' Yes = 6, No = 7
-            If Result = 6 Then
+            If Result = System.Windows.Forms.DialogResult.Yes Then
                 If Control.ModifierKeys = Keys.Control Then
                     MyParent.Print_Protocol(Messprotokoll.ToString, MyParent._lang.GetLangVal("frmCola_Faktor", "Me.Text"), True)
                 Else
