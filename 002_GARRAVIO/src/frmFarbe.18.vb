@@ -523,7 +523,7 @@ Partial Friend Class frmFarbe
             PrepareMetamericIndex()
 
 
-            If MyParent._LIMS.Type = 0 Then
+            If MyParent._LIMS.Type = GUI_PARA.clsGUILIMS.enumExport.nothing Then
                 cmdLIS.Enabled = False
             End If
 

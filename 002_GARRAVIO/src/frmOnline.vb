@@ -189,7 +189,7 @@ Friend Class frmOnline
 
                 End Select
 
-                If MyParent._LIMS.Type = 0 Then
+                If MyParent._LIMS.Type = GUI_PARA.clsGUILIMS.enumExport.nothing Then
                     cmdLIS.Enabled = False
                 Else
                     cmdLIS.Enabled = True
@@ -259,7 +259,7 @@ Friend Class frmOnline
         Set(ByVal value As frmFarbe)
             MyParentForm = value
             If MyParentForm IsNot Nothing Then
-                If MyParent._LIMS.Type = 0 Then
+                If MyParent._LIMS.Type = GUI_PARA.clsGUILIMS.enumExport.nothing Then
                     MyParentForm.cmdLIS.Enabled = False
                 Else
                     MyParentForm.cmdLIS.Enabled = True
@@ -292,7 +292,7 @@ Friend Class frmOnline
             OriginalFile = False
             MyParent.ToolStripStatusLabel4.Text = "0 Byte"
 
-            If MyParent._LIMS.Type <> 0 Then
+            If MyParent._LIMS.Type <> GUI_PARA.clsGUILIMS.enumExport.nothing Then
                 MyParent.DisposeLIMSWriter()
                 MyParent.ToolStripStatusLabel16.Visible = False
             End If
@@ -695,11 +695,11 @@ Friend Class frmOnline
             cmdDelete.Enabled = False
             TableIsFilled = False
 
-            If MyParent._LIMS.Type = 0 Then
+            If MyParent._LIMS.Type = GUI_PARA.clsGUILIMS.enumExport.nothing Then
                 cmdLIS.Enabled = False
             End If
 
-            If MyParent._LIMS.Type <> 0 Then
+            If MyParent._LIMS.Type <> GUI_PARA.clsGUILIMS.enumExport.nothing Then
                 MyParent.CreateLIMSWriter()
                 MyParent.ToolStripStatusLabel16.Visible = True
             Else
@@ -1000,7 +1000,7 @@ Friend Class frmOnline
             ' rows, where each new measurement goes out at the next tick. Once GetLimsRow2 has
             ' sent the last row of an export run, the flag is False and the timer stays off.
             If MyParent IsNot Nothing Then
-                If MyParent._LIS_Export_Runs Or (OnlineMessung = 1 And MyParent._LIMS.SendSingleDataRows And MyParent._LIMS.Type <> 0) Then
+                If MyParent._LIS_Export_Runs Or (OnlineMessung = 1 And MyParent._LIMS.SendSingleDataRows And MyParent._LIMS.Type <> GUI_PARA.clsGUILIMS.enumExport.nothing) Then
                     Uhr.Enabled = True
                 Else
                     Uhr.Enabled = False
@@ -1703,14 +1703,14 @@ naechstesElement:
             IsSaved.Initialize()
 
             'Check for required LIS fields
-            If MyParent._LIMS.Type = 5 Then
+            If MyParent._LIMS.Type = GUI_PARA.clsGUILIMS.enumExport.Acron Then
                 If Not CheckAcronDataset() Then
                     MyMsg = "Einige ACRON-Pflichtfelder wurden in der Tabelle nicht gesetzt! Die Daten können nicht exportiert werden." & vbNewLine
                     MyMsg &= "Die fehlenden Daten können manuell in die Tabelle eingetragen werden."
                     MessageBox.Show(MyMsg, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Sub
                 End If
-            ElseIf MyParent._LIMS.Type <> 4 Then
+            ElseIf MyParent._LIMS.Type <> GUI_PARA.clsGUILIMS.enumExport.database Then
                 If Not MyParent._LIMS.AllowZeroFields Then
                     If Not CheckDataset() Then
                         MyMsg = "Einige LIMS-Pflichtfelder wurden in der Tabelle nicht gesetzt! Die Daten können nicht exportiert werden." & vbNewLine
@@ -1731,18 +1731,18 @@ naechstesElement:
                 If ._LIMS.IsRemovableDisk Then
                     If Not CheckRemovableDisk(MyParent._LIMS.FilePath) Then Exit Sub
                 End If
-                If OnlineMessung <> 1 And ._LIMS.Type <> 0 Then
+                If OnlineMessung <> 1 And ._LIMS.Type <> GUI_PARA.clsGUILIMS.enumExport.nothing Then
                     MyMsg = String.Empty
                     ' A LIMS file that has not yet been picked up blocks every export type except
                     ' the database type 4.
-                    If MyParent.CheckLimsFileChecker And ._LIMS.Type <> 4 Then
+                    If MyParent.CheckLimsFileChecker And ._LIMS.Type <> GUI_PARA.clsGUILIMS.enumExport.database Then
                         MyMsg = ._lang.GetLangVal("frmOnline", "SendMemNotToLIMS")
                         MessageBox.Show(MyMsg, ._lang.GetLangVal("General", "MessageBox Warnung"), MessageBoxButtons.OK, MessageBoxIcon.Information)
                         MyParent._Writer.Save_Message = " --- no data were exported because the last file was not imported by the LIMS system, file name = " & MyParent._Lims_File_Checker.File_Path
                         Application.UseWaitCursor = False
                         Application.DoEvents()
                         Exit Sub
-                    ElseIf ._LIMS.Type = 5 Then
+                    ElseIf ._LIMS.Type = GUI_PARA.clsGUILIMS.enumExport.Acron Then
                         If ._LIMS_Writer.SendToAcron(dt) Then
                             If OnlineMessung = 0 And Not OriginalMessung And Not OriginalFile Then
                                 cmdDelete.Enabled = True
@@ -1759,7 +1759,7 @@ naechstesElement:
                         Application.UseWaitCursor = False
                         Application.DoEvents()
                         Exit Sub
-                    ElseIf ._LIMS.Type = 4 Then
+                    ElseIf ._LIMS.Type = GUI_PARA.clsGUILIMS.enumExport.database Then
                         If ._LIMS_Writer.SendToDatabase(dt) Then
                             If OnlineMessung = 0 And Not OriginalMessung And Not OriginalFile Then
                                 cmdDelete.Enabled = True
@@ -1873,7 +1873,7 @@ naechstesElement:
                         ' Elapsed milliseconds to seconds. Example: 1234 ms gives 1.234 s.
                         HF = Math.Round(CDbl(StopS) / 1000, 4)
                         If Not ._LIMS.SendSingleDataRows Then ._LIMS_Writer.SendAllRecords()
-                        If ._LIMS.Type = 4 Then
+                        If ._LIMS.Type = GUI_PARA.clsGUILIMS.enumExport.database Then
                             MyResultStr = " --- user " & MyParent._MN_User.User_Name & " saved QUARIRIA® data to SQL database system"
                         Else
                             MyResultStr = " --- user " & ._MN_User.User_Name & " saved QUARIRIA® data to LIS system"

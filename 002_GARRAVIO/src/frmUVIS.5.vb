@@ -263,7 +263,7 @@ Partial Friend Class frmUVIS
                 ' The old Save_To_DB flag is mapped: True sets LIMS type 4 and False leaves the
                 ' type unchanged. The column is removed from the in-memory table only.
                 If .Columns.Contains("Save_To_DB") Then
-                    If CType(MyDatarow("Save_To_DB"), Boolean) Then _LIMS.Type = 4
+                    If CType(MyDatarow("Save_To_DB"), Boolean) Then _LIMS.Type = GUI_PARA.clsGUILIMS.enumExport.database
                     .Columns.Remove("Save_To_DB")
                 End If
 

@@ -280,7 +280,7 @@ Partial Friend Class frmUVIS
             Hide_Scan_ToolStrip()
 
             ' LIMS type 0 hides the LIMS status label; any other type shows it.
-            If _LIMS.Type = 0 Then
+            If _LIMS.Type = GUI_PARA.clsGUILIMS.enumExport.nothing Then
                 ToolStripStatusLabel16.Visible = False
             Else
                 ToolStripStatusLabel16.Visible = True

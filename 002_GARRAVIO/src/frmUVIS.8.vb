@@ -150,7 +150,7 @@ Partial Friend Class frmUVIS
             ReDim _LIMS.AdditionalFieldSize(0)
             ReDim _LIMS.AdditionalFieldPosition(0)
             ReDim _LIMS.AdditionalFieldValue(0)
-            _LIMS.Type = 0
+            _LIMS.Type = GUI_PARA.clsGUILIMS.enumExport.nothing
             _LIMS.StartChar = 2
             _LIMS.SepChar = 3
             _LIMS.EndChar = 4
