@@ -127,10 +127,9 @@ Partial Friend Class frmKennlinien
 
                 e.Graphics.DrawString(drawString, Font12Bold, drawbrush, xPos, yPos)
 
-                ' For the first wavelength the reference row is printed whenever a connection type
-                ' is set, even if chkStatistik is off. For the other four wavelengths it is
-                ' printed only when chkStatistik is checked.
-                If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.NONE Then
+                ' The reference row (measured on all but a UV/VIS photometer): for the first
+                ' wavelength even if chkStatistik is off, for the other four only when it is checked.
+                If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.UV_VIS Then
 
                     yPos += 1.2 * HeightZeileBold
 
@@ -199,7 +198,7 @@ Partial Friend Class frmKennlinien
                 e.Graphics.DrawString(drawString, Font12Bold, drawbrush, xPos, yPos)
 
                 If chkStatistik.Checked Then
-                    If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.NONE Then
+                    If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.UV_VIS Then
                         ' Here the reference row advances by a normal line height, while in the
                         ' first block it advances by a bold line height.
                         yPos = yPos + 1.2 * HeightZeile
@@ -261,7 +260,7 @@ Partial Friend Class frmKennlinien
                 e.Graphics.DrawString(drawString, Font12Bold, drawbrush, xPos, yPos)
 
                 If chkStatistik.Checked Then
-                    If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.NONE Then
+                    If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.UV_VIS Then
                         yPos = yPos + 1.2 * HeightZeile
                         xPos = xPos + e.Graphics.MeasureString(WLS(2) & " nm : ", Font12Normal).Width
 
@@ -320,7 +319,7 @@ Partial Friend Class frmKennlinien
 
                 If chkStatistik.Checked Then
 
-                    If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.NONE Then
+                    If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.UV_VIS Then
                         yPos = yPos + 1.2 * HeightZeile
                         xPos = xPos + e.Graphics.MeasureString(WLS(3) & " nm : ", Font12Normal).Width
 
@@ -379,8 +378,6 @@ Partial Friend Class frmKennlinien
 
                 If chkStatistik.Checked Then
 
-                    ' This block compares ConnectionType with 0, while the blocks above compare it
-                    ' with CONNECTION_TYPE.NONE.
                     If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.UV_VIS Then
                         yPos = yPos + 1.2 * HeightZeile
                         xPos = xPos + e.Graphics.MeasureString(WLS(4) & " nm : ", Font12Normal).Width

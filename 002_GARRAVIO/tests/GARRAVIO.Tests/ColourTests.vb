@@ -57,11 +57,6 @@ Public Class ColourTests
                    Function(r) String.Join(";", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) Convert.ToString(c.Value))))))
     End Function
 
-    Private Shared Function Fehlerlog() As String
-        Dim Log As String = Path.Combine(Application.StartupPath, "errorlog", "error.log")
-        Return If(File.Exists(Log), File.ReadAllText(Log), String.Empty)
-    End Function
-
     ''' <summary>The numbers of a result label ("L* = 86.04, a* = -1.0, b* = 66.0" gives 86.04, -1, 66).</summary>
     Private Shared Function Zahlen(ByVal Text As String) As Double()
         Return System.Text.RegularExpressions.Regex.Matches(Text, "-?\d+(\.\d+)?").Cast(Of System.Text.RegularExpressions.Match).Select(

@@ -149,6 +149,30 @@ Public Class DeviceTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The noise test against air, printed on the printer the print dialog offers: a UV/VIS
+    ''' photometer measures no reference noise, and its page is drawn whole, without reference rows.
+    ''' </summary>
+    <Fact>
+    Public Sub NoiseTestOnAUvVisPhotometerPrintsItsPageWithoutError()
+        Dim f As frmUVIS = Verbunden()
+        Dim Vorher As Integer = Fehlerlog().Length
+        Dim k As frmKennlinien = Nothing
+        Try
+            k = Selbsttest(f)
+            Fuehren(f, Sub()
+                           Beantworte(Of Form)(Sub(d) d.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(c.Controls.Cast(Of Control))).
+                                                   OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick(), "DialogForm")
+                           k.cmdRauschen.PerformClick()
+                       End Sub,
+                    Sub(d) d.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Yes").PerformClick())
+            Assert.True(Auf(Function() k.cmdDrucken.Enabled))
+            Assert.DoesNotContain("PrintDocument4_PrintPage", Fehlerlog().Substring(Vorher))
+        Finally
+            If k IsNot Nothing Then Auf(Sub() k.Close())
+        End Try
+    End Sub
+
     <Fact>
     Public Sub PumpWindowShowsThePumpInfoAndSavesTheSettingsToThePump()
         Dim f As frmUVIS = Main()

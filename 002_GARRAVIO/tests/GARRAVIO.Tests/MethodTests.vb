@@ -114,13 +114,6 @@ Public Class MethodTests
         Auf(Sub() t.Stop())
     End Sub
 
-    Private Shared Function Fehlerlog() As String
-        For Each p As String In {Path.Combine(Application.StartupPath, "errorlog", "error.log"), Path.Combine(Application.StartupPath, "errorlog\error.log")}
-            If File.Exists(p) Then Return File.ReadAllText(p)
-        Next
-        Return String.Empty
-    End Function
-
     Private Shared Function Methoden() As String()
         Return File.ReadAllLines(Path.Combine(Geraeteordner, "methods.txt"))
     End Function

@@ -116,6 +116,14 @@ Friend Module Programm
         End Using
     End Sub
 
+    ''' <summary>The program's error log (empty before its first entry).</summary>
+    Friend Function Fehlerlog() As String
+        For Each p As String In {Path.Combine(Application.StartupPath, "errorlog", "error.log"), Path.Combine(Application.StartupPath, "errorlog\error.log")}
+            If File.Exists(p) Then Return File.ReadAllText(p)
+        Next
+        Return String.Empty
+    End Function
+
     ''' <summary>
     ''' Closes the main window as Beenden does (its FormClosing saves the settings and closes the
     ''' photometer), ends its thread, and stops the stand-in devices (SIGTERM lets the start script
