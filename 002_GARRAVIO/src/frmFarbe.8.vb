@@ -325,8 +325,10 @@ Partial Friend Class frmFarbe
                 v_Stern = 0
                 L_Stern = Math.Round(Farbrechner.Get_L_Stern(xyz(1)), 1)
                 ' L* is rounded to one decimal before it is passed on, so u* and v* come from the
-                ' rounded value. Element 0 of the result is shown as u* and element 1 as v*.
-                uv_Stern = Farbrechner.Get_uv_Stern(xyz(0), Nxyz(0), xyz(1), 100, L_Stern, 0, 0, 0)
+                ' rounded value. Element 0 of the result is shown as u* and element 1 as v*. It takes
+                ' the chromaticities x, y of the sample and of the white (Xn, Yn = 100, Zn).
+                Dim xyY As Double() = clsColor.From_XYZ_To_xyY(xyz), Nxy As Double() = clsColor.From_XYZ_To_xyY(Nxyz(0), 100, Nxyz(1))
+                uv_Stern = Farbrechner.Get_uv_Stern(xyY(0), Nxy(0), xyY(1), Nxy(1), L_Stern, 0, 0, 0)
                 u_Stern = uv_Stern(0)
                 v_Stern = uv_Stern(1)
                 Me.lblErgebnis1.Text = "L* = " + Math.Round(L_Stern, 2).ToString(Me.CI) + ", u* = " + Math.Round(u_Stern, 1).ToString(Me.CI) + ", v* = " + Math.Round(v_Stern, 1).ToString(Me.CI)

@@ -57,10 +57,10 @@ Public Class ColourTests
                    Function(r) String.Join(";", r.Cells.Cast(Of DataGridViewCell).Select(Function(c) Convert.ToString(c.Value))))))
     End Function
 
-    ''' <summary>The numbers of a result label ("L* = 86.04, a* = -1.0, b* = 66.0" gives 86.04, -1, 66).</summary>
+    ''' <summary>The values of a result label ("L* = 86.04, a* = -1.0, b* = 66.0" or "L*10= 86.04 ; ..." gives 86.04, -1, 66).</summary>
     Private Shared Function Zahlen(ByVal Text As String) As Double()
-        Return System.Text.RegularExpressions.Regex.Matches(Text, "-?\d+(\.\d+)?").Cast(Of System.Text.RegularExpressions.Match).Select(
-            Function(m) Double.Parse(m.Value, Globalization.CultureInfo.InvariantCulture)).ToArray
+        Return System.Text.RegularExpressions.Regex.Matches(Text, "=\s*(-?\d+(\.\d+)?)").Cast(Of System.Text.RegularExpressions.Match).Select(
+            Function(m) Double.Parse(m.Groups(1).Value, Globalization.CultureInfo.InvariantCulture)).ToArray
     End Function
 
     Private Shared Sub Gelb(ByVal f As frmUVIS, ByVal Farbe As frmFarbe, ByVal Name As String)
@@ -161,21 +161,25 @@ Public Class ColourTests
         Dim f As frmUVIS = Main()
         Dim Texte As New List(Of String), Boxen As System.Windows.Forms.Timer = Nothing
         Dim Farbe As frmFarbe = Oeffnen(f, Texte, Boxen)
-        Gelb(f, Farbe, "Gelb D65")
-        Dim Gemessen() As Double = Zahlen(Auf(Function() Farbe.lblErgebnis1.Text))
-        Dim UnterA() As Double = Zahlen(Auf(Function()
-                                                Farbe.lstLicht.SelectedIndex = 0
-                                                Return Farbe.lblErgebnis1.Text
-                                            End Function))
-        Dim UnterD65() As Double = Zahlen(Auf(Function()
-                                                  Farbe.lstLicht.SelectedIndex = 1
-                                                  Return Farbe.lblErgebnis1.Text
-                                              End Function))
-        ' Adapted to A the lightness stays within a few units and the yellow turns redder; back to D65 gives the measured values.
-        Assert.InRange(UnterA(0), Gemessen(0) - 3, Gemessen(0) + 3)
-        Assert.True(UnterA(1) > Gemessen(1) + 1, String.Join(" ", UnterA))
-        For i As Integer = 0 To 2
-            Assert.InRange(UnterD65(i), Gemessen(i) - 0.5, Gemessen(i) + 0.5)
+        ' On the CIE L*a*b* scale, then on CIE L*u*v*.
+        For Each Skala As Integer In {0, 1}
+            Auf(Sub() Farbe.lstFarbmessung.SelectedIndex = Skala)
+            Gelb(f, Farbe, "Gelb D65")
+            Dim Gemessen() As Double = Zahlen(Auf(Function() Farbe.lblErgebnis1.Text))
+            Dim UnterA() As Double = Zahlen(Auf(Function()
+                                                    Farbe.lstLicht.SelectedIndex = 0
+                                                    Return Farbe.lblErgebnis1.Text
+                                                End Function))
+            Dim UnterD65() As Double = Zahlen(Auf(Function()
+                                                      Farbe.lstLicht.SelectedIndex = 1
+                                                      Return Farbe.lblErgebnis1.Text
+                                                  End Function))
+            ' Adapted to A the lightness stays within a few units (and on L*a*b* the yellow turns redder); back to D65 gives the measured values.
+            Assert.InRange(UnterA(0), Gemessen(0) - 3, Gemessen(0) + 3)
+            If Skala = 0 Then Assert.True(UnterA(1) > Gemessen(1) + 1, String.Join(" ", UnterA))
+            For i As Integer = 0 To 2
+                Assert.InRange(UnterD65(i), Gemessen(i) - 0.5, Gemessen(i) + 0.5)
+            Next
         Next
         Schliessen(Farbe, Boxen)
     End Sub
