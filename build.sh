@@ -4,6 +4,9 @@ set -e
 cd "$(dirname "$0")"
 # The modem-line library that lets Mono's SerialPort open the stand-in devices' pseudo-terminals.
 mkdir -p stubs/ptyfix/bin && cc -shared -fPIC -O2 -o stubs/ptyfix/bin/libptyfix.so stubs/ptyfix/ptyfix.c -ldl
+# The tests start from what the build puts in their folders, as in a clean checkout: a run leaves its
+# data there (the stand-in devices' stored methods, settings, logs, exports), which the build keeps.
+rm -rf */tests/*/bin/Release/net48
 dotnet build All.sln -c Release -nologo -v q
 RUNNER=~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48
 PTYFIX=$PWD/stubs/ptyfix/bin/libptyfix.so
