@@ -9,6 +9,7 @@ Friend Class clsChangeFormFontsSize : Implements IDisposable
     Private CI As System.Globalization.CultureInfo = System.Globalization.CultureInfo.InvariantCulture
     Private CropFactor As Single = 0
     Private ScreenXRes As Single = 96
+    Private ParentScaled As Boolean = False
 
     'Dispose override zelf geschreven
     Friend ReadOnly Property IsDisposed() As Boolean
@@ -113,11 +114,17 @@ Friend Class clsChangeFormFontsSize : Implements IDisposable
                     Dim iFont As String = i.Font.FontFamily.Name
                     ' Keeps unit, style, charset and vertical flag, so only the size changes.
                     Dim iSize As Font = New Font(iFont, iFontSize, iStyle, iUnit, GdiCharSet, GdiVerticalFont)
-                    i.Font = iSize
-                    i.Refresh()
+                    ' A child that inherits its font from an already scaled container keeps it.
+                    If Not (ParentScaled AndAlso i.Parent IsNot Nothing AndAlso i.Font Is i.Parent.Font) Then
+                        i.Font = iSize
+                        i.Refresh()
+                    End If
                     If i.Controls.Count > 0 Then
                         ' Recurse into containers so nested controls are scaled too.
+                        Dim WasScaled As Boolean = ParentScaled
+                        ParentScaled = True
                         ResizeFonts(i.Controls, FormText)
+                        ParentScaled = WasScaled
                     End If
                 Catch ex As Exception
                     WriteError("Sub ResizeFonts-1, Form.Text = " & FormText, ex)
