@@ -82,7 +82,7 @@ Partial Friend Class clsColor
     Private Sub D65_To_E()
         Me.MBrad(0)(0) = 1.050285
         Me.MBrad(1)(0) = 3.9078E-02
-        Me.MBrad(2)(0) = -1.409E-03
+        Me.MBrad(2)(0) = -2.409E-03
         Me.MBrad(0)(1) = 2.7087E-02
         Me.MBrad(1)(1) = 0.972947
         Me.MBrad(2)(1) = 2.652E-03
