@@ -130,39 +130,39 @@ Partial Friend Class clsColor
 
 
     Friend Function From_D55_To_A(ByVal X As Double, ByVal Y As Double, ByVal Z As Double) As Double()
-        Call D50_To_A()
+        Call D55_To_A()
         Call Calc(X, Y, Z)
         Return XYZ
     End Function
 
 
     Friend Function From_D55_To_C(ByVal X As Double, ByVal Y As Double, ByVal Z As Double) As Double()
-        Call D50_To_C()
+        Call D55_To_C()
         Call Calc(X, Y, Z)
         Return XYZ
     End Function
 
     Friend Function From_D55_To_D50(ByVal X As Double, ByVal Y As Double, ByVal Z As Double) As Double()
-        Call D50_To_D75()
+        Call D55_To_D50()
         Call Calc(X, Y, Z)
         Return XYZ
     End Function
 
 
     Friend Function From_D55_To_D65(ByVal X As Double, ByVal Y As Double, ByVal Z As Double) As Double()
-        Call D50_To_D55()
+        Call D55_To_D65()
         Call Calc(X, Y, Z)
         Return XYZ
     End Function
 
     Friend Function From_D55_To_D75(ByVal X As Double, ByVal Y As Double, ByVal Z As Double) As Double()
-        Call D50_To_D65()
+        Call D55_To_D75()
         Call Calc(X, Y, Z)
         Return XYZ
     End Function
 
     Friend Function From_D55_To_E(ByVal X As Double, ByVal Y As Double, ByVal Z As Double) As Double()
-        Call D50_To_E()
+        Call D55_To_E()
         Call Calc(X, Y, Z)
         Return XYZ
     End Function
