@@ -38,9 +38,9 @@ Partial Friend Class clsColor
             cb = (-0.7 * a) * sinnha + (0.7 * b) * cosnha
             db2 = (0.7 * da) * sinnha + (0.7 * db) * cosnha
             c = Sqrt(ce ^ 2 + cb ^ 2)
-            ' A negative ce + cb makes Sqrt return NaN instead of throwing, so dc becomes NaN and
+            ' A zero c makes the division return NaN instead of throwing, so dc becomes NaN and
             ' the catch block does not run.
-            dc = Abs((dce * ce / (2 * Sqrt(ce + cb))) + ((db2 * cb) / (2 * Sqrt(ce + cb))))
+            dc = Abs((dce * ce / c) + ((db2 * cb) / c))
 
             'Farbwinkel
             Phi = Me.ArcTan(cb, ce)
@@ -59,11 +59,11 @@ Partial Friend Class clsColor
             ry = cx * Sin(Phi)
 
             'für r(Normierung auf Gesamtlänge cx)
-            dcl = Abs(cx * Sin(Phi) - cx * Sin(Phi + dPhi))
-            dcl = dcl + Abs(cx * Sin(Phi) - cx * Sin(Phi - dPhi))
+            dcl = Abs(cx * Cos(Phi) - cx * Cos(Phi + dPhi))
+            dcl = dcl + Abs(cx * Cos(Phi) - cx * Cos(Phi - dPhi))
             dcl = dcl / 2
-            dcl2 = Abs(cx * Cos(Phi) - cx * Cos(Phi + dPhi))
-            dcl2 = dcl2 + Abs(cx * Cos(Phi) - cx * Cos(Phi - dPhi))
+            dcl2 = Abs(cx * Sin(Phi) - cx * Sin(Phi + dPhi))
+            dcl2 = dcl2 + Abs(cx * Sin(Phi) - cx * Sin(Phi - dPhi))
             dcl2 = dcl2 / 2
 
             ' The radial part dcx is added after the angle part: dcl takes its Cos share and dcl2
@@ -380,7 +380,7 @@ Partial Friend Class clsColor
                     d(1) = 0
                     d(2) = 0
                 Else
-                    d(1) = Math.Round(Y - Gardner(i)(2), 1) 'keine Toleranzspanne im Weißpunktdreieck
+                    d(1) = Math.Round(Y - (Yl + Yh) / 2, 1) 'keine Toleranzspanne im Weißpunktdreieck
                     d(2) = 9
                 End If
 
