@@ -129,9 +129,9 @@ Partial Class clsColor
                     For zoneIndex As Integer = 0 To 4
                         ' k marks a sample that lies farther from its nearest shade than that
                         ' zone's first step. In the all-zone search it ends as the last zone whose
-                        ' step min exceeds. In a single-zone search it is the zone number counted
-                        ' from 1.
-                        If min > DEZonen(zoneIndex) Then k = zoneIndex
+                        ' step min exceeds, counted from 1. In a single-zone search it is the zone
+                        ' number counted from 1.
+                        If min > DEZonen(zoneIndex) Then k = zoneIndex + 1
                     Next
                 Case 2
                     For zone = 0 To Red.GetUpperBound(0)
@@ -242,7 +242,7 @@ Partial Class clsColor
                     MinPos2 = MinPos2 - Red.GetUpperBound(0) - Brown.GetUpperBound(0) - BrownYellow.GetUpperBound(0) - Yellow.GetUpperBound(0) - 4
             End Select
             If W = 1 Or W = 0 Then 'Ausgabe von Pt-Co
-                If zone = 0 Or zone = Delta_E.GetUpperBound(0) Or Not IsBetween(ratio) Then 'Außerhalb des Definierbaren Bereichs
+                If (i = 0 And MinPos = 0) Or (i = 4 And MinPos = GreenYellow.GetUpperBound(0)) Or Not IsBetween(ratio) Then 'Außerhalb des Definierbaren Bereichs
                     DB(0) = Colornames(i) & "-" & (MinPos + 1).ToString(CI)
                 Else 'aufgrund der Messunsicherheit ist dayzwischen definierbar
                     DB(0) = BetweenText & " " & Colornames(i) & "-" & (MinPos + 1).ToString(CI) & " " _
@@ -251,7 +251,7 @@ Partial Class clsColor
                 If k > 0 Then DB(0) = " > " & Colornames(i) & "-1" 'Paleler als der Kritische Ton kann eher Co ausgegeben werden
             End If
             If W = 2 Then 'Ausgabe von Rot
-                If zone = 0 Or zone = Red.GetUpperBound(0) Or Not IsBetween(ratio) Then 'Außerhalb des Definierbaren Bereichs
+                If MinPos = 0 Or MinPos = Red.GetUpperBound(0) Or Not IsBetween(ratio) Then 'Außerhalb des Definierbaren Bereichs
                     DB(0) = Colornames(0) & "-" & (MinPos + 1).ToString(CI)
                 Else 'aufgrund der Messunsicherheit ist dayzwischen definierbar
                     DB(0) = BetweenText & " " & Colornames(0) & "-" & (MinPos + 1).ToString(CI) & " " _
@@ -260,7 +260,7 @@ Partial Class clsColor
                 If k = 1 Then DB(0) = " > " & Colornames(0) & "-1" 'Paleler als der Kritische Ton kann eher Co ausgegeben werden
             End If
             If W = 3 Then 'Ausgabe von Bb
-                If zone = 0 Or zone = Brown.GetUpperBound(0) Or Not IsBetween(ratio) Then 'Außerhalb des Definierbaren Bereichs
+                If MinPos = 0 Or MinPos = Brown.GetUpperBound(0) Or Not IsBetween(ratio) Then 'Außerhalb des Definierbaren Bereichs
                     DB(0) = Colornames(1) & "-" & (MinPos + 1).ToString(CI)
                 Else 'aufgrund der Messunsicherheit ist dayzwischen definierbar
                     DB(0) = BetweenText & " " & Colornames(1) & "-" & (MinPos + 1).ToString(CI) & " " _
@@ -269,7 +269,7 @@ Partial Class clsColor
                 If k = 2 Then DB(0) = " > " & Colornames(1) & "-1" 'Paleler als der Kritische Ton kann eher Co ausgegeben werden
             End If
             If W = 4 Then 'Ausgabe von BY
-                If zone = 0 Or zone = BrownYellow.GetUpperBound(0) Or Not IsBetween(ratio) Then 'Außerhalb des Definierbaren Bereichs
+                If MinPos = 0 Or MinPos = BrownYellow.GetUpperBound(0) Or Not IsBetween(ratio) Then 'Außerhalb des Definierbaren Bereichs
                     DB(0) = Colornames(2) & "-" & (MinPos + 1).ToString(CI)
                 Else 'aufgrund der Messunsicherheit ist dayzwischen definierbar
                     DB(0) = BetweenText & " " & Colornames(2) & "-" & (MinPos + 1).ToString(CI) & " " _
@@ -278,7 +278,7 @@ Partial Class clsColor
                 If k = 3 Then DB(0) = " > " & Colornames(2) & "-1" 'Paleler als der Kritische Ton kann eher Co ausgegeben werden
             End If
             If W = 5 Then 'Ausgabe von GE
-                If zone = 0 Or zone = Yellow.GetUpperBound(0) Or Not IsBetween(ratio) Then 'Außerhalb des Definierbaren Bereichs
+                If MinPos = 0 Or MinPos = Yellow.GetUpperBound(0) Or Not IsBetween(ratio) Then 'Außerhalb des Definierbaren Bereichs
                     DB(0) = Colornames(3) & "-" & (MinPos + 1).ToString(CI)
                 Else 'aufgrund der Messunsicherheit ist dayzwischen definierbar
                     DB(0) = BetweenText & " " & Colornames(3) & "-" & (MinPos + 1).ToString(CI) & " " _
@@ -287,7 +287,7 @@ Partial Class clsColor
                 If k = 4 Then DB(0) = " > " & Colornames(3) & "-1" 'Paleler als der Kritische Ton kann eher Co ausgegeben werden
             End If
             If W = 6 Then 'Ausgabe von YG
-                If zone = 0 Or zone = GreenYellow.GetUpperBound(0) Or Not IsBetween(ratio) Then 'Außerhalb des Definierbaren Bereichs
+                If MinPos = 0 Or MinPos = GreenYellow.GetUpperBound(0) Or Not IsBetween(ratio) Then 'Außerhalb des Definierbaren Bereichs
                     DB(0) = Colornames(4) & "-" & (MinPos + 1).ToString(CI)
                 Else 'aufgrund der Messunsicherheit ist dayzwischen definierbar
                     DB(0) = BetweenText & " " & Colornames(4) & "-" & (MinPos + 1).ToString(CI) & " " _
@@ -355,23 +355,23 @@ Partial Class clsColor
             DB = Calculate_ASTM2(XYZ2)
             ' Each grade names the upper end of its half-step band, so 2.3 gives "L 2.5". Above 8
             ' the result is "D 8".
-            If DB < 0.5 Then ASTM = "L 0.5"
+            If DB <= 0.5 Then ASTM = "L 0.5"
             If DB > 8 Then ASTM = "D 8"
-            If DB > 0.5 And DB < 1 Then ASTM = "L 1"
-            If DB > 1 And DB < 1.5 Then ASTM = "L 1.5"
-            If DB > 1.5 And DB < 2 Then ASTM = "L 2"
-            If DB > 2 And DB < 2.5 Then ASTM = "L 2.5"
-            If DB > 2.5 And DB < 3 Then ASTM = "L 3"
-            If DB > 3 And DB < 3.5 Then ASTM = "L 3.5"
-            If DB > 3.5 And DB < 4 Then ASTM = "L 4"
-            If DB > 4 And DB < 4.5 Then ASTM = "L 4.5"
-            If DB > 4.5 And DB < 5 Then ASTM = "L 5"
-            If DB > 5 And DB < 5.5 Then ASTM = "L 5.5"
-            If DB > 5.5 And DB < 6 Then ASTM = "L 6"
-            If DB > 6 And DB < 6.5 Then ASTM = "L 6.5"
-            If DB > 6.5 And DB < 7 Then ASTM = "L 7"
-            If DB > 7 And DB < 7.5 Then ASTM = "L 7.5"
-            If DB > 7.5 And DB < 8 Then ASTM = "L 8"
+            If DB > 0.5 And DB <= 1 Then ASTM = "L 1"
+            If DB > 1 And DB <= 1.5 Then ASTM = "L 1.5"
+            If DB > 1.5 And DB <= 2 Then ASTM = "L 2"
+            If DB > 2 And DB <= 2.5 Then ASTM = "L 2.5"
+            If DB > 2.5 And DB <= 3 Then ASTM = "L 3"
+            If DB > 3 And DB <= 3.5 Then ASTM = "L 3.5"
+            If DB > 3.5 And DB <= 4 Then ASTM = "L 4"
+            If DB > 4 And DB <= 4.5 Then ASTM = "L 4.5"
+            If DB > 4.5 And DB <= 5 Then ASTM = "L 5"
+            If DB > 5 And DB <= 5.5 Then ASTM = "L 5.5"
+            If DB > 5.5 And DB <= 6 Then ASTM = "L 6"
+            If DB > 6 And DB <= 6.5 Then ASTM = "L 6.5"
+            If DB > 6.5 And DB <= 7 Then ASTM = "L 7"
+            If DB > 7 And DB <= 7.5 Then ASTM = "L 7.5"
+            If DB > 7.5 And DB <= 8 Then ASTM = "L 8"
         Catch ex As Exception
             WriteError("Function Calculate_ASTM, XYZ2 = " & XYZ2.ToString, ex)
         End Try
@@ -421,7 +421,7 @@ Partial Class clsColor
             If Theta <> oriTheta Then IsOriginalSaybolt = False
             ' This is the distance of the sample from white (L = 100, a = b = 0) in Lab space.
             Dim scale As Double = Math.Sqrt((100 - Lab(0)) ^ 2 + Lab(1) ^ 2 + Lab(2) ^ 2)
-            Dim h As Double = (Lab(0) * dLab(0) + Lab(1) * dLab(1) + Lab(2) * dLab(2)) / (2.0 * scale)
+            Dim h As Double = ((100 - Lab(0)) * dLab(0) + Lab(1) * dLab(1) + Lab(2) * dLab(2)) / (2.0 * scale)
             ' s is rounded before clamping. With the default constants, scale 10 gives 45.4 +
             ' 32.8077 / (1 - 2.2356) = 18.8. A pure white sample (scale 0) has log10 = -infinity,
             ' so s = 45.4, which is then clamped to 30.
