@@ -771,7 +771,7 @@ Partial Friend Class clsColor
 
         'Cat XVI,   Bradford - Stockman 7OE
         MBrad(0)(0) = 1.040046
-        MBrad(1)(0) = 0.26802
+        MBrad(1)(0) = 0.026802
         MBrad(2)(0) = -0.005645
         MBrad(0)(1) = 0.019876
         MBrad(1)(1) = 0.987617
