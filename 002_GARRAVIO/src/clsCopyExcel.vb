@@ -342,6 +342,8 @@ Friend Class clsCopyExcel
                             ExRow = ExTable2.Rows(i4) 'Zeile lokalisieren
                             For i5 = 0 To ExTable2.Columns.Count - 1 'Schleife für Spaltenanzeige in der aktuellen Zeile
                                 ebr = (frmUVIS.GetCellString(i5) & (i4 + 2).ToString(CI)).Trim
+                                ' A DBNull cell is left empty; the conversions below would throw on it.
+                                If ExRow(i5) Is System.DBNull.Value Then Continue For
                                 ' Strings and Booleans are exclusive cases; the numeric types
                                 ' below are tested separately, and a column of any other type is
                                 ' not written.
@@ -618,8 +620,7 @@ Friend Class clsCopyExcel
                         Meldung = MyParent._lang.GetLangVal("frmOnline", "EXCELAPPOpen4") 'Meldung "Keine gültige EXCEL-Datei wurde ausgewählt, bitte eine auswählen.
                         MessageBox.Show(Meldung, MyParent._lang.GetLangVal("General", "MessageBox Hinweis"), MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Pfad = GetPath()
-                    End If
-                    If Pfad.Trim.Length < 2 Then
+                    ElseIf Pfad.Trim.Length < 2 Then
                         Pfad = GetPath()
                     End If
                     If Pfad = String.Empty Then
@@ -832,7 +833,6 @@ Friend Class clsCopyExcel
             Erase Liste
             Erase ExcelTabNames
             If Not drv Is Nothing Then
-                drv.Dispose()
                 drv = Nothing
             End If
         End Try
@@ -876,7 +876,7 @@ Friend Class clsCopyExcel
                         ' the flagged rows land on consecutive sheet rows. With row 1 unflagged,
                         ' grid row 0 goes to i5 = 0 and grid row 2 to i5 = 2 - 1 = 1.
                         If IstInverse Then
-                            i5 = sta - I + coll 'reversed excerpt
+                            i5 = sta - I - coll 'reversed excerpt
                         Else
                             i5 = I - coll
                         End If
@@ -1140,10 +1140,8 @@ skip:
 
                             m = m + 1
                         ElseIf sv > 0 Then
-                            ' An unflagged row is counted against the sheet of the last flagged
-                            ' row, because sv keeps its value. Before the first flagged row sv is
-                            ' still -99, and nothing is counted.
-                            threeD(sv - 1) = threeD(sv - 1) + 1
+                            ' An unflagged row takes no sheet row, because the sheet counters in
+                            ' threeE only rise for flagged rows.
                         End If
                         If IstInverse Then
                             MyParent.ToolStripProgressBar1.Value = dgv.Rows.Count - I
@@ -1289,12 +1287,14 @@ skip:
                     Meldung = MyParent._lang.GetLangVal("clsCopyExcel", "WrongYear")
                     System.Media.SystemSounds.Exclamation.Play()
                     MessageBox.Show(Meldung, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    System.Windows.Forms.Application.UseWaitCursor = False
                     Return False
                 End If
             End If
 
             Call FillRallavikGrid()
 
+            System.Windows.Forms.Application.UseWaitCursor = False
             EApp.Visible = True
 
             Return True
@@ -1504,7 +1504,7 @@ skip:
     ''' Expects the date text as "yyyy?MM?dd" (characters 0-3, 5-6 and 8-9). It returns 16 plus the
     ''' days since 1 January of the current year, so 1 January gives 16, matching A16, and ten days
     ''' later gives 26. The year is always the current one, not the year in the text. Results below
-    ''' 15 or above 366 become -99.
+    ''' 15 or above 382 become -99.
     ''' </summary>
     Private Function GetDayNumberFromDate(ByRef MDate As String) As Integer
         Try
@@ -1522,7 +1522,7 @@ skip:
             Dim CH2 As String = "#" & MMM & "/" & TTT & "/" & jjj & "#"
             DayNr = DayNr + CInt(DateDiff(DateInterval.DayOfYear, CDate(CH1), CDate(CH2)))
             If DayNr < 15 Then DayNr = -99
-            If DayNr > 366 Then DayNr = -99
+            If DayNr > 382 Then DayNr = -99
             Return DayNr
         Catch ex As Exception
             WriteError("Function GetDayNumberFromDate", ex)
