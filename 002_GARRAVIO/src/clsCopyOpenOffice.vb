@@ -184,9 +184,9 @@ Friend Class clsCopyOpenOffice
                                 Else
 
                                     ' -999999 marks a missing value, and that cell is left empty.
-                                    ' A DBNull cell makes CDbl throw, which ends the whole copy
-                                    ' and returns 0.
-                                    If CDbl(ExRow.Item(J)) <> -999999.0# Then
+                                    ' A DBNull cell is also left empty.
+                                    If ExRow.Item(J) Is System.DBNull.Value Then
+                                    ElseIf CDbl(ExRow.Item(J)) <> -999999.0# Then
                                         oo.SetCellValue(CellPos, ExRow.Item(J))
                                     End If
                                 End If
@@ -445,7 +445,7 @@ Friend Class clsCopyOpenOffice
 
             For RowPos = sta To ende Step ste
                 If IstInverse Then
-                    DestRowCount = (sta - RowPos) + InvalidRowsNumber
+                    DestRowCount = (sta - RowPos) - InvalidRowsNumber
                 Else
                     ' Skipped rows are subtracted so the copied rows stay contiguous. For example,
                     ' RowPos 5 with 2 skipped rows gives 3, written to row 3 + Start + 1, which is
@@ -638,7 +638,7 @@ Friend Class clsCopyOpenOffice
                             If ComboBoBoXContent.Count = 1 Then
                                 oo.Active_Sheet = 0
                             Else
-                                ComboBoBoxAddCounter += 1
+                                ComboBoBoxAddCounter = CShort(ComboBoBoXContent.Count - 1)
                                 oo.InsertSpreadsheet2(SortTabName, ComboBoBoxAddCounter)
                                 oo.Active_Sheet = ComboBoBoxAddCounter
                                 WriteOpenHeaderText()
@@ -660,8 +660,8 @@ Friend Class clsCopyOpenOffice
                         End If
 
                         ' On a new sheet the first row lands at 1 - 0 + 1 = row 2, under the
-                        ' header. A skipped row adds one to LastValidRowInSheet of the sheet used
-                        ' last, which lowers the row of that sheet's later rows.
+                        ' header. A skipped row does not change LastValidRowInSheet, so the rows
+                        ' of a sheet stay contiguous.
                         CellPos = "A" & (DestRowCount(LastSheetPos - 1) - LastValidRowInSheet(LastSheetPos - 1) + 1).ToString(CI)
                         If dgv.Rows.Item(RowPos).Cells.Item(0).Value Is System.DBNull.Value Then
                         Else
@@ -714,9 +714,6 @@ Friend Class clsCopyOpenOffice
                         MyParent.StatusStrip1.Refresh()
                         NumberOfRowsCopied += 1
                     Else
-                        If LastSheetPos > 0 Then
-                            LastValidRowInSheet(LastSheetPos - 1) += 1
-                        End If
                     End If
                 Next
             End Using
