@@ -256,6 +256,7 @@ Friend Class clsCopySemikolon
             Return con
         Catch ex As Exception
             WriteError("Sub CopyToSemikolon, Exception 2", ex)
+            con = 0
             MyParent.ToolStripProgressBar1.Visible = False
             Application.UseWaitCursor = False
         End Try
