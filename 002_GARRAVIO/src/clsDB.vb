@@ -327,10 +327,9 @@ Friend Class clsDB
     Private Function GetValue(ByVal Value As String, ByVal Index As Integer) As String
         Dim bu As New System.Text.StringBuilder(100)
         Try
-            ' Lowercasing happens before the type test, so string and date values are also
-            ' written in lower case. It also lets the bool test below compare with "true"
-            ' only.
-            Value = LCase(Value)
+            ' A lower-case copy lets the bool test below compare with "true" only; string and
+            ' date values keep their case.
+            Dim LowerValue As String = LCase(Value)
             ' Types match by substring, so "datetime" counts as date and "boolean" as bool. A
             ' type containing none of the three words goes to the numeric branch.
             If Me.ExtFieldTypes(Index).IndexOf("date", System.StringComparison.CurrentCulture) > -1 Then
@@ -344,7 +343,7 @@ Friend Class clsDB
             ElseIf Me.ExtFieldTypes(Index).IndexOf("bool", System.StringComparison.CurrentCulture) > -1 Then
                 ' Only the exact text "true" gives 1; empty, "false", "1" or anything else
                 ' gives 0.
-                If Value = "true" Then Return "1" Else Return "0"
+                If LowerValue = "true" Then Return "1" Else Return "0"
 
             Else
                 ' A decimal comma becomes a point, so "1,25" is written as 1.25. A value with
@@ -389,13 +388,14 @@ Friend Class clsDB
             Return True
         Catch ex As Exception
             WriteError("Function SaveSQLServerData, SQLCommandText = " & SQLCommandText, ex)
+            DisconnectSQLServer()
             Return False
         End Try
     End Function
 
     Private Function SaveSQLServerDataTable(ByRef dt As DataTable) As Boolean
         Try
-            Dim row As DataRow = Nothing, SQLCommand As String = String.Empty
+            Dim row As DataRow = Nothing, SQLCommand As String = String.Empty, AllSaved As Boolean = True
             If MyParent._DB_Connection.ConnectionType = ConnectionType.SQLServer Then
                 For i As Integer = 0 To dt.Rows.Count - 1
                     row = dt.Rows(i)
@@ -404,14 +404,14 @@ Friend Class clsDB
                     ' the database.
                     If CBool(row(13)) Then
                         SQLCommand = GetSQLCommandFromDataRow(row)
-                        ' The result is ignored. A failed insert is only logged, the loop goes
-                        ' on, and the method still returns True.
-                        SaveSQLServerData(SQLCommand)
+                        ' A failed insert is logged and the loop goes on, but the method then
+                        ' returns False.
+                        If Not SaveSQLServerData(SQLCommand) Then AllSaved = False
                     End If
                 Next
             End If
             row = Nothing : SQLCommand = Nothing
-            Return True
+            Return AllSaved
         Catch ex As Exception
             WriteError("Function SaveSQLServerDataTable, tb.TableName = " & dt.TableName, ex)
             Return False
@@ -498,19 +498,19 @@ Friend Class clsDB
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
     Private Function SaveOLEDataTable(ByRef dt As DataTable) As Boolean
         Try
-            Dim SQLCommand As String = String.Empty, row As DataRow = Nothing
+            Dim SQLCommand As String = String.Empty, row As DataRow = Nothing, AllSaved As Boolean = True
             If MyParent._DB_Connection.ConnectionType = ConnectionType.MSAccess Then
                 For i As Integer = 0 To dt.Rows.Count - 1
                     row = dt.Rows(i)
                     If CBool(row(13)) Then
                         SQLCommand = GetSQLCommandFromDataRow(row)
-                        SaveOLEData(SQLCommand)
+                        If Not SaveOLEData(SQLCommand) Then AllSaved = False
                     End If
                 Next
             End If
             row = Nothing : SQLCommand = String.Empty
 
-            Return True
+            Return AllSaved
         Catch ex As Exception
             WriteError("Function SaveOLEDataTable, tb.TableName = " & dt.TableName, ex)
             Return False
@@ -552,6 +552,7 @@ Friend Class clsDB
             Return True
         Catch ex As Exception
             WriteError("Function SaveOLEData, SQLCommandText = " & SQLCommandText, ex)
+            DisconnectOLEServer()
             Return False
         End Try
     End Function
@@ -609,18 +610,18 @@ Friend Class clsDB
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
     Private Function SaveODBCDataTable(ByRef dt As DataTable) As Boolean
         Try
-            Dim row As DataRow = Nothing, SQLCommand As String = String.Empty
+            Dim row As DataRow = Nothing, SQLCommand As String = String.Empty, AllSaved As Boolean = True
             If MyParent._DB_Connection.ConnectionType = ConnectionType.ODBC Then
                 For i As Integer = 0 To dt.Rows.Count - 1
                     row = dt.Rows(i)
                     If CBool(row(13)) Then
                         SQLCommand = GetSQLCommandFromDataRow(row)
-                        SaveODBCData(SQLCommand)
+                        If Not SaveODBCData(SQLCommand) Then AllSaved = False
                     End If
                 Next
             End If
             row = Nothing : SQLCommand = String.Empty
-            Return True
+            Return AllSaved
         Catch ex As Exception
             WriteError("Function SaveODBCDataTable, tb.TableName = " & dt.TableName, ex)
             Return False
@@ -662,6 +663,7 @@ Friend Class clsDB
             Return True
         Catch ex As Exception
             WriteError("Function SaveODBCData, SQLCommandText = " & SQLCommandText, ex)
+            DisconnectODBCServer()
             Return False
         End Try
     End Function
@@ -716,18 +718,18 @@ Friend Class clsDB
     ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
     Private Function SaveOracleDataTable(ByRef dt As DataTable) As Boolean
         Try
-            Dim SQLCommand As String = String.Empty, row As DataRow = Nothing
+            Dim SQLCommand As String = String.Empty, row As DataRow = Nothing, AllSaved As Boolean = True
             If MyParent._DB_Connection.ConnectionType = ConnectionType.Oracle Then
                 For i As Integer = 0 To dt.Rows.Count - 1
                     row = dt.Rows(i)
                     If CBool(row(13)) Then
                         SQLCommand = GetSQLCommandFromDataRow(row)
-                        SaveOracleData(SQLCommand)
+                        If Not SaveOracleData(SQLCommand) Then AllSaved = False
                     End If
                 Next
             End If
             row = Nothing : SQLCommand = String.Empty
-            Return True
+            Return AllSaved
         Catch ex As Exception
             WriteError("Function SaveOracleDataTable, tb.TableName = " & dt.TableName, ex)
             Return False
@@ -770,6 +772,7 @@ Friend Class clsDB
             Return True
         Catch ex As Exception
             WriteError("Function SaveOracleData, SQLCommandText = " & SQLCommandText, ex)
+            DisconnectOracleServer()
             Return False
         End Try
     End Function
