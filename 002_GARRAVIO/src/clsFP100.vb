@@ -190,6 +190,7 @@ Friend Class clsFP100
 #Region "Dispose"
     Private Sub CleanUp()
         Try
+            IsConnected = False
             ' The stream is closed before the port that owns it.
             If Com1Stream IsNot Nothing Then
                 Com1Stream.Close()
@@ -327,7 +328,10 @@ Friend Class clsFP100
 
             'STEP 4
             'READ VALUES
-            If Not IsConnected = True Then Exit Sub
+            If Not IsConnected = True Then
+                If Com1 IsNot Nothing AndAlso Com1.IsOpen = True Then Com1.Close()
+                Exit Sub
+            End If
             ReadPumpValues()
         Catch ex As Exception
             WriteError("Sub FindPump", ex)
@@ -466,11 +470,14 @@ Friend Class clsFP100
             If IsSytem = True Then Exit Sub
             ReadMode = 1
             ' Text commands end with CR and are read in ReadMode 1, which ends at the first CR of
-            ' the reply. The reply content is not checked before the change is logged and counted.
+            ' the reply. The change is logged and counted only when a CR-terminated reply arrives.
             Command = "sri " & RequestInterval.ToString(CI).Trim & ControlChars.Cr
+            ComEingang = String.Empty
             Clear()
-            MyParent._Writer.Save_Message = " --- set FP 100 request interval to " & RequestInterval.ToString(CI) & " by user " & MyParent._MN_User.User_Name
-            SaveStatus += 1
+            If IsMode1Complete() Then
+                MyParent._Writer.Save_Message = " --- set FP 100 request interval to " & RequestInterval.ToString(CI) & " by user " & MyParent._MN_User.User_Name
+                SaveStatus += 1
+            End If
         Catch ex As Exception
             WriteError("Sub SetRequestInterval", ex)
             ComEingang = "ERROR"
@@ -481,9 +488,12 @@ Friend Class clsFP100
             If IsSytem = True Then Exit Sub
             ReadMode = 1
             Command = "srl " & RequestLimit.ToString(CI).Trim & ControlChars.Cr
+            ComEingang = String.Empty
             Clear()
-            MyParent._Writer.Save_Message = " --- set FP 100 request limit to " & RequestLimit.ToString(CI) & " by user " & MyParent._MN_User.User_Name
-            SaveStatus += 1
+            If IsMode1Complete() Then
+                MyParent._Writer.Save_Message = " --- set FP 100 request limit to " & RequestLimit.ToString(CI) & " by user " & MyParent._MN_User.User_Name
+                SaveStatus += 1
+            End If
         Catch ex As Exception
             WriteError("Sub SetRequestLimit", ex)
             ComEingang = "ERROR"
@@ -494,9 +504,12 @@ Friend Class clsFP100
             If IsSytem = True Then Exit Sub
             ReadMode = 1
             Command = "pwm " & PumpSpeed.ToString(CI).Trim & ControlChars.Cr
+            ComEingang = String.Empty
             Clear()
-            MyParent._Writer.Save_Message = " --- set FP 100 pump speed to " & PumpSpeed.ToString(CI) & " by user " & MyParent._MN_User.User_Name
-            SaveStatus += 1
+            If IsMode1Complete() Then
+                MyParent._Writer.Save_Message = " --- set FP 100 pump speed to " & PumpSpeed.ToString(CI) & " by user " & MyParent._MN_User.User_Name
+                SaveStatus += 1
+            End If
         Catch ex As Exception
             WriteError("SetPumpSpeed", ex)
             ComEingang = "ERROR"
