@@ -248,6 +248,10 @@ Friend Class clsInternet : Implements IDisposable
         Catch ex As Exception
             Dim Err As String = "Function GetHTMLText, Pfad = " & Pfad & ", Mime = " & Mime & ", WaitTime = " & WaitTime.ToString(CI) & ", Delete = " & Delete.ToString
             WriteError(Err, ex)
+            Dim wex As WebException = TryCast(ex, WebException)
+            If wex IsNot Nothing AndAlso wex.Response IsNot Nothing Then
+                wex.Response.Close()
+            End If
             Message.Append(" - ends with error : " & vbNewLine & Err & vbNewLine)
             MyParent.StopUhrBeenden()
             If MyParent._Warten_Fenster IsNot Nothing AndAlso Not MyParent._Warten_Fenster.IsDisposed Then
@@ -256,6 +260,10 @@ Friend Class clsInternet : Implements IDisposable
         Finally
             Zeichen = Nothing
             Zeichen = Nothing
+            If wResponse IsNot Nothing Then
+                wResponse.Close()
+                wResponse = Nothing
+            End If
         End Try
         MyParent.ToolStripProgressBar1.Visible = False
         Application.UseWaitCursor = False
