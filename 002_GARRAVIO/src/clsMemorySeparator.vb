@@ -153,11 +153,12 @@ Friend Class clsMemorySeparator
     Dim ZeileVonBis As Integer = 0
     Dim DF() As String
     Dim z As Integer
+    Dim Complete As Boolean = True
     Try
       ' Clipboard.SetText raises on an empty string, which ends the import with False.
       If CopyToClipboard = True Then Clipboard.SetText(Memory)
       ' A field holding only "?" becomes "NN", which the numeric conversions below read as 0.
-      Memory = Memory.Replace(";?;", ";NN;")
+      Memory = Memory.Replace(";?;", ";NN;").Replace(";?;", ";NN;")
       ' Lines are split on CR only, so a following LF stays at the start of the next piece and is
       ' trimmed away below.
       DF = Memory.Split(CType(vbCr, Char))
@@ -192,6 +193,8 @@ Friend Class clsMemorySeparator
           If SR.Substring(0, 1) = ControlChars.Lf Then SR = SR.Substring(1)
           SR = SR.Trim
           SeperateMemoryLine(SR, True)
+          ' SR is cleared only when the line was imported.
+          If SR <> String.Empty Then Complete = False
           ' The bar advances by 10 per imported line and wraps to 0 one step before the maximum.
           ' With a maximum of 100 it runs 0, 10 ... 90, 0.
           If MyParent.ToolStripProgressBar1.Value < MyParent.ToolStripProgressBar1.Maximum - 10 Then _
@@ -209,7 +212,7 @@ Friend Class clsMemorySeparator
       MyParentForm.CheckQuaririaData()
       ' Runs last so the read-only state reflects the final cell values.
       SetWritable()
-      Return True
+      Return Complete
     Catch ex As Exception
       WriteError("Function Seperate_Memory, Memory.Length = " & Memory.Length.ToString(CI), ex)
       Return False
@@ -532,9 +535,9 @@ Friend Class clsMemorySeparator
       For i As Integer = 0 To MyParentForm.Grid1.Rows.Count - 1
         Dim MyDGVR As DataGridViewRow = MyParentForm.Grid1.Rows(i)
         Try
-          ' Grid row i is paired with table row i by position, so formats match only while the
-          ' grid shows the table in its own row order.
-          MyRow = myDT.Rows(i)
+          ' The table row is taken from the grid row's bound item, so formats match in any
+          ' sort or filter order.
+          MyRow = CType(MyDGVR.DataBoundItem, DataRowView).Row
           Dim DecForm As String = frmUVIS.GetDecimalFormat(CInt(MyRow.Item(12)))
           ' Density and expected value share the row's decimal count.
           MyDGVR.Cells(6).Style.Format = DecForm
