@@ -238,7 +238,7 @@ Partial Friend Class clsOpenOffice
         Try
             xCell = xSheet.getCellRangeByName(CellName)
             XProperty = xCell
-            XProperty.setPropertyValue("HoriJustify", New Uno.Any(4))
+            XProperty.setPropertyValue("HoriJustify", New Uno.Any(1)) '1 = CellHoriJustify LEFT
         Catch ex As Exception
             WriteError("Sub SetCellFormatLeft, CellName = " & CellName, ex)
         End Try
