@@ -153,7 +153,7 @@ Friend Class clsOpenOfficeHelper
         Get
             Try
                 Dim objSheetAddress As unoidl.com.sun.star.table.CellRangeAddress
-                objSheetAddress = Sheet.getCellRangeByName(RangeName)
+                objSheetAddress = CType(Sheet.getCellRangeByName(RangeName), unoidl.com.sun.star.sheet.XCellRangeAddressable).getRangeAddress()
                 Return objSheetAddress
             Catch ex As Exception
                 WriteError("Property Create_Cell_Range_Address", ex)
