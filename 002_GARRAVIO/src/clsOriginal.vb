@@ -155,7 +155,7 @@ Friend Class clsOriginal
                     Dim i As Int32
                     Do
                         i = Asc(Inhalt.Substring(0, 1))
-                        If i < 30 Then
+                        If i <= 30 Then
                             Inhalt = Inhalt.Substring(1)
                         End If
                     Loop Until i > 30
@@ -463,8 +463,10 @@ Friend Class clsOriginal
                 CDFText.Remove(0, CDFText.Length)
             End If
             MyParent._Software.IsBusy = True
+            Dim OAttr As FileAttributes = File.GetAttributes(OFile)
             File.SetAttributes(OFile, FileAttributes.Normal)
             SOrg = MyParent._Writer.ReadText(OFile, FileMode.Open, System.Text.Encoding.GetEncoding("windows-1252")) 'display.text
+            File.SetAttributes(OFile, OAttr)
             MyParent._Encryptor.Set_Data = SOrg
             MyParent._Encryptor.Decrypt()
             SOrg = MyParent._Encryptor.Get_Data
@@ -484,6 +486,13 @@ Friend Class clsOriginal
                     sTmp = MyParent._lang.GetLangVal("clsOriginal", "WrongFile")
                     MessageBox.Show(sTmp, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Error)
                     MyParent._Writer.Save_Message = " --- tried to open file " & OFile & ", this is not an original file!"
+                    Try
+                        MyCDF.CDF_Close()
+                        If File.Exists(Pfad2) Then
+                            File.Delete(Pfad2)
+                        End If
+                    Catch
+                    End Try
                     Fehler = True                   ' Error flag
                     MyParent._Software.IsBusy = False
                     Exit Sub
@@ -543,6 +552,7 @@ Friend Class clsOriginal
                             File.Copy(OFile, (QPath & "\" & FName))
                             MyParent._Writer.Save_Message = "   --- software security is set to 'high', move file " & OFile & " to quarantine folder " & QPath & "\" & FName
                             Try
+                                File.SetAttributes(OFile, FileAttributes.Normal)
                                 File.Delete(OFile)
                                 MyParent._Writer.Save_Message = "   --- " & OFile & " deleted"
                                 If File.Exists(Pfad2) Then
@@ -612,6 +622,12 @@ Friend Class clsOriginal
             MyParent._Software.IsBusy = False
         Catch ex As Exception
             WriteError("Sub OpenFile", ex)
+            Try
+                If File.Exists(Pfad2) Then
+                    File.Delete(Pfad2)
+                End If
+            Catch
+            End Try
             sTmp = MyParent._lang.GetLangVal("clsOriginal", "OpenErr")
             MessageBox.Show(sTmp, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Error)
             MyParent._Software.IsBusy = False
