@@ -195,7 +195,7 @@ Friend Class clsOriginalImporter
                 .Minimum = 0
                 .Value = 0
                 ' Value runs from 0 to the last file index, so 5 files give a Maximum of 4.
-                .Maximum = FileInfo.GetUpperBound(0)
+                .Maximum = Math.Max(0, FileInfo.GetUpperBound(0))
                 .Visible = True
             End With
 
@@ -203,27 +203,33 @@ Friend Class clsOriginalImporter
             For i As Integer = 0 To FileInfo.GetUpperBound(0)
                 MyParent.ToolStripProgressBar1.Value = i
                 MyParent.ToolStrip1.Refresh()
+                If String.Equals(FileInfo(i).Name, "quariria_serv_db.xml", StringComparison.OrdinalIgnoreCase) Then Continue For
                 ' A file is moved only after both loading and adding succeed. A file that loads
                 ' but cannot be added stays in the folder and is tried again on the next run.
-                If LoadFile(FileInfo(i)) Then
-                    If Add_To_Quariria_Database() Then
-                        ' The source is deleted only after the copy has succeeded.
-                        File.Copy(FileInfo(i).FullName, InitialDirectory & "\imported\" & FileInfo(i).Name)
-                        File.Delete(FileInfo(i).FullName)
-                        CountedFiles += 1
+                Try
+                    If LoadFile(FileInfo(i)) Then
+                        If Add_To_Quariria_Database() Then
+                            ' The source is deleted only after the copy has succeeded.
+                            File.Copy(FileInfo(i).FullName, InitialDirectory & "\imported\" & FileInfo(i).Name)
+                            File.Delete(FileInfo(i).FullName)
+                            CountedFiles += 1
+                        Else
+                            Protokoll.Append(" - file " & FileInfo(i).Name & " could not be added to database" & vbCrLf)
+                            CountedNoAdd += 1
+                        End If
                     Else
-                        Protokoll.Append(" - file " & FileInfo(i).Name & " could not be added to database" & vbCrLf)
-                        CountedNoAdd += 1
+                        File.Copy(FileInfo(i).FullName, InitialDirectory & "\quarantaine\" & FileInfo(i).Name)
+
+
+                        CountedCorruptedFiles += 1
+                        File.Delete(FileInfo(i).FullName)
+
+                        Protokoll.Append(" - file " & FileInfo(i).Name & " is corrupt, load impossible" & vbCrLf)
                     End If
-                Else
-                    File.Copy(FileInfo(i).FullName, InitialDirectory & "\quarantaine\" & FileInfo(i).Name)
-
-
-                    CountedCorruptedFiles += 1
-                    File.Delete(FileInfo(i).FullName)
-
-                    Protokoll.Append(" - file " & FileInfo(i).Name & " is corrupt, load impossible" & vbCrLf)
-                End If
+                Catch ex As Exception
+                    WriteError("Sub OpenDiretory, file = " & FileInfo(i).FullName, ex)
+                    Protokoll.Append(" - file " & FileInfo(i).Name & " could not be moved" & vbCrLf)
+                End Try
             Next
 
             Protokoll.Append(vbCrLf & vbCrLf)
@@ -283,7 +289,7 @@ Friend Class clsOriginalImporter
                 Eingang = Eingang.Substring(2)
             End If
             ' A "?" between separators becomes "NN" before the line is split into fields.
-            Eingang = Eingang.Replace(";?;", ";NN;")
+            Eingang = Eingang.Replace(";?;", ";NN;").Replace(";?;", ";NN;")
             Zeilen = Eingang.Split(vbCr)
 
             For i As Integer = 0 To Zeilen.GetUpperBound(0)
@@ -455,21 +461,23 @@ Friend Class clsOriginalImporter
                             NewRow(23) = CType(ZEILE_(23), Integer) '6-point-vector: Max wavelength position down 
                         End If
 
-                    Case Is = 28 'SIG File with values from DIN (ISO-Table)
+                End Select
+                If ZEILE_.Length >= 28 Then 'SIG File with values from DIN (ISO-Table)
 
                         If ZEILE_(24).Trim <> String.Empty Then
-                            NewRow(24) = CType(ZEILE_(24), Integer)
+                            NewRow(24) = ZEILE_(24)
                         End If
                         If ZEILE_(25).Trim <> String.Empty Then
-                            NewRow(25) = CType(ZEILE_(25), Integer)
+                            NewRow(25) = ZEILE_(25)
                         End If
                         If ZEILE_(26).Trim <> String.Empty Then
-                            NewRow(26) = CType(ZEILE_(26), Integer)
+                            NewRow(26) = ZEILE_(26)
                         End If
                         If ZEILE_(27).Trim <> String.Empty Then
-                            NewRow(27) = CType(ZEILE_(27), Integer)
+                            NewRow(27) = ZEILE_(27)
                         End If
-
+                End If
+                Select Case ZEILE_.Length
                     Case 29
                         If ZEILE_(28).Trim <> String.Empty Then
                             NewRow(28) = ZEILE_(28)
@@ -571,7 +579,11 @@ Friend Class clsOriginalImporter
                     NewKey(0) = tmpDR(0)
                     NewKey(1) = tmpDR(3)
                     NewKey(2) = tmpDR(4)
-                    NewKey(3) = tmpDR(5)
+                    If tmpDR(5) Is System.DBNull.Value Then
+                        NewKey(3) = 0
+                    Else
+                        NewKey(3) = tmpDR(5)
+                    End If
                     If tmpDR(6) Is System.DBNull.Value Then
                         NewKey(4) = 0
                     Else
@@ -598,6 +610,8 @@ Friend Class clsOriginalImporter
                             newRow(k) = tmpDR(k)
                         Next
                         If newRow(6) Is System.DBNull.Value Then newRow(6) = 0
+                        If newRow(5) Is System.DBNull.Value Then newRow(5) = 0
+                        If newRow(17) Is System.DBNull.Value Then newRow(17) = " "
 
                         tmpDT_.Rows.Add(newRow)
 
