@@ -490,6 +490,8 @@ Friend Class clsQuaririaDatabaseManager
                     Message = "  - standard method database copied from " & old & " to " & SpezialMethodenPfad
                     MyParent._Writer.Save_Message = Message
                     IO.File.Delete(old)
+                    MyParent.EncryptIni(SpezialMethodenPfad, False)
+                    OpenDataFile(SpezialMethodenPfad)
                 Else
                     CreateLeftDataset(True)
                 End If
@@ -497,7 +499,7 @@ Friend Class clsQuaririaDatabaseManager
                 ' A False result is treated as a corrupt or externally changed file, which is
                 ' copied to ".cor" before deletion. With IsSave the user is only informed and the
                 ' file is replaced by an empty one. Otherwise Yes loads it anyway and No replaces
-                ' it. An existing ".cor" makes the copy throw, leaving the file untouched.
+                ' it.
                 Dim Result As Boolean = MyParent.EncryptIni(SpezialMethodenPfad, False)
                 If Not Result Then
                     Dim Dialog_result As Integer
@@ -508,7 +510,7 @@ Friend Class clsQuaririaDatabaseManager
                         Message = MyParent._lang.GetLangVal("frmMethodCenter", "CorruptDataFile2") & vbCrLf
                         Message = Message & "'" & SpezialMethodenPfad & "'"
                         MessageBox.Show(Message, MyParent._lang.GetLangVal("General", "MessageBox Hinweis"), MessageBoxButtons.OK, MessageBoxIcon.Information)
-                        IO.File.Copy(SpezialMethodenPfad, Dateiname)
+                        IO.File.Copy(SpezialMethodenPfad, Dateiname, True)
                         IO.File.Delete(SpezialMethodenPfad)
                         MyParent._Writer.Save_Message = "   --- method file deleted due to security settings"
                         CreateLeftDataset(True)
@@ -517,7 +519,7 @@ Friend Class clsQuaririaDatabaseManager
                         Message = Message & "'" & SpezialMethodenPfad & "'"
                         Dialog_result = MessageBox.Show(Message, MyParent._lang.GetLangVal("General", "MessageBox Warnung"), MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
                         If Dialog_result = Windows.Forms.DialogResult.No Then
-                            IO.File.Copy(SpezialMethodenPfad, Dateiname)
+                            IO.File.Copy(SpezialMethodenPfad, Dateiname, True)
                             IO.File.Delete(SpezialMethodenPfad)
                             MyParent._Writer.Save_Message = "   --- user decided to delete corrupt file"
                             CreateLeftDataset(True)
@@ -614,9 +616,14 @@ Friend Class clsQuaririaDatabaseManager
                                 Next
                             End If
                             ' CreateLeftDataset also writes an empty method file to
-                            ' SpezialMethodenPfad, whatever Pfad is. False leaves that file
-                            ' unencrypted.
+                            ' SpezialMethodenPfad, so it is pointed at a temporary file here and
+                            ' the standard file stays untouched.
+                            Dim StandardPfad As String = SpezialMethodenPfad
+                            Dim TempPfad As String = IO.Path.GetTempFileName()
+                            SpezialMethodenPfad = TempPfad
                             CreateLeftDataset(False)
+                            SpezialMethodenPfad = StandardPfad
+                            If IO.File.Exists(TempPfad) Then IO.File.Delete(TempPfad)
                             dt_SpecialMethods = ds_SpecialMethods.Tables(0)
 
                             Dim dr As DataRow = Nothing
@@ -890,7 +897,7 @@ Friend Class clsQuaririaDatabaseManager
                     Dim dr, tmpRow As DataRow
                     For i As Integer = 0 To dt0.Rows.Count - 1
                         ' A row that fails to copy or add, including a key clash, is skipped
-                        ' without a log entry.
+                        ' and logged.
                         Try
                             tmpRow = dt0.Rows(i)
 
@@ -936,7 +943,7 @@ Friend Class clsQuaririaDatabaseManager
                                 QuaririaDatabaseHasChanged = True
                             End If
                         Catch ex As Exception
-
+                            WriteError("Sub Add_To_Quariria_Database, row = " & i.ToString(CI), ex)
                         End Try
 
                     Next
@@ -1143,7 +1150,8 @@ Friend Class clsQuaririaDatabaseManager
                             MyParent._Writer.Save_Message = " --- NANOCOLR database is corrupt, copied to " & DB.WorkPath & ".problem"
 
                             SaveNewQuaririaDatabaseXML()
-                            Open_Quariria_XML_Database()
+                            .Tables.Clear()
+                            .Tables.Add(GetQuaririaDatabaseTable())
                         Catch ex As Exception
                             WriteError("Sub CheckDatabaseStructure(I)", ex)
                         End Try
@@ -1163,8 +1171,8 @@ Friend Class clsQuaririaDatabaseManager
                         Next
                     End If
 
-                    If Not .Tables(0).Columns.Contains(XMLNames(28)) Then
-                        CorrectEstimatedValues(.Tables(0))
+                    Dim Schaetzwerte As Boolean = Not .Tables(0).Columns.Contains(XMLNames(28))
+                    If Schaetzwerte Then
                         ' FLAG_1 is removed here and added again empty by the loop below, so its
                         ' stored values are dropped in this upgrade.
                         If .Tables(0).Columns.Contains("FLAG_1") Then
@@ -1206,6 +1214,9 @@ Friend Class clsQuaririaDatabaseManager
                         End If
 
                     Next
+                    ' The estimates are cut out of the remarks once the loop has added column
+                    ' XMLNames(28) in its place.
+                    If Schaetzwerte Then CorrectEstimatedValues(.Tables(0))
 
                     ' Defaults are forced to deleted = False, SendTo = True, and 0 for the counter
                     ' and turbidity columns, so rows added later get these values.
@@ -1340,13 +1351,13 @@ Friend Class clsQuaririaDatabaseManager
                 For i As Integer = 0 To .Rows.Count - 1
                     If Not .Rows(i)(8) Is DBNull.Value Then
                         str = .Rows(i)(8).ToString.Trim
-                        ' A remark containing "~" gets its value cut out into position 28, and the
-                        ' shortened remark is written back. Position 28 must exist, or the first
-                        ' such row throws and the function returns False.
+                        ' A remark containing "~" gets its value cut out into column XMLNames(28),
+                        ' and the shortened remark is written back. That column must exist, or the
+                        ' first such row throws and the function returns False.
                         If str.IndexOf("~", StringComparison.CurrentCulture) > -1 Then
                             v = GetEstimeatedValue(str)
                             .Rows(i)(8) = str
-                            .Rows(i)(28) = v
+                            .Rows(i)(XMLNames(28)) = v
                         End If
                     End If
                 Next
