@@ -134,7 +134,10 @@ Friend Class clsReg
                     ' Schluessel is reassigned to each subkey in turn. CheckErgebnis reads
                     ' DisplayVersion through it, so it must run while Schluessel still points at
                     ' that entry.
-                    Schluessel = Registry.LocalMachine.OpenSubKey(Uninstall32Path & "\" & Instalationen(i), False)
+                    ' The key held so far is closed before the next entry takes its place.
+                    Dim Unterschluessel As RegistryKey = Registry.LocalMachine.OpenSubKey(Uninstall32Path & "\" & Instalationen(i), False)
+                    If Schluessel IsNot Nothing Then Schluessel.Close()
+                    Schluessel = Unterschluessel
                     If Schluessel IsNot Nothing Then
                         ' A missing DisplayName yields "FALSE". That matches neither product name,
                         ' so the entry is ignored.
