@@ -181,7 +181,7 @@ Friend Class clsRegression
 
 
     ''' <summary>
-    ''' One flag per UsedY entry; only used rows can be flagged. Below 6 or above 41 rows no test
+    ''' One flag per UsedY entry; only used rows can be flagged. Below 6 or above 40 rows no test
     ''' runs and every flag is False.
     ''' </summary>
     Friend ReadOnly Property Get_Outliers() As Boolean()
@@ -924,11 +924,13 @@ Friend Class clsRegression
             Calc_Variance()
             T_Wert = 0
             Nachweisgrenze = 0
+            Erfassungsgrenze = 0
             Bestimmungsgrenze = 0
+            Statistic.CriticalY_Value = 0
             Dim Borders() As Double
 
             ' The limits and the critical y value are computed for the linear fit only. For Grad 2
-            ' to 4, T_Wert, Nachweisgrenze and Bestimmungsgrenze stay 0.
+            ' to 4, T_Wert, the three limits and the critical y value stay 0.
             If Grad = 1 Then
                 Borders = Get_Detection_Borders(GetAdditionalFreiheitsgerade(), Signifikanz)
                 Nachweisgrenze = Borders(0)
@@ -2169,8 +2171,8 @@ Friend Class clsRegression
 
             ClearAusreißer()
 
-            ' Runs only for 6 to 41 rows and a non-zero slope, since B divides below.
-            If Werte.GetUpperBound(0) > 40 Or Werte.GetUpperBound(0) < 5 Or B = 0 Then
+            ' Runs only for 6 to 40 rows and a non-zero slope, since B divides below.
+            If Werte.GetUpperBound(0) > 39 Or Werte.GetUpperBound(0) < 5 Or B = 0 Then
                 Exit Sub
             End If
 
@@ -2244,7 +2246,7 @@ Friend Class clsRegression
         Try
             ClearAusreißer()
 
-            If Werte.GetUpperBound(0) > 40 Or Werte.GetUpperBound(0) < 5 Then
+            If Werte.GetUpperBound(0) > 39 Or Werte.GetUpperBound(0) < 5 Then
                 Exit Sub
             End If
 
@@ -2310,7 +2312,7 @@ Friend Class clsRegression
         Try
             ClearAusreißer()
 
-            If Werte.GetUpperBound(0) > 40 Or Werte.GetUpperBound(0) < 5 Then
+            If Werte.GetUpperBound(0) > 39 Or Werte.GetUpperBound(0) < 5 Then
                 Exit Sub
             End If
 
@@ -2374,7 +2376,7 @@ Friend Class clsRegression
         Try
             ClearAusreißer()
 
-            If Werte.GetUpperBound(0) > 40 Or Werte.GetUpperBound(0) < 5 Then
+            If Werte.GetUpperBound(0) > 39 Or Werte.GetUpperBound(0) < 5 Then
                 Exit Sub
             End If
 
