@@ -136,7 +136,7 @@ Friend Class clsSECOMAM
             Temp = CopyArray(Daten, 0, 7)
             Dim A, B, AB As Integer
             Dim Wert As Double
-            A = Temp(0) + Temp(1)
+            A = CInt(Temp(0)) + CInt(Temp(1))
             B = 0
             For i As Integer = 2 To 6
                 B = B + Temp(i)
