@@ -203,8 +203,8 @@ Friend Class clsSendToLIMS
             If Server IsNot Nothing Then
                 If Server.Connected Then
                     Server.Shutdown(SocketShutdown.Both)
-                    Server.Close()
                 End If
+                Server.Close()
                 Server = Nothing
             End If
         Catch ex As Exception
@@ -456,8 +456,10 @@ Friend Class clsSendToLIMS
         Dim datumszeit(3) As String
         datumszeit(0) = D(3)
         datumszeit(1) = D(4)
-        datumszeit(2) = D(24)
-        datumszeit(3) = D(25)
+        If D.GetUpperBound(0) >= 25 Then
+            datumszeit(2) = D(24)
+            datumszeit(3) = D(25)
+        End If
         Try
             Dim Element As Integer
             Dim EndZeichen As String
@@ -468,12 +470,14 @@ Friend Class clsSendToLIMS
             Dim CheckSum As String
             If MyParent._LIMS.DatumIstEinFeld Then
                 ' When date and time form one field, the time slot becomes "@@" and is dropped in
-                ' the assembly loop below. This happens for both date pairs, indexes 3/4 and
+                ' the assembly loop below. This happens for indexes 3/4 and, when present,
                 ' 24/25.
                 D(3) = D(3) & " " & D(4)
                 D(4) = "@@"
-                D(24) = D(24) & " " & D(25)
-                D(25) = "@@"
+                If D.GetUpperBound(0) >= 25 Then
+                    D(24) = D(24) & " " & D(25)
+                    D(25) = "@@"
+                End If
             End If
             AnzahlFelder = MyParent._LIMS.FieldCount
             AnzahlFelder = AnzahlFelder - MyParent._LIMS.AdditionalFieldsCount
@@ -584,8 +588,10 @@ Friend Class clsSendToLIMS
             ' caller.
             D(3) = datumszeit(0)
             D(4) = datumszeit(1)
-            D(24) = datumszeit(2)
-            D(25) = datumszeit(3)
+            If D.GetUpperBound(0) >= 25 Then
+                D(24) = datumszeit(2)
+                D(25) = datumszeit(3)
+            End If
             'Jetzt die Line End einfügen
             AnzahlFelder = MyParent._LIMS.LineEnd
             If AnzahlFelder > 0 Then
@@ -631,7 +637,7 @@ Friend Class clsSendToLIMS
                         ACRON_Date = TmpString(2) & "." & TmpString(1) & "." & TmpString(0)
                     Else
                         'Tag zuerst
-                        ACRON_Date = TmpString(2) & "." & TmpString(1) & "." & TmpString(0)
+                        ACRON_Date = TmpString(0) & "." & TmpString(1) & "." & TmpString(2)
                     End If
                     Return ACRON_Date
                 End If
@@ -1209,6 +1215,8 @@ Friend Class clsSendToLIMS
                         ' Only the latest message is kept. Earlier unread replies are overwritten.
                         Last_Received = Nachricht
                     End If
+                Else
+                    Ende = True
                 End If
             Loop Until Ende
         Catch ex As Exception
