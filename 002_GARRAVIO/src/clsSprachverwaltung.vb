@@ -263,7 +263,7 @@ Friend Class clsSprachverwaltung
                     rText = iDR.Item(lng).ToString
                 End If
                 ' Window titles keep their text unchanged.
-                If frm = "Me.Text" Then
+                If cont = "Me.Text" Then
                     Exit Try
                 End If
                 ' With ConnectionType 1, every "UV/" is removed, so "UV/VIS" becomes "VIS".
