@@ -208,7 +208,7 @@ Friend Class clsUpdate
             MyParent.ToolStripProgressBar1.Value = 0
             MyParent.ToolStripProgressBar1.Visible = True
             ULog.Append(" - download size = " & wResponse.ContentLength.ToString(CI) & " byte" & ControlChars.NewLine)
-            MyParent.ToolStripProgressBar1.Maximum = CInt(wResponse.ContentLength)
+            If wResponse.ContentLength >= 0 Then MyParent.ToolStripProgressBar1.Maximum = CInt(wResponse.ContentLength)
 
             'works with System.Net 1.0
             Using filestrea As New System.IO.FileStream(TmpPath, IO.FileMode.Create)
@@ -221,7 +221,7 @@ Friend Class clsUpdate
 
                     fsOutBinaryWriter.Write(Buff, 0, lngLen)
 
-                    MyParent.ToolStripProgressBar1.Value += lngLen
+                    If MyParent.ToolStripProgressBar1.Value + lngLen <= MyParent.ToolStripProgressBar1.Maximum Then MyParent.ToolStripProgressBar1.Value += lngLen
                 Loop While Not lngLen = 0
             End Using
             wResponse.Close()
@@ -240,6 +240,7 @@ Friend Class clsUpdate
             MyParent._Writer.Save_Update_Message = "   --- GetHTTPZip terminates without error"
 
         Catch ex As Exception
+            If Not wResponse Is Nothing Then wResponse.Close()
             WriteError("Sub GetHTTPZip, sURL = " & sURL, ex)
             MyParent.StopUhrBeenden()
             MyParent._Writer.Save_Update_Message = "   --- error during download:"
@@ -363,6 +364,7 @@ Friend Class clsUpdate
             If Not ex.GetBaseException Is Nothing Then ULog.Append(ex.GetBaseException.ToString & ControlChars.NewLine)
             WriteError("Sub ShellCopy, source = " & source & ", destination = " & destination, ex)
             ULog.Append(" - error in Sub ShellCopy!!!" & ControlChars.NewLine)
+            Throw
         End Try
 
         ULog.Append(" - end Sub ShellCopy" & ControlChars.NewLine)
@@ -549,7 +551,7 @@ Friend Class clsUpdate
             lngDummi = CInt(MessageBox.Show(strMessage, MyParent._lang.GetLangVal("General", "MessageBox Hinweis"), MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation))
 
             If lngDummi = DialogResult.Yes Then
-                Dim Exepfad As String = "uvvis_webupdater.exe"
+                Dim Exepfad As String = System.IO.Path.Combine(Application.StartupPath, "uvvis_webupdater.exe")
 
                 If System.IO.File.Exists(Exepfad) Then
 
