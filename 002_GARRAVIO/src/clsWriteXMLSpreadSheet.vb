@@ -217,9 +217,11 @@ Friend Class clsWriteXMLSpreadSheet
                                 Else
                                     If ExTable2.Columns(Zelle).DataType Is System.Type.GetType("System.Boolean") Then
                                         cell.Datentyp = CellDataTypes.Boolean
-                                        ' A DBNull in a Boolean column makes this conversion
-                                        ' throw, which ends the whole export with 0.
-                                        If CType(ExRow(Zelle), Boolean) Then
+                                        ' A DBNull in a Boolean column is written as an empty
+                                        ' cell.
+                                        If ExRow(Zelle) Is System.DBNull.Value Then
+                                            cell.Value = String.Empty
+                                        ElseIf CType(ExRow(Zelle), Boolean) Then
                                             cell.Value = "1"
                                         Else
                                             cell.Value = "0"
@@ -302,14 +304,17 @@ Friend Class clsWriteXMLSpreadSheet
                                     ' ----------------------------------------------
                                     ' end of change for 2.5.0
                                     ' ----------------------------------------------
-                                    If ExTable2.Columns(Zelle).DataType Is System.Type.GetType("System.Int32") Then
+                                    If ExTable2.Columns(Zelle).DataType Is System.Type.GetType("System.Int32") Or _
+                                       ExTable2.Columns(Zelle).DataType Is System.Type.GetType("System.Int64") Or _
+                                       ExTable2.Columns(Zelle).DataType Is System.Type.GetType("System.Int16") Or _
+                                       ExTable2.Columns(Zelle).DataType Is System.Type.GetType("System.Byte") Then
                                         If ExRow(Zelle) Is System.DBNull.Value Then
                                             cell.Value = String.Empty
                                         Else
                                             ' As with floating values, -999999 becomes an empty
                                             ' cell.
-                                            If CType(ExRow(Zelle), Integer) <> -999999 Then
-                                                cell.Value = CStr(CType(ExRow(Zelle), Integer))
+                                            If CType(ExRow(Zelle), Long) <> -999999 Then
+                                                cell.Value = CStr(CType(ExRow(Zelle), Long))
                                             Else
                                                 cell.Value = String.Empty
                                             End If
