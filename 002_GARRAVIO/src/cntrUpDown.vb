@@ -16,7 +16,7 @@ Public Class cntrUpDown
         RaiseEvent evUp(Me, New System.EventArgs)
     End Sub
     ''' <summary>
-    ''' Construction errors are swallowed, leaving the buttons possibly uncreated.
+    ''' Construction errors are passed on to the caller.
     ''' </summary>
     Friend Sub New()
         Try
@@ -26,7 +26,7 @@ Public Class cntrUpDown
             ' Fügen Sie Initialisierungen nach dem InitializeComponent()-Aufruf hinzu.
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 End Class
