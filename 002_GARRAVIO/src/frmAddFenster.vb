@@ -107,6 +107,7 @@ Friend Class frmAddFenster
                 Me.Close()
             Else
                 Label1.Text = MyParent._LIMS.AdditionalFieldName(Position)
+                Me.txtField.Clear()
                 Me.txtField.Focus()
             End If
         Catch ex As Exception
