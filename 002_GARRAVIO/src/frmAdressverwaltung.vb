@@ -263,6 +263,7 @@ Friend Class frmAdressverwaltung
                 bmp = New Bitmap(FullImage.Width, FullImage.Height)
             End If
 
+            If btgr IsNot Nothing Then btgr.Dispose()
             btgr = Graphics.FromImage(bmp)
             btgr.Clear(Color.White)
             EmptyImage = bmp
@@ -429,7 +430,7 @@ Friend Class frmAdressverwaltung
             If Not File.Exists(myImagePath) Then
                 Exit Sub
             End If
-            FullImage = Image.FromFile(myImagePath)
+            FullImage = LoadImageFile(myImagePath)
 
             InitialzeEmptyImage(False)
 
@@ -517,7 +518,9 @@ Friend Class frmAdressverwaltung
                 cmdOpenImage.Enabled = False
                 cmdBearbeiten.Enabled = True
 
-                IsSaved = True
+                IsNewAddress = False
+                IsChangedAddress = False
+                HasChanged = False
             Else
                 System.Media.SystemSounds.Hand.Play()
                 Exit Sub
@@ -772,7 +775,7 @@ Friend Class frmAdressverwaltung
                 MyParent._Printer.UseLogo = True
                 ' A missing logo file falls back to the built-in letter_head resource.
                 If File.Exists(txtImage.Text.Trim) Then
-                    FullImage = Image.FromFile(txtImage.Text.Trim)
+                    FullImage = LoadImageFile(txtImage.Text.Trim)
                     MyParent._Customer.Image = FullImage
                 Else
                     FullImage = My.Resources.Resources.letter_head
@@ -1003,6 +1006,14 @@ Friend Class frmAdressverwaltung
         End Try
     End Sub
 
+    Private Function LoadImageFile(ByVal FileName As String) As Drawing.Image
+        Using img As Drawing.Image = Drawing.Image.FromFile(FileName)
+            Dim copy As New Bitmap(img)
+            copy.SetResolution(img.HorizontalResolution, img.VerticalResolution)
+            Return copy
+        End Using
+    End Function
+
     Private Sub FillCustomer()
 
         Try
@@ -1018,7 +1029,7 @@ Friend Class frmAdressverwaltung
             ' Row 0 always uses the built-in letter_head resource, whatever its Image field holds.
             If lstZ1L.SelectedIndex <> 0 Then
                 If File.Exists(txtImage.Text.Trim) Then
-                    FullImage = Drawing.Image.FromFile(txtImage.Text.Trim)
+                    FullImage = LoadImageFile(txtImage.Text.Trim)
                     MyParent._Customer.Image = FullImage
                 Else
                     FullImage = My.Resources.Resources.letter_head
@@ -1113,6 +1124,7 @@ Friend Class frmAdressverwaltung
 
     Private Sub DrawString()
         Try
+            If btgr IsNot Nothing Then btgr.Dispose()
             btgr = Graphics.FromImage(Pic.Image)
 
             Dim x As Single = 0.0!, y As Single = 0.0!
@@ -1192,12 +1204,15 @@ Friend Class frmAdressverwaltung
 
     Private Sub ClearImage()
         Try
+            Dim oldImage As Drawing.Image = Pic.Image
             bmp = New Bitmap(Pic.Width, Pic.Height)
 
+            If btgr IsNot Nothing Then btgr.Dispose()
             btgr = Graphics.FromImage(bmp)
             btgr.Clear(Color.White)
 
             Pic.Image = bmp
+            If oldImage IsNot Nothing AndAlso oldImage IsNot EmptyImage Then oldImage.Dispose()
 
             If chkNoLogo.Checked Then
                 lblPixel.Text = String.Empty
