@@ -168,6 +168,8 @@ Friend Class frmBericht
             End If
         Catch ex As Exception
             WriteError("Sub cmdDrucken_Click", ex)
+        Finally
+            cmdDrucken.Enabled = True
         End Try
     End Sub
 
@@ -233,6 +235,7 @@ Friend Class frmBericht
 
     Private Sub cmdUndelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdUndelete.Click
         Undelete()
+        Me.FillList()
     End Sub
 
     Private Sub Undelete()
