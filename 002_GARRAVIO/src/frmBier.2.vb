@@ -117,7 +117,7 @@ Partial Friend Class frmBier
                 AText = AText.Trim
                 ' Trim already strips trailing CR and LF, so this strips a line break only if
                 ' other characters still follow it.
-                If AText.Substring(AText.Length - 2) = vbCrLf Then
+                If AText.EndsWith(vbCrLf, StringComparison.Ordinal) Then
                     AText = AText.Substring(0, AText.Length - 2)
                     AText = AText.Trim
                 End If
