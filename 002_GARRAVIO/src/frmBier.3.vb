@@ -292,23 +292,30 @@ Partial Class frmBier
     Private Sub LoadSettingsFile()
         Try
             If System.IO.File.Exists(Path) Then
-                ' Detaches dt1 to dt5 from the old set before it is thrown away; they keep their
-                ' rows.
-                ds.Tables.Clear()
                 ' The file is kept encrypted on disk. The read must stay between this call and the
                 ' re-encrypting one below.
                 MyParent.EncryptIni(Path, False)
+                Dim loaded As New DataSet
+                loaded.Locale = CI
+                ' Must match the encoding SaveStandards writes with.
+                Dim UsedEncoding As System.Text.Encoding = System.Text.Encoding.GetEncoding("windows-1252")
+                Dim Gelesen As Boolean = False
+                Try
+                    MyParent._Writer.Reset_XML_Counter()
+                    Gelesen = MyParent._Writer.DS_Read_XML(Path, loaded, UsedEncoding)
+                Finally
+                    MyParent.EncryptIni(Path, True)
+                End Try
+                ' A failed read keeps the tables built by Initialize_Standards.
+                If Not Gelesen Then Exit Sub
+                ' Detaches dt1 to dt5 from the old set before it is thrown away; they keep their
+                ' rows.
+                ds.Tables.Clear()
                 If ds IsNot Nothing Then
                     ds.Dispose()
                     ds = Nothing
                 End If
-                ds = New DataSet
-                ds.Locale = CI
-                ' Must match the encoding SaveStandards writes with.
-                Dim UsedEncoding As System.Text.Encoding = System.Text.Encoding.GetEncoding("windows-1252")
-                MyParent._Writer.Reset_XML_Counter()
-                MyParent._Writer.DS_Read_XML(Path, ds, UsedEncoding)
-                MyParent.EncryptIni(Path, True)
+                ds = loaded
             End If
         Catch ex As Exception
             WriteError("Sub LoadSettingsFile", ex)
