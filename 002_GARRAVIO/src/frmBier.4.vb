@@ -118,6 +118,7 @@ Partial Friend Class frmBier
                     If Val(txtFaktor.Text) < 1 Then
                         Media.SystemSounds.Hand.Play()
                         txtFaktor.Focus()
+                        MessungLäuft = False
                         SwitchButtonOff(TempSave)
                         Exit Sub
                     End If
@@ -135,6 +136,7 @@ Partial Friend Class frmBier
                     If Val(txtFaktor.Text) < 1 Then
                         Media.SystemSounds.Hand.Play()
                         txtFaktor.Focus()
+                        MessungLäuft = False
                         SwitchButtonOff(TempSave)
                         Exit Sub
                     End If
@@ -144,6 +146,7 @@ Partial Friend Class frmBier
                     If Val(txtFaktor.Text) < 1 Then
                         Media.SystemSounds.Hand.Play()
                         txtFaktor.Focus()
+                        MessungLäuft = False
                         SwitchButtonOff(TempSave)
                         Exit Sub
                     End If
@@ -162,6 +165,7 @@ Partial Friend Class frmBier
                     If Val(txtFaktor.Text) < 1 Then
                         Media.SystemSounds.Hand.Play()
                         txtFaktor.Focus()
+                        MessungLäuft = False
                         SwitchButtonOff(TempSave)
                         Exit Sub
                     End If
@@ -174,6 +178,7 @@ Partial Friend Class frmBier
                     If Val(txtFaktor.Text) < 1 Then
                         Media.SystemSounds.Hand.Play()
                         txtFaktor.Focus()
+                        MessungLäuft = False
                         SwitchButtonOff(TempSave)
                         Exit Sub
                     End If
@@ -183,12 +188,14 @@ Partial Friend Class frmBier
                     If Val(txtFaktor.Text) < 1 Then
                         Media.SystemSounds.Hand.Play()
                         txtFaktor.Focus()
+                        MessungLäuft = False
                         SwitchButtonOff(TempSave)
                         Exit Sub
                     End If
                     If Val(txtVolumen.Text) < 1 Then
                         Media.SystemSounds.Hand.Play()
                         txtVolumen.Focus()
+                        MessungLäuft = False
                         SwitchButtonOff(TempSave)
                         Exit Sub
                     End If
@@ -198,6 +205,7 @@ Partial Friend Class frmBier
                     If Val(txtFaktor.Text) < 1 Then
                         Media.SystemSounds.Hand.Play()
                         txtFaktor.Focus()
+                        MessungLäuft = False
                         SwitchButtonOff(TempSave)
                         Exit Sub
                     End If
@@ -207,6 +215,7 @@ Partial Friend Class frmBier
                     If Val(txtFaktor.Text) < 1 Then
                         Media.SystemSounds.Hand.Play()
                         txtFaktor.Focus()
+                        MessungLäuft = False
                         SwitchButtonOff(TempSave)
                         Exit Sub
                     End If
@@ -225,6 +234,7 @@ Partial Friend Class frmBier
                     If Val(txtFaktor.Text) < 1 Then
                         Media.SystemSounds.Hand.Play()
                         txtFaktor.Focus()
+                        MessungLäuft = False
                         SwitchButtonOff(TempSave)
                         Exit Sub
                     End If
@@ -339,7 +349,7 @@ Partial Friend Class frmBier
             Protokoll = String.Empty
             If Test_Version <> String.Empty Then Protokoll = Test_Version & vbCrLf
 
-            Protokoll = txtErgebnis.Text
+            Protokoll &= txtErgebnis.Text
 
             ' The ID is generated with the sample name and appended as a separate line.
             If MyParent._Printer.UseGUID Then
@@ -367,9 +377,10 @@ Partial Friend Class frmBier
                 Exit Sub
             End If
 
+            Protokoll = String.Empty
             If Test_Version <> String.Empty Then Protokoll = Test_Version & vbCrLf
 
-            Protokoll = txtErgebnis.Text
+            Protokoll &= txtErgebnis.Text
 
             If Protokoll <> String.Empty Then
                 ' Holding Ctrl passes True as the last argument to Print_Protocol.
@@ -531,7 +542,7 @@ Partial Friend Class frmBier
                     For Index = 0 To 3
                         txtErgebnis.Text &= Eisen(Index)(0).ToString(CI) & " " & unid & " = " & Eisen(Index)(1).ToString(CI) & vbCrLf
                     Next
-                    txtErgebnis.Text &= lblEx11.Text & " " & lblEx11.Text & " ,  "
+                    txtErgebnis.Text &= lblEx11.Text & " " & lblEx12.Text & " ,  "
                     txtErgebnis.Text &= lblEx21.Text & " " & lblEx22.Text & vbCrLf
                 Case 3
                     'Kupfer
