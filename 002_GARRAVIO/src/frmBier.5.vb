@@ -8,8 +8,8 @@ Partial Friend Class frmBier
         Dim Faktor As Double
         Dim Ext As Double
 
-		' Val reads only a leading number and treats '.' as the decimal mark, so "1,5" gives 1.
-		Faktor = Val(txtFaktor.Text.Trim)
+		' Val reads only a leading number and treats '.' as the decimal mark, so a comma is replaced first.
+		Faktor = Val(txtFaktor.Text.Trim.Replace(",", "."))
 		
 		Try
 			
@@ -26,8 +26,8 @@ Partial Friend Class frmBier
 			Einheit = "EBC"
 			Verdünnung = "0"
 			
-			' Faktor was already read above, so this replacement affects only later reads of
-			' txtFaktor.
+			' Faktor was already read above with the same replacement; this one serves later reads
+			' of txtFaktor.
 			txtFaktor.Text = txtFaktor.Text.Replace(",", ".")
 			
 			Ext = GetExtinktion("430", "10", String.Empty, NullString, 0)
@@ -100,8 +100,8 @@ Partial Friend Class frmBier
         Try
             Ergebnis = -99
 
-            Ext = GetExtinktion("275", "10", String.Empty, NullString, 0)
             NullString = NullWert & " = " & Octan
+            Ext = GetExtinktion("275", "10", String.Empty, NullString, 0)
             Einheit = "BE"
             Verdünnung = "0"
 
@@ -167,13 +167,12 @@ Partial Friend Class frmBier
         Try
             Ergebnis = - 99
 
+            NullString = NullWert & " = " & Petrolether
             Ext = GetExtinktion("450", "10", String.Empty, NullString, 0)
             LastTest = 5
 
             Einheit = "mg/L"
             Verdünnung = GetVerdünnung(txtFaktor.Text)
-
-            NullString = NullWert & " = " & Petrolether
 
             If Ext = -999 Then
                 lblErgebnis.Text = "ERROR!"
@@ -220,8 +219,8 @@ Partial Friend Class frmBier
         Try
             Ergebnis = - 99
 
-            Ext = GetExtinktion("450", "10", String.Empty, NullString, 0)
             NullString = NullWert & " = " & Hexan
+            Ext = GetExtinktion("450", "10", String.Empty, NullString, 0)
             LastTest = 6
 
             Einheit = "mg/L"
@@ -271,9 +270,9 @@ Partial Friend Class frmBier
 
             Ergebnis = - 99
 
+            NullString = NullWert & " = " & BlindWert
             Ext = GetExtinktion("600", "10", String.Empty, NullString, 0)
             NullIsMeasured = False
-            NullString = NullWert & " = " & BlindWert
             LastTest = 7
 
             Einheit = "mg/L"
@@ -325,12 +324,12 @@ Partial Friend Class frmBier
         Try
             Ergebnis = - 99
 
+            NullString = NullWert & " = " & BlindWert
             Ext = GetExtinktion("445", "10", String.Empty, NullString, 0)
             LastTest = 8
 
             Einheit = "mg/L Cu"
             Verdünnung = "0"
-            NullString = NullWert & " = " & BlindWert
 
             If Ext = -999 Then
                 lblErgebnis.Text = "ERROR!"
@@ -341,12 +340,12 @@ Partial Friend Class frmBier
 
             lblEx12.Text = Ext.ToString("0.000", CI)
 
-            ' FillExRow receives the unrounded value, before the rounding to whole numbers below.
+            ' FillExRow receives the unrounded value, before the rounding to two decimals below.
             Ergebnis = (Ext * 8.8) * (1 + Verdünnungsfaktor)
             dErgebnis = (0.026) * (1 + Verdünnungsfaktor)
             FillExRow(Ext, 0, 0, 0, Ergebnis, 0)
 
-            Ergebnis = System.Math.Round(Ergebnis, 0)
+            Ergebnis = System.Math.Round(Ergebnis, 2)
 
             lblErgebnis.Text = Ergebnis.ToString(CI) & "(" & dErgebnis.ToString(CI) & ") mg/L"
 
@@ -375,8 +374,8 @@ Partial Friend Class frmBier
         Try
             Ergebnis = - 99
 
-            Ext = GetExtinktion("530", "10", String.Empty, NullString, 0)
             NullString = NullWert & " = " & BlindWert
+            Ext = GetExtinktion("530", "10", String.Empty, NullString, 0)
             LastTest = 9
 
             Einheit = "mg/L Ni"
@@ -426,13 +425,13 @@ Partial Friend Class frmBier
         Try
             Ergebnis = - 99
 
+            NullString = NullWert & " = " & Wasser
             Ext = GetExtinktion("448", "10", MyParent._lang.GetLangVal("frmEnzyme", "Einsetzen2"), NullString, 0)
             Ext2 = 0
             LastTest = 10
 
             Einheit = "TBZ"
             Verdünnung = GetVerdünnung(txtFaktor.Text)
-            NullString = NullWert & " = " & Wasser
 
             If Ext = -999 Then
                 lblErgebnis.Text = "ERROR!"
@@ -446,14 +445,14 @@ Partial Friend Class frmBier
             ' Waits until GetCuvette reports "0" or until 240 s have passed. On timeout the second
             ' reading is taken anyway.
             Dim Exit_Loop As Boolean = False
-            Dim Start As Integer = Environment.TickCount
+            Dim Start As System.Diagnostics.Stopwatch = System.Diagnostics.Stopwatch.StartNew()
             Do
                 ' DoEvents keeps the form responsive while polling.
                 System.Windows.Forms.Application.DoEvents()
                 If MyParent._Com1.GetCuvette = "0" Then
                     Exit_Loop = True
                 End If
-                If Environment.TickCount > Start + (240 * 1000) Then
+                If Start.ElapsedMilliseconds > (240 * 1000) Then
                     Exit_Loop = True
                 End If
             Loop Until Exit_Loop = True
@@ -468,10 +467,10 @@ Partial Friend Class frmBier
             End If
             lblEx22.Text = "Smp. " & Ext2.ToString("0.000", CI)
 
-            ' Blank minus sample. For example, 0.600 - 0.450 with factor 1 gives 1.5, which
-            ' Math.Round rounds to even, giving 2 TBZ. A sample reading above the blank gives a
+            ' Sample minus blank. For example, 0.600 - 0.450 with factor 1 gives 1.5, which
+            ' Math.Round rounds to even, giving 2 TBZ. A blank reading above the sample gives a
             ' negative result.
-            Ergebnis = ((Ext - Ext2) * 10 * Val(txtFaktor.Text)) * (1 + Verdünnungsfaktor)
+            Ergebnis = ((Ext2 - Ext) * 10 * Val(txtFaktor.Text)) * (1 + Verdünnungsfaktor)
             dErgebnis = (0.06 * Val(txtFaktor.Text)) * (1 + Verdünnungsfaktor)
             Ergebnis = System.Math.Round(Ergebnis, 0)
             dErgebnis = System.Math.Round(dErgebnis, 1)
@@ -504,12 +503,12 @@ Partial Friend Class frmBier
         Try
             Ergebnis = - 99
 
+            NullString = NullWert & " = " & BlindWert
             Ext = GetExtinktion("335", "10", String.Empty, NullString, 0)
             LastTest = 11
 
             Einheit = "mg/Kg Diacetyl"
             Verdünnung = "0"
-            NullString = NullWert & " = " & BlindWert
 
             If Ext = -999 Then
                 lblErgebnis.Text = "ERROR!"
@@ -553,12 +552,12 @@ Partial Friend Class frmBier
         Try
             Ergebnis = - 99
 
+            NullString = NullWert & " = " & BlindWert
             Ext = GetExtinktion("360", "10", String.Empty, NullString, 0)
             LastTest = 0
 
             Einheit = "mg/L"
             Verdünnung = "0"
-            NullString = NullWert & " = " & BlindWert
 
             If Ext = -999 Then
                 lblErgebnis.Text = "ERROR!"
@@ -683,7 +682,7 @@ Partial Friend Class frmBier
                 Calculate_Cyclamat = False
                 Exit Function
             End If
-            lblEx12.Text = Ext.ToString("0.000", CI)
+            lblEx22.Text = Ext.ToString("0.000", CI)
 
             'apply regression
             Gradient = 1.0 / Gradient
@@ -828,10 +827,10 @@ Partial Friend Class frmBier
             Gradient = 1.0 / Gradient
 
             CalErr1 = CalErr0 / (Gradient ^ 2)
-            ' Ext / ((1 / F1) * F0) equals Ext * F1 / F0. For example, F1 = 0.5, Ext = 0.400 and
-            ' volume 10 give 0.02 mg/L.
-            Ergebnis = (Ext / (Gradient * F0)) * (1 + Verdünnungsfaktor)
-            dErgebnis = ((0.003 / (Gradient * F0)) + ((CalErr0 * Ext) / ((Gradient ^ 2) * F0))) * (1 + Verdünnungsfaktor)
+            ' Ext * (1 / F1) / F0 equals Ext / (F1 * F0). For example, F1 = 0.5, Ext = 0.400 and
+            ' volume 10 give 0.08 mg/L.
+            Ergebnis = ((Ext * Gradient) / F0) * (1 + Verdünnungsfaktor)
+            dErgebnis = ((0.003 * Gradient / F0) + ((CalErr0 * Ext * (Gradient ^ 2)) / F0)) * (1 + Verdünnungsfaktor)
 
             Ergebnis = System.Math.Round(Ergebnis, 3)
             dErgebnis = System.Math.Round(dErgebnis, 4)
