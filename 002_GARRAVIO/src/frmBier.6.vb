@@ -95,7 +95,8 @@ Partial Friend Class frmBier
                     i = i + 1
                 Loop Until i > 2
 
-                FAN(1) = System.Math.Round(tmpStandard / 3, 3)
+                tmpStandard = System.Math.Round(tmpStandard / 3, 3)
+                FAN(1) = tmpStandard
                 lblEx32.Text = Standard & " " & tmpStandard.ToString("0.000", CI)
             End If
 
@@ -169,10 +170,10 @@ Partial Friend Class frmBier
 
             Ergebnis = -99
 
+            NullString = NullWert & " = " & BlindWert
             Dim tmpExt1 As Double = GetExtinktion("450", "10", "450 nm", NullString, 0)
             Dim tmpExt2 As Double = 0
 
-            NullString = NullWert & " = " & BlindWert
             LastTest = 15
             Einheit = "mg/L"
             Verdünnung = GetVerdünnung(txtFaktor.Text)
@@ -231,10 +232,10 @@ Partial Friend Class frmBier
 
             Ergebnis = -99
 
+            NullString = NullWert & " = " & BlindWert
             Dim tmpExt1 As Double = GetExtinktion("255", "10", "255 nm", NullString, 0)
             Dim tmpExt2 As Double = 0
 
-            NullString = NullWert & " = " & BlindWert
             LastTest = 16
             Einheit = "mg/L"
             Verdünnung = GetVerdünnung(txtFaktor.Text)
@@ -688,7 +689,7 @@ Partial Friend Class frmBier
                 ' whole number by CInt. Example: a raw 400 gives 101.44, so 101 EBC. Its error is
                 ' then 3 * 101 * 0.05 = 15.
                 EBCvalues = CInt(EBCvalues * 0.2536 * (1 + Verdünnungsfaktor))
-                dErgebnis = System.Math.Round(3 * EBCvalues * 0.05 * (1 + Verdünnungsfaktor), 0)
+                dErgebnis = System.Math.Round(3 * EBCvalues * 0.05, 0)
                 ' Values above 180 are not shown as numbers. The row is stored with -999 and the
                 ' label shows the limit instead.
                 If EBCvalues > 180 Then
