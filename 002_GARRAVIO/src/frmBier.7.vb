@@ -129,6 +129,7 @@ Partial Friend Class frmBier
 
                                     'wrong cuvette tpye: 20mm cuvette placed again in photometer again):
                                     If MyParent._Com1.CheckForCorrectCell("20") = False Then
+                                        MyParent._Software.IsBusy = False
                                         Return -999
                                     End If
 
@@ -145,6 +146,7 @@ Partial Friend Class frmBier
 
                                     'wrong cuvette tpye: 40mm cuvette placed again in photometer again):
                                     If MyParent._Com1.CheckForCorrectCell("40") = False Then
+                                        MyParent._Software.IsBusy = False
                                         Return -999
                                     End If
 
@@ -164,6 +166,7 @@ Partial Friend Class frmBier
 
                                         'wrong cuvette tpye: 50mm cuvette placed again in photometer again):
                                         If MyParent._Com1.CheckForCorrectCell("50") = False Then
+                                            MyParent._Software.IsBusy = False
                                             Return -999
                                         End If
 
@@ -180,6 +183,7 @@ Partial Friend Class frmBier
 
                                         'wrong cuvette tpye: 40mm cuvette placed again in photometer again):
                                         If MyParent._Com1.CheckForCorrectCell("40") = False Then
+                                            MyParent._Software.IsBusy = False
                                             Return -999
                                         End If
 
@@ -198,6 +202,7 @@ Partial Friend Class frmBier
                                     MessageBox.Show(Text, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Error)
 
                                     If MyParent._Com1.CheckForCorrectCell("10") = False Then
+                                        MyParent._Software.IsBusy = False
                                         Return -999
                                     End If
 
@@ -648,6 +653,7 @@ Partial Friend Class frmBier
                 Buffer = MyParent._lang.GetLangVal("frmStandard", "TruebungsKuevette")
                 Call MessageBox.Show(Buffer, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Error)
 
+                MyParent.HaltMeasurement(True)
                 Return -999
             End If
 
