@@ -113,6 +113,7 @@ Partial Friend Class frmBier
 				Case 8
 					Label2.Text = CIE & " MEBAK 2002, 2.29.4"
 					lblEx11.Text = MyParent._lang.GetLangVal("frmStatistik", "ShortExt") & "(445nm) :"
+					lblWellenlänge.Text = "445 nm"
 					txtKüvette.Text = "10 mm"
 					DrawKupfer()
 				Case 9
@@ -147,6 +148,8 @@ Partial Friend Class frmBier
 					lblEx11.Text = "delta " & Estr & "(314nm) :"
 					lblEx12.Text = String.Empty
 					lblEx21.Text = MyParent._lang.GetLangVal("frmStatistik", "ShortExt") & "(314nm) :"
+					lblEx21.Visible = True
+					lblEx22.Visible = True
 					lblFaktor.Visible = True
 					txtFaktor.Visible = True
 					chkSave.Visible = True
@@ -175,6 +178,7 @@ Partial Friend Class frmBier
 					txtVolumen.Visible = True
 					lblVolumen.Visible = True
 					chkSave.Visible = True
+					chkSave.Enabled = False
 					LoadEisenStandards()
 					txtKüvette.Text = "40 mm"
 					lblWellenlänge.Text = "560 nm"
@@ -635,6 +639,7 @@ Partial Friend Class frmBier
 					Exit Sub
 				Else
 					RunList = True
+					cmdStop.Enabled = True
 				End If
 			Else
 				cmdStop.Enabled = False
