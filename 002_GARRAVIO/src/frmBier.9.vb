@@ -113,7 +113,7 @@ Partial Friend Class frmBier
             btgr.DrawString(s, font8, Brushes.Blue, mx, my + 5)
             mx = mx + btgr.MeasureString(s, font8).Width
             btgr.DrawString("3", font8, Brushes.Blue, mx, my - 5)
-            mx = mx + btgr.MeasureString("3", font10).Width - 5
+            mx = mx + btgr.MeasureString("3", font8).Width
             s = " x 92.043"
             btgr.DrawString(s, font10, Brushes.Blue, mx, my)
         Catch ex As Exception
