@@ -45,7 +45,7 @@ Friend Class frmBioScan
             Protokoll = String.Empty
             Protokoll = GetProtocolText.Trim
             If Protokoll <> String.Empty Then
-                If Protokoll.Substring(Protokoll.Length - 2) = vbCrLf Then
+                If Protokoll.EndsWith(vbCrLf, StringComparison.Ordinal) Then
                     Protokoll = Protokoll.Substring(0, Protokoll.Length - 2)
                     Protokoll = Protokoll.Trim
                 End If
@@ -335,7 +335,7 @@ Friend Class frmBioScan
             Grid1.Columns(10).HeaderText = "Factor"
             Grid1.Columns(11).HeaderText = "Lamda"
             Grid1.Columns(12).HeaderText = "A(Lamda)"
-            Grid1.Columns(13).HeaderText = "A320"
+            Grid1.Columns(13).HeaderText = st
             Grid1.Columns(14).HeaderText = "Lid f."
             Grid1.Columns(15).HeaderText = "Smooth f."
             For i As Integer = 0 To Grid1.Columns.Count - 1
@@ -559,6 +559,10 @@ Friend Class frmBioScan
             Dim L, neu As Integer
             L = -99 : neu = -99 : zwert = -99!
             L = CInt(dt.Rows(RowIndex)(11)) 'Lamda
+            If L < low Or L > CInt(MyParent._Scans(nr).Maximum_X_Value) Then
+                Grid1.Rows(RowIndex).Cells(11).Value = 230
+                Exit Sub
+            End If
             a260 = CDbl(dt.Rows(RowIndex)(6)) 'A 260
             neu = GetIndex(low, L)
             If chkRaw.Checked Then
@@ -603,6 +607,12 @@ Friend Class frmBioScan
                 System.Media.SystemSounds.Hand.Play()
                 Exit Sub
             End If
+            For i As Integer = 0 To dt.Rows.Count - 1
+                If CInt(MyParent._Scans(CInt(dt.Rows(i)(16))).Maximum_X_Value) < value Then
+                    System.Media.SystemSounds.Hand.Play()
+                    Exit Sub
+                End If
+            Next
             ZeroWL = value
             chkZero320.Text = "blank correction (A" & ZeroWL.ToString(CI).Trim & ")"
             Grid1.Columns(13).HeaderText = "A" & value.ToString(CI).Trim
@@ -618,6 +628,7 @@ Friend Class frmBioScan
                 End If
                 dr(13) = Math.Round(zwert, 3)
             Next
+            CalculateTable2()
             Grid1.Refresh()
         Catch ex As Exception
             WriteError("Sub SetNewZERO", ex)
@@ -854,66 +865,68 @@ Friend Class frmBioScan
             ndt.Columns.Add("_5", System.Type.GetType("System.String"))
             dr = ndt.NewRow
             With dr
-                .Item(0) = "BRIBEREN QUARIRIA® UV/VIS"
+                dr.Item(0) = "BRIBEREN QUARIRIA® UV/VIS"
                 ndt.Rows.Add(dr)
                 dr = ndt.NewRow
-                .Item(0) = "Bioanalysis Scan Protocol"
+                dr.Item(0) = "Bioanalysis Scan Protocol"
                 ndt.Rows.Add(dr)
                 dr = ndt.NewRow
-                .Item(0) = MyParent._lang.GetLangVal("General", "Anwender")
-                .Item(1) = MyParent._MN_User.User_Name
+                dr.Item(0) = MyParent._lang.GetLangVal("General", "Anwender")
+                dr.Item(1) = MyParent._MN_User.User_Name
                 ndt.Rows.Add(dr)
                 dr = ndt.NewRow
-                .Item(0) = MyParent._lang.GetLangVal("General", "Computer")
-                .Item(1) = MyParent._MN_User.Computer_Name
+                dr.Item(0) = MyParent._lang.GetLangVal("General", "Computer")
+                dr.Item(1) = MyParent._MN_User.Computer_Name
                 ndt.Rows.Add(dr)
                 dr = ndt.NewRow
-                .Item(0) = MyParent._lang.GetLangVal("frmMethodCenter", "GroupBox2")
-                .Item(1) = MyParent._Scans(0).DetectorName
+                dr.Item(0) = MyParent._lang.GetLangVal("frmMethodCenter", "GroupBox2")
+                dr.Item(1) = MyParent._Scans(0).DetectorName
                 ndt.Rows.Add(dr)
                 dr = ndt.NewRow
-                .Item(0) = MyParent._lang.GetLangVal("General", "Datum")
-                .Item(1) = Format(MyParent._Scans(0).DateStamp, MyParent._Software.DateFormat)
+                dr.Item(0) = MyParent._lang.GetLangVal("General", "Datum")
+                dr.Item(1) = Format(MyParent._Scans(0).DateStamp, MyParent._Software.DateFormat)
                 ndt.Rows.Add(dr)
                 dr = ndt.NewRow
-                .Item(0) = MyParent._lang.GetLangVal("frmUVIS", "ToolTipLabel2")
-                .Item(1) = Format(MyParent._Scans(0).DateStamp, MyParent._Software.TimeFormat)
+                dr.Item(0) = MyParent._lang.GetLangVal("frmUVIS", "ToolTipLabel2")
+                dr.Item(1) = Format(MyParent._Scans(0).DateStamp, MyParent._Software.TimeFormat)
                 ndt.Rows.Add(dr)
                 dr = ndt.NewRow
-                .Item(0) = "Experiment Title"
-                .Item(1) = MyParent._Scans(0).ExperimentTitle
+                dr.Item(0) = "Experiment Title"
+                dr.Item(1) = MyParent._Scans(0).ExperimentTitle
                 ndt.Rows.Add(dr)
                 dr = ndt.NewRow
-                .Item(0) = "Method"
-                .Item(1) = lstProbe.Text
+                dr.Item(0) = "Method"
+                dr.Item(1) = lstProbe.Text
                 ndt.Rows.Add(dr)
                 dr = ndt.NewRow
-                .Item(0) = "Scan Range"
-                .Item(1) = CStr(MyParent._Scans(0).Minimum_X_Value) & " nm to " & CStr(MyParent._Scans(0).Maximum_X_Value) & " nm"
+                dr.Item(0) = "Scan Range"
+                dr.Item(1) = CStr(MyParent._Scans(0).Minimum_X_Value) & " nm to " & CStr(MyParent._Scans(0).Maximum_X_Value) & " nm"
                 ndt.Rows.Add(dr)
                 dr = ndt.NewRow
-                .Item(0) = "Lid Factor"
-                .Item(1) = PresentLidFactor.ToString(CI)
+                dr.Item(0) = "Lid Factor"
+                dr.Item(1) = PresentLidFactor.ToString(CI)
                 ndt.Rows.Add(dr)
                 dr = ndt.NewRow
-                .Item(0) = "Blanc A" & ZeroWL.ToString(CI).Trim
+                dr.Item(0) = "Blanc A" & ZeroWL.ToString(CI).Trim
                 If chkZero320.Checked Then
-                    .Item(1) = "Yes"
+                    dr.Item(1) = "Yes"
                 Else
-                    .Item(1) = "No"
+                    dr.Item(1) = "No"
                 End If
+                ndt.Rows.Add(dr)
                 If Not chkRaw.Checked Then
                     dr = ndt.NewRow
-                    .Item(3) = "Smooth factor"
-                    .Item(4) = MyParent._Scans(0).Smooth_Factor.ToString(CI)
+                    dr.Item(3) = "Smooth factor"
+                    dr.Item(4) = MyParent._Scans(0).Smooth_Factor.ToString(CI)
                     ndt.Rows.Add(dr)
                 End If
                 If MyParent._Printer.UseGUID Then
                     dr = ndt.NewRow
                     Dim Guid As String = String.Empty
                     Guid = MyParent.WriteGUID("BioScan", MyParent._Scans(0).SampleName)
-                    .Item(0) = "GUID ="
-                    .Item(2) = Guid
+                    dr.Item(0) = "GUID ="
+                    dr.Item(2) = Guid
+                    ndt.Rows.Add(dr)
                 End If
                 nds.Tables.Add(ndt)
             End With
