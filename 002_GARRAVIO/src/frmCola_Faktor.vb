@@ -269,7 +269,9 @@ Friend Class frmCola_Faktor
                     dv.Item(lstLOTs.SelectedIndex).Row("deleted") = True
                     ' With the default filter, this removal keeps list positions equal to view
                     ' positions.
-                    lstLOTs.Items.Remove(Me.lstLOTs.Items.Item(lstLOTs.SelectedIndex))
+                    If dv.Count < lstLOTs.Items.Count Then
+                        lstLOTs.Items.RemoveAt(lstLOTs.SelectedIndex)
+                    End If
                     MyParent._Log_Writer.WriteLog(ReportMessage, EventLogEntryType.Warning, 1095)
                     If lstLOTs.Items.Count = 0 Then
                         txtName.Text = String.Empty
@@ -366,6 +368,7 @@ Friend Class frmCola_Faktor
     ''' </summary>
     Private Sub cmdFaktorMessen_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdFaktorMessen.Click
         Dim StartPause As Boolean = False
+        Dim Gemessen As Boolean = False
         Try
             ' alle Felder eingegeben ?
             If CheckTextBox(txtName) = False Then Exit Sub
@@ -386,6 +389,7 @@ Friend Class frmCola_Faktor
             If Messen() = True Then
                 cmdSave.Enabled = True
                 cmdCopy.Enabled = True
+                Gemessen = True
                 ' Marks an unsaved factor, so closing the form asks before discarding it.
                 NewMethodIsSaved = False
             Else
@@ -396,7 +400,7 @@ Friend Class frmCola_Faktor
         End Try
         ' This runs after every measurement attempt that got past the field checks, whether it
         ' succeeded or not.
-        cmdFaktorMessen.Enabled = False
+        cmdFaktorMessen.Enabled = Not Gemessen
         ProgressBar1.Visible = False
         Application.UseWaitCursor = False
         ' Pause aufheben bei automatischem Shakeausschalten
@@ -840,6 +844,7 @@ Friend Class frmCola_Faktor
                 ' In a single determination there is no deviation, and the mean is the one
                 ' reading.
                 Abweichung = 0
+                NullExtinktion(1) = 0.0
                 Mittelwert = NullExtinktion(0)
             End If
             ' The factor is 57.6 divided by the mean absorbance, so a mean of 0.576 gives 100.0. A
@@ -859,7 +864,9 @@ Friend Class frmCola_Faktor
             dFaktor = Math.Round(dFaktor, MyParent._Messungen.FehlerStellen)
             lblFaktor.Text = MyParent._lang.GetLangVal("General", "Faktor") & " : " & Faktor.ToString(CI) & " " & Fehler
             Messprotokoll.Append(MyParent._lang.GetLangVal("General", "Extinktion") & " " & MyParent._lang.GetLangVal("General", "Probe") & " 1 : " & NullExtinktion(0).ToString(CI) & vbNewLine)
-            Messprotokoll.Append(MyParent._lang.GetLangVal("General", "Extinktion") & " " & MyParent._lang.GetLangVal("General", "Probe") & " 2 : " & NullExtinktion(1).ToString(CI) & vbNewLine)
+            If chkDoppel.Checked = True Then
+                Messprotokoll.Append(MyParent._lang.GetLangVal("General", "Extinktion") & " " & MyParent._lang.GetLangVal("General", "Probe") & " 2 : " & NullExtinktion(1).ToString(CI) & vbNewLine)
+            End If
             If IstAbweichung = True Then
                 Messprotokoll.Append(MyParent._lang.GetLangVal("frmCola_Faktor", "Abweichung") & " : " & Abweichung.ToString(CI) & " %" & vbNewLine)
             End If
