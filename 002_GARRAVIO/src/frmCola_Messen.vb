@@ -259,8 +259,7 @@ Friend Class frmCola_Messen
                 ExtinktionsString = "Ext. > 3.5 : " & Value.ToString(CI)
                 Value = 0
             Else
-                ' In single mode Ext(1) is not refreshed, so the second value is whatever that
-                ' slot last held: 0, or a reading from an earlier duplicate run.
+                ' In single mode Messen sets Ext(1) to 0.
                 ExtinktionsString = Format(Ext(0), "0.000") & "/" & Format(Ext(1), "0.000")
 
             End If
@@ -774,6 +773,7 @@ Friend Class frmCola_Messen
                     ProgressBar1.Value = 0
                 End If
 
+                ProbeExtinktion(1) = 0.0
                 Extinktion = ProbeExtinktion(0)
                 Me.Abweichung = 0
                 IstAbweichung = False
@@ -789,11 +789,10 @@ Friend Class frmCola_Messen
                     dPhosphat = Extinktion * dFaktor + 0.003 * Faktor
                     Einheit = "mg/100ml"
                 Case 1 ' Lanlator classic
-                    ' Index 1 also scales with the weight in g. CDbl follows the current culture
-                    ' while the range check used Val, so the same text can be read differently by
-                    ' the two.
-                    Phosphat = Extinktion * Faktor * CDbl(txtEinwaage.Text) * 35.84229391
-                    dPhosphat = (Extinktion * dFaktor + 0.003 * Faktor) * CDbl(txtEinwaage.Text) * 35.84229391
+                    ' Index 1 also scales with the weight in g, read with Val like the range
+                    ' check.
+                    Phosphat = Extinktion * Faktor * Val(txtEinwaage.Text.Trim) * 35.84229391
+                    dPhosphat = (Extinktion * dFaktor + 0.003 * Faktor) * Val(txtEinwaage.Text.Trim) * 35.84229391
                     Einheit = "%"
                 Case 2 ' Lanlator Light
                     Phosphat = Extinktion * Faktor * 1.926153846
@@ -961,6 +960,7 @@ Friend Class frmCola_Messen
                     System.Media.SystemSounds.Hand.Play()
                 Else
                     RunList = True
+                    cmdStop.Enabled = True
                 End If
             Else
                 cmdStop.Enabled = False
@@ -985,6 +985,7 @@ Friend Class frmCola_Messen
                     txtEinwaage.Visible = True
 
                 Case Else
+                    txtEinwaage.Text = "20"
                     Label8.Visible = False
                     Label11.Visible = False
                     txtEinwaage.Visible = False
