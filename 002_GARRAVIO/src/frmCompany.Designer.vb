@@ -6,9 +6,11 @@ Partial Class frmCompany
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         Try
-            If disposing AndAlso components IsNot Nothing Then
+            If disposing Then
                 CleanUp()
+            End If
 
+            If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
         Finally
