@@ -139,11 +139,11 @@ Partial Friend Class frmCreateMethod
                         Select Case Method.ScanKineticTime
                             Case "0"
                                 lstScanKinInt.SelectedIndex = 0
-                            Case "0.1"
+                            Case "0.1", "0.10"
                                 lstScanKinInt.SelectedIndex = 1
                             Case "0.25"
                                 lstScanKinInt.SelectedIndex = 2
-                            Case "0.5"
+                            Case "0.5", "0.50"
                                 lstScanKinInt.SelectedIndex = 3
                             Case "0.75"
                                 lstScanKinInt.SelectedIndex = 4
