@@ -33,7 +33,7 @@ Partial Friend Class frmCreateMethod
             If Me.txtForm.Text.Trim.Length = 0 Then : Me.txtForm.Text = "unknown" : End If
             If Me.lstUnit.Text.Trim.Length > 10 Then : Me.lstUnit.Text = Me.lstUnit.Text.Substring(0, 10) : End If
             If Me.lstUnit.Text.Trim.Length = 0 Then : Me.lstUnit.Text = " " : End If
-            If Me.txtF0.Text.Trim.Length > 9 Then : Me.txtF0.Text = Me.txtF0.Text.Trim.Substring(0, 8) : End If
+            If Me.txtF0.Text.Trim.Length > 8 Then : Me.txtF0.Text = Me.txtF0.Text.Trim.Substring(0, 8) : End If
             If Me.txtF0.Text.Trim.Length = 0 Then : Me.txtF0.Text = "0" : End If
             If Me.txtF1.Text.Trim.Length > 8 Then : Me.txtF1.Text = Me.txtF1.Text.Trim.Substring(0, 8) : End If
             If Me.txtF1.Text.Trim.Length = 0 Then : Me.txtF1.Text = "0" : End If
@@ -99,6 +99,9 @@ Partial Friend Class frmCreateMethod
                     Me.NewMethod.Form = Me.txtForm.Text
                     Me.NewMethod.F0 = Me.txtF0.Text
                     Me.NewMethod.F1 = Me.txtF1.Text
+                    Me.NewMethod.F2 = Me.txtF2.Text
+                    Me.NewMethod.F3 = Me.txtF3.Text
+                    Me.NewMethod.F4 = Me.txtF4.Text
                     Me.NewMethod.Range1 = Me.txtVon.Text
                     Me.NewMethod.Range2 = Me.txtBis.Text
                     Me.NewMethod.Time1 = "0"
