@@ -558,7 +558,7 @@ Friend Class frmEinstellungen
             ' Puts back the file name removed in SeperateDatabaseName, adding a backslash only
             ' when the folder has none. For example, "C:\Lab" + "nano.mdb" gives
             ' "C:\Lab\nano.mdb", and so does "C:\Lab\".
-            If txtDatenbankPfad.Text.Substring(txtDatenbankPfad.Text.Length - 1) = "\" Then
+            If txtDatenbankPfad.Text.EndsWith("\", StringComparison.Ordinal) Then
                 MyParent.Daten_Bank_Path = txtDatenbankPfad.Text + Datenbankname
             Else
                 MyParent.Daten_Bank_Path = txtDatenbankPfad.Text + "\" + Datenbankname
