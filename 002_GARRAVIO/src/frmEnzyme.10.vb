@@ -489,7 +489,7 @@ Partial Friend Class frmEnzyme
             End If
             If MyParent._Geraet.OutOfRange = True Then
                 System.Media.SystemSounds.Hand.Play()
-                Grid1.Rows(Zeile).Cells(5).Style.ForeColor = Color.Red
+                Grid1.Rows(Zeile).Cells(6).Style.ForeColor = Color.Red
             End If
 
 
@@ -628,7 +628,7 @@ Partial Friend Class frmEnzyme
 
                 ' Under Formel 6 the third reaction (index 2) starts at parameter 1 for blanks and
                 ' samples.
-                If iReaktion = 2 And Formel = 6 Then ImpfProben = 1
+                If iReaktion = 2 And Formel = 6 Then ImpfProben = 1 Else ImpfProben = 0
                 Abbrechen = False
 
                 For iParameter = ImpfProben To AnzahlParameter - 1
