@@ -428,6 +428,7 @@ Partial Friend Class frmEnzyme
                 LastMeasurment(iRow)(Reaktion).Pos = i
                 LastMeasurment(iRow)(Reaktion).SampleIndex = ProbenIndex
             Else
+                iRow = GetEmptyRowIndex(Parameter) + i
                 LastMeasurment(iRow)(Reaktion).Sample = -99
                 LastMeasurment(iRow)(Reaktion).Parameter = -99
                 LastMeasurment(iRow)(Reaktion).Pos = -99
@@ -549,8 +550,8 @@ Partial Friend Class frmEnzyme
                         End If
                     End If
                 Loop While CuvetteFound = False And Abbrechen = False And Beenden = False
-                ' Only Abbrechen is tested here, because Beenden already returned inside the loop.
-                If Abbrechen = True Then Return False
+                ' Beenden is tested here as well, because it can be set during the last round of the loop.
+                If Abbrechen = True Or Beenden = True Then Return False
                 Application.UseWaitCursor = True
             End If
             strMessung &= MyParent._lang.GetLangVal("frmEnzyme", "gemessen")
@@ -570,6 +571,7 @@ Partial Friend Class frmEnzyme
                 LastMeasurment(iRow)(Reaktion).Pos = i
                 LastMeasurment(iRow)(Reaktion).SampleIndex = ProbenIndex
             Else
+                iRow = GetEmptyRowIndex(Parameter) + If(chkDoppel.Checked, (2 * Probe) + 2, Probe + 1) + i
                 LastMeasurment(iRow)(Reaktion).Sample = -99
                 LastMeasurment(iRow)(Reaktion).Parameter = -99
                 LastMeasurment(iRow)(Reaktion).Pos = -99
