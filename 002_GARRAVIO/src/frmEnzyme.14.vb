@@ -636,9 +636,9 @@ Partial Friend Class frmEnzyme
 
                 yTextposition = yTextposition + 10
 
-                ' In this formula the factor 2 applies to tests 41 and 42. This is a different
-                ' set from the one used for F above (42 and 43).
-                If TestID = 41 Or TestID = 42 Then
+                ' In this formula the factor 2 applies to tests 42 and 43. This is the same
+                ' set as the one used for F above.
+                If TestID = 42 Or TestID = 43 Then
                     breiteSummenformel = CInt(e.Graphics.MeasureString("e  x  d  x  2  x  v  x  1000", Font12Bold).Width + 10)
                 Else
                     breiteSummenformel = CInt(e.Graphics.MeasureString("e  x  d  x  v  x  1000", Font12Bold).Width + 10)
@@ -657,7 +657,7 @@ Partial Friend Class frmEnzyme
                 e.Graphics.DrawString(Zeile, Font12BoldGreek, Pinsel, xTextposition, yTextposition - 1)
                 xTextposition = xTextposition + 5
 
-                If TestID = 41 Or TestID = 42 Then
+                If TestID = 42 Or TestID = 43 Then
                     Zeile = "  x  d  x  2  x  v  x  1000"
                 Else
                     Zeile = "  x  d  x  v  x  1000"
