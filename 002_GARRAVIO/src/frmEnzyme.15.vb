@@ -301,6 +301,7 @@ Partial Friend Class frmEnzyme
                 For jj = 0 To Grid1.Rows.Count - 1                  'einzelne Zeile (Test)
                     If Zeile >= e.MarginBounds.Bottom - (6 * Zeile9) Then
                         LastPrintedRow(2) = jj - 1
+                        LastPrintedRow(1) = 1
                         e.HasMorePages = True
                         MyParent.SetFormLanguage()
                         Exit Sub
@@ -496,9 +497,10 @@ Partial Friend Class frmEnzyme
                     Next k
 
                     Zeile += (1.2 * Zeile9)
-                    For j = LastPrintedRow(2) + 1 To Grid1.Rows.Count - 1
+                    For j = 0 To Grid1.Rows.Count - 1
                         If Zeile >= e.MarginBounds.Bottom - (6 * Zeile9) Then
                             LastPrintedRow(2) = j - 1
+                            LastPrintedRow(1) = 1
                             e.HasMorePages = True
                             MyParent.SetFormLanguage()
                             Exit Sub
@@ -564,9 +566,10 @@ Partial Friend Class frmEnzyme
                     Next k
 
                     Zeile += (1.2 * Zeile9)
-                    For j = LastPrintedRow(2) + 1 To Grid1.Rows.Count - 1
+                    For j = If(LastPrintedRow(1) = 99, 0, LastPrintedRow(2) + 1) To Grid1.Rows.Count - 1
                         If Zeile >= e.MarginBounds.Bottom - (6 * Zeile9) Then
                             LastPrintedRow(2) = j - 1
+                            LastPrintedRow(1) = 1
                             e.HasMorePages = True
                             MyParent.SetFormLanguage()
                             Exit Sub
