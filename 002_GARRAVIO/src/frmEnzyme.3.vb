@@ -20,9 +20,12 @@ Partial Friend Class frmEnzyme
                     '(dort kann die ComboBox nicht mehr "zurückspringen") wieder die alte Auswahl
                     'auslöst
                     IsSystem = True
+                    lstAnzahl.SelectedIndex = AnzahlProben - 1
                     IsSystem = False
                     Exit Sub
                 End If
+            Else
+                Exit Sub
             End If
 
             ' Index 0 means one sample, so AnzahlProben starts at 1.
@@ -226,6 +229,7 @@ Partial Friend Class frmEnzyme
             IsSystem = False
 
         Catch ex As Exception
+            IsSystem = False
             WriteError("Sub txtEinwaage_TextChanged, Text =" & txtEinwaage.Text, ex)
 
         End Try
@@ -251,6 +255,7 @@ Partial Friend Class frmEnzyme
             IsSystem = False
 
         Catch ex As Exception
+            IsSystem = False
             WriteError("Sub txtVerdünnung_TextChanged, Text =" & txtVerdünnung.Text, ex)
         End Try
     End Sub
@@ -332,6 +337,7 @@ Partial Friend Class frmEnzyme
             ZellIvent.Cell = Grid1.EditingControl
             ' ZellIvent keeps the row and column where editing began; CellKeyPress reads them for
             ' every key.
+            RemoveHandler ZellIvent.Cell.KeyPress, AddressOf CellKeyPress
             AddHandler ZellIvent.Cell.KeyPress, AddressOf CellKeyPress
         Catch ex As Exception
             WriteError("Sub Grid1_EditingControlShowing", ex)
