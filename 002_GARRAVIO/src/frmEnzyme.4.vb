@@ -48,9 +48,9 @@ Partial Friend Class frmEnzyme
                 h = (lstAnzahl.SelectedIndex + 1) * AnzahlParameter + 2 * AnzahlParameter - 1
 
                 If chkNurErsterParameter.Checked = True Then
-                    ' Keeps only the first block. With 2 parameters and 3 samples, 9 - (9 + 1) / 2
-                    ' = 4 rows, which is the blank and 3 samples. CInt rounds halves to even.
-                    h = CInt(h - ((h + 1) / 2))
+                    ' Keeps only the first block, which is the blank and the samples. With 3
+                    ' samples that is 4 rows.
+                    h = (lstAnzahl.SelectedIndex + 1) + 1
                 End If
 
                 For n = 1 To h
@@ -367,8 +367,8 @@ Partial Friend Class frmEnzyme
             x = 2 * x + AnzahlParameter - 1
 
             If chkNurErsterParameter.Checked = True Then
-                ' 17 - 18 / 2 = 8 rows, which is blank A and B plus six sample rows.
-                x = CInt(x - ((x + 1) / 2))
+                ' Blank A and B plus two rows per sample, so 3 samples give 8 rows.
+                x = 2 * (lstAnzahl.SelectedIndex + 1) + 2
             End If
 
             For n = 1 To x
@@ -654,8 +654,8 @@ Partial Friend Class frmEnzyme
                 drNew(2) = 0 ' Wait Time
                 drNew(3) = ProbeVolumen(0)
                 drNew(4) = 1
-                drNew = dtMessErgebnis.Rows(i + 3)
                 drNew(11) = False
+                drNew = dtMessErgebnis.Rows(i + 3)
 
                 txt = MyParent._lang.GetLangVal("frmEnzyme", "ProbeNr") & " " & RowCount.ToString(CI) & " (B)"
                 drNew(1) = txt
@@ -849,6 +849,7 @@ Partial Friend Class frmEnzyme
             frmUVIS.Sleep(200)
             Result = GetDetektorValue(True)
             ' If the read fails, the previous zero values stay in place.
+            If Abbrechen Then Exit Sub
             ZeroRawREF = Result(0)
             ZeroRawMeas = Result(1)
         Catch ex As Exception
