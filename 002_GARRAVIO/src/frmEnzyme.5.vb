@@ -118,6 +118,7 @@ Partial Friend Class frmEnzyme
             End If
 
         Catch ex As Exception
+            Abbrechen = True
             WriteError("Sub GetDetektorValue, IsZero = " & IsZero.ToString, ex)
         End Try
         Return RetVal
@@ -310,7 +311,7 @@ Partial Friend Class frmEnzyme
             header1 = String.Empty
             ' The second table leaves out the last eight columns. It also skips columns 2 to 4,
             ' which the first table already shows.
-            Ende = Grid1.Columns.Count - 8
+            Dim Ende As Integer = Grid1.Columns.Count - 8
 
             For J As Integer = 1 To Ende
                 If J < 2 Or J > 4 Then
@@ -386,7 +387,7 @@ Partial Friend Class frmEnzyme
                         End If
                         ' Valid absorbances lie from 0.002 to 3.5, the same upper limit CalcExt
                         ' caps at. An empty (DBNull) cell is read as 0.002 and therefore passes.
-                        If value < 0.002 Or value > 3.5 Then retVal = False
+                        If value < 0.002 Or value > 3.5 Then retVal = False : Exit For
                     End If
 
                     If Grid1.Columns(6).Visible = True Then   'Check E2(log2) Value
@@ -396,7 +397,7 @@ Partial Friend Class frmEnzyme
                         Else
                             value = Val(Grid1.Rows(Row).Cells(6).Value)
                         End If
-                        If value < 0.002 Or value > 3.5 Then retVal = False
+                        If value < 0.002 Or value > 3.5 Then retVal = False : Exit For
                     End If
 
                     If Formel = 6 Then
@@ -409,7 +410,7 @@ Partial Friend Class frmEnzyme
                             Else
                                 value = Val(Grid1.Rows(Row).Cells(7).Value)
                             End If
-                            If value < 0.002 Or value > 3.5 Then retVal = False
+                            If value < 0.002 Or value > 3.5 Then retVal = False : Exit For
                         End If
 
                     ElseIf Grid1.Columns(7).Visible = True Then
@@ -419,7 +420,7 @@ Partial Friend Class frmEnzyme
                         Else
                             value = Val(Grid1.Rows(Row).Cells(7).Value)
                         End If
-                        If value < 0.002 Or value > 3.5 Then retVal = False
+                        If value < 0.002 Or value > 3.5 Then retVal = False : Exit For
                     End If
                 End If
             Next
@@ -711,7 +712,6 @@ Partial Friend Class frmEnzyme
                 For K = 0 To 2 * AnzahlProben - 1
                     ReDim dESacc(K)(1)
                 Next K
-                ' Ende is also reassigned in CreateProtokoll, which Calculate runs right after.
                 Ende = 1
             Else
                 ReDim dESacc(AnzahlProben - 1)
