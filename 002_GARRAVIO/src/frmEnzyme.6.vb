@@ -46,7 +46,7 @@ Partial Friend Class frmEnzyme
                 startrow = startrow + 1
             End If
             For cnt As Integer = 0 To Ende 'Zeilen für die einzelnen Paramter
-                row = row + cnt
+                If cnt > 0 Then row = row + 1
                 If row <= dtMessErgebnis.Rows.Count - 1 Then
                     drMessErgebnis = dtMessErgebnis.Rows(row)
 
