@@ -240,7 +240,7 @@ Partial Friend Class frmEnzyme
                     ESa = drMessErgebnis(7) ' y2 nach endesignal   '10^6 verdünnung bereits berücksichtigen
                     Delta_ESb = ESa - ESe - Std2 'RefG2
                     drMessErgebnis(9) = Math.Round(Delta_ESb, 4)
-                    If Delta_ESb < 0.1 Then Grid1.Rows(row).Cells(9).Style.ForeColor = Color.Red : Status(row) = 4 _
+                    If Delta_ESb < 0 Then Grid1.Rows(row).Cells(9).Style.ForeColor = Color.Red : Status(row) = 4 _
                     Else : If Delta_ESb < 0.1 Then Grid1.Rows(row).Cells(9).Style.ForeColor = Color.Red : Status(row) = 6 Else Grid1.Rows(row).Cells(9).Style.ForeColor = Color.Black
                     ' Parameter must be a valid index into ProbeVolumen.
                     Delta_ESb = (Verdünnung * F3 * Delta_ESb) / (Epsilon * 0.1 * Volumen / ProbeVolumen(Parameter))   'Einheitenumrechnung
@@ -322,7 +322,7 @@ Partial Friend Class frmEnzyme
             Dim d As Double = 0
             If chkDoppel.Checked Then startrow += 1
             For i As Integer = 0 To Ende
-                row += i
+                If i > 0 Then row += 1
                 drMessErgebnis = dtMessErgebnis.Rows(row)
                 If drMessErgebnis(5) Is DBNull.Value Then drMessErgebnis(5) = 0
                 d = drMessErgebnis(5) ' y1 nach startsignal 
