@@ -42,7 +42,7 @@ Partial Friend Class frmEnzyme
                 ' Column 8 of the sample row is overwritten with the corrected absorption, and the
                 ' blank row keeps its own value.
                 drMessErgebnis(8) = Math.Round(A1, 4)
-                If A1 < 0.1 Then                                                       'Absorption kleiner als 0,1'
+                If A1 < 0.0 Then
                     ' Grid1 and dtMessErgebnis are addressed with the same index, so the grid must
                     ' show the table rows in table order.
                     Grid1.Rows(row).Cells(8).Style.ForeColor = Color.Red
@@ -357,7 +357,7 @@ Partial Friend Class frmEnzyme
                 End If
                 If A1 < 0.0 Then
                     Grid1.Rows(row).Cells(10).Style.ForeColor = Color.Red
-                    Status(row) = 3
+                    Status(row) = 4
                 ElseIf A1 = 0.0 Then
                     Grid1.Rows(row).Cells(10).Style.ForeColor = Color.Red
                     Status(row) = 6
