@@ -619,6 +619,8 @@ Partial Friend Class frmEnzyme
 
         Catch ex As Exception
             WriteError("Sub cmdNeuMessen_Click", ex)
+            cmdNeuMessen.BackColor = Me.BackColor
+            System.Windows.Forms.Application.UseWaitCursor = False
         End Try
 
     End Sub
