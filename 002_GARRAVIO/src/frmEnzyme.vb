@@ -86,7 +86,7 @@ Partial Friend Class frmEnzyme
             If Uhr IsNot Nothing Then Uhr.Enabled = False : Uhr = Nothing
             If Protokoll <> String.Empty Then
                 Protokoll = Protokoll.Trim
-                If Protokoll.Substring(Protokoll.Length - 2) = ControlChars.CrLf Then
+                If Protokoll.EndsWith(ControlChars.CrLf, StringComparison.Ordinal) Then
                     Protokoll = Protokoll.Substring(0, Protokoll.Length - 2)
                     Protokoll = Protokoll.Trim
                 End If
