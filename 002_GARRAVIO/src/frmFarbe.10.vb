@@ -227,16 +227,19 @@ Partial Friend Class frmFarbe
             Select Case KuevettenIndex
                 Case 5
                     For i = 0 To Trans2.GetUpperBound(0)
+                        ' The 2 mm cuvette (index 5) is measured into column 5, which keeps it;
+                        ' column 9 holds the 2 mm values for the other routines.
+                        Trans2(i)(9) = Trans2(i)(5)
+                        fTrans2(i)(9) = fTrans2(i)(5)
                         Extinktion = GetExtFromTrans(Trans2(i)(9))
                         ' Factors relative to column 9. Columns 0 to 4 correspond to the 10, 14,
-                        ' 20, 40 and 50 cuvettes against 2, giving 5, 7, 10, 20 and 25. Column 5
-                        ' gets 16.25, column 7 gets 66.675 and column 8 gets 12.7.
+                        ' 20, 40 and 50 cuvettes against 2, giving 5, 7, 10, 20 and 25. Column 7
+                        ' gets 66.675 and column 8 gets 12.7.
                         Trans2(i)(0) = GetTransFromExt(Extinktion * 5)
                         Trans2(i)(1) = GetTransFromExt(Extinktion * 7)
                         Trans2(i)(2) = GetTransFromExt(Extinktion * 10)
                         Trans2(i)(3) = GetTransFromExt(Extinktion * 20)
                         Trans2(i)(4) = GetTransFromExt(Extinktion * 25)
-                        Trans2(i)(5) = GetTransFromExt(Extinktion * 16.25)
                         Trans2(i)(7) = GetTransFromExt(Extinktion * 66.675)
                         Trans2(i)(8) = GetTransFromExt(Extinktion * 12.7)
 
@@ -245,7 +248,6 @@ Partial Friend Class frmFarbe
                         fTrans2(i)(2) = fTrans2(i)(9) * 10
                         fTrans2(i)(3) = fTrans2(i)(9) * 20
                         fTrans2(i)(4) = fTrans2(i)(9) * 25
-                        fTrans2(i)(5) = fTrans2(i)(9) * 16.25
                         fTrans2(i)(7) = fTrans2(i)(9) * 66.675
                         fTrans2(i)(8) = fTrans2(i)(9) * 12.7
                     Next
@@ -276,6 +278,7 @@ Partial Friend Class frmFarbe
                         Extinktion = GetExtFromTrans(Trans2(i)(1))
                         ' Ratios against column 1, e.g. column 2 is 20/14 = 1.4285714 and column 4
                         ' is 50/14 = 3.5714286.
+                        Trans2(i)(9) = GetTransFromExt(Extinktion / 7)
                         Trans2(i)(0) = GetTransFromExt(Extinktion / 1.4)
                         Trans2(i)(2) = GetTransFromExt(Extinktion * 1.4285714)
                         Trans2(i)(3) = GetTransFromExt(Extinktion * 2.8571428)
@@ -284,6 +287,7 @@ Partial Friend Class frmFarbe
                         Trans2(i)(7) = GetTransFromExt(Extinktion * 9.525)
                         Trans2(i)(8) = GetTransFromExt(Extinktion * 1.814285)
 
+                        fTrans2(i)(9) = fTrans2(i)(1) / 7
                         fTrans2(i)(0) = fTrans2(i)(1) / 1.4
                         fTrans2(i)(2) = fTrans2(i)(1) * 1.4285714
                         fTrans2(i)(3) = fTrans2(i)(1) * 2.8571428
@@ -414,7 +418,7 @@ Partial Friend Class frmFarbe
             For i = Transmission.GetUpperBound(0) - Lim + 1 To Transmission.GetUpperBound(0)
                 ErgGauss = 0
                 For zz = -1 * Lim To Lim
-                    If i + zz < Transmission.GetUpperBound(0) Then
+                    If i + zz <= Transmission.GetUpperBound(0) Then
                         ErgGauss = ErgGauss + (GAUSS(zz) * Transmission(i + zz))
                     Else
                         ' Near the end, i - Lim + zz is used instead. With i = upper bound and zz
