@@ -229,10 +229,10 @@ Partial Friend Class frmFarbe
 #Region "Sub CalculateHess"
     Private Sub CalculateHess(ByVal Dif As Integer)
         Try
-            Dim E450 As Double = Math.Log10(1 / Trans2(100)(KuevettenIndex))   'log of 1/transmission at 450 nm Blue
-            Dim E460 As Double = Math.Log10(1 / Trans2(110)(KuevettenIndex))   'log of 1/transmission at 460 nm Blue
-            Dim E540 As Double = Math.Log10(1 / Trans2(200)(KuevettenIndex))   'log of 1/transmission at 540 nm Green
-            Dim E620 As Double = Math.Log10(1 / Trans2(280)(KuevettenIndex))   'log of 1/transmission at 620 nm Red
+            Dim E450 As Double = Math.Log10(1 / Trans2(90)(KuevettenIndex))   'log of 1/transmission at 450 nm Blue
+            Dim E460 As Double = Math.Log10(1 / Trans2(100)(KuevettenIndex))   'log of 1/transmission at 460 nm Blue
+            Dim E540 As Double = Math.Log10(1 / Trans2(180)(KuevettenIndex))   'log of 1/transmission at 540 nm Green
+            Dim E620 As Double = Math.Log10(1 / Trans2(260)(KuevettenIndex))   'log of 1/transmission at 620 nm Red
             Dim Fehler450 As Double
             Dim Fehler460 As Double
             Dim Fehler540 As Double
@@ -466,7 +466,7 @@ Partial Friend Class frmFarbe
             If Faerbung(Dif)(3) > 250 Then
                 Faerbung(Dif)(3) = Faerbung(Dif)(3) / 10
                 Faerbung(Dif)(3) = Faerbung(Dif)(3) + 0.5
-                Faerbung(Dif)(3) = Math.Round(Faerbung(Dif)(3), 1)
+                Faerbung(Dif)(3) = Math.Floor(Faerbung(Dif)(3))
                 Faerbung(Dif)(3) = Faerbung(Dif)(3) * 10
             End If
             If Faerbung(Dif)(3) < 2 Then Faerbung(Dif)(3) = 0
@@ -518,11 +518,13 @@ Partial Friend Class frmFarbe
                 End If
             Else
                 Dim Temp As Double = Val(T_str)
-                ICUMSA(Dif) = (C * 100) / (Temp * 1.22961)
-                fICUMSA(Dif) = (v1_eerr * 100) / (Temp * 1.22961)
-                ' Only the error is scaled by the factor; the ICUMSA value itself is not.
-                Dim ICUMSAFac As Double = Get_ICUMSA_Factor(Temp)
-                fICUMSA(Dif) *= ICUMSAFac
+                If Temp <> 0 Then
+                    ICUMSA(Dif) = (C * 100) / (Temp * 1.22961)
+                    fICUMSA(Dif) = (v1_eerr * 100) / (Temp * 1.22961)
+                    ' Only the error is scaled by the factor; the ICUMSA value itself is not.
+                    Dim ICUMSAFac As Double = Get_ICUMSA_Factor(Temp)
+                    fICUMSA(Dif) *= ICUMSAFac
+                End If
             End If
             ICUMSA(Dif) = Math.Round(ICUMSA(Dif), 2)
         Catch ex As Exception
