@@ -227,10 +227,10 @@ Inherits System.Windows.Forms.Form
                     ' In the CIE tint formula the x coefficient is 1000 for one standard observer
                     ' and 900 for the other; rbt2Grad selects 1000.
                     CIETint(Dif) = 1000 * (Nxn - Fn(0)(Dif)(KuevettenIndex)) - 650 * (Nyn - Fn(1)(Dif)(KuevettenIndex))
-                    dCIETint(Dif) = 1000 * fFn(0)(Dif)(KuevettenIndex) - 650 * fFn(1)(Dif)(KuevettenIndex)
+                    dCIETint(Dif) = 1000 * fFn(0)(Dif)(KuevettenIndex) + 650 * fFn(1)(Dif)(KuevettenIndex)
                 Else
                     CIETint(Dif) = 900 * (Nxn - Fn(0)(Dif)(KuevettenIndex)) - 650 * (Nyn - Fn(1)(Dif)(KuevettenIndex))
-                    dCIETint(Dif) = 900 * fFn(0)(Dif)(KuevettenIndex) - 650 * fFn(1)(Dif)(KuevettenIndex)
+                    dCIETint(Dif) = 900 * fFn(0)(Dif)(KuevettenIndex) + 650 * fFn(1)(Dif)(KuevettenIndex)
                 End If
                 CIETint(Dif) = Round(CIETint(Dif), MyParent._Messungen.FehlerStellen)
                 dCIETint(Dif) = Round(dCIETint(Dif), MyParent._Messungen.FehlerStellen)
@@ -373,7 +373,7 @@ Inherits System.Windows.Forms.Form
                     LabFehler(1) = fa(Dif)(0)
                     LabFehler(2) = fb(Dif)(0)
                 Case 5
-                    Lab = Farbrechner.Check_Lab_For_C2(LStern(Dif)(0), aStern(Dif)(0), bStern(Dif)(0), lstLicht.SelectedIndex)
+                    Lab = Farbrechner.Check_Lab_For_C2(LStern(Dif)(9), aStern(Dif)(9), bStern(Dif)(9), lstLicht.SelectedIndex)
                     LabFehler(0) = fL(Dif)(9)
                     LabFehler(1) = fa(Dif)(9)
                     LabFehler(2) = fb(Dif)(9)
@@ -412,8 +412,9 @@ Inherits System.Windows.Forms.Form
                 Exit Sub
             End If
             ' The a* and b* uncertainties are scaled by the ratio of the converted to the
-            ' unconverted value, so they follow the conversion done in Check_Lab_For_C2.
-            PhEurErgebnis = Farbrechner.Calculate_PhEur(Lab(0), Lab(1), fa(Dif)(4) * Lab(1) / aStern(Dif)(4), Lab(2), fb(Dif)(4) * Lab(2) / bStern(Dif)(4), PhEurFarbe)
+            ' unconverted value, so they follow the conversion done in Check_Lab_For_C2. A zero
+            ' component keeps its unscaled uncertainty.
+            PhEurErgebnis = Farbrechner.Calculate_PhEur(Lab(0), Lab(1), If(aStern(Dif)(4) = 0, fa(Dif)(4), fa(Dif)(4) * Lab(1) / aStern(Dif)(4)), Lab(2), If(bStern(Dif)(4) = 0, fb(Dif)(4), fb(Dif)(4) * Lab(2) / bStern(Dif)(4)), PhEurFarbe)
             PhEurString(Dif) = PhEurErgebnis(0)
             ' Val reads only a period as the decimal separator, whatever the current culture.
             PhEurAbstand(Dif) = Val(PhEurErgebnis(1))
@@ -454,7 +455,7 @@ Inherits System.Windows.Forms.Form
             Select Case FirstCuvette
                 Case "10"
                     IodFarbZahl(Dif) = -0.000000006838 * Pow(Gelbwert, 5) + 0.000002500909 * Pow(Gelbwert, 4) - 0.000258829224 * Pow(Gelbwert, 3) + 0.011138050735 * Pow(Gelbwert, 2) - 0.042785677109 * Gelbwert + 0.25
-                    fIodFarbZahl(Dif) = (0.00000003419 * Pow(Gelbwert, 4) + 0.000010003636 * Pow(Gelbwert, 3) + 0.000776487672 * Pow(Gelbwert, 2) + 0.02227610147 * Gelbwert - 0.05) * fGelbwert
+                    fIodFarbZahl(Dif) = (0.00000003419 * Pow(Gelbwert, 4) + 0.000010003636 * Pow(Gelbwert, 3) + 0.000776487672 * Pow(Gelbwert, 2) + 0.02227610147 * Gelbwert + 0.05) * fGelbwert
                 Case "14"
                     IodFarbZahl(Dif) = 0.00003371 * Pow(Gelbwert, 3) - 0.00220738 * Pow(Gelbwert, 2) + 0.11251854 * Gelbwert - 0.09
                     fIodFarbZahl(Dif) = (0.0001011 * Pow(Gelbwert, 2) + 0.00441476 * Gelbwert + 0.12) * fGelbwert
