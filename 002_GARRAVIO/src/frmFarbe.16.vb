@@ -135,7 +135,7 @@ Partial Class frmFarbe
                     ' line breaks at both ends. For example, "  A" & vbNewLine & "B" & vbNewLine &
                     ' vbNewLine becomes "A" & vbNewLine & "B". Text that does not end in vbNewLine
                     ' is not trimmed at all.
-                    If str.Substring(str.Length - 2) = vbNewLine Then
+                    If str.EndsWith(vbNewLine, StringComparison.Ordinal) Then
                         str = str.Substring(0, str.Length - 2)
                         str = str.Trim
                     End If
@@ -187,20 +187,19 @@ Partial Class frmFarbe
             ' Remove empties the StringBuilder object itself, so every other reference to the same
             ' builder, sb above included, now sees empty text. Any text that qualified has already
             ' been archived above.
-            If Not Reports(0) Is Nothing Then
+            If Not Reports Is Nothing AndAlso Not Reports(0) Is Nothing Then
                 If Reports(0).Length > 0 Then Reports(0).Remove(0, Reports(0).Length)
             End If
-            If Not Reports(1) Is Nothing Then
+            If Not Reports Is Nothing AndAlso Not Reports(1) Is Nothing Then
                 If Reports(1).Length > 0 Then Reports(1).Remove(0, Reports(1).Length)
             End If
-            If Not Reports(2) Is Nothing Then
+            If Not Reports Is Nothing AndAlso Not Reports(2) Is Nothing Then
                 If Reports(2).Length > 0 Then Reports(2).Remove(0, Reports(2).Length)
             End If
 
 
             Reports = Nothing
             Reports = Nothing
-            ExTable = Nothing
             ExRow = Nothing
             '
             'The font resources we consumed should be disposed so that any operating system resources consumed by these fonts are freed.
