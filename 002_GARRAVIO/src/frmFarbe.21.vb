@@ -126,14 +126,9 @@ Partial Friend Class frmFarbe
                 Y = Y + H1 * 1.2
                 ' "0" darf nicht auf die Kommastelle runtergerundet werden ----22.06.2009
 
-                FF(0)(VarPos)(KuevettenIndex) = Math.Round(FF(0)(VarPos)(KuevettenIndex), 2)
-                ' With the line above and the one below, this writes the 2-decimal rounding back
-                ' into FF itself, not just into the printed text. Every later read of these X, Y,
-                ' Z values, including the certificate's XYZ line, sees the rounded numbers.
-                FF(1)(VarPos)(KuevettenIndex) = Math.Round(FF(1)(VarPos)(KuevettenIndex), 2)
-                FF(2)(VarPos)(KuevettenIndex) = Math.Round(FF(2)(VarPos)(KuevettenIndex), 2)
-
-                Header = "Color XYZ" + Kuerzel + " : " + FF(0)(VarPos)(KuevettenIndex).ToString(CI) + "; " + FF(1)(VarPos)(KuevettenIndex).ToString(CI) + "; " + FF(2)(VarPos)(KuevettenIndex).ToString(CI)
+                ' The 2-decimal rounding applies to the printed text only; the X, Y, Z values in
+                ' FF keep their full precision for later reads.
+                Header = "Color XYZ" + Kuerzel + " : " + Math.Round(FF(0)(VarPos)(KuevettenIndex), 2).ToString(CI) + "; " + Math.Round(FF(1)(VarPos)(KuevettenIndex), 2).ToString(CI) + "; " + Math.Round(FF(2)(VarPos)(KuevettenIndex), 2).ToString(CI)
                 e.Graphics.DrawString(Header, Font12Normal, PrintBrush, X, Y)
                 Y = Y + H1 * 1.2
                 Header = "Color L*a*b*" + Kuerzel + " : " + LStern(VarPos)(KuevettenIndex).ToString(CI) + "; " + aStern(VarPos)(KuevettenIndex).ToString(CI) + "; " + bStern(VarPos)(KuevettenIndex).ToString(CI)
@@ -365,9 +360,9 @@ Partial Friend Class frmFarbe
                 X = X + 100
                 Using myBrush As New System.Drawing.SolidBrush(Drawing.Color.FromArgb(RGB(0)(VarPos), RGB(1)(VarPos), RGB(2)(VarPos)))
 
-                    ' The top edge is Y + 10 - 60, that is Y - 50. With a height of 380 the swatch
-                    ' reaches Y + 330.
-                    Dim rect2 As New Rectangle(X + 10, CInt(Y + 10) - 60, 180, 380)
+                    ' The top edge is Y + 10 - 118, that is Y - 108. With a height of 380 the swatch
+                    ' reaches Y + 272.
+                    Dim rect2 As New Rectangle(X + 10, CInt(Y + 10) - 118, 180, 380)
                     e.Graphics.FillRectangle(myBrush, rect2)
 
                     ' The certificate is always a single page.
