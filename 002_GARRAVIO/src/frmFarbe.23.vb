@@ -479,7 +479,7 @@ Partial Friend Class frmFarbe
                     Intern = False
                     If IsCalculated = True Then
                         If YI(ActPos) > -99 Then
-                            lblErgebnis1.Text = "YI = " & YI(ActPos)
+                            lblErgebnis1.Text = "YI = " & YI(ActPos).ToString(CI)
                         Else
                             lblErgebnis1.Text = "YI = --- "
                         End If
