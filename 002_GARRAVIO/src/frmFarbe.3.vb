@@ -159,9 +159,9 @@ Partial Friend Class frmFarbe
                     FehlerText = MyParent.GetError(fFF(2)(1)(KuevettenIndex))
                     addonText.Append(" ; Z" & Kuerzel & tmp & ": " & MyParent.SFN(FF(2)(1)(KuevettenIndex)) & " " & FehlerText)
                     If lstFarbmessung.SelectedIndex = 6 Then
-                        addonText.Append("(" & MyParent._Lang.GetLangVal("frmScandaten", "chkLuft"))
+                        addonText.Append("(" & MyParent._Lang.GetLangVal("frmScandaten", "chkLuft") & ")")
                     Else
-                        addonText.Append("(" & MyParent._Lang.GetLangVal("PrintSM", "Blind1"))
+                        addonText.Append("(" & MyParent._Lang.GetLangVal("PrintSM", "Blind1") & ")")
                     End If
                     addonText.Append(vbNewLine)
                 End If
@@ -268,7 +268,7 @@ Partial Friend Class frmFarbe
                     ' Failed.
                     If Math.Abs(dE(SavedRefDEIndex)) < Math.Abs(DeltaGrenze) Then
                         lblErgebnis1.ForeColor = Color.Green
-                        lblErgebnis1.ForeColor = Color.Green
+                        lblErgebnis2.ForeColor = Color.Green
                         addonText.Append(MyParent._Lang.GetLangVal("frmProbenwechsler", "Status") & " : OK" & vbNewLine)
                     Else
                         lblErgebnis1.ForeColor = Color.Red
