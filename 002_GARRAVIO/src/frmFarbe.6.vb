@@ -363,8 +363,8 @@ Partial Class frmFarbe
 					If ExportRowIsSet = False Then SaveExportDataset("[---]", "Klett " & lstKlettFilter.Text)
 				End If
 				' The difference line uses both readings and is shown only when neither is
-				' negative.
-				If KlettZahl1(0) >= 0 And KlettZahl1(1) >= 0 Then 'No "answer"
+				' negative and reading (1) is not 9999.
+				If KlettZahl1(0) >= 0 And KlettZahl1(1) >= 0 And KlettZahl1(1) <> 9999 Then 'No "answer"
 					M.Append("dKlett " & (KlettMax + 360).ToString(CI) & " nm  =  " & (KlettZahl2(1) - KlettZahl2(0)).ToString(CI) & " ,  ")
 					M.Append("dKlett Filter " & lstKlettFilter.Text & " = " & (KlettZahl1(1) - KlettZahl1(0)).ToString(CI))
 				Else
