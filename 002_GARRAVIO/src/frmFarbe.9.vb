@@ -161,6 +161,7 @@ Partial Friend Class frmFarbe
 
                 If KuevettenProblem = False Then
                     Dim Antwort As Integer = 0
+                    Dim CuvetteCode As String = ComWait
                     'Null-Kuevette gesetzt, Wertaufnahme runterfahren 13.05.2016
                     ComWait = "MessageBox ProbeVorhanden"
                     If chkNeu1.Checked = False Then
@@ -179,7 +180,7 @@ Partial Friend Class frmFarbe
                     Else
 
                         CuvetteIsSet = True
-                        FirstCuvette = ComWait
+                        FirstCuvette = CuvetteCode
                         KuevettenProblem = True
 
                         NullIstSchonDa = True
