@@ -793,8 +793,8 @@ Friend Class frmFarbstandard
         Dim E As Double
         Try
             E = Val(txtDE.Text.Trim)
-            ' At 0.5 or below the tolerances are left as they are. Otherwise the same value is
-            ' written to dL, da and db.
+            ' At 0.5 or below the tolerances are left as they are. Otherwise, when the selected
+            ' formula gives a value, the same value is written to dL, da and db.
             If E > 0.5 Then
                 Dim L As Double
                 Select Case lstDE.SelectedIndex
@@ -806,9 +806,11 @@ Friend Class frmFarbstandard
                     Case 5
                 End Select
 
-                txtdL.Text = L.ToString(CI)
-                txtdA.Text = L.ToString(CI)
-                txtdB.Text = L.ToString(CI)
+                If L > 0 Then
+                    txtdL.Text = L.ToString(CI)
+                    txtdA.Text = L.ToString(CI)
+                    txtdB.Text = L.ToString(CI)
+                End If
             End If
         Catch ex As Exception
             WriteError("Sub SetDeltaLab", ex)
