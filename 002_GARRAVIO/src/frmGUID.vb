@@ -133,8 +133,8 @@ Friend Class frmGUID
             Dim Flag As Boolean = False
             '------------------------------------------------------------------
             'GUID database exists, len(MyParent.dt_GUID) > 0
-            For i As Integer = 0 To MyParent.dt_GUID.Rows.Count - 1
-                r = MyParent.dt_GUID.Rows(i)
+            For i As Integer = 0 To DataGrid2.Rows.Count - 1
+                r = CType(DataGrid2.Rows(i).DataBoundItem, DataRowView).Row
                 If (txtGUID.Text = r.Item(6).ToString) = True Then
                     DataGrid2.Rows(i).Selected = True
                     Flag = True
