@@ -102,7 +102,9 @@ Friend Class frmHash
             'Copy
             If Control.ModifierKeys = Keys.Control And e.KeyCode = Keys.C Then
                 ' Copies the whole trimmed text, not just the selection.
-                Call Clipboard.SetText(txtEingabe.Text.Trim)
+                If txtEingabe.Text.Trim.Length > 0 Then
+                    Call Clipboard.SetText(txtEingabe.Text.Trim)
+                End If
             End If
 
             'Paste
