@@ -112,7 +112,7 @@ Partial Friend Class frmIQK
 				Case "1631" 'Kohlenwasserstoffe IR Caarbontetrachlorid
 					Return String.Empty
 				Case "1651" 'Kohlenwasserstoffe IR Trichlorethen
-					Return String.Empty
+					Return GetCellSizeRect(row, Nr)
                 Case "1771" 'TOC Berylliumfluorid
                     Return String.Empty
 
