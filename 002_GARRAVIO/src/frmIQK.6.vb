@@ -467,12 +467,13 @@ Partial Friend Class frmIQK
                     End Using
                 End If
                 'Cancel Toggling if "No"  Or "Cancel"
+                Dim PreviousValue As Boolean = Not CBool(Cell.EditedFormattedValue)
                 If Result = DialogResult.No Or Result = DialogResult.Cancel Then
-                    Cell.Value = True
+                    Cell.Value = PreviousValue
                 End If
                 Grid1.CommitEdit(DataGridViewDataErrorContexts.Commit)
                 If Result = DialogResult.No Or Result = DialogResult.Cancel Then
-                    Cell.Value = True
+                    Cell.Value = PreviousValue
                     Grid1.CommitEdit(DataGridViewDataErrorContexts.Commit)
                 End If
                 ' AcceptChanges marks every pending change in the table as unchanged. Code that
