@@ -180,6 +180,8 @@ Partial Friend Class frmIQK
                 If IsIQK Then
                     If lbltxtGrenzeVon.Text.Trim <> String.Empty Then
                         Stringvalue = lbltxtGrenzeVon.Text & " - " & lbltxtGrenzeBis.Text & " " & lbltxtEinheit.Text
+                    Else
+                        Stringvalue = String.Empty
                     End If
                 Else
                     ' Example: Grenzwert 5 and Toleranz 0.5 give "4.5 - 5.5" plus the unit, with
