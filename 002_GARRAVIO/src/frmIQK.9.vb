@@ -191,12 +191,12 @@ Partial Friend Class frmIQK
                         LS = -1
                         ' Limit and tolerance are read from the text boxes only outside IQK and
                         ' for evaluations 0 and 1. Otherwise earlier values set by the TextChanged
-                        ' handlers stay in effect. CType from String converts with the current
-                        ' culture, while the handlers use Val.
+                        ' handlers stay in effect. Like the handlers, Val is used, with a comma
+                        ' read as decimal point.
                         If Not IsIQK And lstAuswertung.SelectedIndex < 2 Then
                             If txtGrenzwert.Text.Length > 0 And txtToleranz.Text.Length > 0 Then
-                                Grenzwert = CType(txtGrenzwert.Text, Single)
-                                Toleranz = CType(txtToleranz.Text, Single)
+                                Grenzwert = CType(Val(txtGrenzwert.Text.Trim.Replace(",", ".")), Single)
+                                Toleranz = CType(Val(txtToleranz.Text.Trim.Replace(",", ".")), Single)
                             End If
                         End If
                         If Grenzwert > 0 Then
@@ -225,6 +225,7 @@ Partial Friend Class frmIQK
                                         End Using
                                     End If
                                     If Toleranz > 0 Then
+                                        impGrenz1 = CType(SpaceTop + (352 - iy - 60), Single)
                                         ' Grenzwert - Toleranz
                                         PunktY = Grenzwert - Toleranz
                                         PunktY = (PunktY * R) + g
