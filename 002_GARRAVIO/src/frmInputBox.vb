@@ -141,8 +141,11 @@ Friend Class frmInputBox
                     Me.TextBox4.Text = Werte(3).ToString(CI)
                     Me.TextBox5.Text = Werte(4).ToString(CI)
                 Else
+                    Me.MinimumSize = System.Drawing.Size.Empty
                     Me.Width = 295
                     Me.Height = 140
+                    Me.MinimumSize = Me.Size
+                    Me.MaximumSize = Me.Size
 
                     Me.Label1.Visible = True
                     Me.Label2.Visible = False
