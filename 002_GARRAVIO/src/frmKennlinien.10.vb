@@ -151,6 +151,7 @@ Partial Friend Class frmKennlinien
                 ' SN(i)(1) is the general statistical extinction value for wavelength i. It is
                 ' printed with the Ext unit only when chkStatistik is checked.
                 If chkStatistik.Checked Then
+                    If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Then yPos += 1.2 * HeightZeileBold
                     'Statistische werte allgemein
                     drawString = _lang.GetLangVal("frmEinstellungen", "StatExt") & " = " & SN(0)(1).ToString(CI) & " " & Ext
                     e.Graphics.DrawString(drawString, Font10, drawbrush, xPos, yPos)
