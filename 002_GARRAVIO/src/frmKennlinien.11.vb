@@ -412,8 +412,9 @@ Partial Friend Class frmKennlinien
                 sb.Append("R2 = " & OrigRef(TESTintervall)(1).ToString(CI) & ", ")
                 sb.Append(vbNewLine)
             Next
-            ' Mean of the twenty uncorrected 354 nm absorbances.
+            ' Means of the twenty uncorrected and corrected 354 nm absorbances.
             EMedian_354 = EE_354 / 20
+            EMedian_690 = E_Reference_354 / 20
 
             For TESTintervall = 0 To 19
                 EEinzel = CDbl(OrigMess(TESTintervall)(1)) / CDbl(OrigMess(TESTintervall)(0))
@@ -431,14 +432,16 @@ Partial Friend Class frmKennlinien
             sb.Append("ME = " & EMedian_354.ToString("0.000", CI) & ", ")
             sb.Append("Emax = " & Emax_354.ToString("0.000", CI) & ", ")
             sb.Append("Emin = " & Emin_354.ToString("0.000", CI) & ", ")
-            sb.Append("ST(E) = " & EE_354.ToString("0.000", CI) & vbNewLine)
+            sb.Append("ST(E) = " & stE_354.ToString("0.000", CI) & vbNewLine)
             sb.Append("ME(kor) = " & EMedian_690.ToString("0.000", CI) & ", ")
             sb.Append("Emax(kor) = " & EMax_690.ToString("0.000", CI) & ", ")
             sb.Append("Emin(kor) = " & EMin_690.ToString("0.000", CI) & ", ")
-            sb.Append("ST(E, kor) = " & E_Reference_354.ToString("0.000", CI) & vbNewLine)
+            sb.Append("ST(E, kor) = " & stE_Einzel_354.ToString("0.000", CI) & vbNewLine)
 
-            ' Clears the corrected extremes and the accumulators before the 690 nm pass reuses
+            ' Clears the extremes and the accumulators before the 690 nm pass reuses
             ' these variables.
+            Emax_354 = -99999999
+            Emin_354 = 99999
             EMax_690 = -99999999
             EMin_690 = 99999
             EE_354 = 0.0
@@ -474,14 +477,30 @@ Partial Friend Class frmKennlinien
                 sb.Append("R2 = " & newRef(TESTintervall)(1).ToString(CI) & ", ")
                 sb.Append(vbNewLine)
             Next
+            EMedian_354 = EE_354 / 20
+            EMedian_690 = E_Reference_354 / 20
+
+            For TESTintervall = 0 To 19
+                EEinzel = CDbl(newMess(TESTintervall)(1)) / CDbl(newMess(TESTintervall)(0))
+                EEinzel = -1.0 * Math.Log10(EEinzel)
+                F_in_690 = CDbl(newRef(TESTintervall)(0)) / CDbl(newRef(TESTintervall)(1))
+                E_Messung_690 = (CDbl(newMess(TESTintervall)(1)) / CDbl(newMess(TESTintervall)(0))) * F_in_690
+                E_Messung_690 = -1.0 * Math.Log10(E_Messung_690)
+
+                stE_354 += (EMedian_354 - EEinzel) ^ 2
+                stE_Einzel_354 += (EMedian_690 - E_Messung_690) ^ 2
+            Next
+            stE_354 = Math.Sqrt(stE_354 / 19.0)
+            stE_Einzel_354 = Math.Sqrt(stE_Einzel_354 / 19.0)
+
             sb.Append("ME = " & EMedian_354.ToString("0.000", CI) & ", ")
             sb.Append("Emax = " & Emax_354.ToString("0.000", CI) & ", ")
             sb.Append("Emin = " & Emin_354.ToString("0.000", CI) & ", ")
-            sb.Append("ST(E) = " & EE_354.ToString("0.000", CI) & vbNewLine)
+            sb.Append("ST(E) = " & stE_354.ToString("0.000", CI) & vbNewLine)
             sb.Append("ME(kor) = " & EMedian_690.ToString("0.000", CI) & ", ")
             sb.Append("Emax(kor) = " & EMax_690.ToString("0.000", CI) & ", ")
             sb.Append("Emin(kor) = " & EMin_690.ToString("0.000", CI) & ", ")
-            sb.Append("ST(E, kor) = " & E_Reference_354.ToString("0.000", CI) & vbNewLine)
+            sb.Append("ST(E, kor) = " & stE_Einzel_354.ToString("0.000", CI) & vbNewLine)
 
             ' Hands the full protocol text to the parent for printing, titled "WEK Photometer
             ' Test".
