@@ -14,6 +14,7 @@ Partial Friend Class frmKennlinien
 
     Private Sub cmdLampeVIS_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdLampeVIS.Click
         ' Ermittlung VIS-Lampenlinie
+        Dim button_disabled As Boolean = False
 
 
         Try
@@ -54,6 +55,7 @@ Partial Friend Class frmKennlinien
                 End If
 
                 If MyParent.btnTrennen.Enabled Then
+                    button_disabled = True
                     MyParent.btnTrennen.Enabled = False
                     MyParent.mnTrennen.Enabled = False
                 End If
@@ -150,7 +152,7 @@ Partial Friend Class frmKennlinien
                         ' The mean is rounded only after the deviation sum above has used the
                         ' unrounded value.
                         Mittelwert = Math.Round(Mittelwert, 1)
-                        StandAbw = 3 * Math.Sqrt(StandAbw) / 9
+                        StandAbw = 3 * Math.Sqrt(StandAbw / 9)
                         ' GetError runs before the rounding below, which reads FehlerStellen after
                         ' this call.
                         MyParent.GetError(StandAbw)
@@ -237,6 +239,8 @@ Partial Friend Class frmKennlinien
         ' This runs after the Try as well, so the form language is restored even when an exception
         ' left the protocol language active.
         MyParent.SetFormLanguage()
+        Application.UseWaitCursor = False
+        SwitchOffButton(button_disabled)
         ProgressBar1.Visible = False
     End Sub
 
@@ -696,18 +700,17 @@ Partial Friend Class frmKennlinien
 #Region " Toolbar Rauschen "
     Private Sub frmKennlinien_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         '-- Tooltip im express test erstellen
-        Using tp As New ToolTip
+        Dim tp As ToolTip = ToolTip1
             Dim txt As String = MyParent._lang.GetLangVal("frmEinstellungen", "ToolTip cmdRauschen")
             txt &= " (VIS, no Cell)"
             tp.SetToolTip(cmdRauschen, txt)
-        End Using
 
 
     End Sub
     Private Sub frmKennlinien_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Try
             '-- Tooltip im express test erstellen
-            Using tp As New ToolTip
+            Dim tp As ToolTip = ToolTip1
                 Dim txt As String = MyParent._lang.GetLangVal("frmEinstellungen", "ToolTip cmdRauschen")
                 txt &= " (VIS, no Cell)"
                 ' The tooltip follows the same modifier choice as cmdRauschen_Click: Ctrl+Alt
@@ -726,7 +729,6 @@ Partial Friend Class frmKennlinien
                     txt &= " (VIS, with Cell)"
                     tp.SetToolTip(cmdRauschen, txt)
                 End If
-            End Using
         Catch ex As Exception
             WriteError("Sub frmKennlinien_KeyDown", ex)
         End Try
@@ -786,6 +788,7 @@ Partial Friend Class frmKennlinien
                     System.Media.SystemSounds.Hand.Play()
                     MyParent.HaltMeasurement(True)
 
+                    SwitchOffButton(button_disabled)
                     Exit Sub
                 End If
 
@@ -802,6 +805,7 @@ Partial Friend Class frmKennlinien
                     '-- Küvette leer?
                     If Not IsCuvetteClear() Then
                         System.Media.SystemSounds.Hand.Play()
+                        SwitchOffButton(button_disabled)
                         Exit Sub
                     End If
                 End If
@@ -837,12 +841,12 @@ Partial Friend Class frmKennlinien
                         result = MessageBox.Show(meld, MyParent._lang.GetLangVal("General", "MessageBox Hinweis"), MessageBoxButtons.YesNo, MessageBoxIcon.Information)
 
                         meld = "   --- signal-to-noise test performed and "
+                        ' The heading is set whether printed now or not, so a later reprint
+                        ' uses it as well.
+                        MyParent.SetProtocolLanguage()
+                        Überschrift2 = MyParent._lang.GetLangVal("frmEinstellungen", "StatExt2")
+                        MyParent.SetFormLanguage()
                         If result = vbYes Then
-                            ' The heading is set only when printing now. Otherwise Überschrift2
-                            ' keeps its previous text.
-                            MyParent.SetProtocolLanguage()
-                            Überschrift2 = MyParent._lang.GetLangVal("frmEinstellungen", "StatExt2")
-                            MyParent.SetFormLanguage()
                             PrintTest(5)
                             meld &= "printed "
                         Else
