@@ -58,7 +58,7 @@ Partial Friend Class frmKennlinien
             MyParent._MNMessage.Show()
             MyParent._MNMessage.BringToFront()
 
-            If MyParent._Software.Abbrechen Then Return False
+            If MyParent._Software.Abbrechen Then Return AbortStreulicht()
 
             ProgressBar1.Value = 3
 
@@ -80,7 +80,7 @@ Partial Friend Class frmKennlinien
             MyParent._MNMessage.Show()
             MyParent._MNMessage.BringToFront()
 
-            If MyParent._Software.Abbrechen Then Return False
+            If MyParent._Software.Abbrechen Then Return AbortStreulicht()
 
             Antwort = MyParent._Com1.WaitForCuvette(False, False)
 
@@ -139,7 +139,7 @@ Partial Friend Class frmKennlinien
             MyParent._MNMessage.Show()
             MyParent._MNMessage.BringToFront()
 
-            If MyParent._Software.Abbrechen Then Return False
+            If MyParent._Software.Abbrechen Then Return AbortStreulicht()
 
             ProgressBar1.Value = 7
 
@@ -155,7 +155,7 @@ Partial Friend Class frmKennlinien
 
             GetZeroValue2("220", False)
 
-            If MyParent._Software.Abbrechen Then Return False
+            If MyParent._Software.Abbrechen Then Return AbortStreulicht()
 
             ProgressBar1.Value = 8
 
@@ -171,7 +171,7 @@ Partial Friend Class frmKennlinien
             MyParent._MNMessage.Show()
             MyParent._MNMessage.BringToFront()
 
-            If MyParent._Software.Abbrechen Then Return False
+            If MyParent._Software.Abbrechen Then Return AbortStreulicht()
             Antwort = MyParent._Com1.WaitForCuvette(True, False)
 
             MyParent._MNMessage.Hide()
@@ -250,6 +250,14 @@ Partial Friend Class frmKennlinien
             MyParent.SetFormLanguage()
             Return False
         End Try
+    End Function
+
+    Private Function AbortStreulicht() As Boolean
+        MyParent._MNMessage.Hide()
+        ProgressBar1.Visible = False
+        System.Windows.Forms.Application.UseWaitCursor = False
+        MyParent.SetFormLanguage()
+        Return False
     End Function
 #End Region
 
@@ -658,6 +666,7 @@ Partial Friend Class frmKennlinien
             System.Windows.Forms.Application.UseWaitCursor = False
         Catch ex As Exception
             WriteError("Function NanoCheck", ex)
+            Success = False
             MyParent._Software.IsBusy = False
             MyParent._Software.NanocheckIsRunning = False
 
@@ -745,6 +754,7 @@ Partial Friend Class frmKennlinien
             End If
         Catch ex As Exception
             WriteError("Function IsCuvetteClear", ex)
+            Success = False
         End Try
 
         Return Success
