@@ -20,6 +20,7 @@ Partial Friend Class frmKennlinien
     ''' logged.
     ''' </summary>
     Private Function Lampenlinie(ByVal Weg As Integer, ByVal RunMulti As Boolean, ByVal Counter As Integer, ByVal Unterfahren As Boolean) As Boolean
+        Dim Wartezustand As Boolean = False
         Try
             ' Zeile1 to Zeile5 are cleared before any check, so an aborted run never leaves an
             ' earlier report's lines behind.
@@ -59,6 +60,7 @@ Partial Friend Class frmKennlinien
                     Return False
                 End If
             End If
+            Wartezustand = True
             Application.UseWaitCursor = True
             GroupBox9.Enabled = False
             Dim Wartetext As String = MyParent._lang.GetLangVal("General", "Wartenfenster")
@@ -89,6 +91,12 @@ Partial Friend Class frmKennlinien
         Catch ex As Exception
             WriteError("Sub Lampenlinie, Weg =  " & Weg.ToString(CI) & ", RunMulti = " & RunMulti.ToString() & ", Counter = " & Counter.ToString(CI) & ", Unterfahren = " & Unterfahren.ToString(), ex)
             Return False
+        Finally
+            If Wartezustand Then
+                MyParent._MNMessage.Hide()
+                Application.UseWaitCursor = False
+                GroupBox9.Enabled = True
+            End If
         End Try
     End Function
 
