@@ -151,7 +151,7 @@ Partial Friend Class frmKennlinien
             OriginalData.Append(MyParent._lang.GetLangVal("PR", "Sollwert") & ";")
             OriginalData.Append(MyParent._lang.GetLangVal("PR", "Toleranz") & ";")
             OriginalData.Append(MyParent._lang.GetLangVal("PR", "SollBereich") & ";")
-            OriginalData.Append(MyParent._lang.GetLangVal("PR", "Loesung1") & ";")
+            OriginalData.Append(MyParent._lang.GetLangVal("PR", "Loesung2") & ";")
             OriginalData.Append(MyParent._lang.GetLangVal("PR", "VB") & vbNewLine)
 
             OriginalData.Append(" ;[E];[±E];[E];" & MyParent._lang.GetLangVal("General", "Wert") & "; " & vbNewLine)
