@@ -421,7 +421,7 @@ Friend Class frmKinetik
         Dim Z, i As Integer
 
         Try
-            If DataGrid.Rows.Count < 2 Then    'Tabelle spaltenweise überschreiben wenn leer
+            If DataGrid.Rows.Count < 1 Then    'Tabelle spaltenweise überschreiben wenn leer
                 For Z = 0 To Werte.GetUpperBound(0) 'Von allen Konzentrationen
                     myReihe = dt.NewRow()
                     myReihe.Item(0) = Math.Round(Werte(Z)(0), 0)
@@ -841,6 +841,13 @@ Friend Class frmKinetik
         End Try
     End Sub
 
+    Private Function AktivWert(ByVal z As Integer) As Double
+        If RadioButton2.Checked = True Then Return W2(z)
+        If RadioButton3.Checked = True Then Return W3(z)
+        If RadioButton4.Checked = True Then Return W5(z)
+        Return W1(z)
+    End Function
+
     Private Sub SelectPoints()
         Dim Y1, Y2 As Double
 
@@ -852,6 +859,12 @@ Friend Class frmKinetik
             'ptsStart und ptsEnde umrechnen in X
             Y1 = IndexF1 * InvXstr(ptsStart.X) + IndexF0 'Merken erster Balken 
             Y2 = IndexF1 * InvXstr(ptsEnde.X) + IndexF0  'Merken letzter Balken 
+
+            If (Y1 > Y2) Then
+                Dim tmpY As Double = Y1
+                Y1 = Y2
+                Y2 = tmpY
+            End If
 
             For Zaehler = 0 To Werte.GetUpperBound(0) 'Index beschreiben
 
@@ -871,7 +884,7 @@ Friend Class frmKinetik
                         SmallY = xY2
                         BigY = xY1
 
-                        If Werte(Zaehler)(1) < SmallY Or Werte(Zaehler)(1) > BigY Then
+                        If AktivWert(Zaehler) < SmallY Or AktivWert(Zaehler) > BigY Then
                             myReihe.Item(2) = False
                         Else
                             myReihe.Item(2) = True
@@ -880,7 +893,7 @@ Friend Class frmKinetik
                         SmallY = xY1
                         BigY = xY2
 
-                        If Werte(Zaehler)(1) < SmallY Or Werte(Zaehler)(1) > BigY Then
+                        If AktivWert(Zaehler) < SmallY Or AktivWert(Zaehler) > BigY Then
                             myReihe.Item(2) = False
                         Else
                             myReihe.Item(2) = True
@@ -899,12 +912,15 @@ Friend Class frmKinetik
     Private Sub ClearImage()
         Try
             ' A new bitmap is made for every redraw, sized to Picture1.
+            Dim altBmp As Bitmap = bmp
+            If Not (btgr Is Nothing) Then btgr.Dispose()
             bmp = New System.Drawing.Bitmap(Picture1.Width, Picture1.Height)
             btgr = Graphics.FromImage(bmp)
 
             btgr.Clear(Color.White)
 
             Picture1.Image = bmp
+            If Not (altBmp Is Nothing) Then altBmp.Dispose()
         Catch ex As Exception
             WriteError("Sub ClearImage", ex)
         End Try
@@ -955,6 +971,10 @@ Friend Class frmKinetik
                 Label2.Text = Math.Round(InvXstr(e.X), 1).ToString(CI) & " s / " & (Math.Round(InvYstr(e.Y), 3)).ToString(CI) & " 1/Ext"
             End If
 
+            If RadioButton4.Checked = True Then
+                Label2.Text = Math.Round(InvXstr(e.X), 1).ToString(CI) & " s / " & (Math.Round(InvYstr(e.Y), 3)).ToString(CI) & " 1/(2Ext^2)"
+            End If
+
         Catch ex As Exception
             WriteError("Sub Picture1_MouseMove, e.X = " & e.X.ToString(CI) & ", e.Y = " & e.Y.ToString(CI), ex)
         End Try
@@ -997,6 +1017,7 @@ Friend Class frmKinetik
             StrichabstandX = CInt(Breite / 10)
             StrichabstandY = CInt(Höhe / 10)
 
+            If Not (btgr Is Nothing) Then btgr.Dispose()
             btgr = Graphics.FromImage(Picture1.Image)
 
             btgr.DrawLine(SStift, 15, CSng((Höhe + Margin_Y)), CSng((Breite + Margin_X)), CSng((Höhe + Margin_Y)))
@@ -1111,6 +1132,7 @@ Friend Class frmKinetik
             ' and not over the previous line. After PrintScale, btgr draws into the new bitmap.
             GetMax()
             PrintScale(False)
+            If Not (btgr Is Nothing) Then btgr.Dispose()
             btgr = Graphics.FromImage(Picture1.Image)
             ' Pixels 10 and 290 match the 300-pixel Picture1. With bx = 15 and FaktorX = 0.45 they
             ' map to about -11.1 s and 611.1 s, so the line runs slightly past both ends of the
@@ -1700,7 +1722,6 @@ Friend Class frmKinetik
                 Else
                     Text = MyParent._lang.GetLangVal("frmKinetik", "CalError")
                     MessageBox.Show(Text, MyParent._lang.GetLangVal("General", "Massagebox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Error)
-                    Exit Sub
                 End If
 
             End Using
