@@ -186,7 +186,7 @@ Friend Class frmLOG
 
             ' Starting one past the current caret moves a repeated search beyond the match already
             ' selected. For example, a match selected at 40 makes the next search start at 41.
-            If intStart > 0 Then
+            If intStart > 0 OrElse txtLOG.SelectionLength > 0 Then
                 intStart += 1
             End If
 
@@ -205,9 +205,9 @@ Friend Class frmLOG
             If intFound > -1 Then
                 txtLOG.Focus()
                 txtLOG.SelectionStart = intFound
-                txtLOG.SelectionLength = txtSuche.Text.Length
+                txtLOG.SelectionLength = txtSuche.Text.Trim.Length
                 txtLOG.ScrollToCaret()
-                txtLOG.Select(intFound, txtSuche.Text.Length)
+                txtLOG.Select(intFound, txtSuche.Text.Trim.Length)
             End If
 
         Catch ex As Exception
