@@ -83,6 +83,7 @@ Partial Friend Class frmMethodCenter
             Dim FI As frmUVIS.OpenPathResult = MyParent._Writer.GetFolder(MyParent._lang.GetLangVal("frmMethodCenter", "ContextCopyDatabase"), Folder, True)
             If FI.Result = DialogResult.Cancel Or FI.Result = DialogResult.Abort Then
                 Path = String.Empty
+                Exit Sub
             Else
                 If Decrypt = True Then
                     Path = FI.Path
@@ -145,10 +146,12 @@ Partial Friend Class frmMethodCenter
             End Using
 
             If IO.File.Exists(Filename) = True Then
-                ' Older copies shift one step before the chosen file is copied in: .old.old goes
+                ' The chosen file is read first, as it may be the database or one of its copies.
+                ' Older copies then shift one step before it is written in: .old.old goes
                 ' to .old.old.old, .old to .old.old, and the current file to .old. This order
                 ' frees each target first, because the two copies that follow do not overwrite and
                 ' would throw if their target still existed.
+                Dim Inhalt() As Byte = IO.File.ReadAllBytes(Filename)
                 If IO.File.Exists(Methodenpfad & ".old.old") = True Then
                     IO.File.Copy(Methodenpfad & ".old.old", Methodenpfad & ".old.old.old", True)
                     IO.File.Delete(Methodenpfad & ".old.old")
@@ -161,7 +164,7 @@ Partial Friend Class frmMethodCenter
                     IO.File.Copy(Methodenpfad, Methodenpfad & ".old")
                     IO.File.Delete(Methodenpfad)
                 End If
-                IO.File.Copy(Filename, Methodenpfad)
+                IO.File.WriteAllBytes(Methodenpfad, Inhalt)
             Else
                 ' No file is replaced, but the current database is still checked and reopened
                 ' below.
@@ -277,8 +280,7 @@ Partial Friend Class frmMethodCenter
                     ' The trimmed text of column 1 decides whether a row is empty. Any exception,
                     ' such as a null value, ends the pass and is logged.
                     MNumber = r.Cells(1).Value.ToString.Trim
-                    If MNumber = String.Empty Then T.Rows.Remove(r)
-                    i += 1
+                    If MNumber = String.Empty Then T.Rows.Remove(r) Else i += 1
                 End If
 
             Loop Until i >= T.Rows.Count - 1
@@ -371,6 +373,7 @@ Partial Friend Class frmMethodCenter
         Catch W As Exception
             WriteError("Sub FillPhotometerTable (II)", W)
         Finally
+            MyParent._Software.PortIsActive = False
             MetList = Nothing
             Mets = Nothing
             MetList = Nothing
