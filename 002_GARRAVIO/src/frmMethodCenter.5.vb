@@ -220,6 +220,7 @@ Partial Class frmMethodCenter
                 Exit Sub
             ElseIf MyParent._Software.Abbrechen Then
                 Me.CloseTimer()
+                Exit Sub
             End If
             If Me.Sekunden = 0 Then
                 ' Timer1 stays off while the scan is triggered and the sample name is set, and it
