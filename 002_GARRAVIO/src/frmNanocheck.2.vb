@@ -158,11 +158,11 @@ Partial Friend Class frmNanocheck
                         ' The lot is the file name after the last "\", cut before its first dot
                         ' and after its first "_". For example, "C:\Check\NC_0815.txt" gives
                         ' "0815". A name without "_" keeps the whole part before the dot, and
-                        ' every file name needs a dot.
+                        ' a name without a dot is not cut there.
                         lngIndex = temp(i).LastIndexOf("\", StringComparison.Ordinal)
                         strLot = temp(i).Substring(lngIndex + 1)
                         lngIndex = strLot.IndexOf(".", StringComparison.Ordinal)
-                        strLot = strLot.Substring(0, lngIndex)
+                        If lngIndex >= 0 Then strLot = strLot.Substring(0, lngIndex)
                         lngIndex = strLot.IndexOf("_", StringComparison.Ordinal)
                         strLot = strLot.Substring(lngIndex + 1)
                         lstLots.Items.Add(strLot)
