@@ -271,12 +271,12 @@ Partial Class frmNanocheck
       MyParent._Encryptor.Encrypt()
       content = MyParent._Encryptor.Get_Data
 
-      lstLots.Items.Add(txtLOT2.Text.Trim)
-
       ' FileMode.Create together with the existence check above means this always writes a new
       ' file.
-      MyParent._Writer.SaveText(content, f, IO.FileMode.Create, System.Text.Encoding.GetEncoding("windows-1252"))
+      If Not MyParent._Writer.SaveText(content, f, IO.FileMode.Create, System.Text.Encoding.GetEncoding("windows-1252")) Then Return WriteOK
       'Writen into File
+
+      lstLots.Items.Add(txtLOT2.Text.Trim)
 
       WriteOK = True
     Catch ex As Exception
