@@ -100,9 +100,9 @@ Partial Friend Class frmNanocheck
                         If split_text.GetUpperBound(0) > 1 Then
                             Result(k - 5)(3) = split_text(2)
                         End If
-
-                        k = k + 1
                     End If
+
+                    k = k + 1
                 Loop
 
 
@@ -127,9 +127,9 @@ Partial Friend Class frmNanocheck
                         If split_text.GetUpperBound(0) > 1 Then
                             Result(k - k_Start)(4) = split_text(2)
                         End If
-
-                        k = k + 1
                     End If
+
+                    k = k + 1
                 Loop Until k = text_array.GetUpperBound(0)
 
                 GroupBox2.Enabled = False
@@ -314,13 +314,6 @@ Partial Friend Class frmNanocheck
 
             MyParent.ToolStripProgressBar1.Value = 40
 
-            ' Adding the lot does not select it, so the file is not loaded here; that happens when
-            ' the user picks it in lstLots.
-            lstLots.Items.Add(lstLots2.Text.Trim)
-            If lstLots.Items.Count > 0 Then
-                lstLots.Enabled = True
-            End If
-
             MyParent.ToolStripProgressBar1.Value = 60
 
             ' Verschluesseln
@@ -331,7 +324,13 @@ Partial Friend Class frmNanocheck
             ui_text = MyParent._Encryptor.Get_Data
 
             ' ----------
-            MyParent._Writer.SaveText(DirectCast(ui_text, String), MyParent.NanoCheck_Path & "\nanocheck_" & lstLots2.Text.Trim & ".def", IO.FileMode.Create, System.Text.Encoding.GetEncoding("windows-1252"))
+            ' Adding the lot does not select it, so the file is not loaded here; that happens when
+            ' the user picks it in lstLots. A lot whose file was not written is not added.
+            If MyParent._Writer.SaveText(DirectCast(ui_text, String), MyParent.NanoCheck_Path & "\nanocheck_" & lstLots2.Text.Trim & ".def", IO.FileMode.Create, System.Text.Encoding.GetEncoding("windows-1252")) Then lstLots.Items.Add(lstLots2.Text.Trim)
+            If lstLots.Items.Count > 0 Then
+                lstLots.Enabled = True
+            End If
+
             MyParent.ToolStripProgressBar1.Value = 70
             Application.UseWaitCursor = False
             MyParent.ToolStripProgressBar1.Visible = False
