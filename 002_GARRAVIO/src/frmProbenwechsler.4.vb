@@ -681,11 +681,19 @@ Partial Friend Class frmProbenwechsler
                         Case Else : MyParent._tData.CuvetteType = -1
                     End Select
 
-                    ' i - myStart matches PresentRowPos only while the run started at myStart with
-                    ' PresentRowPos 0. A row past the end throws and halts through the Catch.
-                    MyParent._tData.SampleComments = SampleList.Rows(i - myStart).Item(3).ToString
+                    ' PresentRowPos selects the row for this position. Past the last row the
+                    ' position is recorded as "Pos. n" with no comment.
+                    If PresentRowPos <= SampleList.Rows.Count - 1 Then
+                        MyParent._tData.SampleComments = SampleList.Rows(PresentRowPos).Item(3).ToString
+                    Else
+                        MyParent._tData.SampleComments = String.Empty
+                    End If
                     MyParent._tData.SampleName = "Pos. " & i.ToString(CI)
-                    MyParent._tData.ExperimentTitle = SampleList.Rows(i - myStart).Item(1).ToString
+                    If PresentRowPos <= SampleList.Rows.Count - 1 Then
+                        MyParent._tData.ExperimentTitle = SampleList.Rows(PresentRowPos).Item(1).ToString
+                    Else
+                        MyParent._tData.ExperimentTitle = "Pos. " & i.ToString(CI)
+                    End If
                     MyParent._tData.SampleID = i.ToString(CI)
                     MyParent._tData.W1 = CInt(lstWL2.Text.Trim)
                     MyParent._tData.W2 = CInt(lstWellenlänge.Text.Trim)
@@ -703,9 +711,19 @@ Partial Friend Class frmProbenwechsler
                     lblEinheit.Text = String.Empty
                     Label8.Text = String.Empty
                     If i < myEnde Then
-                        If chkNadelspülen.Checked Then NadelSpülen(Tiefe)
+                        If chkNadelspülen.Checked Then
+                            If NadelSpülen(Tiefe) = False Then
+                                System.Media.SystemSounds.Exclamation.Play()
+                                Exit Sub
+                            End If
+                        End If
                     Else
-                        If chkNach.Checked = False And chkNadelspülen.Checked Then NadelSpülen(Tiefe)
+                        If chkNach.Checked = False And chkNadelspülen.Checked Then
+                            If NadelSpülen(Tiefe) = False Then
+                                System.Media.SystemSounds.Exclamation.Play()
+                                Exit Sub
+                            End If
+                        End If
                     End If
                     lblStatus.Text = String.Empty
                     lblStatus.Refresh()
