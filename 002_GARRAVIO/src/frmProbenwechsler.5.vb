@@ -666,9 +666,9 @@ Partial Friend Class frmProbenwechsler
                     'Remark
                     ExportRow(8) = WertString & " Std.Failed"
                 End If
+            Else
+                ExportRow(8) = WertString
             End If
-
-            ExportRow(8) = WertString
 
             'Probenverdünnung
             ExportRow(9) = Verdünnungsfaktor.ToString(CI)
