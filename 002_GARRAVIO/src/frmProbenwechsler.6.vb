@@ -269,6 +269,7 @@ Partial Class frmProbenwechsler
                 Else
                     ' Declining clears the parent's abort flag, so the run carries on.
                     MyParent._Software.Abbrechen = False
+                    Exit Sub
                 End If
             Else
                 Msg = MyParent._lang.GetLangVal("frmProbenwechsler", "FailedStandard") & ". Pos = " & StandardFailedPos.ToString(CI)
