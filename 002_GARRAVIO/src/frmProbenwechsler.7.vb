@@ -27,9 +27,9 @@ Partial Friend Class frmProbenwechsler
                     If LastCell = "0" Or LastCell.Trim = String.Empty Then
                         Dim q As Integer = 0
 
-                        ' The loop asks at most five times: q reaches 5 on the fifth pass, and the
-                        ' click then ends without resuming. PauseType, the play icon and the
-                        ' disabled buttons stay as they were.
+                        ' The loop asks at most five times: q reaches 5 on the fifth pass, and if
+                        ' that reading shows no cuvette the click ends without resuming. PauseType,
+                        ' the play icon and the disabled buttons then stay as they were.
                         Do
                             Message = MyParent._lang.GetLangVal("frmProbenwechsler", "KeineKuevetteNachPause")
                             MessageBox.Show(Message, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -41,7 +41,7 @@ Partial Friend Class frmProbenwechsler
                             ' loop.
                             If LastCell = "14" Then LastCell = "0"
                             q = q + 1
-                            If q > 4 Then Exit Sub
+                            If q > 4 AndAlso Val(LastCell) <= 0 Then Exit Sub
 
                         Loop While Val(LastCell) <= 0
                     End If
@@ -67,6 +67,7 @@ Partial Friend Class frmProbenwechsler
                         System.Media.SystemSounds.Exclamation.Play() 'Ton abspielen
 
                         MessageBox.Show(Message, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        SetPauseButton_Start()
                         Exit Sub
 
                     End If
