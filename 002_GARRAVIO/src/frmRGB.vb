@@ -250,9 +250,9 @@ Friend Class frmRGB
                 txtTheta.Text = txtTheta.Text.Replace(",", ".")
 
                 'Nur Administratoren dürfen die Sayboltwerte ändern.
-                If Val(txtAlpha.Text.Trim) <> 45.4 Then
-                    If Not MyParent._MN_User.Is_Administrator Then
-                        txtAlpha.Text = "45.4"
+                If Val(txtAlpha.Text.Trim) <> Val(._Color_Settings.SayboltAlpha.ToString(CI)) Then
+                    If Not MyParent._MN_User.Is_Administrator AndAlso Val(txtAlpha.Text.Trim) <> 45.4 Then
+                        txtAlpha.Text = ._Color_Settings.SayboltAlpha.ToString(CI)
                         MyParent.SetControlRed(txtAlpha, String.Empty, True)
                         Exit Sub
                     Else
@@ -261,9 +261,9 @@ Friend Class frmRGB
                 End If
 
 
-                If Val(txtBeta.Text.Trim) <> 32.8077 Then
-                    If Not MyParent._MN_User.Is_Administrator Then
-                        txtBeta.Text = "32.8077"
+                If Val(txtBeta.Text.Trim) <> Val(._Color_Settings.SayboltBeta.ToString(CI)) Then
+                    If Not MyParent._MN_User.Is_Administrator AndAlso Val(txtBeta.Text.Trim) <> 32.8077 Then
+                        txtBeta.Text = ._Color_Settings.SayboltBeta.ToString(CI)
                         MyParent.SetControlRed(txtBeta, String.Empty, True)
                         Exit Sub
                     Else
@@ -271,9 +271,9 @@ Friend Class frmRGB
                     End If
                 End If
 
-                If Val(txtTheta.Text.Trim) <> 2.2356 Then
-                    If Not MyParent._MN_User.Is_Administrator Then
-                        txtTheta.Text = "2.2356"
+                If Val(txtTheta.Text.Trim) <> Val(._Color_Settings.SayboltTheta.ToString(CI)) Then
+                    If Not MyParent._MN_User.Is_Administrator AndAlso Val(txtTheta.Text.Trim) <> 2.2356 Then
+                        txtTheta.Text = ._Color_Settings.SayboltTheta.ToString(CI)
                         MyParent.SetControlRed(txtTheta, String.Empty, True)
                         Exit Sub
                     Else
