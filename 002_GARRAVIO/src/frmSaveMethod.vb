@@ -379,6 +379,7 @@ Friend Class frmSaveMethod
 
             ' IsMetFree reports a free slot only as the exact string "TRUE". Anything else marks
             ' the number red.
+            Me.NumberIsFree = False
             B1 = Me.MyParent._Com1.IsMetFree(Me.lstNummer.Text)
             If B1 = "TRUE" Then
                 System.Media.SystemSounds.Asterisk.Play()
@@ -528,10 +529,6 @@ Friend Class frmSaveMethod
             If Not Me.CheckTextBox(Me.txtVon, String.Empty) Then Exit Sub
             If Not Me.CheckTextBox(Me.txtBis, String.Empty) Then Exit Sub
 
-            ' Any limit exceeded here stops the save. Some fields are truncated or focused so the
-            ' next press can succeed.
-            If Not Me.MethodePrüfen() Then Exit Sub
-
             Me.Method.MethodNumber = Me.lstNummer.Text.Trim
             Me.Method.MethodName = Me.txtTitel.Text.Trim
             Me.Method.Unit = Me.lstEinheit.Text.Trim
@@ -551,6 +548,10 @@ Friend Class frmSaveMethod
             Me.Method.ScanKineticTime = "0"
             Me.Method.ScanKineticNumber = "0"
             Me.Method.BAR_Code_Number = CInt(Val(Me.txtBarCode.Text.Trim))
+
+            ' Any limit exceeded here stops the save. Some fields are truncated or focused so the
+            ' next press can succeed.
+            If Not Me.MethodePrüfen() Then Exit Sub
 
             ' A range with no decimal point gets "." plus one "0" whenever decimals is not "0".
             ' For example, "5" becomes "5.0", while "5.25" is left unchanged. The comma was
