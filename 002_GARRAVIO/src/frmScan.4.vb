@@ -259,8 +259,8 @@ Partial Friend Class frmScan
         Try
 
             ' Drags shorter than 10 px in either direction count as clicks and never zoom.
-            If Abs(X - ptsStart.X) < 10 Then Exit Sub
-            If Abs(Y - ptsStart.Y) < 10 Then Exit Sub
+            If Abs(X + KorX - ptsStart.X) < 10 Then Exit Sub
+            If Abs(Y + KorY - ptsStart.Y) < 10 Then Exit Sub
 
             If (X < 20 Or Y < 20) Then Return
             If (X > PictureBox1.Location.X + PictureBox1.Width - 20) Or (Y > PictureBox1.Location.Y + PictureBox1.Height - 20) Then Exit Sub
