@@ -25,8 +25,8 @@ Partial Friend Class frmScan
                 .Y_Multiplicator = 1.0
 
                 ' IsSystem is set before any other step so that code checking it skips redraws and
-                ' unsaved marking while the baseline state changes. Only the leaving branch resets
-                ' it.
+                ' unsaved marking while the baseline state changes. Only the leaving branch, or an
+                ' error outside the mode, resets it.
                 MyParent._Software.IsSystem = True
                 chkNullLine.Checked = True
 
@@ -88,6 +88,7 @@ Partial Friend Class frmScan
             End With
 
         Catch ex As Exception
+            If Not IsNullLinie Then MyParent._Software.IsSystem = False
             Call WriteError("Sub cmdNullLinie_Click", ex)
         End Try
 
@@ -514,6 +515,7 @@ Partial Friend Class frmScan
             End If
             IsScroll = False
         Catch ex As Exception
+            IsScroll = False
             Call WriteError("Sub TrackSmoothFactor_Scroll", ex)
         End Try
 
@@ -538,6 +540,7 @@ Partial Friend Class frmScan
             End If
             IsScroll = False
         Catch ex As Exception
+            IsScroll = False
             Call WriteError("Sub TrackMultiplicator_Scroll", ex)
         End Try
 
@@ -560,6 +563,7 @@ Partial Friend Class frmScan
             End If
             IsScroll = False
         Catch ex As Exception
+            IsScroll = False
             Call WriteError("Sub TrackXShift_Scroll", ex)
         End Try
     End Sub
@@ -587,6 +591,7 @@ Partial Friend Class frmScan
             If Not MyParent._Software.IsSystem Then Call DrawNew()
             IsScroll = False
         Catch ex As Exception
+            IsScroll = False
             Call WriteError("Sub TrackYShift_Scroll", ex)
         End Try
     End Sub
