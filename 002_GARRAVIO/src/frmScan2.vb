@@ -512,8 +512,10 @@ Partial Friend Class frmScan
     Private Sub PeakVergleich(ByVal X As Integer, ByVal y As Integer)
         Dim M1() As Double = Nothing
         Dim SS As Integer = 0
+        Dim SI() As Integer = Nothing
         Try
             ReDim M1(MyParent._Scans.GetUpperBound(0))
+            ReDim SI(MyParent._Scans.GetUpperBound(0))
             M1.Initialize()
             prscan = MyParent._Scan_Values.PresentScan
             Dim t As Double
@@ -527,27 +529,28 @@ Partial Friend Class frmScan
                         Exit For
                     End If
                 Next
+                SI(s) = SS
             Next
             ' Whether the smoothed arrays are used is decided by the present scan's Smooth flag,
             ' and that choice then applies to every scan.
             If MyParent._Scans(prscan).Smooth > 0 Then
                 If MyParent._Draw_Settings.ShowExtinction Then
                     For t1 = 0 To MyParent._Scans.GetUpperBound(0)
-                        M1(t1) = MyParent._Scans(t1).GPoint(SS)
+                        M1(t1) = MyParent._Scans(t1).GPoint(SI(t1))
                     Next
                 Else
                     For t1 = 0 To MyParent._Scans.GetUpperBound(0)
-                        M1(t1) = MyParent._Scans(t1).TGPoint(SS)
+                        M1(t1) = MyParent._Scans(t1).TGPoint(SI(t1))
                     Next
                 End If
             Else
                 If MyParent._Draw_Settings.ShowExtinction Then
                     For t1 = 0 To MyParent._Scans.GetUpperBound(0)
-                        M1(t1) = MyParent._Scans(t1).EPoint(SS)
+                        M1(t1) = MyParent._Scans(t1).EPoint(SI(t1))
                     Next
                 Else
                     For t1 = 0 To MyParent._Scans.GetUpperBound(0)
-                        M1(t1) = MyParent._Scans(t1).TPoint(SS)
+                        M1(t1) = MyParent._Scans(t1).TPoint(SI(t1))
                     Next
                 End If
             End If
