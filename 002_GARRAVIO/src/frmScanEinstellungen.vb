@@ -40,7 +40,7 @@ Friend Class frmScanEinstellungen
             ' The current scan is redrawn only when CheckOpenWindow("frmScan") gives more than
             ' -99, a scan is selected, and it is not a lamp line.
             If MyParent.Get_Scans_Length > 0 Then
-                If MyParent.CheckOpenWindow("frmScan") > -99 And MyParent._Scan_Values.PresentScan > -1 And Not MyParent._Scans(MyParent._Scan_Values.PresentScan).IsLampLine Then
+                If MyParent.CheckOpenWindow("frmScan") > -99 AndAlso MyParent._Scan_Values.PresentScan > -1 AndAlso Not MyParent._Scans(MyParent._Scan_Values.PresentScan).IsLampLine Then
                     MyParent.DrawScan(1, -99)
                 End If
             End If
@@ -700,6 +700,7 @@ Friend Class frmScanEinstellungen
 
 
         Me.lstFavoriten.Items.Clear()
+        Me.cmdDelete.Enabled = False
         For i As Integer = 0 To Me.dvFavoriten.Count - 1
             Dim Name As String = Me.dvFavoriten(i).Row.Item("NAME").ToString
             Me.lstFavoriten.Items.Add(Name)
