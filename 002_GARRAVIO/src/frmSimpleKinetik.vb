@@ -414,11 +414,11 @@ Partial Friend Class frmSimpleKinetik
             End If
 
             ' Value is the interval converted from seconds to minutes. It is rejected when it
-            ' exceeds twice the duration. For example, 3600 s gives 60 min: that passes with a 30
-            ' min duration (60 ≤ 60) but fails with 20 min (60 > 40).
+            ' exceeds the duration, which would leave fewer than two readings. For example, 3600 s
+            ' gives 60 min: that passes with a 60 min duration (60 ≤ 60) but fails with 30 min.
             Dim Value As Double = Val(lstInterval.Text.Trim) / 60.0
 
-            If Value > 2 * Val(lstZeit.Text.Trim) Then
+            If Value > Val(lstZeit.Text.Trim) Then
                 Me.MyParent.HaltMeasurement(True)
                 Message = Me.MyParent._lang.GetLangVal("General", "WrongInterval")
                 System.Windows.Forms.MessageBox.Show(Message, Me.MyParent._lang.GetLangVal("General", "MessageBox Warnung"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
