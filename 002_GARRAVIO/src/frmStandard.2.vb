@@ -166,6 +166,9 @@ Partial Friend Class frmStandard
             If FirstCuvette <> "14" Then
                 XY = MyParent._lang.GetLangVal("frmStandard", "TruebungsKuevette")
                 MessageBox.Show(XY, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Error)
+                MyParent.HaltMeasurement(True)
+                AlteBezeichnung = String.Empty
+                SwitchOffButton(SwitchOff)
                 cmdTrübung.Enabled = True
                 Exit Sub
             End If
@@ -202,6 +205,7 @@ Partial Friend Class frmStandard
             If Verdünnungsfaktor > 0 Then NTU = NTU * (1 + Verdünnungsfaktor)
             Eingang.Append(GetTrübungsProtocol(NTU) & vbNewLine)
             MyParent.HaltMeasurement(False)
+            SwitchOffButton(SwitchOff)
 
             ' This converts NTU to EBC by a fixed ratio, with CInt rounding to the nearest
             ' integer. For example, 400 NTU gives 0.2536 × 400 = 101.44, which becomes 101 EBC.
@@ -505,6 +509,7 @@ Partial Friend Class frmStandard
 
             MyParent.SetProtocolLanguage()
             RechenträgerEingang.Append(GetProtocolHeader(lstWellenlänge.Text))
+            MyParent.SetProtocolLanguage()
 
             If chkLuft.Checked = True Then
                 RechenträgerEingang.Append(MyParent._lang.GetLangVal("frmScandaten", "chkLuft") & " : " & MyParent._lang.GetLangVal("General", "Yes"))
@@ -584,6 +589,7 @@ Partial Friend Class frmStandard
         Try
             MyParent.SetProtocolLanguage()
             Eingang.Append(GetProtocolHeader("860"))
+            MyParent.SetProtocolLanguage()
 
             If Verdünnungsfaktor > 0 Then Eingang.Append(MyParent._lang.GetLangVal("XML_Photometer", "Verdünnung") & " : [1 + " & Verdünnungsfaktor.ToString(CI) & "]" & vbNewLine)
 
