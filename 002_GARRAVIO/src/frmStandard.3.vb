@@ -140,8 +140,8 @@ Partial Friend Class frmStandard
                         Result += F(3) * (Extinktion ^ 3)
                         Result += F(2) * (Extinktion ^ 2)
                         Result += F(1) * Extinktion
-                        Result = Result * (1 + Verdünnungsfaktor)
                         Result += F(0)
+                        Result = Result * (1 + Verdünnungsfaktor)
                         'Fehler
                         If Extinktion < 0.501 Then
                             ' The error terms follow the derivative of the polynomial, 4·F4·E³ +
@@ -357,12 +357,14 @@ Partial Friend Class frmStandard
         Dim x As Integer
         Dim r As Integer
         Dim c As Integer
+        Dim IsDecrypted As Boolean = False
 
         Try
             ' The method file is decrypted only while it is read, then encrypted again. When the
             ' file holds two tables, the second one holds the methods.
             If System.IO.File.Exists(DataDir) Then
                 MyParent.EncryptIni(DataDir, False)
+                IsDecrypted = True
                 ds1 = New DataSet
                 ds1.Locale = CI
 
@@ -382,6 +384,7 @@ Partial Friend Class frmStandard
                 Next
 
                 MyParent.EncryptIni(DataDir, True)
+                IsDecrypted = False
                 InitializeLeftMethod()
                 ' dt2 receives exactly the rows added to lstMethoden, in the same order, so a list
                 ' index also indexes dt2. Rows are copied by column position, so both tables must
@@ -405,6 +408,7 @@ Partial Friend Class frmStandard
             End If
         Catch ex As Exception
             WriteError("Sub GetMetList", ex)
+            If IsDecrypted Then MyParent.EncryptIni(DataDir, True)
 
         End Try
         ' Leaves no method selected after loading, even after an error.
@@ -457,9 +461,8 @@ Partial Friend Class frmStandard
                     MyMesgTyp = MyParent._lang.GetLangVal("frmStandard", "Truebung") & " NTU (860 nm/<90°)"
                 End If
             End If
-            ' Unlike the Val call in Berechnen, CInt throws on non-numeric text. The exception is
-            ' caught below and no row is exported.
-            MyDec = CInt(txtDezimalen.Text.Trim)
+            ' As in Berechnen, Val returns 0 for text that is not a number.
+            MyDec = CInt(Val(txtDezimalen.Text.Trim))
 
             ' With no calculated result shown, the absorbance is exported with 3 decimals instead
             ' of a concentration.
@@ -496,7 +499,7 @@ Partial Friend Class frmStandard
                 MyResult = 0
             ElseIf Me.StandardMeasurement.NominalValue > 0 Then
                 If MyResult < Me.StandardMeasurement.NominalValue - Me.StandardMeasurement.Tolerance Or MyResult > Me.StandardMeasurement.NominalValue + Me.StandardMeasurement.Tolerance Then
-                    myMeldung = ", Std. ( " & Me.StandardMeasurement.NominalValue.ToString(CI) & " failed ("
+                    myMeldung &= ", Std. ( " & Me.StandardMeasurement.NominalValue.ToString(CI) & " failed ("
                     myMeldung &= MyResult.ToString(CI) & ")"
                 Else
                     myMeldung &= ", Std. OK"
