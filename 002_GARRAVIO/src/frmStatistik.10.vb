@@ -458,7 +458,7 @@ Partial Friend Class frmStatistik
 
             ClearVariables()
 
-            If Grid1.Rows.Count > 2 And Grid1.Rows(1).Cells(1).ToString = String.Empty Then
+            If Grid1.Rows.Count > 2 And Convert.ToString(Grid1.Rows(1).Cells(1).Value, CultureInfo.InvariantCulture) <> String.Empty Then
                 Dim Msg As String = MyParent._lang.GetLangVal("frmStatistik", "Daten Loeschen")
                 Dim Ergebnis As Int32 = CInt(MessageBox.Show(Msg, MyParent._lang.GetLangVal("General", "MessageBox Warnung"), MessageBoxButtons.YesNo, MessageBoxIcon.Warning))
                 If Ergebnis = DialogResult.No Then Exit Sub
