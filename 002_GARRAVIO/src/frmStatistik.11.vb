@@ -57,11 +57,6 @@ Partial Friend Class frmStatistik
             End If
             MyStb.Append(ControlChars.NewLine)
 
-            If chkSimulation.Checked Then
-                MyStb.Append(MyParent._lang.GetLangVal("frmStatistik", "SimulationMode") & ControlChars.NewLine)
-            End If
-            MyStb.Append(ControlChars.NewLine)
-
             MyStb.Append(MyParent._lang.GetLangVal("PrintSM", "Anzahl") & " : " & GetAllPoints.ToString(CI) & ControlChars.NewLine)
             MyStb.Append(MyParent._lang.GetLangVal("frmCreateMethod", "WL") & " : " & lstWellenlänge.Text & ControlChars.NewLine)
             MyStb.Append(MyParent._lang.GetLangVal("PrintSM", "Unit") & lstEinheit.Text & ControlChars.NewLine)
@@ -193,20 +188,20 @@ Partial Friend Class frmStatistik
 
             MyStb.Append(MyParent._lang.GetLangVal("PrintSM", "Title2") & ControlChars.NewLine)
             MyStb.Append(MyParent._lang.GetLangVal("PrintSM", "Varianz") & " Va = " & Format(V(lstReg.SelectedIndex), "0.0000") & ControlChars.NewLine)
-            MyStb.Append(MyParent._lang.GetLangVal("PrintSM", "R") & " R^2 = " & Format(K(lstReg.SelectedIndex), "0.0000"))
-            MyStb.Append(MyParent._lang.GetLangVal("PrintSM", "Restst") & " Sy = " & Format(Sy0(lstReg.SelectedIndex), "0.0000"))
+            MyStb.Append(MyParent._lang.GetLangVal("PrintSM", "R") & " R^2 = " & Format(K(lstReg.SelectedIndex), "0.0000") & ControlChars.NewLine)
+            MyStb.Append(MyParent._lang.GetLangVal("PrintSM", "Restst") & " Sy = " & Format(Sy0(lstReg.SelectedIndex), "0.0000") & ControlChars.NewLine)
 
             ' SF0, SF1, the DIN 32645 limits and VB1 are reported only for the linear regression.
             If lstReg.SelectedIndex = 0 Then
-                MyStb.Append(MyParent._lang.GetLangVal("PrintSM", "Stv") & " a S(F0) = " & Format(SF0(0), "0.0000"))
-                MyStb.Append(MyParent._lang.GetLangVal("PrintSM", "Stv") & " b S(F1) = " & Format(SF1(0), "0.0000"))
+                MyStb.Append(MyParent._lang.GetLangVal("PrintSM", "Stv") & " a S(F0) = " & Format(SF0(0), "0.0000") & ControlChars.NewLine)
+                MyStb.Append(MyParent._lang.GetLangVal("PrintSM", "Stv") & " b S(F1) = " & Format(SF1(0), "0.0000") & ControlChars.NewLine)
             End If
-            MyStb.Append(MyParent._lang.GetLangVal("PrintSM", "VerfSt") & " s(x0) = " & Format(verfSt(lstReg.SelectedIndex), "0.0000"))
-            MyStb.Append(MyParent._lang.GetLangVal("PrintSM", "VerfVar") & " V(x0) = " & Format(verfVarKo(lstReg.SelectedIndex), "0.0000") & " %")
+            MyStb.Append(MyParent._lang.GetLangVal("PrintSM", "VerfSt") & " s(x0) = " & Format(verfSt(lstReg.SelectedIndex), "0.0000") & ControlChars.NewLine)
+            MyStb.Append(MyParent._lang.GetLangVal("PrintSM", "VerfVar") & " V(x0) = " & Format(verfVarKo(lstReg.SelectedIndex), "0.0000") & " %" & ControlChars.NewLine)
 
-            MyStb.Append("Sx =" & Format(Sx(lstReg.SelectedIndex), "0.0000"))
-            MyStb.Append("Sy =" & Format(Sy(lstReg.SelectedIndex), "0.0000"))
-            MyStb.Append("Sxy =" & Format(Sxy(lstReg.SelectedIndex), "0.0000"))
+            MyStb.Append("Sx =" & Format(Sx(lstReg.SelectedIndex), "0.0000") & ControlChars.NewLine)
+            MyStb.Append("Sy =" & Format(Sy(lstReg.SelectedIndex), "0.0000") & ControlChars.NewLine)
+            MyStb.Append("Sxy =" & Format(Sxy(lstReg.SelectedIndex), "0.0000") & ControlChars.NewLine)
             ' Alpha index 5 reports 0.950, the same as index 1, matching the percentage printed
             ' above.
             If lstReg.SelectedIndex = 0 Then
@@ -234,7 +229,7 @@ Partial Friend Class frmStatistik
             If lstReg.SelectedIndex = 2 Then
                 Dim _tmp As String
                 _tmp = "VB(1/2) = ±" & Format(VB2, "0.000") & " " & lstEinheit.Text & ControlChars.NewLine
-                Format(_tmp, "")
+                MyStb.Append(_tmp)
             End If
             MyStb.Append(Firma(0) & "    " & Firma(1) & ControlChars.NewLine)
             MyStb.Append(Firma(2) & ControlChars.NewLine)
@@ -634,10 +629,9 @@ Partial Friend Class frmStatistik
                 If MyParent._Software.IsSave Then
                     _message = MyParent._lang.GetLangVal("frmMethodCenter", "CorruptDataFile2")
                     MessageBox.Show(_message, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Error)
-                    ' File.Copy without overwrite throws if a .cor file from an earlier failure
-                    ' already exists. The original file is then not deleted, and the catch block
-                    ' only logs the error.
-                    IO.File.Copy(Pfad, Pfad & ".cor")
+                    ' File.Copy overwrites a .cor file left from an earlier failure, so the
+                    ' original file is still deleted.
+                    IO.File.Copy(Pfad, Pfad & ".cor", True)
                     IO.File.Delete(Pfad)
                     SavedAsFile = True
                     Exit Sub
@@ -646,7 +640,7 @@ Partial Friend Class frmStatistik
                     Dim _vbResult As Integer = 0
                     _vbResult = MessageBox.Show(_message, MyParent._lang.GetLangVal("General", "MessageBox Warnung"), MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
                     If _vbResult = DialogResult.No Then
-                        IO.File.Copy(Pfad, Pfad & ".cor")
+                        IO.File.Copy(Pfad, Pfad & ".cor", True)
                         IO.File.Delete(Pfad)
                         SavedAsFile = True
                         Exit Sub
