@@ -54,6 +54,8 @@ Partial Friend Class frmStatistik
                 MyParent._Writer.DS_Read_XML(tmpPfad, tmpDS, tmpEncoding)
                 ' ################################################################################
                 ' #### temporäre Datei löschen
+                Dim tmpFileDate As String = GetDateFromFile(tmpPfad)
+                Dim tmpFileTime As String = GetTimeFromFile(tmpPfad)
                 System.IO.File.Delete(tmpPfad)
                 ' ################################################################################
 
@@ -81,12 +83,12 @@ Partial Friend Class frmStatistik
                     If MyDatatable.Columns.Contains("CREATION_DATE") Then
                         _Ersteller.CreationDate = tmpRow("CREATION_DATE").ToString.Trim
                     Else
-                        _Ersteller.CreationDate = GetDateFromFile(tmpPfad)
+                        _Ersteller.CreationDate = tmpFileDate
                     End If
                     If MyDatatable.Columns.Contains("CREATION_TIME") Then
                         _Ersteller.CreationTime = tmpRow("CREATION_TIME").ToString.Trim
                     Else
-                        _Ersteller.CreationTime = GetTimeFromFile(tmpPfad)
+                        _Ersteller.CreationTime = tmpFileTime
                     End If
                     If MyDatatable.Columns.Contains("CREATED_BY") Then
                         _Ersteller.Name = tmpRow("CREATED_BY").ToString.Trim
