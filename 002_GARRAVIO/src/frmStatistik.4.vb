@@ -139,6 +139,7 @@ Partial Friend Class frmStatistik
             ' columns just beep.
             If IsCalculated = False Or e.ColumnIndex <> 1 Then
                 Media.SystemSounds.Hand.Play()
+                MyParent.HaltMeasurement(True)
                 Exit Sub
             End If
 
@@ -165,6 +166,7 @@ Partial Friend Class frmStatistik
                 Media.SystemSounds.Hand.Play()
                 Application.UseWaitCursor = False
                 Grid1.ClearSelection()
+                MyParent.HaltMeasurement(True)
                 Exit Sub
             End If
 
@@ -178,6 +180,7 @@ Partial Friend Class frmStatistik
                 MessageBox.Show(tmp, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Application.UseWaitCursor = False
                 Grid1.ClearSelection()
+                MyParent.HaltMeasurement(True)
                 Exit Sub
             End If
 
@@ -187,6 +190,7 @@ Partial Friend Class frmStatistik
                 MessageBox.Show(z, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Application.UseWaitCursor = False
                 Grid1.ClearSelection()
+                MyParent.HaltMeasurement(True)
                 Exit Sub
             End If
 
@@ -209,6 +213,7 @@ Partial Friend Class frmStatistik
                 MyParent._Geraet.OutOfRange = True
                 Application.UseWaitCursor = False
                 Grid1.ClearSelection()
+                MyParent.HaltMeasurement(True)
                 Exit Sub
             End If
 
@@ -333,9 +338,9 @@ Partial Friend Class frmStatistik
 
     Private Sub lstAnzahl_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstAnzahl.SelectedIndexChanged
         Try
+            If lstAnzahl.SelectedIndex = OldListIndex Then Exit Sub
             ' IsIntern lets the table rebuild blank cells without the validation refusing them.
             IsIntern = True
-            If lstAnzahl.SelectedIndex = OldListIndex Then Exit Sub
 
             ' Before activation the table is rebuilt without asking and OldListIndex is not
             ' updated. Afterwards, row 0's concentration is blanked only when Löschen agrees.
