@@ -286,14 +286,13 @@ Partial Friend Class frmStatistik
 
         Try
             'erste Zeile leer
-            Using row As DataGridViewRow = Grid1.Rows(0)
+            Dim row As DataGridViewRow = Grid1.Rows(0)
                 ' Only column 1 of row 0 is tested. A Value of Nothing throws and returns False.
                 If row.Cells(1).Value.ToString = String.Empty Then
                     Return True
                 Else
                     Return False
                 End If
-            End Using
 
         Catch ex As Exception
             WriteError("Function IsFirstRowEmpty", ex)
@@ -529,10 +528,14 @@ Partial Friend Class frmStatistik
         Try
             ' A picture box with zero width or height makes the Bitmap constructor throw. The
             ' error is logged and the old image stays.
+            Dim oldBmp As Bitmap = bmp
+            Dim oldGr As Graphics = btgr
             bmp = New Bitmap(Picture1.Width, Picture1.Height)
             btgr = Graphics.FromImage(bmp)
             btgr.Clear(Color.White)
             Picture1.Image = bmp
+            If oldGr IsNot Nothing Then oldGr.Dispose()
+            If oldBmp IsNot Nothing Then oldBmp.Dispose()
 
         Catch ex As Exception
             WriteError("Sub ClearImage", ex)
@@ -581,6 +584,7 @@ Partial Friend Class frmStatistik
 
         Catch ex As Exception
             WriteError("Function CheckValues", ex)
+            AlleOK = False
         End Try
 
         Return AlleOK
