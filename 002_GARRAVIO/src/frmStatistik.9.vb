@@ -448,7 +448,7 @@ Partial Friend Class frmStatistik
                                     ' 25 and page 3 lists 26 to 30. Since the next page starts at
                                     ' 25, this test is not met again, and that page lists every
                                     ' remaining standard.
-                                    If Punkte = 24 Then
+                                    If Punkte = 24 AndAlso Punkte < Me.Messpunkte - 1 Then
                                         StartIndex = 25
                                         MehrSeiten = True
                                         Exit For
