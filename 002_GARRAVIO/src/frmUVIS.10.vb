@@ -536,6 +536,7 @@ Partial Friend Class frmUVIS
 			RGBFenster.SetMyParent = Me
 			If _Software.UseFontChecker Then CheckFormFonts(RGBFenster.Controls, RGBFenster.Text)
 			RGBFenster.ShowDialog()
+			RGBFenster.Dispose()
 		Catch ex As Exception
 			WriteError("Sub mnRGB2_Click", ex)
 		End Try
