@@ -34,8 +34,9 @@ Partial Friend Class frmUVIS
         Dim Logo As Image = My.Resources.MNSYMBOL
         Dim TextBrush As SolidBrush = New SolidBrush(Color.Black)
         Dim r As RectangleF = New RectangleF(0, 0, 0, 0)
-        Dim myImage As Image = _Scan_Fenster.PictureBox1.Image
+        Dim myImage As Image = Nothing
         Try
+            If Not _Scan_Fenster Is Nothing AndAlso Not _Scan_Fenster.IsDisposed Then myImage = _Scan_Fenster.PictureBox1.Image
             ' Report texts are in the protocol language. SetFormLanguage at the end of the sub
             ' switches back, and it also runs after an error.
             SetProtocolLanguage()
@@ -148,9 +149,9 @@ Partial Friend Class frmUVIS
                 If B > e.MarginBounds.Width Then
                     ' A file line wider than the margin is printed as its first 80 characters, and
                     ' the rest goes on the next line.
-                    e.Graphics.DrawString(z.Substring(0, 80), _Printer.Font10Normal, TextBrush, CSng(x), CSng(y))
+                    e.Graphics.DrawString(z.Substring(0, Math.Min(80, z.Length)), _Printer.Font10Normal, TextBrush, CSng(x), CSng(y))
                     y = y + 1.2 * PrintFontHeightNormal10
-                    e.Graphics.DrawString(z.Substring(80), _Printer.Font10Normal, TextBrush, CSng(x), CSng(y))
+                    e.Graphics.DrawString(z.Substring(Math.Min(80, z.Length)), _Printer.Font10Normal, TextBrush, CSng(x), CSng(y))
                 Else
                     e.Graphics.DrawString(z, _Printer.Font10Normal, TextBrush, CSng(x), CSng(y))
                 End If
@@ -167,8 +168,10 @@ Partial Friend Class frmUVIS
 
                 y = y + 2 * PrintFontHeightNormal10
                 'Ausgabe des Bildes
-                r = New RectangleF(CSng(x), CSng(y), myImage.Width, myImage.Height)
-                e.Graphics.DrawImage(myImage, r)
+                If Not myImage Is Nothing Then
+                    r = New RectangleF(CSng(x), CSng(y), myImage.Width, myImage.Height)
+                    e.Graphics.DrawImage(myImage, r)
+                End If
 
                 If y >= TextHeight Then
                     'Äußeren Grafikrand überhaupt berücksichtigen e.MarginBounds.Height - e.MarginBounds.Top
@@ -452,8 +455,6 @@ Partial Friend Class frmUVIS
             Dim x As Double = 0
             Dim y As Double = 0
 
-            _Printer.AnzahlSeiten = 1
-
             _Printer.Seite += 1
             If _Printer.Seite = 1 Then
                 'Berechnung der Zeilenzahl
@@ -497,7 +498,7 @@ Partial Friend Class frmUVIS
             Dim FileTitle As String = String.Empty
             If _Printer.PrintProtocolName = "LOG File" Then
 
-                Name = _Printer.PrintProtocolName
+                FileTitle = _Printer.PrintProtocolName
             End If
             'Print the common headlines
             If _Printer.UseGUID Then
