@@ -742,27 +742,27 @@ Partial Friend Class frmUVIS
                                 'Integralinformation einlesen
                                 ReadScanIntegrals(mycdf, escans, scanexists)
 
-                            End If
-
-                            ' Every scan gets the same file-level GUID, and guid_0_0 wins here too
+                            ' Every loaded scan gets the same file-level GUID, and guid_0_0 wins here too
                             ' because it is read last.
                             If gotguid Then
 
                                 If .CDF_HasAtt("guid_0", -1) Then
 
-                                    _Scans(scanexists).GUID = .CDF_GetAttText(-1, "guid_0")
+                                    _Scans(dimID(scanexists)(0)).GUID = .CDF_GetAttText(-1, "guid_0")
 
                                 End If
 
                                 If .CDF_HasAtt("guid_0_0", -1) Then
 
-                                    _Scans(scanexists).GUID = .CDF_GetAttText(-1, "guid_0_0")
+                                    _Scans(dimID(scanexists)(0)).GUID = .CDF_GetAttText(-1, "guid_0_0")
 
                                 End If
 
                             Else
 
-                                _Scans(scanexists).GUID = "---"
+                                _Scans(dimID(scanexists)(0)).GUID = "---"
+
+                            End If
 
                             End If
 
