@@ -14,6 +14,9 @@ Partial Friend Class frmUVIS
 
 #Region " *** Declarations ********************************************************** "
 
+    ' Index of the scan that the last resolution enhancement was computed from (-1 = none)
+    Private _EnhanceSourceScan As Integer = -1
+
 #End Region
 
 #Region " *** declarations clsUVIS_Scans ******************************************** "
@@ -119,7 +122,8 @@ Partial Friend Class frmUVIS
             "Resolution Enhancement Scan(" & (prScan + 1).ToString(CI) & ")", myShaHash, -99, _Scans(prScan).DetectorName, True, newFarbe)
 
             ' CreateScan appends, so the new scan is taken as the last entry.
-            ' RedrawEnhanceResolution later reads its source from the entry just before it.
+            ' RedrawEnhanceResolution later reads its source from the entry kept here.
+            _EnhanceSourceScan = prScan
             prScan = _Scans.GetUpperBound(0)
             _Scans(prScan).IsEnhanced = True
 
@@ -159,13 +163,15 @@ Partial Friend Class frmUVIS
                 Return 0
             End If
 
+            Dim srcScan As Integer = If(_EnhanceSourceScan >= 0, _EnhanceSourceScan, prscan - 1)
+
             If _Scan_Fenster.chkGlaetten.Checked = True Then
 
                 For i As Integer = 0 To EnhancementData.GetUpperBound(0)
 
-                    ' Each point is recomputed from the predecessor rather than from the current
+                    ' Each point is recomputed from the source scan rather than from the current
                     ' value, so repeated wheel events do not accumulate.
-                    _Scans(prscan).GPoint(i) = _Scans(prscan - 1).GPoint(i) - myFactor * EnhancementData(i)
+                    _Scans(prscan).GPoint(i) = _Scans(srcScan).GPoint(i) - myFactor * EnhancementData(i)
                     _Scans(prscan).GPoint(i) = Math.Round(_Scans(prscan).GPoint(i), 3)
 
                 Next
@@ -174,7 +180,7 @@ Partial Friend Class frmUVIS
 
                 For i As Integer = 0 To EnhancementData.GetUpperBound(0)
 
-                    _Scans(prscan).EPoint(i) = _Scans(prscan - 1).EPoint(i) - myFactor * EnhancementData(i)
+                    _Scans(prscan).EPoint(i) = _Scans(srcScan).EPoint(i) - myFactor * EnhancementData(i)
                     _Scans(prscan).EPoint(i) = Math.Round(_Scans(prscan).EPoint(i), 3)
 
                 Next
