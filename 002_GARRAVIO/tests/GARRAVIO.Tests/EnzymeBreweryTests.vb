@@ -425,4 +425,35 @@ Public Class EnzymeBreweryTests
             Auf(Function() String.Join(" | ", Application.OpenForms.OfType(Of frmEnzyme).Select(Function(x) x.lblMessung.Text))))
     End Sub
 
+    <Fact>
+    Public Sub RecalculationAfterTheDilutionKeepsTheStatusOfEverySample()
+        Dim e As frmEnzyme = Enzyme(0)
+        Try
+            Auf(Sub() e.lstAnzahl.SelectedIndex = 1)
+            Manuell(e, {0.1, 0.15}, {0.2, 0.8}, {0.2, 0.6})
+            ' typing the dilution calculates again; sample 2 (0.4 - 0.05 = 0.35) stays OK
+            Auf(Sub() e.txtVerdünnung.Text = "1")
+            Auf(Sub() e.cmdCopy.PerformClick())
+            Dim Zeile As String = Auf(Function() Clipboard.GetText()).Split({vbCr, vbLf}, StringSplitOptions.None).First(Function(z) z.StartsWith("Sample no. 2"))
+            Assert.Contains(vbTab & "OK" & vbTab, Zeile)
+        Finally
+            Schliessen(e)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SampleCountGoesBackWhenTheUnsavedResultIsKept()
+        Dim e As frmEnzyme = Enzyme(0)
+        Try
+            Manuell(e, {0.1, 0.15}, {0.2, 0.8})
+            ' "not saved or printed" answered No: the count goes back and the result stays
+            Beantwortet("MessageBoxForm", Sub(d) d.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "No").PerformClick(),
+                        Sub() e.lstAnzahl.SelectedIndex = 1)
+            Assert.Equal(0, Auf(Function() e.lstAnzahl.SelectedIndex))
+            Assert.Equal("0.475 g/l", Zelle(e, 1, 10))
+        Finally
+            Schliessen(e)
+        End Try
+    End Sub
+
 End Class
