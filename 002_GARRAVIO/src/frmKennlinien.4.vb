@@ -529,7 +529,7 @@ Partial Class frmKennlinien
             MyParent._MNMessage.Show()
             MyParent._MNMessage.BringToFront()
             If MyParent._Software.Abbrechen = True Then
-                Return False
+                Return AbortStreulicht()
             End If
 
             ProgressBar1.Value = 3
@@ -549,7 +549,7 @@ Partial Class frmKennlinien
             MyParent._MNMessage.BringToFront()
 
             If MyParent._Software.Abbrechen = True Then
-                Return False
+                Return AbortStreulicht()
             End If
 
             GetZeroValue("370", True)
@@ -569,7 +569,7 @@ Partial Class frmKennlinien
             MyParent._MNMessage.BringToFront()
 
             If MyParent._Software.Abbrechen = True Then
-                Return False
+                Return AbortStreulicht()
             End If
 
 
@@ -629,7 +629,7 @@ Partial Class frmKennlinien
             MyParent._MNMessage.Show()
             MyParent._MNMessage.BringToFront()
             If MyParent._Software.Abbrechen = True Then
-                Return False
+                Return AbortStreulicht()
             End If
 
             ProgressBar1.Value = 7
@@ -643,7 +643,7 @@ Partial Class frmKennlinien
             GetZeroValue("340", False)
 
             If MyParent._Software.Abbrechen = True Then
-                Return False
+                Return AbortStreulicht()
             End If
 
             ProgressBar1.Value = 8
@@ -658,7 +658,7 @@ Partial Class frmKennlinien
             GetZeroValue("370", False)
 
             If MyParent._Software.Abbrechen = True Then
-                Return False
+                Return AbortStreulicht()
             End If
 
             ProgressBar1.Value = 9
@@ -673,7 +673,7 @@ Partial Class frmKennlinien
             MyParent._MNMessage.BringToFront()
 
             If MyParent._Software.Abbrechen = True Then
-                Return False
+                Return AbortStreulicht()
             End If
 
             ' Warten bis Küvettenentnahme
