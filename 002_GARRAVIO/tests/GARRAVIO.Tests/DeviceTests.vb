@@ -173,6 +173,40 @@ Public Class DeviceTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The noise test not printed at once: its original (saved, printed later) still starts with
+    ''' the test's heading.
+    ''' </summary>
+    <Fact>
+    Public Sub NoiseTestNotPrintedKeepsItsHeading()
+        Dim f As frmUVIS = Verbunden()
+        Dim k As frmKennlinien = Nothing
+        Try
+            k = Selbsttest(f)
+            Fuehren(f, Sub() k.cmdRauschen.PerformClick(), Nothing)
+            Assert.Equal(f._lang.GetLangVal("frmEinstellungen", "StatExt2"), Original(k).Split({vbCrLf}, StringSplitOptions.None)(0))
+        Finally
+            If k IsNot Nothing Then Auf(Sub() k.Close())
+        End Try
+    End Sub
+
+    ''' <summary>The VIS lamp test hands the disconnect button back when it has run.</summary>
+    <Fact>
+    Public Sub VisLampTestEnablesDisconnectAgain()
+        Dim f As frmUVIS = Verbunden()
+        Dim k As frmKennlinien = Nothing
+        Try
+            Auf(Sub() f.mnAlleScansLoeschen_Click(Nothing, EventArgs.Empty))
+            k = Selbsttest(f)
+            Fuehren(f, Sub() k.cmdLampeVIS.PerformClick(), Nothing)
+            Assert.True(Auf(Function() k.cmdDrucken.Enabled))
+            Assert.True(Auf(Function() f.btnTrennen.Enabled And f.mnTrennen.Enabled))
+        Finally
+            If k IsNot Nothing Then Auf(Sub() k.Close())
+            Auf(Sub() f.mnAlleScansLoeschen_Click(Nothing, EventArgs.Empty))
+        End Try
+    End Sub
+
     <Fact>
     Public Sub PumpWindowShowsThePumpInfoAndSavesTheSettingsToThePump()
         Dim f As frmUVIS = Main()
