@@ -129,6 +129,14 @@ Public Class SystemTests
             End Sub)
         Assert.Equal(Name, Auf(Function() d.lstZ1L.Text))
         Assert.Contains(Name, File.ReadAllText(f.Address_Path, System.Text.Encoding.GetEncoding("windows-1252")))
+        ' An edit after the save is not saved: closing asks, and No keeps the window open.
+        Auf(Sub()
+                d.cmdBearbeiten.PerformClick()
+                d.txtZ2.Text = "Probenweg 2"
+                Antworte("No")
+                d.Close()
+            End Sub)
+        Assert.True(Auf(Function() d.Visible))
         Auf(Sub()
                 Antworte("Yes")
                 d.cmdDeleteAddress.PerformClick()
@@ -177,6 +185,32 @@ Public Class SystemTests
             Assert.True(Auf(Function() f.mnFensterAnordnen.Enabled))
             Auf(Sub() f.mnFensterAnordnen.PerformClick())
             Assert.NotEqual(Auf(Function() f._Scan_Fenster.Location), Auf(Function() b.Location))
+        Finally
+            Auf(Sub()
+                    b.Close()
+                    f._Software.IsSystem = True
+                    f.mnAlleScansLoeschen_Click(Nothing, EventArgs.Empty)
+                    f._Software.IsSystem = False
+                    If Not f._Scan_Fenster.IsDisposed Then f._Scan_Fenster.Close()
+                End Sub)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ReportWindowPrintsAgainAfterAPrint()
+        Dim f As frmUVIS = Main()
+        Auf(Sub()
+                f.mnSimulateScan.PerformClick()
+                f.mnBerichtOeffnen.PerformClick()
+            End Sub)
+        Dim b As frmBericht = Fenster(Of frmBericht)()
+        Try
+            ' The print dialog is cancelled; the print button stays usable for the next print.
+            Auf(Sub()
+                    Beantworte(Of Form)(Sub(p) p.Close(), "DialogForm")
+                    b.cmdDrucken.PerformClick()
+                End Sub)
+            Assert.True(Auf(Function() b.cmdDrucken.Enabled))
         Finally
             Auf(Sub()
                     b.Close()
