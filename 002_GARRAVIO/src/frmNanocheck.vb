@@ -25,11 +25,11 @@ Imports Microsoft.Office.Interop
         ' The Finally block makes the base Form release its handle and child controls even when
         ' CleanUp or components.Dispose throws.
         Try
-            ' CleanUp runs only on an explicit Dispose call and only when a components container
-            ' exists; a finalizer pass with disposing False skips it.
-            If disposing AndAlso components IsNot Nothing Then
+            ' CleanUp runs only on an explicit Dispose call; a finalizer pass with disposing False
+            ' skips it.
+            If disposing Then
                 CleanUp()
-                components.Dispose()
+                If components IsNot Nothing Then components.Dispose()
             End If
         Finally
             MyBase.Dispose(disposing)

@@ -5,9 +5,9 @@ Partial Class frmSaveMethod
     'Das Formular überschreibt den Löschvorgang, um die Komponentenliste zu bereinigen.
     <System.Diagnostics.DebuggerNonUserCode()> _
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
-        If disposing AndAlso components IsNot Nothing Then
+        If disposing Then
             CleanUp()
-            components.Dispose()
+            If components IsNot Nothing Then components.Dispose()
         End If
         MyBase.Dispose(disposing)
     End Sub
