@@ -66,7 +66,7 @@ Friend Class frmWeinscan
             ' read from the grid and the parent.
             Protokoll = GetProtocolText.Trim
             If Protokoll <> String.Empty Then
-                If Protokoll.Substring(Protokoll.Length - 2) = vbCrLf Then
+                If Protokoll.EndsWith(vbCrLf, StringComparison.Ordinal) Then
                     Protokoll = Protokoll.Substring(0, Protokoll.Length - 2)
                     Protokoll = Protokoll.Trim
                 End If
