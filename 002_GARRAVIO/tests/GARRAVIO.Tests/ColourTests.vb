@@ -19,6 +19,8 @@ Public Class ColourTests
     ''' Measures a sample as the user does: OK, the blank in when asked, out, the sample in, out
     ''' (a UI timer reads the message window and sets the stand-in's cell holder).
     ''' </summary>
+    Private Shared Leerzelle As String = "cell=10"
+
     Private Shared Sub Messen(ByVal f As frmUVIS, ByVal Farbe As frmFarbe, ByVal Name As String, ByVal ParamArray Probenwerte() As String)
         Dim Zuletzt As String = String.Empty
         Dim t As New System.Windows.Forms.Timer With {.Interval = 200}
@@ -26,7 +28,7 @@ Public Class ColourTests
                                If Not f._MNMessage.Visible OrElse f._MNMessage.txtLabel.Text = Zuletzt Then Return
                                Zuletzt = f._MNMessage.txtLabel.Text
                                If Zuletzt.StartsWith(f._lang.GetLangVal("frmUVIS", "MessageBox NullKuvette")) Then
-                                   Probe("cell=10", "absorbance=0")
+                                   Probe(Leerzelle, "absorbance=0")
                                ElseIf Zuletzt.StartsWith(f._lang.GetLangVal("General", "ProbeEntfernen")) Then
                                    Probe("cell=0")
                                ElseIf Zuletzt.StartsWith(f._lang.GetLangVal("frmUVIS", "MessageBox SampleKuvette")) Then
@@ -181,6 +183,70 @@ Public Class ColourTests
                 Assert.InRange(UnterD65(i), Gemessen(i) - 0.5, Gemessen(i) + 0.5)
             Next
         Next
+        Schliessen(Farbe, Boxen)
+    End Sub
+
+    <Fact>
+    Public Sub AGreySampleMeasuredUnderD55StaysGreyUnderA()
+        Dim f As frmUVIS = Main()
+        Dim Texte As New List(Of String), Boxen As System.Windows.Forms.Timer = Nothing
+        Dim Farbe As frmFarbe = Oeffnen(f, Texte, Boxen)
+        Auf(Sub()
+                Farbe.lstFarbmessung.SelectedIndex = 0
+                Farbe.lstLicht.SelectedIndex = 4
+            End Sub)
+        Messen(f, Farbe, "Grau D55", "cell=10", "absorbance=0.3")
+        ' Adapting the D55 white to the A white keeps a flat spectrum neutral (From_D55_To_A).
+        Dim UnterA() As Double = Zahlen(Auf(Function()
+                                                Farbe.lstLicht.SelectedIndex = 0
+                                                Return Farbe.lblErgebnis1.Text
+                                            End Function))
+        Assert.InRange(UnterA(1), -1, 1)
+        Assert.InRange(UnterA(2), -1, 1)
+        Schliessen(Farbe, Boxen)
+    End Sub
+
+    <Fact>
+    Public Sub AnAstmValueOnAStandardStepGetsItsGrade()
+        Dim f As frmUVIS = Main()
+        Dim Texte As New List(Of String), Boxen As System.Windows.Forms.Timer = Nothing
+        Dim Farbe As frmFarbe = Oeffnen(f, Texte, Boxen)
+        Auf(Sub() Farbe.lstFarbmessung.SelectedIndex = 10)
+        ' 10 mm at 0.0885 is 32.5 mm at 0.288 in X, Y and Z: 0.25 + 0.8695 * 3 * 0.288 gives 1.0.
+        Messen(f, Farbe, "ASTM 1", "cell=10", "absorbance=0.0885")
+        Assert.StartsWith("ASTM Color ISO 2049, 32.5 mm : L 1 (1)", Auf(Function() Farbe.lblErgebnis1.Text))
+        Schliessen(Farbe, Boxen)
+    End Sub
+
+    <Fact>
+    Public Sub TheTwoMillimetreCellKeepsItsReadingAndGivesTheTenMillimetreValues()
+        Dim f As frmUVIS = Main()
+        Dim Texte As New List(Of String), Boxen As System.Windows.Forms.Timer = Nothing
+        Dim Farbe As frmFarbe = Oeffnen(f, Texte, Boxen)
+        Leerzelle = "cell=2"
+        Try
+            Messen(f, Farbe, "Grau 2 mm", "cell=2", "absorbance=0.02")
+        Finally
+            Leerzelle = "cell=10"
+        End Try
+        ' Y is 100 * 10^-A (about 95.5 at 2 mm, 79.4 for the same sample at 10 mm).
+        Assert.InRange(Farbe.FF(1)(0)(5), 94.5, 96.5)
+        Assert.InRange(Farbe.FF(1)(0)(0), 78.4, 80.4)
+        Schliessen(Farbe, Boxen)
+    End Sub
+
+    <Fact>
+    Public Sub HessIvesReadsTheAbsorbancesAtItsOwnWavelengths()
+        Dim f As frmUVIS = Main()
+        Dim Texte As New List(Of String), Boxen As System.Windows.Forms.Timer = Nothing
+        Dim Farbe As frmFarbe = Oeffnen(f, Texte, Boxen)
+        Auf(Sub() Farbe.lstFarbmessung.SelectedIndex = 15)
+        File.WriteAllText(Path.Combine(Geraeteordner, "rampe.txt"), "400;0.5" & vbLf & "700;0" & vbLf)
+        Messen(f, Farbe, "Hess-Ives", "cell=10", "spectrum=rampe.txt")
+        ' HI = 6 (43.45 E620 + 162.38 E540 + 22.89 (E450 + E460) / 2) / 10 mm, E at nm + 0.5 less the lamp compensation.
+        Dim E As Func(Of Integer, Double) = Function(nm) 0.5 * (700 - nm - 0.5) / 300 - Math.Log10(1.0039893926 - 0.0000016626 * (nm - 360))
+        Dim HI As Double = 6 * (43.45 * E(620) + 162.38 * E(540) + 22.89 * (E(450) + E(460)) / 2) / 10
+        Assert.Equal(HI, Zahlen(Auf(Function() Farbe.lblErgebnis1.Text))(0), 0)
         Schliessen(Farbe, Boxen)
     End Sub
 
