@@ -42,6 +42,27 @@ Public Class AutosamplerTests
         End Try
     End Sub
 
+    ''' <summary>A standard in the sample list: its check outcome is the result's remark.</summary>
+    <Fact>
+    Public Sub StandardPositionShowsItsCheckInTheRemark()
+        Dim f As frmUVIS = Verbunden()
+        Tray("1;0", "2;0.5")
+        Try
+            Dim w As frmProbenwechsler = Wechsler(f)
+            Auf(Sub()
+                    Einrichten(f, w, 2, 2)
+                    Dim r As DataRow = f.Batch_List.Tables(0).Rows(0)
+                    r(4) = 1 : r(5) = 0.5 : r(6) = 0.1
+                    If w.lstMethode.DropDownStyle = ComboBoxStyle.DropDown Then w.lstMethode.Text = "Test"
+                    w.lstWellenlänge.Text = "546"
+                End Sub)
+            Starten(f, w)
+            Assert.Equal({"Std.OK"}, Spalte(8).Select(Function(z) z.Trim).ToArray)
+        Finally
+            Schliessen(f)
+        End Try
+    End Sub
+
     ''' <summary>A typed method keeps its decimals when the window is opened anew (vials 2 to 4).</summary>
     <Fact>
     Public Sub TypedMethodRoundsToTheDecimalsTheWindowShows()

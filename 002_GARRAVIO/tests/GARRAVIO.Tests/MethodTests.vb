@@ -229,6 +229,44 @@ Public Class MethodTests
         End Try
     End Sub
 
+    ''' <summary>A calibration saved under a number the photometer holds leaves that method there.</summary>
+    <Fact>
+    Public Sub CalibrationIsNotSavedOverAMethodOfThePhotometer()
+        Dim f As frmUVIS = Verbinden()
+        Dim Nr As String = FreieNummer()
+        Auf(Sub() f._Com1.SetMet(Methode(Nr, "Alt", "0", "1")))
+        Dim Texte As New List(Of String)
+        Dim t As System.Windows.Forms.Timer = Auf(Function() Meldungen(Texte))
+        Try
+            Auf(Sub() f.mnMethode.PerformClick())
+            Dim s As frmStatistik = Offen(Of frmStatistik)()
+            Auf(Sub()
+                    s.chkSimulation.Checked = True
+                    s.txtMethodenName.Text = "Neu"
+                    s.lstWellenlänge.Text = "546"
+                    s.lstAnzahl.SelectedIndex = 0
+                    For i As Integer = 0 To 4
+                        Tippe(s.Grid1, i, 2, i.ToString(CI))
+                        Tippe(s.Grid1, i, 1, (0.1 * (i + 1)).ToString("0.0", CI))
+                    Next
+                    s.Grid1.Focus()
+                    s.txtBemerkung.Focus()
+                    Beantworte(Of frmSaveMethod)(Sub(d)
+                                                     d.lstNummer.Text = Nr
+                                                     d.txtFormel.Text = "P"
+                                                     d.cmdSpeichern.PerformClick()
+                                                     If d.Visible Then d.Close()
+                                                 End Sub)
+                    s.cmdSpeichern.PerformClick()
+                End Sub)
+            Assert.Equal("Alt", Methoden.First(Function(l) l.StartsWith(Nr & ";")).Split(";"c)(1))
+        Finally
+            Auf(Sub() t.Stop())
+            Aufraeumen()
+            Auf(Sub() f._Com1.DelMet(Nr))
+        End Try
+    End Sub
+
     ''' <summary>
     ''' A new method without barcode is saved in the database although the photometer holds
     ''' methods without barcode (0 counts as none), and copied into the photometer.
@@ -428,6 +466,27 @@ Public Class MethodTests
                 End Sub)
             Assert.DoesNotContain(Name, Auf(Function() m.DataGrid1.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(2).Value.ToString).ToList))
             Assert.DoesNotContain(Name, Auf(Function() f._Quariria_DB_Manager.Get_Special_Methods_Data_Table.Rows.Cast(Of DataRow).Select(Function(r) r("Method_NAME").ToString).ToList))
+        Finally
+            Aufraeumen()
+        End Try
+    End Sub
+
+    ''' <summary>Recovering the method database from its own file keeps it and its methods.</summary>
+    <Fact>
+    Public Sub MethodDatabaseRecoveredFromItselfStays()
+        Dim f As frmUVIS = Main()
+        Dim Datenbank As String = Path.Combine(Application.StartupPath, "methods", "special_methods.xml")
+        Dim Name As String = "S" & (DateTime.Now.Ticks Mod 1000000).ToString(CI)
+        Try
+            Auf(Sub() f.mnSondermethoden.PerformClick())
+            Dim m As frmMethodCenter = Offen(Of frmMethodCenter)()
+            Auf(Sub() m.New_Save_Left = Methode("252", Name, "0", "1"))
+            Auf(Sub()
+                    Datei(Datenbank)
+                    m.cmRecover.PerformClick()
+                End Sub)
+            Assert.True(File.Exists(Datenbank))
+            Assert.Contains(Name, Auf(Function() m.DataGrid1.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(2).Value.ToString).ToList))
         Finally
             Aufraeumen()
         End Try
