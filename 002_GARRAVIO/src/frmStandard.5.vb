@@ -81,9 +81,9 @@ Partial Friend Class frmStandard
             ExRow.Item(14) = Me.Verdünnungsfaktor
 
             Dim n As Integer
-            ' Non-numeric text throws here and the row is dropped. The digits are clamped to 0 to
-            ' 4, so 7 rounds 1.234567 to 1.2346.
-            n = CType(Me.txtDezimalen.Text.Trim, Integer)
+            ' Val gives 0 for non-numeric text. The digits are clamped to 0 to 4, so 7 rounds
+            ' 1.234567 to 1.2346.
+            n = CInt(Val(Me.txtDezimalen.Text.Trim))
             If n > 4 Then n = 4
             If n < 0 Then n = 0
             ExRow.Item(15) = Math.Round(Result, n)
