@@ -50,6 +50,7 @@ Partial Friend Class frmUVIS
             SimpleKinetikFenster.StartPosition = FormStartPosition.CenterScreen
             CheckFormFonts(SimpleKinetikFenster.Controls, SimpleKinetikFenster.Text)
             SimpleKinetikFenster.ShowDialog()
+            SimpleKinetikFenster.Dispose()
 
             ' Cancel leaves the values at 0.
             If _tData.W1 <= 0 Or _tData.Interval <= 0 Or _tData.Time <= 0 Then Exit Sub
