@@ -106,6 +106,37 @@ Public Class ScanTests
     End Sub
 
     <Fact>
+    Public Sub KineticsRefusesAnIntervalLongerThanTheMeasuringTime()
+        Probe("cell=0", "absorbance=0")
+        Dim f As frmUVIS = Main()
+        Dim Texte As New List(Of String)
+        Dim Offen As Boolean
+        Dim t As System.Windows.Forms.Timer = Auf(Function() Meldungen(Texte))
+        Try
+            ' 180 s in 2 min: no second reading within the measuring time.
+            Auf(Sub()
+                    Beantworte(Of frmSimpleKinetik)(Sub(d)
+                                                        d.lstWellenlaenge.Text = "546"
+                                                        d.lstInterval.SelectedItem = "180"
+                                                        d.lstZeit.SelectedItem = "2"
+                                                        d.lstKuevette.SelectedIndex = 1
+                                                        d.txtProbe.Text = "Kinetik"
+                                                        d.cmdOK.PerformClick()
+                                                        Offen = d.Visible
+                                                        If Offen Then d.Close()
+                                                    End Sub)
+                    f.mnKinetik2.PerformClick()
+                End Sub)
+        Finally
+            Auf(Sub() t.Stop())
+        End Try
+        ' The warning is shown and the window stays open.
+        Assert.Equal({"OK Warning"}, Texte)
+        Assert.True(Offen)
+        Assert.Empty(Auf(Function() Application.OpenForms.OfType(Of frmKinetik).ToArray))
+    End Sub
+
+    <Fact>
     Public Sub KineticsOpenOfficeExportWritesTheRowsWithTheirDate()
         Dim f As frmUVIS = Main()
         Dim Pfad As String = NeueDatei("kinetik.ods")
@@ -357,8 +388,8 @@ Public Class ScanTests
         Ereignis("OnMouseUp").Invoke(c, {New MouseEventArgs(Knopf, 1, X2, Y2, 0)})
     End Sub
 
-    ''' <summary>A photometer scan 400-600 nm of a sample with peaks at 450 and 540 nm.</summary>
-    Private Function ScanMitPeaks() As frmUVIS.Scan
+    ''' <summary>A photometer scan from Von (400) to 600 nm of a sample with peaks at 450 and 540 nm.</summary>
+    Private Function ScanMitPeaks(Optional ByVal Von As Double = 400) As frmUVIS.Scan
         Dim f As frmUVIS = Main()
         File.WriteAllLines(Path.Combine(Geraeteordner, "peaks.txt"), Enumerable.Range(0, 101).Select(Function(i)
                                                                                                         Dim nm As Double = 400 + 2 * i
@@ -369,7 +400,7 @@ Public Class ScanTests
         Dim Ende As ManualResetEvent = Nutzer("spectrum=peaks.txt")
         Try
             Auf(Sub()
-                    f._Scan_Settings.Start_Value_X = 400
+                    f._Scan_Settings.Start_Value_X = Von
                     f._Scan_Settings.End_Value_X = 600
                     f.mnScannen.PerformClick()
                 End Sub)
@@ -504,6 +535,23 @@ Public Class ScanTests
             Dim i As Integer = Array.IndexOf(V.XPoint, 430.0)
             Assert.Equal(3, Auf(Function() f.Get_Scans_Length))
             Assert.Equal(Math.Round(D.EPoint(i) / S.EPoint(i), 3), V.EPoint(i), 3)
+        Finally
+            Aufraeumen()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub PeakComparisonScalesEachScanAtThePickedWavelength()
+        Dim f As frmUVIS = Main()
+        ScanMitPeaks()
+        ' The same sample from 420 nm: at the picked wavelength (about 445 nm) both scans agree.
+        ScanMitPeaks(420)
+        Try
+            Auf(Sub()
+                    f._Scan_Fenster.cmdVergleich.PerformClick()
+                    Maus(f._Scan_Fenster.PictureBox1, MouseButtons.Left, 200, 150, 200, 150)
+                End Sub)
+            Assert.Equal(1, Auf(Function() f._Scans(0).ScalingFactor), 2)
         Finally
             Aufraeumen()
         End Try
@@ -666,6 +714,32 @@ Public Class ScanTests
                                         End Function)
             Assert.Equal(3, Auf(Function() f.Get_Scans_Length))
             Assert.Equal("Resolution Enhancement Scan(2)", S.SampleName)
+        Finally
+            Aufraeumen()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ResolutionFactorRecomputesTheEnhancementFromItsSourceScan()
+        Dim f As frmUVIS = Main()
+        Dim S As frmUVIS.Scan = Simuliert()
+        Try
+            ' Scan 1 is enhanced (factor 2) while its derivative is the scan just before the enhancement.
+            Dim Vorher As Double() = Auf(Function()
+                                             f.mnAbleitung.PerformClick()
+                                             f._Scan_Fenster.lstScan.SelectedIndex = 0
+                                             f.mnResolutionEnhancement.PerformClick()
+                                             Return CType(f._Scans(2).EPoint.Clone, Double())
+                                         End Function)
+            Dim Nachher As Double() = Auf(Function()
+                                              f._Scan_Fenster.trcResolutionFactor.Value = 3
+                                              GetType(TrackBar).GetMethod("OnScroll", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f._Scan_Fenster.trcResolutionFactor, {EventArgs.Empty})
+                                              Return f._Scans(2).EPoint
+                                          End Function)
+            ' Source minus 3 times the data that factor 2 took off.
+            For Each i As Integer In {0, 100, 300}
+                Assert.Equal(S.EPoint(i) + 1.5 * (Vorher(i) - S.EPoint(i)), Nachher(i), 2)
+            Next
         Finally
             Aufraeumen()
         End Try
