@@ -332,12 +332,11 @@ Partial Friend Class frmMethodCenter
                 ' -99 means no right-hand grid row belongs to this method. The cells follow the
                 ' Nummer, Name, Unit, Form order used by WriteToRightTable.
                 If UpdateRowIndex > -99 Then
-                    Using updateRow As DataGridViewRow = DataGrid2.Rows(UpdateRowIndex)
+                    Dim updateRow As DataGridViewRow = DataGrid2.Rows(UpdateRowIndex)
                         updateRow.Cells(0).Value = Neu.MethodNumber
                         updateRow.Cells(1).Value = Neu.MethodName
                         updateRow.Cells(2).Value = Neu.Unit
                         updateRow.Cells(3).Value = Neu.Form
-                    End Using
                 End If
             End If
 

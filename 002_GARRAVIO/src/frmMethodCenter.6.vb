@@ -502,7 +502,7 @@ Partial Friend Class frmMethodCenter
         Try
             ' wenn Line negativ: Fehler darstellen und Return = False setzen
             If Line < 0 Or Line >= DataGrid1.SelectedRows.Count Then System.Media.SystemSounds.Hand.Play() : Return RetValue
-            Using Row As DataGridViewRow = DataGrid1.SelectedRows(Line)
+            Dim Row As DataGridViewRow = DataGrid1.SelectedRows(Line)
                 Methode_ID = CInt(Row.Cells(1).Value)
                 If Methode_ID > 199 And Methode_ID < 300 Then
                     Get_Left_Method(Row)
@@ -510,7 +510,6 @@ Partial Friend Class frmMethodCenter
                 Else
                     RetValue = False
                 End If
-            End Using
             Return RetValue
         Catch Ex As Exception
             WriteError("Function DataGrid1Selected, Line = " & Line.ToString(CI), Ex)
@@ -541,7 +540,7 @@ Partial Friend Class frmMethodCenter
         Dim MethodID As Integer
         Try
             If Line < 0 Or Line >= DataGrid2.SelectedRows.Count Then System.Media.SystemSounds.Hand.Play() : Return RetValue
-            Using Row As DataGridViewRow = DataGrid2.SelectedRows(Line)
+            Dim Row As DataGridViewRow = DataGrid2.SelectedRows(Line)
                 MethodID = CInt(Row.Cells(0).Value)
                 If MethodID > 199 And MethodID < 300 Then
                     Get_Right_Method(MethodID)
@@ -549,7 +548,6 @@ Partial Friend Class frmMethodCenter
                 Else
                     RetValue = False
                 End If
-            End Using
             Return RetValue
         Catch Ex As Exception
             WriteError("Function DataGrid2Selected, Line = " & Line.ToString(CI), Ex)
