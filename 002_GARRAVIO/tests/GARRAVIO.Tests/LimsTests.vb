@@ -225,6 +225,44 @@ Public Class LimsTests
         End Using
     End Sub
 
+    ''' <summary>Results the database does not take (here it refuses the password) stay in the photometer's memory.</summary>
+    <Fact>
+    Public Sub DatabaseModeKeepsTheMemoryWhenTheDatabaseRefusesTheResults()
+        Dim f As frmUVIS = Main()
+        Dim Ort As String = "dbx" & Environment.TickCount.ToString
+        Einstellen(f, Sub(d)
+                          d.chkUseDataBase.Checked = True
+                          d.TabControl1.SelectedTab = d.TabPage6
+                          d.rbtODBC.Checked = True
+                          d.lstConnection.SelectedIndex = 2
+                          d.txtServerName.Text = "localhost"
+                          d.cmdServer_Name.PerformClick()
+                          d.txtDatabase.Text = "quariria_uvvis"
+                          d.cmdDB_Name.PerformClick()
+                          d.txtUser.Text = "garravio"
+                          d.cmdUser_Name.PerformClick()
+                          d.txtPassword.Text = "garravio"
+                          d.cmdPassword.PerformClick()
+                          d.txtTable.Text = "measurements"
+                          d.cmdTable_Name.PerformClick()
+                          Zuordnen(d, "Ort", 2)
+                          d.txtPassword.Text = "changed"
+                          d.cmdPassword.PerformClick()
+                      End Sub)
+        Senden(Ergebnisse(f, Ort))
+        Dim t As Windows.Forms.Timer = Auf(Function() Antworte(New List(Of String)))
+        Dim o As frmOnline = Auf(Function()
+                                     f.mnOffline.PerformClick()
+                                     Return f.MdiChildren.OfType(Of frmOnline).Single
+                                 End Function)
+        Try
+            Assert.Equal({Ort}, Auf(Function() o.Grid1.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(2).Value)).ToArray))
+        Finally
+            Auf(Sub() o.Close())
+            Auf(Sub() t.Stop())
+        End Try
+    End Sub
+
     <Fact>
     Public Sub AcronModeWritesTheVariablesOfEachResult()
         Dim f As frmUVIS = Main()

@@ -211,6 +211,29 @@ Public Class ResultTableTests
         Schliessen(o)
     End Sub
 
+    ''' <summary>An unticked row between rows of one place takes no sheet row, and the next row goes below the last one.</summary>
+    <Fact>
+    Public Sub ExcelExportByPlaceKeepsEveryTickedRow()
+        Dim f As frmUVIS = Main()
+        Dim o As frmOnline = Stick("2026-01-11", "H1", "H1", "H1")
+        Dim Name As String = Path.Combine(Ordner, "place.xls")
+        If File.Exists(Name) Then File.Delete(Name)
+        Auf(Sub()
+                o.Grid1.Rows(1).Cells(13).Value = False
+                o.chkProbenort.Checked = True
+                f._Office_Applications.SaveOriginalExcelFormat = True
+                Datei(Name)
+                o.cmdExcel.PerformClick()
+                f._Office_Applications.SaveOriginalExcelFormat = False
+            End Sub)
+        Dim Mappe As New Xml.XmlDocument
+        Mappe.Load(Name)
+        Const SS As String = "urn:schemas-microsoft-com:office:spreadsheet"
+        Dim Blatt As Xml.XmlElement = Mappe.GetElementsByTagName("Worksheet", SS).Cast(Of Xml.XmlElement).Single(Function(w) w.GetAttribute("Name", SS) = "H1")
+        Assert.Equal(3, Blatt.GetElementsByTagName("Row", SS).Count)
+        Schliessen(o)
+    End Sub
+
     ''' <summary>
     ''' The program finds the LibreOffice stand-in through the uninstall entry of Mono's registry
     ''' (stubs/Office/registry, set by build.sh).
