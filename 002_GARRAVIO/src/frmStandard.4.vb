@@ -584,6 +584,7 @@ Partial Friend Class frmStandard
                 System.Media.SystemSounds.Hand.Play()
             Else
                 RunList = True
+                cmdStop.Enabled = True
             End If
 
         Else
