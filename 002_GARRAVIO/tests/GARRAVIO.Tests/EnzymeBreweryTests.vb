@@ -193,6 +193,69 @@ Public Class EnzymeBreweryTests
     End Sub
 
     <Fact>
+    Public Sub BreweryThiobarbituricAcidIsSampleMinusBlank()
+        Dim f As frmUVIS = Verbunden()
+        Dim b As frmBier = Bier(f)
+        Try
+            Auf(Sub()
+                    b.lstTest.SelectedIndex = 10
+                    b.txtFaktor.Text = "1"
+                End Sub)
+            b.BeginInvoke(Sub() b.cmdOK.PerformClick())
+            Kuevette(f, "zero", "0")
+            Kuevette(f, "sample", "0.2")
+            Kuevette(f, "sample", "0.6")
+            Warte(Function() b.lblErgebnis.Text <> String.Empty)
+            ' (0.6 - 0.2) x 10 = 4 TBZ
+            Assert.Equal("4(0.1) TBZ", Auf(Function() b.lblErgebnis.Text))
+        Finally
+            Schliessen(b)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub BreweryIronIsAbsorbanceOverTheSlope()
+        Dim f As frmUVIS = Verbunden()
+        Dim b As frmBier = Bier(f)
+        Try
+            Auf(Sub()
+                    b.lstTest.SelectedIndex = 13
+                    b.txtFaktor.Text = "1"
+                    b.txtVolumen.Text = "10"
+                End Sub)
+            b.BeginInvoke(Sub() b.cmdOK.PerformClick())
+            Kuevette(f, "zero", "0", "40")
+            Kuevette(f, "0.04 mg/L", "0.1", "40")
+            Kuevette(f, "0.08 mg/L", "0.2", "40")
+            Kuevette(f, "0.16 mg/L", "0.4", "40")
+            Kuevette(f, "0.32 mg/L", "0.8", "40")
+            Kuevette(f, "sample", "0.5", "40")
+            Warte(Function() b.lblErgebnis.Text <> String.Empty)
+            ' 2.5 Abs per mg/L: 0.5 / 2.5 / 10 = 0.02
+            Assert.StartsWith("0.02 (", Auf(Function() b.lblErgebnis.Text))
+        Finally
+            Schliessen(b)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub BreweryCopperKeepsTwoDecimals()
+        Dim f As frmUVIS = Verbunden()
+        Dim b As frmBier = Bier(f)
+        Try
+            Auf(Sub() b.lstTest.SelectedIndex = 8)
+            b.BeginInvoke(Sub() b.cmdOK.PerformClick())
+            Kuevette(f, "zero", "0")
+            Kuevette(f, "sample", "0.05")
+            Warte(Function() b.lblErgebnis.Text <> String.Empty)
+            ' 0.05 x 8.8 = 0.44 mg/L
+            Assert.Equal("0.44(0.026) mg/L", Auf(Function() b.lblErgebnis.Text))
+        Finally
+            Schliessen(b)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AnisidineValueByDgfFromThreeReadings()
         Dim f As frmUVIS = Verbunden()
         Auf(Sub() f.mnAnisidinzahl.PerformClick())
@@ -362,9 +425,9 @@ Public Class EnzymeBreweryTests
     End Function
 
     ''' <summary>Waits for the request that contains Aufforderung, puts a cuvette of this absorbance in, takes it out when asked.</summary>
-    Private Shared Sub Kuevette(ByVal f As frmUVIS, ByVal Aufforderung As String, ByVal Wert As String)
+    Private Shared Sub Kuevette(ByVal f As frmUVIS, ByVal Aufforderung As String, ByVal Wert As String, Optional ByVal Zelle As String = "10")
         Warte(Function() f._MNMessage.Visible AndAlso f._MNMessage.txtLabel.Text.Contains(Aufforderung))
-        Probe("absorbance=" & Wert, "cell=10")
+        Probe("absorbance=" & Wert, "cell=" & Zelle)
         Warte(Function() f._MNMessage.Visible AndAlso f._MNMessage.txtLabel.Text.Contains("remove"))
         Probe("cell=0")
     End Sub
