@@ -1139,9 +1139,6 @@ skip:
                             '-----max schleife
 
                             m = m + 1
-                        ElseIf sv > 0 Then
-                            ' An unflagged row takes no sheet row, because the sheet counters in
-                            ' threeE only rise for flagged rows.
                         End If
                         If IstInverse Then
                             MyParent.ToolStripProgressBar1.Value = dgv.Rows.Count - I

@@ -713,7 +713,6 @@ Friend Class clsCopyOpenOffice
                         MyParent.ToolStripProgressBar1.Value = RowPos
                         MyParent.StatusStrip1.Refresh()
                         NumberOfRowsCopied += 1
-                    Else
                     End If
                 Next
             End Using
