@@ -433,8 +433,8 @@ Partial Friend Class frmUVIS
     '''*******************************************************************************
     Friend ReadOnly Property Get_Time_String() As String
         Get
-            If _Software.DateFormat Is Nothing Then Return Format(System.DateTime.Now, "hh:mm:ss")
-            ' The Nothing test checks DateFormat, while the blank test and the format itself use
+            If _Software.TimeFormat Is Nothing Then Return Format(System.DateTime.Now, "hh:mm:ss")
+            ' The Nothing test, the blank test and the format itself all use
             ' TimeFormat. The fallback "hh" is a 12-hour clock with no AM/PM marker, so 14:05:09
             ' becomes "02:05:09".
             If _Software.TimeFormat.Trim = String.Empty Then Return Format(System.DateTime.Now, "hh:mm:ss")
@@ -451,7 +451,7 @@ Partial Friend Class frmUVIS
         Get
             ' The time fallback follows the same rule as Get_Time_String, but it is applied to the
             ' fixed measurement start time.
-            If _Software.DateFormat Is Nothing Then Return Format(tmpStartTime, "hh:mm:ss")
+            If _Software.TimeFormat Is Nothing Then Return Format(tmpStartTime, "hh:mm:ss")
             If _Software.TimeFormat.Trim = String.Empty Then Return Format(tmpStartTime, "hh:mm:ss")
             Return Format(tmpStartTime, _Software.TimeFormat)
         End Get
@@ -468,7 +468,7 @@ Partial Friend Class frmUVIS
             ' changes the date but still yields only the time of day.
             Dim tmpDate As Date = tmpStartTime
             tmpDate = tmpDate.Add(TimeSpan.FromSeconds(Interval))
-            If _Software.DateFormat Is Nothing Then Return Format(tmpDate, "hh:mm:ss")
+            If _Software.TimeFormat Is Nothing Then Return Format(tmpDate, "hh:mm:ss")
             If _Software.TimeFormat.Trim = String.Empty Then Return Format(tmpDate, "hh:mm:ss")
             Return Format(tmpDate, _Software.TimeFormat)
         End Get
@@ -483,8 +483,8 @@ Partial Friend Class frmUVIS
         Get
             ' This is always "yyyy-MM-ddTHH:mm:ss", a 24-hour clock with no fraction or time-zone
             ' offset, and it ignores the DateFormat and TimeFormat options. DateTime.Now is read
-            ' separately for the date and for the time.
-            Return Format(System.DateTime.Now, "yyyy-MM-dd") & "T" & Format(System.DateTime.Now, "HH:mm:ss")
+            ' once for both the date and the time.
+            Return Format(System.DateTime.Now, "yyyy-MM-dd'T'HH:mm:ss")
         End Get
     End Property
 #End Region
@@ -766,13 +766,12 @@ Partial Friend Class frmUVIS
             Try
                 ' Save_Type must be set before ShowDialog, which blocks until the experiment
                 ' dialog is closed.
-                Using tmpExpFenster As New frmExperiment
-                    tmpExpFenster.SetMyParent = Me
-                    tmpExpFenster.StartPosition = FormStartPosition.CenterScreen
-                    tmpExpFenster.Save_Type = Type
-                    tmpExpFenster.ShowDialog()
-                    Return tmpExpFenster
-                End Using
+                Dim tmpExpFenster As New frmExperiment
+                tmpExpFenster.SetMyParent = Me
+                tmpExpFenster.StartPosition = FormStartPosition.CenterScreen
+                tmpExpFenster.Save_Type = Type
+                tmpExpFenster.ShowDialog()
+                Return tmpExpFenster
             Catch ex As Exception
                 WriteError("Property GetExperimentWindow", ex)
                 ' After an error the caller receives Nothing and has to check for it.
