@@ -162,7 +162,7 @@ Partial Friend Class frmUVIS
             _Software.MNCultureString = "de-DE"
             _Software.MutexName = "09f88c8f-93c7-4a6f-b0c3-b762521ae4b2"
             _Software.TestVersion = String.Empty
-            _Software.TimeFormat = "hh:mm:ss"
+            _Software.TimeFormat = "HH:mm:ss"
             _Printer.PrintFooter = 1
             _Printer.UseLogo = True
             _Printer.UseGUID = False
