@@ -526,7 +526,7 @@ Partial Friend Class frmUVIS
         _MN_User.Company_Name = String.Empty
         _MN_User.Is_Staff = False
 
-        If _MN_User.Domain_Name = "INTRANET" Then
+        If _MN_User.Domain_Name = "INTRANET" AndAlso Not String.Equals(_MN_User.Domain_Name, _MN_User.Computer_Name, StringComparison.OrdinalIgnoreCase) Then
 
             Dim usergroup As String = LCase(_MN_User.User_Name)
 
