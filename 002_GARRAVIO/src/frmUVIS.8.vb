@@ -749,7 +749,7 @@ Partial Friend Class frmUVIS
         Try
             ' Entries are joined with CRLF, with no trailing break, in the same windows-1252
             ' encoding that LoadExclusionPath reads, so a reload gives no empty entry.
-            Dim _Daten As String = "Mobile Broadband Module" & Chr(13) & Chr(10) & "UMTS" & Chr(13) & Chr(10) & "ISDN" & Chr(13) & Chr(10) & "Tooth" & Chr(13) & Chr(10) & "IR"
+            Dim _Daten As String = "Mobile Broadband Module" & Chr(13) & Chr(10) & "UMTS" & Chr(13) & Chr(10) & "ISDN" & Chr(13) & Chr(10) & "Tooth" & Chr(13) & Chr(10) & "IR" & Chr(13) & Chr(10) & "Blue" & Chr(13) & Chr(10) & "GPS"
             _Writer.SaveText(_Daten, Pfad, IO.FileMode.Create, System.Text.Encoding.GetEncoding("windows-1252"))
             ReDim Exclusions(6)
             Exclusions(0) = "Mobile Broadband Module"
