@@ -161,7 +161,7 @@ JP:
                         ' horizontally on the canvas.
                         StY = 115
                         Text = _lang.GetLangVal("General", "Protocol language") & " : " & _Software.Protokollsprache
-                        BIW = CInt(DrawImg.MeasureString(Text, drawFont).Width)
+                        BIW = CInt(DrawImg.MeasureString(Text, drawKursivBold).Width)
                         BIW = CInt((522 - BIW) / 2)
                         StX = BIW
                         DrawImg.DrawString(Text, drawKursivBold, SB, StX, StY)
