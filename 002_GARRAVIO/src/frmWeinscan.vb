@@ -218,9 +218,6 @@ Friend Class frmWeinscan
             cmdCopy.Enabled = False
             cmdOpenOffice.Enabled = False
 
-            If MyParent.Runs_On_Vista = False Then
-                Height += 12
-            End If
             cmdOpenOffice.Enabled = False
             If MyParent._Office_Applications.HasOpenOffice Or MyParent._Office_Applications.HasLibreOffice Then cmdOpenOffice.Enabled = True
 
@@ -358,7 +355,7 @@ Friend Class frmWeinscan
             Grid1.Columns(8).ReadOnly = True
             Grid1.Columns(9).ReadOnly = True
             Grid1.Columns(10).ReadOnly = True
-            Grid1.Columns(11).ReadOnly = False
+            Grid1.Columns(11).ReadOnly = True
             Grid1.Columns(12).ReadOnly = True
             Grid1.Columns(13).ReadOnly = True
             Grid1.Columns(14).ReadOnly = True
@@ -466,7 +463,7 @@ Friend Class frmWeinscan
 
             ' Worked example: A420 0.3, A520 0.4, A620 0.1 and Faktor 2 give IC = 0.8 × 2 = 1.6.
             dblIC(ScanIndex) = (A420 + A520 + A620) * Faktor
-            dblICd(ScanIndex) = Faktor * (A280E + A520E + A620E)
+            dblICd(ScanIndex) = Faktor * (A420E + A520E + A620E)
             dr(7) = Math.Round(dblIC(ScanIndex), 3)
 
             ' This is a ratio, so it is not scaled by Faktor. Example: 0.3 / 0.4 = 0.75.
@@ -474,12 +471,11 @@ Friend Class frmWeinscan
             dblTd(ScanIndex) = A420E / A520 + A520E * A420 / A520 ^ 2
             dr(8) = Math.Round(dblT(ScanIndex), 3)
 
-            ' Shares use undiluted absorbances over the diluted IC. With Faktor 1 they add up to
-            ' 100, for example yellow 0.3 / 0.8 = 37.5 %. With other factors the sum is 100 /
-            ' Faktor.
-            dblGelb(ScanIndex) = 100 * A420 / dblIC(ScanIndex)
-            dblRot(ScanIndex) = 100 * A520 / dblIC(ScanIndex)
-            dblViolett(ScanIndex) = 100 * A620 / dblIC(ScanIndex)
+            ' Shares scale the absorbances by Faktor like IC, so they add up to 100 for any
+            ' factor, for example yellow 0.3 / 0.8 = 37.5 %.
+            dblGelb(ScanIndex) = 100 * A420 * Faktor / dblIC(ScanIndex)
+            dblRot(ScanIndex) = 100 * A520 * Faktor / dblIC(ScanIndex)
+            dblViolett(ScanIndex) = 100 * A620 * Faktor / dblIC(ScanIndex)
 
             ' The d arrays hold propagated uncertainties per scan index. They are kept in memory
             ' only and never shown in the grid.
@@ -491,10 +487,10 @@ Friend Class frmWeinscan
             dr(10) = Math.Round(dblRot(ScanIndex), 1)
             dr(11) = Math.Round(dblViolett(ScanIndex), 1)
 
-            ' The three steps must stay in this order. Example: (0.3 + 0.1) / 2 = 0.2, times A520
-            ' 0.4 gives 0.08, and the result is 100 × (1 − 0.08) = 92.
+            ' The three steps must stay in this order. Example: (0.3 + 0.1) / 2 = 0.2, divided by
+            ' A520 0.4 gives 0.5, and the result is 100 × (1 − 0.5) = 50.
             dbldA(ScanIndex) = (A420 + A620) / 2
-            dbldA(ScanIndex) *= A520
+            dbldA(ScanIndex) /= A520
             dbldA(ScanIndex) = 100 * (1 - dbldA(ScanIndex))
 
             dbldAd(ScanIndex) = A420E * 50 * A520 + A620E * 50 * A520 + A520E * 50 * (A420 + A620)
@@ -993,49 +989,49 @@ Friend Class frmWeinscan
                 ndt.Rows.Add(nRow)
 
                 nRow = ndt.NewRow
-                .Item(0) = "Wine Analysis Scan Protocol"
+                nRow.Item(0) = "Wine Analysis Scan Protocol"
                 ndt.Rows.Add(nRow)
 
                 nRow = ndt.NewRow
-                .Item(0) = MyParent._lang.GetLangVal("General", "Anwender")
-                .Item(1) = MyParent._MN_User.User_Name
+                nRow.Item(0) = MyParent._lang.GetLangVal("General", "Anwender")
+                nRow.Item(1) = MyParent._MN_User.User_Name
                 ndt.Rows.Add(nRow)
 
                 nRow = ndt.NewRow
-                .Item(0) = MyParent._lang.GetLangVal("General", "Computer")
-                .Item(1) = MyParent._MN_User.Computer_Name
+                nRow.Item(0) = MyParent._lang.GetLangVal("General", "Computer")
+                nRow.Item(1) = MyParent._MN_User.Computer_Name
                 ndt.Rows.Add(nRow)
 
                 nRow = ndt.NewRow
-                .Item(0) = MyParent._lang.GetLangVal("frmMethodCenter", "GroupBox2")
-                .Item(1) = MyParent._Scans(0).DetectorName
+                nRow.Item(0) = MyParent._lang.GetLangVal("frmMethodCenter", "GroupBox2")
+                nRow.Item(1) = MyParent._Scans(0).DetectorName
                 ndt.Rows.Add(nRow)
 
                 nRow = ndt.NewRow
-                .Item(0) = MyParent._lang.GetLangVal("General", "Datum")
-                .Item(1) = Format(MyParent._Scans(0).DateStamp, MyParent._Software.DateFormat)
+                nRow.Item(0) = MyParent._lang.GetLangVal("General", "Datum")
+                nRow.Item(1) = Format(MyParent._Scans(0).DateStamp, MyParent._Software.DateFormat)
                 ndt.Rows.Add(nRow)
 
                 nRow = ndt.NewRow
-                .Item(0) = MyParent._lang.GetLangVal("frmUVIS", "ToolTipLabel2")
-                .Item(1) = Format(MyParent._Scans(0).DateStamp, MyParent._Software.TimeFormat)
+                nRow.Item(0) = MyParent._lang.GetLangVal("frmUVIS", "ToolTipLabel2")
+                nRow.Item(1) = Format(MyParent._Scans(0).DateStamp, MyParent._Software.TimeFormat)
                 ndt.Rows.Add(nRow)
 
                 nRow = ndt.NewRow
-                .Item(0) = "Experiment Title"
-                .Item(1) = MyParent._Scans(0).ExperimentTitle
+                nRow.Item(0) = "Experiment Title"
+                nRow.Item(1) = MyParent._Scans(0).ExperimentTitle
                 ndt.Rows.Add(nRow)
 
                 nRow = ndt.NewRow
-                .Item(0) = "Scan Range"
-                .Item(1) = MyParent._Scans(0).Minimum_X_Value & " nm to " & MyParent._Scans(0).Maximum_X_Value & " nm"
+                nRow.Item(0) = "Scan Range"
+                nRow.Item(1) = MyParent._Scans(0).Minimum_X_Value & " nm to " & MyParent._Scans(0).Maximum_X_Value & " nm"
                 ndt.Rows.Add(nRow)
 
                 nRow = ndt.NewRow
                 If chkRaw.Checked = False Then
                     nRow = ndt.NewRow
-                    .Item(3) = "Smooth factor"
-                    .Item(4) = MyParent._Scans(0).Smooth_Factor.ToString(CI)
+                    nRow.Item(3) = "Smooth factor"
+                    nRow.Item(4) = MyParent._Scans(0).Smooth_Factor.ToString(CI)
                     ndt.Rows.Add(nRow)
                 End If
 
@@ -1043,8 +1039,8 @@ Friend Class frmWeinscan
                     nRow = ndt.NewRow
                     Dim GUID As String = String.Empty
                     GUID = MyParent.WriteGUID("BioScan", MyParent._Scans(0).SampleName)
-                    .Item(0) = "GUID ="
-                    .Item(2) = GUID
+                    nRow.Item(0) = "GUID ="
+                    nRow.Item(2) = GUID
                     ndt.Rows.Add(nRow)
                 End If
                 nds.Tables.Add(ndt)
