@@ -16,13 +16,13 @@ Public Class uvvis_webupdater
 
             Me.Label1.Text = ""
             StrWr.Write(Me.Text & " Version " & Application.ProductVersion & vbNewLine)
-            StrWr.Write("- start update on " & Format(Date.Now, "yyyy-MM-dd") & ", " & Format(Date.Now, "hh:mm:ss") & vbNewLine)
+            StrWr.Write("- start update on " & Format(Date.Now, "yyyy-MM-dd, HH:mm:ss") & vbNewLine)
             UpdateExe()
         Catch ex As Exception
             Dim s As String = "- ERROR!!!" & vbNewLine
             s &= "- Form_Load" & vbNewLine
             s &= ex.ToString
-            StrWr.Write(s)
+            If StrWr IsNot Nothing Then StrWr.Write(s)
             Label1.Text = "- ERROR!!!"
             Label1.Refresh()
             s = ex.ToString
@@ -53,7 +53,7 @@ Public Class uvvis_webupdater
             Label1.Text = txt
             Label1.Refresh()
 
-            If IO.File.Exists(f2) Then
+            If IO.File.Exists(f2) AndAlso IO.File.Exists(f1) Then
                 txt = "- copy MGARRAVIO.exe to GARRAVIO.exe.OLD" & vbNewLine
                 StrWr.Write(txt)
                 Label1.Text = txt
@@ -74,7 +74,7 @@ Public Class uvvis_webupdater
             StrWr.Write(txt)
             Label1.Text = txt
             Label1.Refresh()
-            FileCopy(f1, f2)
+            If IO.File.Exists(f1) Then FileCopy(f1, f2)
 
             If IO.File.Exists(f1) Then
                 txt = "- delete GARRAVIO.exe.UPDATE" & vbNewLine
