@@ -285,7 +285,7 @@ Friend Class clsMessageWriter
             End If
             Dim Meldungstext As String = ControlChars.CrLf & ControlChars.CrLf & "ERROR MESSAGE NO. : " & FehlerNummer.ToString(CI) & "/" & ErrCounter.ToString(CI) & " [V " & System.Windows.Forms.Application.ProductVersion & "]"
             ErrCounter += 1
-            Meldungstext &= " on " & Format(DateTime.Now, "yyyy-MM-dd") & " , " & Format(DateTime.Now, "hh:mm:ss")
+            Meldungstext &= " on " & Format(DateTime.Now, "yyyy-MM-dd , HH:mm:ss")
 
             Meldungstext &= ControlChars.CrLf
             Meldungstext &= Fehlermeldung
@@ -553,7 +553,7 @@ Friend Class clsMessageWriter
         Dim LogPath As String = MyParent.netCDF_LOG_Path
         Try
             Dim LogBuilder As New System.Text.StringBuilder(400)
-            LogBuilder.Append(ControlChars.CrLf & " --- " & Format(DateTime.Now, "yyyy-MM-dd") & " , " & Format(DateTime.Now, "hh:mm:ss") & ControlChars.CrLf)
+            LogBuilder.Append(ControlChars.CrLf & " --- " & Format(DateTime.Now, "yyyy-MM-dd , HH:mm:ss") & ControlChars.CrLf)
             LogBuilder.Append("  File : " & Filename & ControlChars.CrLf)
             LogBuilder.Append("  Error : " & ErrorText)
             Using saveFileStream As New FileStream(LogPath, FileMode.Append)

@@ -433,11 +433,10 @@ Partial Friend Class frmUVIS
     '''*******************************************************************************
     Friend ReadOnly Property Get_Time_String() As String
         Get
-            If _Software.TimeFormat Is Nothing Then Return Format(System.DateTime.Now, "hh:mm:ss")
+            If _Software.TimeFormat Is Nothing Then Return Format(System.DateTime.Now, "HH:mm:ss")
             ' The Nothing test, the blank test and the format itself all use
-            ' TimeFormat. The fallback "hh" is a 12-hour clock with no AM/PM marker, so 14:05:09
-            ' becomes "02:05:09".
-            If _Software.TimeFormat.Trim = String.Empty Then Return Format(System.DateTime.Now, "hh:mm:ss")
+            ' TimeFormat. The fallback is the 24-hour clock of the default TimeFormat.
+            If _Software.TimeFormat.Trim = String.Empty Then Return Format(System.DateTime.Now, "HH:mm:ss")
             Return Format(System.DateTime.Now, _Software.TimeFormat)
         End Get
     End Property
@@ -451,8 +450,8 @@ Partial Friend Class frmUVIS
         Get
             ' The time fallback follows the same rule as Get_Time_String, but it is applied to the
             ' fixed measurement start time.
-            If _Software.TimeFormat Is Nothing Then Return Format(tmpStartTime, "hh:mm:ss")
-            If _Software.TimeFormat.Trim = String.Empty Then Return Format(tmpStartTime, "hh:mm:ss")
+            If _Software.TimeFormat Is Nothing Then Return Format(tmpStartTime, "HH:mm:ss")
+            If _Software.TimeFormat.Trim = String.Empty Then Return Format(tmpStartTime, "HH:mm:ss")
             Return Format(tmpStartTime, _Software.TimeFormat)
         End Get
     End Property
@@ -468,8 +467,8 @@ Partial Friend Class frmUVIS
             ' changes the date but still yields only the time of day.
             Dim tmpDate As Date = tmpStartTime
             tmpDate = tmpDate.Add(TimeSpan.FromSeconds(Interval))
-            If _Software.TimeFormat Is Nothing Then Return Format(tmpDate, "hh:mm:ss")
-            If _Software.TimeFormat.Trim = String.Empty Then Return Format(tmpDate, "hh:mm:ss")
+            If _Software.TimeFormat Is Nothing Then Return Format(tmpDate, "HH:mm:ss")
+            If _Software.TimeFormat.Trim = String.Empty Then Return Format(tmpDate, "HH:mm:ss")
             Return Format(tmpDate, _Software.TimeFormat)
         End Get
     End Property
