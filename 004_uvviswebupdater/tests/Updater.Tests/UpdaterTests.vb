@@ -17,6 +17,16 @@ Public Class UpdaterTests
         File.Move(Path.Combine(ordner, "GARRAVIO.exe"), Path.Combine(ordner, "GARRAVIO.exe.update"))
     End Sub
 
+    ' Starts the updater in the program folder, with that folder as argument, and waits for it.
+    Private Shared Sub Aktualisiere(ByVal ordner As String)
+        Dim start As New ProcessStartInfo(GetType(uvvis_webupdater.uvvis_webupdater).Assembly.Location, """" & ordner & """")
+        start.WorkingDirectory = ordner
+        start.UseShellExecute = False
+        Using p As Process = Process.Start(start)
+            Assert.True(p.WaitForExit(120000))
+        End Using
+    End Sub
+
     <Fact>
     Public Sub UpdateReplacesTheProgramCopiesTheAuxiliaryFilesAndStartsIt()
         Dim ordner As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
@@ -28,12 +38,7 @@ Public Class UpdaterTests
             File.WriteAllText(Path.Combine(ordner, "lang.xml"), "alt")
             File.WriteAllText(Path.Combine(ordner, "auxilliary", "lang.xml"), "neu")
 
-            Dim start As New ProcessStartInfo(GetType(uvvis_webupdater.uvvis_webupdater).Assembly.Location, """" & ordner & """")
-            start.WorkingDirectory = ordner
-            start.UseShellExecute = False
-            Using p As Process = Process.Start(start)
-                Assert.True(p.WaitForExit(120000))
-            End Using
+            Aktualisiere(ordner)
 
             Assert.Equal(neu, File.ReadAllBytes(Path.Combine(ordner, "GARRAVIO.exe")))
             Assert.Equal("alt", File.ReadAllText(Path.Combine(ordner, "GARRAVIO.exe.old")))
@@ -43,6 +48,24 @@ Public Class UpdaterTests
             Dim log As String = File.ReadAllText(Path.Combine(ordner, "updater.log"))
             Assert.Contains("- auxilliary file lang.xml copied", log)
             Assert.Contains("- update OK", log)
+            Assert.Equal("neu", File.ReadAllText(Path.Combine(ordner, "started.txt")))
+        Finally
+            Directory.Delete(ordner, True)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub WithoutAnUpdateFileTheProgramStaysAndIsStarted()
+        Dim ordner As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Directory.CreateDirectory(ordner)
+        Try
+            NeuesProgramm(ordner)
+            File.Move(Path.Combine(ordner, "GARRAVIO.exe.update"), Path.Combine(ordner, "GARRAVIO.exe"))
+            Dim alt As Byte() = File.ReadAllBytes(Path.Combine(ordner, "GARRAVIO.exe"))
+
+            Aktualisiere(ordner)
+
+            Assert.Equal(alt, File.ReadAllBytes(Path.Combine(ordner, "GARRAVIO.exe")))
             Assert.Equal("neu", File.ReadAllText(Path.Combine(ordner, "started.txt")))
         Finally
             Directory.Delete(ordner, True)
