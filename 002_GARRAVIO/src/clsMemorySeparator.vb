@@ -342,7 +342,7 @@ Friend Class clsMemorySeparator
           Else ' Neue Einheit
             ' DF(17) is a raw index here. With StartNameIndex 1 it is the same field EstVal reads,
             ' already stripped of "A" and "E" above.
-            ExpVal = CDbl(MyParent._Quariria_DB_Manager.Get_Expected_Value(DF(0), Val(DF(17))))
+            ExpVal = MyParent._Quariria_DB_Manager.Get_Expected_Value(DF(0), Val(DF(17)))
             ' Drops the first character before counting decimals, e.g. "<0.05" is counted as
             ' "0.05".
             Decimals = MyParent.GetDecimals(DF(2).Substring(1))
