@@ -480,7 +480,7 @@ Friend Class clsCopyExcel
         If s Is Nothing Then Exit Sub
         Dim j As Integer = 0
         Try
-            Dim Dummy() As String = MyParent._Quariria_DB_Manager.GetLanguage(MyParent._Software.Sprache)
+            Dim Spaltennamen() As String = MyParent._Quariria_DB_Manager.GetLanguage(MyParent._Software.Sprache)
             Dim ebr As String = String.Empty
             For i As Integer = 0 To dgv.Columns.Count - 1
                 ' The header follows the same column rule as the data copy: the column named
@@ -492,7 +492,7 @@ Friend Class clsCopyExcel
                         j = i
                         If i > 13 Then j = j - 2
                         ebr = (frmUVIS.GetCellString(j) & "1").Trim 'Spaltenname einsetzen
-                        s.Range(ebr).Value = Dummy(i)
+                        s.Range(ebr).Value = Spaltennamen(i)
                         Try
                             s.Range(ebr).HorizontalAlignment = Excel.Constants.xlLeft
                         Catch ex As Exception
