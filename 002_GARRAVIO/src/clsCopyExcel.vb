@@ -507,7 +507,7 @@ Friend Class clsCopyExcel
 
     Friend Function CopyGridToEXCEL(ByVal Pfad As String, ByVal Append As Boolean) As Integer 'von einem DataGrid in eine EXCEL-Datei kopieren und die Datei als xls/xlsx speichern
         Dim EVersion As String = String.Empty 'EXCEL-Version der verwendeten Instanz
-        Dim ebr As String = String.Empty 'Name des ersten Arbeitsblatts
+        Dim StartName As String = String.Empty 'Name des ersten Arbeitsblatts
         Dim ExcelTabNames() As String = Nothing 'TableNamen
         Dim coll As Integer = 0 'Anzahl der übertragenen Zeilen
         Dim MaxName As String = String.Empty 'Tabellenname
@@ -744,7 +744,7 @@ Friend Class clsCopyExcel
                     If MaxName.Length > 31 Then MaxName = MaxName.Substring(0, 31)
                     sh.Name = MaxName
 
-                    ebr = MaxName
+                    StartName = MaxName
                     ' Row 1 holds the header, so new data starts in row 2.
                     Korrektur = 2
                 End If
@@ -795,7 +795,7 @@ Friend Class clsCopyExcel
                         End If
                     End If
                 Else 'Sorted By something
-                    coll = CopyGridToExcelSorted(ExcelTabNames, ebr, spte, epte, ste)
+                    coll = CopyGridToExcelSorted(ExcelTabNames, StartName, spte, epte, ste)
                     If kClose Then 'EXCEL-Instanz neue
                         If Not Pfad = String.Empty Then
                             wb.SaveAs(Pfad)
