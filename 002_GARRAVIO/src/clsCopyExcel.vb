@@ -987,8 +987,8 @@ skip:
         Dim ebr As String = String.Empty 'Range einer Zelle in Excel
         Dim sv As Integer = -99 'Arrayindex des Datagrids
         Dim jj As Integer = 0 'Zielspaltenzeiger
-        Dim threeD() As Integer = Nothing
-        Dim threeE() As Integer = Nothing
+        Dim ZeilenAbzug() As Integer = Nothing
+        Dim ZeilenZaehler() As Integer = Nothing
         Dim m As Integer = 0
 
         Try
@@ -997,13 +997,13 @@ skip:
             Dim l As String 'Test String für die Tabellenblattnamen
 
             Try
-                ReDim threeE(0)
-                ReDim threeD(0)
-                threeE(0) = 1 'set korrektur value, in the sheet it starts with 1 into the first Row
-                threeD(0) = 0 'set Counter of Row kompletly
+                ReDim ZeilenZaehler(0)
+                ReDim ZeilenAbzug(0)
+                ZeilenZaehler(0) = 1 'set korrektur value, in the sheet it starts with 1 into the first Row
+                ZeilenAbzug(0) = 0 'set Counter of Row kompletly
                 ' The ComboBox item list serves as an ordered list of sheet names. An entry's
-                ' position (one-based, as sv) indexes the parallel arrays threeE (last row written
-                ' on that sheet) and threeD (count subtracted from it).
+                ' position (one-based, as sv) indexes the parallel arrays ZeilenZaehler (last row written
+                ' on that sheet) and ZeilenAbzug (count subtracted from it).
                 Using ct As ComboBox = New ComboBox() 'Erstellen einer Pseudoliste
                     Dim ABox As ComboBox.ObjectCollection = New ComboBox.ObjectCollection(ct)
 
@@ -1012,23 +1012,23 @@ skip:
                     ' is 2.
                     If Not StartName = String.Empty Then
                         ABox.Add(StartName)
-                        ReDim Preserve threeE(ABox.Count - 1)
-                        threeE(ABox.Count - 1) = 1
-                        ReDim Preserve threeD(ABox.Count - 1)
-                        threeD(ABox.Count - 1) = 0
+                        ReDim Preserve ZeilenZaehler(ABox.Count - 1)
+                        ZeilenZaehler(ABox.Count - 1) = 1
+                        ReDim Preserve ZeilenAbzug(ABox.Count - 1)
+                        ZeilenAbzug(ABox.Count - 1) = 0
                     End If
 
                     If Not ExcelTabNames(0) = "*" Then 'if Worksheets exist
                         For J = 0 To ExcelTabNames.GetUpperBound(0) 'add the AName To the KeyName
                             ABox.Add(ExcelTabNames(J))
-                            ReDim Preserve threeE(ABox.Count - 1)
+                            ReDim Preserve ZeilenZaehler(ABox.Count - 1)
                             sh = wb.Worksheets.Item(J + 1)
                             ' An existing sheet's counter starts at GetLastExcelRow, so appended
                             ' data begins one row below that value; with data in A2..A10 that is
                             ' 12, and the first write goes to row 13.
-                            threeE(ABox.Count - 1) = GetLastExcelRow(sh)
-                            ReDim Preserve threeD(ABox.Count - 1)
-                            threeD(ABox.Count - 1) = 0
+                            ZeilenZaehler(ABox.Count - 1) = GetLastExcelRow(sh)
+                            ReDim Preserve ZeilenAbzug(ABox.Count - 1)
+                            ZeilenAbzug(ABox.Count - 1) = 0
                         Next J
                     End If
 
@@ -1052,14 +1052,14 @@ skip:
                             l = MyParent._lang.CorrectChars(MyParent.CheckTabname(l))
                             sv = My.Forms.frmUVIS.GetBoxContent(ABox, l)
                             ' sv is used as a one-based position: after Add it is ABox.Count, and
-                            ' threeE and threeD are read at sv - 1.
+                            ' ZeilenZaehler and ZeilenAbzug are read at sv - 1.
                             If sv < 0 Then ' d.h das Worksheet existiert nicht und muss konstruiert werden
                                 ABox.Add(l) 'hinzufügen des Blattstrings, der erst jetzt laut TabNamen in der EXCELDatei sein muss 
                                 sv = ABox.Count 'Länge der permanent geupdateten Liste und gleichzeitig die Zeile der DataGrid-Tabellenzeile
-                                ReDim Preserve threeE(ABox.Count - 1)
-                                threeE(ABox.Count - 1) = 1
-                                ReDim Preserve threeD(ABox.Count - 1)
-                                threeD(ABox.Count - 1) = 0
+                                ReDim Preserve ZeilenZaehler(ABox.Count - 1)
+                                ZeilenZaehler(ABox.Count - 1) = 1
+                                ReDim Preserve ZeilenAbzug(ABox.Count - 1)
+                                ZeilenAbzug(ABox.Count - 1) = 0
                                 ' A newly added sheet gets the header row before it is renamed;
                                 ' the new name is l, the same string used as its key in ABox.
                                 If ABox.Count = 1 Then
@@ -1076,11 +1076,11 @@ skip:
                             End If
 
                             'Bestimmung der Zell-/Zeilennummer für  das laufbarzu beschreibende Arbeitsblatt
-                            threeE(sv - 1) = threeE(sv - 1) + 1
+                            ZeilenZaehler(sv - 1) = ZeilenZaehler(sv - 1) + 1
                             ' The counter is raised before the write, so each sheet's first data
                             ' row is one past its starting value.
-                            If threeE(sv - 1) = 0 Then threeE(sv - 1) = GetLastExcelRow(sh) - 1
-                            ebr = "A" & (threeE(sv - 1) - threeD(sv - 1)).ToString(CI)
+                            If ZeilenZaehler(sv - 1) = 0 Then ZeilenZaehler(sv - 1) = GetLastExcelRow(sh) - 1
+                            ebr = "A" & (ZeilenZaehler(sv - 1) - ZeilenAbzug(sv - 1)).ToString(CI)
 
                             If dgv.Rows(I).Cells(0).Value Is DBNull.Value Then
                                 sh.Range(ebr).Value = "' "
@@ -1098,7 +1098,7 @@ skip:
                                     If Not J = 12 And Not J = 13 Then
                                         jj = J
                                         If J > 13 Then jj = jj - 2
-                                        ebr = frmUVIS.GetCellString(jj) & (threeE(sv - 1) - threeD(sv - 1)).ToString(CI)
+                                        ebr = frmUVIS.GetCellString(jj) & (ZeilenZaehler(sv - 1) - ZeilenAbzug(sv - 1)).ToString(CI)
                                         ebr = ebr.Trim
                                         If J = 1 Or J = 2 Or J = 7 Or J = 10 Or J = 11 Then 'Falls die Spalte "Probe #" oder "analyse Modus" ist, Format Ursprung...
                                             If dgv.Rows(I).Cells(J).Value Is DBNull.Value Then
@@ -1162,10 +1162,10 @@ skip:
                 WriteError("Function CopyGridToExcelSorted", ex)
             End Try
         Finally
-            threeD = Nothing
-            threeE = Nothing
-            Erase threeD
-            Erase threeE
+            ZeilenAbzug = Nothing
+            ZeilenZaehler = Nothing
+            Erase ZeilenAbzug
+            Erase ZeilenZaehler
             jj = Nothing
             ebr = String.Empty
             ebr = Nothing
