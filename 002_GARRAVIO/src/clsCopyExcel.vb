@@ -1311,8 +1311,8 @@ skip:
             Dim DMaxText As String = String.Empty
             Dim NewValue As Double = Nothing
             Dim OldValue As Double = Nothing
-            Dim JJ As String = String.Empty
-            Dim MMM As Integer = Nothing
+            Dim WertText As String = String.Empty
+            Dim LeerzeichenPos As Integer = Nothing
             Dim IUse As Integer = 0
 
             Dim drv As DataGridViewRow = Nothing
@@ -1330,14 +1330,14 @@ skip:
                         RowNumber = GetDayNumberFromDate(drv.Cells(3).Value.ToString.Trim)
 
                         'Phosphat
-                        JJ = drv.Cells(6).Value.ToString.Trim
+                        WertText = drv.Cells(6).Value.ToString.Trim
                         ' Values shown with "<" or ">" are treated as 0. The comma is turned into
                         ' a period because Val only reads a period as the decimal separator:
                         ' "0,25" becomes 0.25.
-                        If JJ.IndexOf("<") > -1 Or JJ.IndexOf(">") > -1 Then JJ = "0"
-                        JJ = JJ.Replace(",", ".")
+                        If WertText.IndexOf("<") > -1 Or WertText.IndexOf(">") > -1 Then WertText = "0"
+                        WertText = WertText.Replace(",", ".")
                         NewValue = 0
-                        If JJ = "0" Then
+                        If WertText = "0" Then
                             ' A 0 is replaced only when estimated values are switched on. The
                             ' value first comes from Get_Expected_Value; if that is also 0, the
                             ' text of column 8 is read from its second character up to the first
@@ -1348,13 +1348,13 @@ skip:
                                 NewValue = MyParent._Quariria_DB_Manager.Get_Expected_Value(drv.Cells(0).Value.ToString, CType(drv.Cells(20).Value, Double))
                                 If NewValue = 0 Then
                                     DMaxText = drv.Cells(8).Value.ToString.Trim
-                                    MMM = DMaxText.IndexOf(" ")
-                                    DMaxText = DMaxText.Substring(1, MMM - 1)
+                                    LeerzeichenPos = DMaxText.IndexOf(" ")
+                                    DMaxText = DMaxText.Substring(1, LeerzeichenPos - 1)
                                     NewValue = Val(DMaxText)
                                 End If
                             End If
                         Else
-                            NewValue = Val(JJ.Trim())
+                            NewValue = Val(WertText.Trim())
                         End If
                         ' An empty cell reads as 0 through CDbl and is overwritten without asking;
                         ' a non-zero cell is only replaced after the user answers Yes.
