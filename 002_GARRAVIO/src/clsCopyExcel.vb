@@ -1507,16 +1507,16 @@ skip:
         Try
             If MDate Is DBNull.Value Then Return -99
             Dim DayNr As Integer = 16
-            Dim MM As DateTime = DateTime.Now
-            Dim Year_Nr As Integer = MM.Year
+            Dim Jetzt As DateTime = DateTime.Now
+            Dim Year_Nr As Integer = Jetzt.Year
             Dim sDate As String = MDate.Trim
-            Dim jjj As String = sDate.Substring(0, 4).Trim
-            Dim MMM As String = sDate.Substring(5, 2).Trim
-            Dim TTT As String = sDate.Substring(8, 2).Trim
+            Dim Jahr As String = sDate.Substring(0, 4).Trim
+            Dim Monat As String = sDate.Substring(5, 2).Trim
+            Dim Tag As String = sDate.Substring(8, 2).Trim
             ' The date strings are assembled month first and parsed with CDate while the thread
             ' runs en-US, the culture set in the constructor.
             Dim CH1 As String = "#1/1/" & Year_Nr.ToString(CI).Trim & "#"
-            Dim CH2 As String = "#" & MMM & "/" & TTT & "/" & jjj & "#"
+            Dim CH2 As String = "#" & Monat & "/" & Tag & "/" & Jahr & "#"
             DayNr = DayNr + CInt(DateDiff(DateInterval.DayOfYear, CDate(CH1), CDate(CH2)))
             If DayNr < 15 Then DayNr = -99
             If DayNr > 382 Then DayNr = -99
