@@ -140,7 +140,7 @@ Namespace My
                 Using clsLogWriter As New clsLogWriter
                     clsLogWriter.SetMyParent = Nothing
 
-                    clsLogWriter.WriteLog(Message, ENUM_LOG_ENTRY.nothing, 9999)
+                    clsLogWriter.WriteLog(Message, ENUM_LOG_ENTRY.nothing, General.MeasurementRoutines.UVISWriteLogs.Exception)
                 End Using
             Catch ex As Exception
                 Dim ErrorMessage As String
