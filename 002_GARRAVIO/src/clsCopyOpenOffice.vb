@@ -277,7 +277,7 @@ Friend Class clsCopyOpenOffice
         Dim EndPosition As Integer
         Dim direction As Integer
         Dim tmp As Integer
-        Dim ReadOnlyString As String
+        Dim Meldung As String
         Dim StartName As String = String.Empty
         Dim LastRow As Integer
         Dim i As Integer
@@ -299,7 +299,7 @@ Friend Class clsCopyOpenOffice
             StartPosition = 0
             EndPosition = 0
             direction = 0
-            ReadOnlyString = String.Empty
+            Meldung = String.Empty
             LastRow = 1
 
             oo = New clsOpenOffice
@@ -329,8 +329,8 @@ Friend Class clsCopyOpenOffice
                     ' Only the last row of sheet 0 is checked. Above 55000 nothing is written and
                     ' 0 is returned.
                     If LastRow > 55000 Then
-                        ReadOnlyString = MyParent._lang.GetLangVal("frmOnline", "Greater55000")
-                        MessageBox.Show(ReadOnlyString, MyParent._lang.GetLangVal("General", "MessageBox Warnung"), MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                        Meldung = MyParent._lang.GetLangVal("frmOnline", "Greater55000")
+                        MessageBox.Show(Meldung, MyParent._lang.GetLangVal("General", "MessageBox Warnung"), MessageBoxButtons.OK, MessageBoxIcon.Warning)
                         System.Windows.Forms.Application.UseWaitCursor = False
                         MyParent.ToolStripProgressBar1.Visible = False
                         Return 0
