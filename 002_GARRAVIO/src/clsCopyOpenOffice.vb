@@ -556,7 +556,7 @@ Friend Class clsCopyOpenOffice
 
         Dim NumberOfRowsCopied As Integer = 0 ' Wieviele Zeilen wurden kopiert?
         Dim Digits As Double = 0.0#
-        Dim ComboBoBoxAddCounter As Short = 0
+        Dim NewSheetIndex As Short = 0
 
         Dim SortTabName As String = String.Empty
 
@@ -572,28 +572,28 @@ Friend Class clsCopyOpenOffice
             ' DestRowCount(i), LastValidRowInSheet(i) and sheet i belong together, so every Add
             ' must be followed by growing both arrays.
             Using TabNam As New ComboBox
-                Dim ComboBoBoXContent As New ComboBox.ObjectCollection(TabNam)
+                Dim SheetNames As New ComboBox.ObjectCollection(TabNam)
 
                 If StartName <> String.Empty Then
-                    ComboBoBoXContent.Add(StartName)
-                    ReDim Preserve DestRowCount(ComboBoBoXContent.Count - 1)
-                    DestRowCount(ComboBoBoXContent.Count - 1) = 0
+                    SheetNames.Add(StartName)
+                    ReDim Preserve DestRowCount(SheetNames.Count - 1)
+                    DestRowCount(SheetNames.Count - 1) = 0
 
-                    ReDim Preserve LastValidRowInSheet(ComboBoBoXContent.Count - 1)
-                    LastValidRowInSheet(ComboBoBoXContent.Count - 1) = 0
+                    ReDim Preserve LastValidRowInSheet(SheetNames.Count - 1)
+                    LastValidRowInSheet(SheetNames.Count - 1) = 0
                 End If
                 If CalcTabNames(0) <> "*" Then
 
                     For RowPos = 0 To CalcTabNames.GetUpperBound(0)
 
-                        ComboBoBoXContent.Add(CalcTabNames(RowPos))
-                        ReDim Preserve DestRowCount(ComboBoBoXContent.Count - 1)
+                        SheetNames.Add(CalcTabNames(RowPos))
+                        ReDim Preserve DestRowCount(SheetNames.Count - 1)
                         oo.Active_Sheet = RowPos
                         ' An existing sheet continues two past its last used row. For example,
                         ' Get_Last_Row 9 gives 11.
-                        DestRowCount(ComboBoBoXContent.Count - 1) = oo.Get_Last_Row + 2
-                        ReDim Preserve LastValidRowInSheet(ComboBoBoXContent.Count - 1)
-                        LastValidRowInSheet(ComboBoBoXContent.Count - 1) = 0
+                        DestRowCount(SheetNames.Count - 1) = oo.Get_Last_Row + 2
+                        ReDim Preserve LastValidRowInSheet(SheetNames.Count - 1)
+                        LastValidRowInSheet(SheetNames.Count - 1) = 0
                     Next
                 End If
 
@@ -618,29 +618,29 @@ Friend Class clsCopyOpenOffice
                         ' sheet's name is, so it can match names already in the list.
                         SortTabName = MyParent._lang.CorrectChars(MyParent.CheckTabname(SortTabName))
 
-                        LastSheetPos = MyParent.GetBoxContent(ComboBoBoXContent, SortTabName)
+                        LastSheetPos = MyParent.GetBoxContent(SheetNames, SortTabName)
                         ' A result below -1 means the name is not listed yet. LastSheetPos is a
                         ' 1-based list position, so the arrays and Active_Sheet use LastSheetPos -
                         ' 1.
                         If LastSheetPos < -1 Then
-                            ComboBoBoXContent.Add(SortTabName)
-                            LastSheetPos = ComboBoBoXContent.Count
+                            SheetNames.Add(SortTabName)
+                            LastSheetPos = SheetNames.Count
 
-                            ReDim Preserve LastValidRowInSheet(ComboBoBoXContent.Count - 1)
-                            LastValidRowInSheet(ComboBoBoXContent.Count - 1) = 0
+                            ReDim Preserve LastValidRowInSheet(SheetNames.Count - 1)
+                            LastValidRowInSheet(SheetNames.Count - 1) = 0
 
-                            ReDim Preserve DestRowCount(ComboBoBoXContent.Count - 1)
-                            DestRowCount(ComboBoBoXContent.Count - 1) = 0
+                            ReDim Preserve DestRowCount(SheetNames.Count - 1)
+                            DestRowCount(SheetNames.Count - 1) = 0
 
                             ' The first key added to an empty list reuses sheet 0, which already
                             ' has its headers. Every later new key gets a new sheet with its own
                             ' header row.
-                            If ComboBoBoXContent.Count = 1 Then
+                            If SheetNames.Count = 1 Then
                                 oo.Active_Sheet = 0
                             Else
-                                ComboBoBoxAddCounter = CShort(ComboBoBoXContent.Count - 1)
-                                oo.InsertSpreadsheet2(SortTabName, ComboBoBoxAddCounter)
-                                oo.Active_Sheet = ComboBoBoxAddCounter
+                                NewSheetIndex = CShort(SheetNames.Count - 1)
+                                oo.InsertSpreadsheet2(SortTabName, NewSheetIndex)
+                                oo.Active_Sheet = NewSheetIndex
                                 WriteOpenHeaderText()
                             End If
                         Else
@@ -728,7 +728,7 @@ Friend Class clsCopyOpenOffice
             LastValidRowInSheet = Nothing
             DestRowCount = Nothing
             tmp = Nothing
-            ComboBoBoxAddCounter = Nothing
+            NewSheetIndex = Nothing
             CellPos = String.Empty
             CellPos = Nothing
             Digits = Nothing
