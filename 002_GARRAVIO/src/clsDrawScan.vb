@@ -1607,9 +1607,9 @@ Friend Class clsDrawScan
         Dim row As Integer = 0
         Dim Peak_Deleted As Boolean = False
         Dim XX As New Single
-        Dim ZZ As New Single
+        Dim LabelX As New Single
         Dim Y0 As New Single
-        Dim CO4 As New Single
+        Dim LabelY As New Single
 
         Try
             Using PeakMarkLine As New Pen(Color.Black, 1)
@@ -1630,27 +1630,27 @@ Friend Class clsDrawScan
                                         LabelFontHeight = btGR.MeasureString(.Text, LableFont).Height
                                         XX = Xstr(MyParent._Scans(Pos).Peaks(.PeakIndex).MaximumXValue, Pos)
                                         Y0 = Ystr(MyParent._Scans(Pos).Peaks(.PeakIndex).MaximumYValue, Pos)
-                                        ZZ = Xstr(.posX, Pos)
-                                        CO4 = Ystr(.posY, Pos)
+                                        LabelX = Xstr(.posX, Pos)
+                                        LabelY = Ystr(.posY, Pos)
 
-                                        If ZZ > 0 And ZZ < Bld.Image.Width AndAlso (CO4 < 0 Or CO4 > Bld.Image.Height) Then
+                                        If LabelX > 0 And LabelX < Bld.Image.Width AndAlso (LabelY < 0 Or LabelY > Bld.Image.Height) Then
                                             If .Vertical = True Then
                                                 ' Y0 ± 40 lies 2 px inside the gap of 42 px that
                                                 ' SetLabels leaves for a moved label.
-                                                CO4 = Y0 - LabelFontWidth - 42
-                                                If CO4 < LabelFontWidth + 11 Then
+                                                LabelY = Y0 - LabelFontWidth - 42
+                                                If LabelY < LabelFontWidth + 11 Then
                                                     'else place under line
-                                                    CO4 = Y0 + 40
+                                                    LabelY = Y0 + 40
                                                 Else
-                                                    CO4 = Y0 - 40
+                                                    LabelY = Y0 - 40
                                                 End If
                                             Else
-                                                CO4 = Y0 - LabelFontHeight - 42
-                                                If CO4 < LabelFontHeight + 11 Then
+                                                LabelY = Y0 - LabelFontHeight - 42
+                                                If LabelY < LabelFontHeight + 11 Then
                                                     'else place under line
-                                                    CO4 = Y0 + 40
+                                                    LabelY = Y0 + 40
                                                 Else
-                                                    CO4 = Y0 - 40
+                                                    LabelY = Y0 - 40
                                                 End If
                                             End If
 
@@ -1659,22 +1659,22 @@ Friend Class clsDrawScan
                                             LabelFontWidth = 0
                                             LabelFontHeight = 0
                                         End If
-                                        If CO4 > 0 And CO4 < Bld.Image.Height AndAlso (ZZ < 0 Or ZZ > Bld.Image.Width) Then
+                                        If LabelY > 0 And LabelY < Bld.Image.Height AndAlso (LabelX < 0 Or LabelX > Bld.Image.Width) Then
                                             If .Vertical = True Then
-                                                CO4 = Y0 - LabelFontWidth - 42
-                                                If CO4 < LabelFontWidth + 11 Then
+                                                LabelY = Y0 - LabelFontWidth - 42
+                                                If LabelY < LabelFontWidth + 11 Then
                                                     'else place under line
-                                                    CO4 = Y0 + 40
+                                                    LabelY = Y0 + 40
                                                 Else
-                                                    CO4 = Y0 - 40
+                                                    LabelY = Y0 - 40
                                                 End If
                                             Else
-                                                CO4 = Y0 - LabelFontHeight - 42
-                                                If CO4 < LabelFontHeight + 11 Then
+                                                LabelY = Y0 - LabelFontHeight - 42
+                                                If LabelY < LabelFontHeight + 11 Then
                                                     'else place under line
-                                                    CO4 = Y0 + 40
+                                                    LabelY = Y0 + 40
                                                 Else
-                                                    CO4 = Y0 - 40
+                                                    LabelY = Y0 - 40
                                                 End If
                                             End If
 
@@ -1682,16 +1682,16 @@ Friend Class clsDrawScan
                                             LabelFontHeight = 0
                                         End If
 
-                                        If CO4 < Y0 Then
+                                        If LabelY < Y0 Then
                                             If .Vertical = True Then
-                                                CO4 = CO4 + LabelFontWidth + 2
+                                                LabelY = LabelY + LabelFontWidth + 2
                                             Else
-                                                CO4 = CO4 + LabelFontHeight + 2
+                                                LabelY = LabelY + LabelFontHeight + 2
                                             End If
                                         Else
-                                            CO4 = CO4 - 2
+                                            LabelY = LabelY - 2
                                         End If
-                                        btGR.DrawLine(PeakMarkLine, XX, Y0, ZZ + 7, CO4)
+                                        btGR.DrawLine(PeakMarkLine, XX, Y0, LabelX + 7, LabelY)
                                     End If
                                 End If
                             End With
@@ -1718,9 +1718,9 @@ Friend Class clsDrawScan
         Dim Peak_Deleted As Boolean = False
 
         Dim XX As New Single
-        Dim ZZ As New Single
+        Dim LabelX As New Single
         Dim Y0 As New Single
-        Dim CO4 As New Single
+        Dim LabelY As New Single
 
         Try
 
@@ -1744,48 +1744,48 @@ Friend Class clsDrawScan
 
                                     XX = Xstr(.FixedXPosition, Pos)
                                     Y0 = Ystr(.FixedYPosition, Pos)
-                                    ZZ = Xstr(.posX, Pos)
-                                    CO4 = Ystr(.posY, Pos)
+                                    LabelX = Xstr(.posX, Pos)
+                                    LabelY = Ystr(.posY, Pos)
 
                                     'If marker out of visible area:
-                                    If ZZ > 0 And ZZ < Bld.Image.Width AndAlso (CO4 < 0 Or CO4 > Bld.Image.Height) Then
+                                    If LabelX > 0 And LabelX < Bld.Image.Width AndAlso (LabelY < 0 Or LabelY > Bld.Image.Height) Then
                                         If .Vertical = True Then
-                                            CO4 = Y0 - sizeW - 42
-                                            If CO4 < sizeW + 11 Then
+                                            LabelY = Y0 - sizeW - 42
+                                            If LabelY < sizeW + 11 Then
                                                 'else place under line
-                                                CO4 = Y0 + 40
+                                                LabelY = Y0 + 40
                                             Else
-                                                CO4 = Y0 - 40
+                                                LabelY = Y0 - 40
                                             End If
                                         Else
-                                            CO4 = Y0 - sizeH - 42
-                                            If CO4 < sizeH + 11 Then
+                                            LabelY = Y0 - sizeH - 42
+                                            If LabelY < sizeH + 11 Then
                                                 'else place under line
-                                                CO4 = Y0 + 40
+                                                LabelY = Y0 + 40
                                             Else
-                                                CO4 = Y0 - 40
+                                                LabelY = Y0 - 40
                                             End If
                                         End If
 
                                         sizeW = 0
                                         sizeH = 0
                                     End If
-                                    If CO4 > 0 And CO4 < Bld.Image.Height AndAlso (ZZ < 0 Or ZZ > Bld.Image.Width) Then
+                                    If LabelY > 0 And LabelY < Bld.Image.Height AndAlso (LabelX < 0 Or LabelX > Bld.Image.Width) Then
                                         If .Vertical = True Then
-                                            CO4 = Y0 - sizeW - 42
-                                            If CO4 < sizeW + 11 Then
+                                            LabelY = Y0 - sizeW - 42
+                                            If LabelY < sizeW + 11 Then
                                                 'else place under line
-                                                CO4 = Y0 + 40
+                                                LabelY = Y0 + 40
                                             Else
-                                                CO4 = Y0 - 40
+                                                LabelY = Y0 - 40
                                             End If
                                         Else
-                                            CO4 = Y0 - sizeH - 42
-                                            If CO4 < sizeH + 11 Then
+                                            LabelY = Y0 - sizeH - 42
+                                            If LabelY < sizeH + 11 Then
                                                 'else place under line
-                                                CO4 = Y0 + 40
+                                                LabelY = Y0 + 40
                                             Else
-                                                CO4 = Y0 - 40
+                                                LabelY = Y0 - 40
                                             End If
                                         End If
 
@@ -1793,17 +1793,17 @@ Friend Class clsDrawScan
                                         sizeH = 0
                                     End If
 
-                                    If CO4 < Y0 Then
+                                    If LabelY < Y0 Then
                                         If .Vertical = True Then
-                                            CO4 = CO4 + sizeW + 2
+                                            LabelY = LabelY + sizeW + 2
                                         Else
-                                            CO4 = CO4 + sizeH + 2
+                                            LabelY = LabelY + sizeH + 2
                                         End If
                                     Else
-                                        CO4 = CO4 - 2
+                                        LabelY = LabelY - 2
                                     End If
 
-                                    btGR.DrawLine(PeakMarkLine, XX, Y0, ZZ + 7, CO4)
+                                    btGR.DrawLine(PeakMarkLine, XX, Y0, LabelX + 7, LabelY)
 
                                 End If
                             End With
