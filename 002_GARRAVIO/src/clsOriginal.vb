@@ -342,30 +342,30 @@ Friend Class clsOriginal
                 End If
                 Dim AHashData As String = String.Empty
                 Dim NewData As StringBuilder
-                Dim mine_lines() As String = Inhalt.Split(ControlChars.Cr)
-                For i = 0 To mine_lines.GetUpperBound(0)
-                    mine_lines(i) = mine_lines(i).Replace(ControlChars.Lf, String.Empty)
-                    mine_lines(i) = mine_lines(i).Replace(ControlChars.Cr, String.Empty)
-                    mine_lines(i) = mine_lines(i).Trim()
-                    If mine_lines(i).Length > 0 Then
-                        If mine_lines(i).Substring(mine_lines(i).Length - 1, 1) = ControlChars.Tab Then
-                            mine_lines(i) = mine_lines(i).Substring(0, mine_lines(i).Length - 1)
+                Dim Zeilen() As String = Inhalt.Split(ControlChars.Cr)
+                For i = 0 To Zeilen.GetUpperBound(0)
+                    Zeilen(i) = Zeilen(i).Replace(ControlChars.Lf, String.Empty)
+                    Zeilen(i) = Zeilen(i).Replace(ControlChars.Cr, String.Empty)
+                    Zeilen(i) = Zeilen(i).Trim()
+                    If Zeilen(i).Length > 0 Then
+                        If Zeilen(i).Substring(Zeilen(i).Length - 1, 1) = ControlChars.Tab Then
+                            Zeilen(i) = Zeilen(i).Substring(0, Zeilen(i).Length - 1)
                         End If
                     End If
                 Next
                 NewData = New StringBuilder(1000)
-                For i = 0 To mine_lines.GetUpperBound(0) - 1
-                    NewData.Append(mine_lines(i) & vbCrLf)
+                For i = 0 To Zeilen.GetUpperBound(0) - 1
+                    NewData.Append(Zeilen(i) & vbCrLf)
                 Next
-                If Not mine_lines(mine_lines.GetUpperBound(0)).Trim = String.Empty Then
-                    NewData.Append(mine_lines(mine_lines.GetUpperBound(0)) & vbCrLf)
+                If Not Zeilen(Zeilen.GetUpperBound(0)).Trim = String.Empty Then
+                    NewData.Append(Zeilen(Zeilen.GetUpperBound(0)) & vbCrLf)
                 End If
                 Inhalt = NewData.ToString
                 AHashData = MyParent.CreateHash(Inhalt)
                 Dim dims(1) As Int32        'Dimensionen definieren
-                MyCDF.CDF_DefDim("_line_count", mine_lines.Length)
+                MyCDF.CDF_DefDim("_line_count", Zeilen.Length)
                 dims(0) = MyCDF.DIM_ID
-                Dim felder() As String = mine_lines(0).Split(";"c)
+                Dim felder() As String = Zeilen(0).Split(";"c)
                 MyCDF.CDF_DefDim("_field_count", felder.Length)
                 dims(1) = MyCDF.DIM_ID
                 MyCDF.VAR_ID = -1       ' VAR_ID ohne Bedeutung bei GLOBAL Attribute
@@ -395,11 +395,11 @@ Friend Class clsOriginal
                 MyCDF.CDF_PutTextATT(GuidFo, "file_guid")
                 MyCDF.CDF_PutTextATT(MyParent._MN_User.HashCode, "user_hash_code")
                 Dim Feldname As String
-                For i = 0 To mine_lines.GetUpperBound(0)
-                    If mine_lines(i).Length > 0 Then
-                        mine_lines(i) = mine_lines(i).Replace(ControlChars.Lf, String.Empty)
+                For i = 0 To Zeilen.GetUpperBound(0)
+                    If Zeilen(i).Length > 0 Then
+                        Zeilen(i) = Zeilen(i).Replace(ControlChars.Lf, String.Empty)
                         Feldname = "_line_" & i.ToString(CI)
-                        MyCDF.CDF_PutTextATT(mine_lines(i), Feldname)
+                        MyCDF.CDF_PutTextATT(Zeilen(i), Feldname)
                     End If
                 Next
                 MyCDF.CDF_EndDef()
@@ -524,12 +524,12 @@ Friend Class clsOriginal
                 Catch ex As Exception
                 End Try
                 OInhalt = String.Empty
-                Dim mines As String = String.Empty
+                Dim Zeile As String = String.Empty
                 Dim ihh As Int32
                 Try
                     For ihh = 0 To RowFe
-                        mines = MyCDF.CDF_GetAttText(-1, "_line_" & ihh.ToString(CI))
-                        OInhalt = OInhalt & mines & vbCrLf
+                        Zeile = MyCDF.CDF_GetAttText(-1, "_line_" & ihh.ToString(CI))
+                        OInhalt = OInhalt & Zeile & vbCrLf
                     Next
                 Catch
                 End Try
