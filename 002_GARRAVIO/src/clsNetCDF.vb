@@ -673,23 +673,23 @@ Friend Class clsNetCDF
         '%SUB: CDF_PutString32
         '%PARAM: Number belegt die Anzahl der Elemente
         Dim i As Integer
-        Dim nix As String
-        Dim big As String
+        Dim NullFuellung As String
+        Dim Puffer As String
 
         Try
             i = 0
-            big = String.Empty
-            nix = String.Empty
+            Puffer = String.Empty
+            NullFuellung = String.Empty
 
             For i = 1 To 29
-                nix = nix + vbNullChar
+                NullFuellung = NullFuellung + vbNullChar
             Next
 
             For i = 1 To Number
-                big = big + Format(i, "000") + nix
+                Puffer = Puffer + Format(i, "000") + NullFuellung
             Next
 
-            error_status = NativeMethods.nc_Put_String(cdfid, varid, big)
+            error_status = NativeMethods.nc_Put_String(cdfid, varid, Puffer)
 
             If error_status <> 0 Then
                 ErrorText = "Sub CDF_PutString32" + Chr(13) + Chr(10)
