@@ -1200,12 +1200,12 @@ skip:
                                     wb = EApp.Workbooks.Item(i)
                                     If wb.Sheets.Count > 0 Then
                                         sh = wb.Sheets.Item(1)
-                                        Dim DummyName As String = "A9"
+                                        Dim ZellenName As String = "A9"
                                         Dim HeaderName2 As String = String.Empty
-                                        If sh.Range(DummyName).Value Is Nothing Then
+                                        If sh.Range(ZellenName).Value Is Nothing Then
                                             HeaderName2 = "x"
                                         Else
-                                            HeaderName2 = sh.Range(DummyName).Value.ToString
+                                            HeaderName2 = sh.Range(ZellenName).Value.ToString
                                         End If
                                         ' The statistics workbook is recognised by a first sheet
                                         ' named "ANALYSE" with "MOYENNE" in A9. Exactly one such
