@@ -147,9 +147,9 @@ Friend Class clsMemorySeparator
   ''' <summary> As long as Memory defined Separator is avid and writable to hear, do append complete lines or sub strings seperated by complete lines, to a string builder object, as soon as a complete line is available write the sub string to the data table </summary>
   ''' <returns>true if successfully separated</returns>
   Friend Function Seperate_Memory(ByRef Memory As String) As Boolean
-    Dim c As String = String.Empty
+    Dim Titel As String = String.Empty
     Dim FL As Integer = 0
-    Dim SR As String = String.Empty
+    Dim Zeile As String = String.Empty
     Dim ZeileVonBis As Integer = 0
     Dim DF() As String
     Dim z As Integer
@@ -162,10 +162,10 @@ Friend Class clsMemorySeparator
       ' Lines are split on CR only, so a following LF stays at the start of the next piece and is
       ' trimmed away below.
       DF = Memory.Split(CType(vbCr, Char))
-      c = MyParent._lang.GetLangVal("frmOnline", "Me.Text") & " - OFFLINE"
-      c &= " ,  " & MyParent._lang.GetLangVal("frmOnline", "Zeile") & " : "
+      Titel = MyParent._lang.GetLangVal("frmOnline", "Me.Text") & " - OFFLINE"
+      Titel &= " ,  " & MyParent._lang.GetLangVal("frmOnline", "Zeile") & " : "
       ' The count includes empty pieces, such as the one after a final CR.
-      MyParentForm.Text = c & DF.Length.ToString(CI)
+      MyParentForm.Text = Titel & DF.Length.ToString(CI)
       SerialNumber = MyParent._Geraet.Seriennummer
       If IsFromStick Then
         ZeileVonBis = 3
@@ -187,14 +187,14 @@ Friend Class clsMemorySeparator
         Return False
       End If
       For z = ZeileVonBis To DF.GetUpperBound(0)
-        SR = DF(z)
-        SR = SR.Trim()
-        If SR <> String.Empty Then
-          If SR.Substring(0, 1) = ControlChars.Lf Then SR = SR.Substring(1)
-          SR = SR.Trim
-          SeperateMemoryLine(SR, True)
-          ' SR is cleared only when the line was imported.
-          If SR <> String.Empty Then Complete = False
+        Zeile = DF(z)
+        Zeile = Zeile.Trim()
+        If Zeile <> String.Empty Then
+          If Zeile.Substring(0, 1) = ControlChars.Lf Then Zeile = Zeile.Substring(1)
+          Zeile = Zeile.Trim
+          SeperateMemoryLine(Zeile, True)
+          ' Zeile is cleared only when the line was imported.
+          If Zeile <> String.Empty Then Complete = False
           ' The bar advances by 10 per imported line and wraps to 0 one step before the maximum.
           ' With a maximum of 100 it runs 0, 10 ... 90, 0.
           If MyParent.ToolStripProgressBar1.Value < MyParent.ToolStripProgressBar1.Maximum - 10 Then _
@@ -220,10 +220,10 @@ Friend Class clsMemorySeparator
       ' Runs also after the early Return False.
       Erase DF
       DF = Nothing
-      SR = String.Empty
-      c = String.Empty
-      SR = Nothing
-      c = Nothing
+      Zeile = String.Empty
+      Titel = String.Empty
+      Zeile = Nothing
+      Titel = Nothing
       FL = Nothing
       ZeileVonBis = Nothing
     End Try
@@ -234,26 +234,26 @@ Friend Class clsMemorySeparator
   Friend Function Seperate_Original(ByRef Original As String) As Boolean
     ' Unlike Seperate_Memory, no field count is checked (but for the raw memory below) and every
     ' non-empty line is imported from the first one on.
-    Dim SR As String = String.Empty
+    Dim Zeile As String = String.Empty
     Dim FL As Integer = 0
-    Dim c As String = String.Empty
+    Dim Titel As String = String.Empty
     Try
       If CopyToClipboard = True Then Clipboard.SetText(Original)
       Dim DF() As String = Original.Split(CType(vbCr, Char))
       ' The original of the raw memory (26 fields a line, as the device sends them) is read as
       ' the memory is.
       If SeperateMemoryLine(DF(0), False) = 25 Then Return Seperate_Memory(Original)
-      c = MyParent._lang.GetLangVal("frmOnline", "Me.Text") & " - ORIGINALS"
-      c &= " ,  " & MyParent._lang.GetLangVal("frmOnline", "Zeile") & " : "
-      MyParentForm.Text = c & DF.Length.ToString(CI)
+      Titel = MyParent._lang.GetLangVal("frmOnline", "Me.Text") & " - ORIGINALS"
+      Titel &= " ,  " & MyParent._lang.GetLangVal("frmOnline", "Zeile") & " : "
+      MyParentForm.Text = Titel & DF.Length.ToString(CI)
       SerialNumber = MyParent._Geraet.Seriennummer
       For x As Integer = 0 To DF.GetUpperBound(0)
-        SR = DF(x)
-        SR = SR.Trim()
-        If SR <> String.Empty Then
-          If SR.Substring(0, 1) = ControlChars.Lf Then SR = SR.Substring(1)
-          SR = SR.Trim
-          SeperateOriginalLine(SR, True)
+        Zeile = DF(x)
+        Zeile = Zeile.Trim()
+        If Zeile <> String.Empty Then
+          If Zeile.Substring(0, 1) = ControlChars.Lf Then Zeile = Zeile.Substring(1)
+          Zeile = Zeile.Trim
+          SeperateOriginalLine(Zeile, True)
           If MyParent.ToolStripProgressBar1.Value < MyParent.ToolStripProgressBar1.Maximum - 10 Then _
             MyParent.ToolStripProgressBar1.Value += 10 Else _
             MyParent.ToolStripProgressBar1.Value = 0
