@@ -74,12 +74,12 @@ Friend Class clsCOM_Checker
             Uhr.Dispose()
             Uhr = Nothing
 
-            Dim z As Integer = CountMe()
+            Dim Anzahl As Integer = CountMe()
 
 
             ' A count of 1 means only this copy is still running. The reservation file is removed
             ' only then, so other copies keep their entries.
-            If z = 1 AndAlso IO.File.Exists(ReservationPath) Then IO.File.Delete(ReservationPath)
+            If Anzahl = 1 AndAlso IO.File.Exists(ReservationPath) Then IO.File.Delete(ReservationPath)
 
             ProzessIDs = Nothing
 
@@ -315,15 +315,15 @@ Friend Class clsCOM_Checker
             Dim Row As DataRow
 
 
-            Dim CnN As String
+            Dim PortName As String
 
             For i As Integer = 0 To dsCOM.Tables("COMS").Rows.Count - 1
 
                 Row = dsCOM.Tables("COMS").Rows(i)
 
-                CnN = Row("PORT_NAME").ToString
+                PortName = Row("PORT_NAME").ToString
 
-                If dicCOM.ContainsKey(CnN) = False Then dicCOM.Add(CnN, CInt(Row("PROCESS_ID")))
+                If dicCOM.ContainsKey(PortName) = False Then dicCOM.Add(PortName, CInt(Row("PROCESS_ID")))
 
             Next
 
