@@ -111,12 +111,12 @@ Friend Class clsChangeFormFontsSize : Implements IDisposable
                         ' name must match exactly, so subclasses of ComboBox are not enlarged.
                         iFontSize = CSng(Math.Round(iFontSize * 1.3, 1))
                     End If
-                    Dim iFont As String = i.Font.FontFamily.Name
+                    Dim iFontFamily As String = i.Font.FontFamily.Name
                     ' Keeps unit, style, charset and vertical flag, so only the size changes.
-                    Dim iSize As Font = New Font(iFont, iFontSize, iStyle, iUnit, GdiCharSet, GdiVerticalFont)
+                    Dim iNewFont As Font = New Font(iFontFamily, iFontSize, iStyle, iUnit, GdiCharSet, GdiVerticalFont)
                     ' A child that inherits its font from an already scaled container keeps it.
                     If Not (ParentScaled AndAlso i.Parent IsNot Nothing AndAlso i.Font Is i.Parent.Font) Then
-                        i.Font = iSize
+                        i.Font = iNewFont
                         i.Refresh()
                     End If
                     If i.Controls.Count > 0 Then
