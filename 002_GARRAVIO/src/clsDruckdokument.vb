@@ -36,7 +36,7 @@ Partial Friend Class clsDruckdokument
   Private Pinsel As SolidBrush = Nothing
   Private Testbreite As Double = 0.0
   Private Rechteck As Rectangle
-  Private IstUV As Int32 = 0
+  Private PhotometerTyp As Int32 = 0
   Private Seite As Int32 = 1
   Private AnzahlSeiten As Int32 = 1
   Private X As Double = 0.0
@@ -45,7 +45,7 @@ Partial Friend Class clsDruckdokument
 
   Friend WriteOnly Property Is_UV() As Int32
     Set(ByVal Value As Int32)
-      IstUV = Value
+      PhotometerTyp = Value
     End Set
   End Property
 
@@ -229,7 +229,7 @@ Partial Friend Class clsDruckdokument
   Friend Sub New()
     Try
       Testbreite = 0.0
-      IstUV = 0
+      PhotometerTyp = 0
       Seite = 1
       AnzahlSeiten = 1
 
@@ -334,7 +334,7 @@ Partial Friend Class clsDruckdokument
         If DoPrint Then e.Graphics.DrawString(Titel, Font16, Pinsel, CSng(Links + (Breite - Testbreite) / 2.0), CSng(Y))
         Y += e.Graphics.MeasureString(Titel, Font16).Height
       End If
-      If IstUV = 1 Then Text = "QUARIRIA® VIS" Else Text = "QUARIRIA® UV/VIS"
+      If PhotometerTyp = 1 Then Text = "QUARIRIA® VIS" Else Text = "QUARIRIA® UV/VIS"
       Testbreite = e.Graphics.MeasureString(Text, Font12IT).Width
       If DoPrint Then e.Graphics.DrawString(Text, Font12IT, Pinsel, CSng(Links + (Breite - Testbreite) / 2.0), CSng(Y))
       Y += e.Graphics.MeasureString(Text, Font12IT).Height + 5.0
