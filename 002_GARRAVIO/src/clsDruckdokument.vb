@@ -334,7 +334,7 @@ Partial Friend Class clsDruckdokument
         If DoPrint Then e.Graphics.DrawString(Titel, Font16, Pinsel, CSng(Links + (Breite - Testbreite) / 2.0), CSng(Y))
         Y += e.Graphics.MeasureString(Titel, Font16).Height
       End If
-      If PhotometerTyp = 1 Then Text = "QUARIRIA® VIS" Else Text = "QUARIRIA® UV/VIS"
+      If PhotometerTyp = CONNECTION_TYPE.VIS Then Text = "QUARIRIA® VIS" Else Text = "QUARIRIA® UV/VIS"
       Testbreite = e.Graphics.MeasureString(Text, Font12IT).Width
       If DoPrint Then e.Graphics.DrawString(Text, Font12IT, Pinsel, CSng(Links + (Breite - Testbreite) / 2.0), CSng(Y))
       Y += e.Graphics.MeasureString(Text, Font12IT).Height + 5.0
