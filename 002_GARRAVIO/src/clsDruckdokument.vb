@@ -34,7 +34,7 @@ Partial Friend Class clsDruckdokument
   Private blackPen3 As Pen = Nothing
 
   Private Pinsel As SolidBrush = Nothing
-  Private Testbreite As Double = 0.0
+  Private Textbreite As Double = 0.0
   Private Rechteck As Rectangle
   Private PhotometerTyp As Int32 = 0
   Private Seite As Int32 = 1
@@ -228,7 +228,7 @@ Partial Friend Class clsDruckdokument
 
   Friend Sub New()
     Try
-      Testbreite = 0.0
+      Textbreite = 0.0
       PhotometerTyp = 0
       Seite = 1
       AnzahlSeiten = 1
@@ -308,19 +308,19 @@ Partial Friend Class clsDruckdokument
         Leerzeichen.FormatFlags = Leerzeichen.FormatFlags Or StringFormatFlags.MeasureTrailingSpaces
         Dim Z1LBreite As Double = e.Graphics.MeasureString(.Z1L & " ", Font9Bold, New PointF(0, 0), Leerzeichen).Width
         Leerzeichen.Dispose()
-        Testbreite = Z1LBreite + e.Graphics.MeasureString(.Z1R, Font9).Width
+        Textbreite = Z1LBreite + e.Graphics.MeasureString(.Z1R, Font9).Width
         X = AlignX(Links, Breite)
         If DoPrint Then e.Graphics.DrawString(.Z1L, Font9Bold, Pinsel, CSng(X), CSng(Y))
         X += Z1LBreite
         If DoPrint Then e.Graphics.DrawString(.Z1R, Font9, Pinsel, CSng(X), CSng(Y))
         Y += e.Graphics.MeasureString("TEST", Font9Bold).Height
 
-        Testbreite = e.Graphics.MeasureString(.Z2, Font9).Width
+        Textbreite = e.Graphics.MeasureString(.Z2, Font9).Width
         X = AlignX(Links, Breite)
         If DoPrint Then e.Graphics.DrawString(.Z2, Font9, Pinsel, CSng(X), CSng(Y))
         Y += e.Graphics.MeasureString("TEST", Font9).Height
 
-        Testbreite = e.Graphics.MeasureString(.Z3, Font9BoldItalic).Width
+        Textbreite = e.Graphics.MeasureString(.Z3, Font9BoldItalic).Width
         X = AlignX(Links, Breite)
         If DoPrint Then e.Graphics.DrawString(.Z3, Font9BoldItalic, Pinsel, CSng(X), CSng(Y))
         Y += e.Graphics.MeasureString("TEST", Font9BoldItalic).Height + 5.0
@@ -330,13 +330,13 @@ Partial Friend Class clsDruckdokument
 
       '--- Title, centred, and the photometer type (Is_UV as ConnectionType: 1 is VIS) ---
       If Titel <> String.Empty Then
-        Testbreite = e.Graphics.MeasureString(Titel, Font16).Width
-        If DoPrint Then e.Graphics.DrawString(Titel, Font16, Pinsel, CSng(Links + (Breite - Testbreite) / 2.0), CSng(Y))
+        Textbreite = e.Graphics.MeasureString(Titel, Font16).Width
+        If DoPrint Then e.Graphics.DrawString(Titel, Font16, Pinsel, CSng(Links + (Breite - Textbreite) / 2.0), CSng(Y))
         Y += e.Graphics.MeasureString(Titel, Font16).Height
       End If
       If PhotometerTyp = CONNECTION_TYPE.VIS Then Text = "QUARIRIA® VIS" Else Text = "QUARIRIA® UV/VIS"
-      Testbreite = e.Graphics.MeasureString(Text, Font12IT).Width
-      If DoPrint Then e.Graphics.DrawString(Text, Font12IT, Pinsel, CSng(Links + (Breite - Testbreite) / 2.0), CSng(Y))
+      Textbreite = e.Graphics.MeasureString(Text, Font12IT).Width
+      If DoPrint Then e.Graphics.DrawString(Text, Font12IT, Pinsel, CSng(Links + (Breite - Textbreite) / 2.0), CSng(Y))
       Y += e.Graphics.MeasureString(Text, Font12IT).Height + 5.0
 
       '--- Document ID left, page counter right ---
@@ -345,8 +345,8 @@ Partial Friend Class clsDruckdokument
         If DoPrint Then e.Graphics.DrawString(Text, Font8, Pinsel, CSng(Links), CSng(Y))
       End If
       Text = MyParent._lang.GetLangVal("Print", "Seite") & " " & Seite.ToString(CI) & " / " & AnzahlSeiten.ToString(CI)
-      Testbreite = e.Graphics.MeasureString(Text, Font8).Width
-      If DoPrint Then e.Graphics.DrawString(Text, Font8, Pinsel, CSng(Links + Breite - Testbreite), CSng(Y))
+      Textbreite = e.Graphics.MeasureString(Text, Font8).Width
+      If DoPrint Then e.Graphics.DrawString(Text, Font8, Pinsel, CSng(Links + Breite - Textbreite), CSng(Y))
       Y += e.Graphics.MeasureString(Text, Font8).Height + 2.0
       If DoPrint Then e.Graphics.DrawLine(blackPen1, CSng(Links), CSng(Y), CSng(Links + Breite), CSng(Y))
 
@@ -359,14 +359,14 @@ Partial Friend Class clsDruckdokument
   End Sub
 
   ''' <summary>
-  ''' Start of a line Testbreite wide after the address alignment: 0 left, 1 centre, 2 right.
+  ''' Start of a line Textbreite wide after the address alignment: 0 left, 1 centre, 2 right.
   ''' </summary>
   Private Function AlignX(ByVal Links As Double, ByVal Breite As Double) As Double
     Select Case MyParent._Customer.Position
       Case 1
-        Return Links + (Breite - Testbreite) / 2.0
+        Return Links + (Breite - Textbreite) / 2.0
       Case 2
-        Return Links + Breite - Testbreite
+        Return Links + Breite - Textbreite
       Case Else
         Return Links
     End Select
