@@ -126,9 +126,7 @@ Friend Class clsOpenOfficeHelper
                 Dim xSpreadSheets As unoidl.com.sun.star.sheet.XSpreadsheets
                 xSpreadSheets = mxDocument.getSheets()
                 xSpreadSheets.insertNewByName(sName, Index)
-                Dim XSheet As unoidl.com.sun.star.sheet.XSpreadsheet
-                XSheet = xSpreadSheets.getByName(sName).Value
-                Return XSheet
+                Return xSpreadSheets.getByName(sName).Value
             Catch ex As Exception
                 WriteError("Property Insert_Spread_Sheet", ex)
                 Return Nothing
@@ -138,11 +136,9 @@ Friend Class clsOpenOfficeHelper
     Friend ReadOnly Property Create_Cell_Address(ByVal Sheet As unoidl.com.sun.star.sheet.XSpreadsheet, ByVal CellName As String) As unoidl.com.sun.star.sheet.XCellAddressable
         Get
             Try
-                Dim objCellAddress As unoidl.com.sun.star.sheet.XCellAddressable
                 ' Returns the top-left cell of the named range, so a range name like "B2:C4" gives
                 ' B2.
-                objCellAddress = Sheet.getCellRangeByName(CellName).getCellByPosition(0, 0)
-                Return objCellAddress
+                Return Sheet.getCellRangeByName(CellName).getCellByPosition(0, 0)
             Catch ex As Exception
                 WriteError("Property Create_Cell_Address", ex)
                 Return Nothing
@@ -152,9 +148,7 @@ Friend Class clsOpenOfficeHelper
     Friend ReadOnly Property Create_Cell_Range_Address(ByVal Sheet As unoidl.com.sun.star.sheet.XSpreadsheet, ByVal RangeName As String) As unoidl.com.sun.star.table.CellRangeAddress
         Get
             Try
-                Dim objSheetAddress As unoidl.com.sun.star.table.CellRangeAddress
-                objSheetAddress = CType(Sheet.getCellRangeByName(RangeName), unoidl.com.sun.star.sheet.XCellRangeAddressable).getRangeAddress()
-                Return objSheetAddress
+                Return CType(Sheet.getCellRangeByName(RangeName), unoidl.com.sun.star.sheet.XCellRangeAddressable).getRangeAddress()
             Catch ex As Exception
                 WriteError("Property Create_Cell_Range_Address", ex)
                 Return Nothing
