@@ -787,7 +787,7 @@ Partial Friend Class frmStatistik
     ''' </summary>
     Private Function SaveToXMLFile2() As Boolean
 
-        Dim SSS As String = String.Empty
+        Dim ErrorMsg As String = String.Empty
 
         ' The wavelength is required before the dialog opens. The empty box is marked red.
         If lstWellenlänge.Text.Trim = String.Empty Then
@@ -809,8 +809,8 @@ Partial Friend Class frmStatistik
                 ' Existing files are never overwritten; the save is refused instead.
                 If System.IO.File.Exists(RetValue.Path) Then
                     System.Media.SystemSounds.Hand.Play()
-                    SSS = MyParent._lang.GetLangVal("General", "FileExists")
-                    MessageBox.Show(SSS, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Stop)
+                    ErrorMsg = MyParent._lang.GetLangVal("General", "FileExists")
+                    MessageBox.Show(ErrorMsg, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Stop)
                     Return False
                 End If
                 'Speichere Methoden Datei
