@@ -32,9 +32,9 @@ Partial Friend Class frmStatistik
            
             Dim ErrorMsg As String = String.Empty 'Fehlertext
 
-            Dim WJump As Boolean
+            Dim ButtonOff As Boolean
             Dim WL As Integer = Val(lstWellenlänge.Text)
-            WJump = False
+            ButtonOff = False
 
             Try
                 If lstKüvette.SelectedIndex = 3 And Not MyParent._Geraet.Hat40MM Then
@@ -79,10 +79,10 @@ Partial Friend Class frmStatistik
             'Nullpipette einsetzen
             IstAbbruch = False
             MyParent._Software.Abbrechen = False 'Reset des Flags zum Abbruch der Messung
-            ' WJump records whether the disconnect controls were enabled. Every failure path below
+            ' ButtonOff records whether the disconnect controls were enabled. Every failure path below
             ' passes it to SwitchOffButton.
             If MyParent.btnTrennen.Enabled = True Then
-                WJump = True
+                ButtonOff = True
                 MyParent.btnTrennen.Enabled = False
                 MyParent.mnTrennen.Enabled = False
             End If
@@ -113,7 +113,7 @@ Partial Friend Class frmStatistik
                 Dt = MyParent._lang.GetLangVal("General", "PhotometerError")
                 MessageBox.Show(Dt, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Stop)
                 ShowNotOK(True)
-                SwitchOffButton(WJump)
+                SwitchOffButton(ButtonOff)
                 Return False
             End If
 
@@ -123,13 +123,13 @@ Partial Friend Class frmStatistik
                 Dt = MyParent._lang.GetLangVal("General", "PhotometerError")
                 MessageBox.Show(Dt, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Stop)
                 ShowNotOK(True)
-                SwitchOffButton(WJump)
+                SwitchOffButton(ButtonOff)
                 Return False
             End If
 
             If Not MyParent.InsertZeroCuvetteInPhotometer(String.Empty) Then
                 ShowNotOK(True)
-                SwitchOffButton(WJump)
+                SwitchOffButton(ButtonOff)
                 Return False
             End If
 
@@ -149,7 +149,7 @@ Partial Friend Class frmStatistik
                         ' "0".
                         If lstKüvette.Text.IndexOf(Dt, StringComparison.Ordinal) < 0 Or Dt = "0" Then
                             ShowNotOK(True)
-                            SwitchOffButton(WJump)
+                            SwitchOffButton(ButtonOff)
                             Return False
                         End If
                     End If
@@ -175,7 +175,7 @@ Partial Friend Class frmStatistik
                         ' MsgBoxResult.No both have the value 7, so this comparison holds.
                         If Result = MsgBoxResult.No Then
                             ShowNotOK(True)
-                            SwitchOffButton(WJump)
+                            SwitchOffButton(ButtonOff)
                             Return False
                         End If
                     End If
@@ -188,7 +188,7 @@ Partial Friend Class frmStatistik
                 Dt = MyParent._lang.GetLangVal("General", "PhotometerError")
                 MessageBox.Show(Dt, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Stop)
                 ShowNotOK(True)
-                SwitchOffButton(WJump)
+                SwitchOffButton(ButtonOff)
                 Return False
             End If
 
