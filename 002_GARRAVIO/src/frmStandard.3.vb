@@ -558,7 +558,7 @@ Partial Friend Class frmStandard
             ExportRow.Item(16) = String.Empty
             ExportRow.Item(17) = String.Empty
 
-            ExportRow.Item(20) = CDbl(Extinktion)
+            ExportRow.Item(20) = Extinktion
             ExportRow.Item(21) = False
             ' The turbidity column is filled only when a turbidity check has stored a value of 0
             ' or more.
