@@ -418,8 +418,8 @@ Partial Friend Class frmStandard
     Private Sub SaveExportDataset(ByVal myNTU As Integer)
         Dim MyResult As Double = 0
         Dim myMeldung As String
-        Dim Range1 As Double
-        Dim Range2 As Double
+        Dim UpperLimit As Double
+        Dim LowerLimit As Double
         Dim MyMesgNr As String
         Dim MyMesgTyp As String
         Dim MyMesgOrt As String
@@ -506,18 +506,18 @@ Partial Friend Class frmStandard
                 End If
             Else
                 If myNTU < 0 Then
-                    ' The names are crossed: Range2 holds the lower limit (method Range1) and
-                    ' Range1 the upper. Dividing the result by (1 + dilution) matches the display
+                    ' LowerLimit holds the lower limit (the method's Range1) and UpperLimit the upper
+                    ' (its Range2). Dividing the result by (1 + dilution) matches the display
                     ' check, which multiplies the limits instead.
-                    Range2 = Val(LeftMethod.Range1)
-                    Range1 = Val(LeftMethod.Range2)
+                    LowerLimit = Val(LeftMethod.Range1)
+                    UpperLimit = Val(LeftMethod.Range2)
 
-                    If Range2 > 0 And MyResult / (1 + Verdünnungsfaktor) < Range2 Then
-                        myMeldung = myMeldung & ", < " & Range2.ToString(CI) & " (" & MyResult.ToString(CI) & ")"
+                    If LowerLimit > 0 And MyResult / (1 + Verdünnungsfaktor) < LowerLimit Then
+                        myMeldung = myMeldung & ", < " & LowerLimit.ToString(CI) & " (" & MyResult.ToString(CI) & ")"
                         MyResult = 0
                     End If
-                    If Range1 > 0 And MyResult / (1 + Verdünnungsfaktor) > Range1 Then
-                        myMeldung = myMeldung & ", > " & Range1.ToString(CI) & " (" & MyResult.ToString(CI) & ")"
+                    If UpperLimit > 0 And MyResult / (1 + Verdünnungsfaktor) > UpperLimit Then
+                        myMeldung = myMeldung & ", > " & UpperLimit.ToString(CI) & " (" & MyResult.ToString(CI) & ")"
                         MyResult = 0
                     End If
                     If SampleIsTurbid Then
