@@ -17,7 +17,7 @@ Friend Class frmSaveMethod
     Private IsActivated As Boolean = False
     Private MethodIsSaved As Boolean = False
 
-    Private FonfFa As System.Drawing.FontFamily = Nothing
+    Private FontFam As System.Drawing.FontFamily = Nothing
     Private Font1 As Font = Nothing
     Private Font2 As Font = Nothing
 
@@ -136,9 +136,9 @@ Friend Class frmSaveMethod
         Try
             Me.Method = Nothing
 
-            If Me.FonfFa IsNot Nothing Then
-                Me.FonfFa.Dispose()
-                Me.FonfFa = Nothing
+            If Me.FontFam IsNot Nothing Then
+                Me.FontFam.Dispose()
+                Me.FontFam = Nothing
             End If
             If Me.Font1 IsNot Nothing Then
                 Me.Font1.Dispose()
@@ -178,9 +178,9 @@ Friend Class frmSaveMethod
         Try
             Me.InitializeComponent()
 
-            Me.FonfFa = New System.Drawing.FontFamily("Arial")
-            Me.Font1 = New System.Drawing.Font(Me.FonfFa, 10, FontStyle.Regular, GraphicsUnit.Point)
-            Me.Font2 = New System.Drawing.Font(Me.FonfFa, 10, FontStyle.Bold, GraphicsUnit.Point)
+            Me.FontFam = New System.Drawing.FontFamily("Arial")
+            Me.Font1 = New System.Drawing.Font(Me.FontFam, 10, FontStyle.Regular, GraphicsUnit.Point)
+            Me.Font2 = New System.Drawing.Font(Me.FontFam, 10, FontStyle.Bold, GraphicsUnit.Point)
 
             Me.lstDezimalen.Items.Add("0")
             Me.lstDezimalen.Items.Add("1")
