@@ -407,9 +407,9 @@ Friend Class frmSaveMethod
             ' gives 0, which counts as no barcode and is accepted. A number beyond Integer range
             ' makes CInt throw, and the catch leaves the result False, which reports the barcode
             ' as taken.
-            Dim Auswahl As Integer = CInt(Val(Me.txtBarCode.Text.Trim))
-            If Auswahl > 0 Then
-                Ergebnis = Me.CheckBarCode(Auswahl)
+            Dim BarCode As Integer = CInt(Val(Me.txtBarCode.Text.Trim))
+            If BarCode > 0 Then
+                Ergebnis = Me.CheckBarCode(BarCode)
                 If Not Ergebnis Then
                     System.Media.SystemSounds.Hand.Play()
                     Me.lblBarCode.Font = Me.Font1
