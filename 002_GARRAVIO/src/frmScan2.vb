@@ -630,9 +630,9 @@ Partial Friend Class frmScan
         End Try
     End Sub
     Friend Sub WriteLabelExtern()
-        Dim Y1 As String
-        Dim D As Boolean = False
-        Y1 = ""
+        Dim LabelText As String
+        Dim IsLabelled As Boolean = False
+        LabelText = ""
         Try
             Using FontB As New System.Drawing.Font("Arial", 12, Drawing.FontStyle.Bold)
                 Using FontS As New System.Drawing.Font("Arial", 10, Drawing.FontStyle.Regular)
@@ -647,30 +647,30 @@ Partial Friend Class frmScan
                                 ' Scan 0 also carries the general experiment title, in bold navy
                                 ' above its sample label.
                                 If i = 0 Then
-                                    Y1 = .GeneralExperimentTitle
-                                    If Y1.Length > 0 Then
-                                        WriteLabel(Y1, Calc_X(210), Get_Maximum_Y_Value(i, False), i, FontB, System.Drawing.Color.Navy, False, -99)
+                                    LabelText = .GeneralExperimentTitle
+                                    If LabelText.Length > 0 Then
+                                        WriteLabel(LabelText, Calc_X(210), Get_Maximum_Y_Value(i, False), i, FontB, System.Drawing.Color.Navy, False, -99)
                                     End If
                                 End If
                                 If i = 0 Then
-                                    Y1 = .SampleName
+                                    LabelText = .SampleName
                                 Else
                                     ' Scans after the first take their name from the text box, not
                                     ' from their own SampleName.
-                                    Y1 = Me.txtSampleName.Text.Trim
+                                    LabelText = Me.txtSampleName.Text.Trim
                                 End If
                                 ' The name falls back from the sample name to SampleID and then to
                                 ' ExperimentTitle. An empty result writes no label.
-                                If Y1.Length = 0 Then
-                                    Y1 = .SampleID
+                                If LabelText.Length = 0 Then
+                                    LabelText = .SampleID
                                 End If
-                                If Y1.Length = 0 Then
-                                    Y1 = .ExperimentTitle
+                                If LabelText.Length = 0 Then
+                                    LabelText = .ExperimentTitle
                                 End If
-                                If Y1.Length > 0 Then
-                                    WriteLabel(Y1, Calc_X(210), Get_Maximum_Y_Value(i, True), i, FontS, .DrawColor, False, -99)
+                                If LabelText.Length > 0 Then
+                                    WriteLabel(LabelText, Calc_X(210), Get_Maximum_Y_Value(i, True), i, FontS, .DrawColor, False, -99)
                                 End If
-                                D = True
+                                IsLabelled = True
 
                             End If
                         End With
@@ -678,16 +678,16 @@ Partial Friend Class frmScan
                     MyParent._Software.IsSystem = False
                     ' One redraw after all labels are written, and only if at least one scan was
                     ' labelled.
-                    If D Then DrawNew()
+                    If IsLabelled Then DrawNew()
 
                 End Using
             End Using
         Catch exc As Exception
             WriteError("Sub WriteLabelExtern", exc)
         Finally
-            D = False
-            Y1 = String.Empty
-            Y1 = Nothing
+            IsLabelled = False
+            LabelText = String.Empty
+            LabelText = Nothing
         End Try
     End Sub
 End Class
