@@ -143,9 +143,9 @@ Partial Friend Class frmStatistik
                 End If
 
                 ' Math.Abs keeps the limits positive regardless of the sign Det returns.
-                Nachweisgrenze = Math.Abs(CDbl(Det.Decision_Limit))
-                Erfassungsgrenze = Math.Abs(CDbl(Det.Detection_Limit))
-                Bestimmungsgrenze = Math.Abs(CDbl(Det.Determination_Limit))
+                Nachweisgrenze = Math.Abs(Det.Decision_Limit)
+                Erfassungsgrenze = Math.Abs(Det.Detection_Limit)
+                Bestimmungsgrenze = Math.Abs(Det.Determination_Limit)
 
                 SF0(0) = Det.Standard_Abweichung_X0
                 SF1(0) = Det.Standard_Abweichung_X1
