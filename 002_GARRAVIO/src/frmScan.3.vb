@@ -506,7 +506,7 @@ Partial Friend Class frmScan
             ' to 600 give MouseF = 1 and MouseB = -200, so x = 350 is index 150. Equal first and
             ' last XPoint divide by zero in Double, which gives NaN or Infinity rather than an
             ' exception.
-            MouseF = (MyParent._Scans(prscan).Count - 1) / (CDbl(MyParent._Scans(prscan).XPoint(MyParent._Scans(prscan).Count - 1)) - CDbl(MyParent._Scans(prscan).XPoint(0)))
+            MouseF = (MyParent._Scans(prscan).Count - 1) / (MyParent._Scans(prscan).XPoint(MyParent._Scans(prscan).Count - 1) - MyParent._Scans(prscan).XPoint(0))
             MouseB = -1 * MyParent._Scans(prscan).XPoint(0) * MouseF
         Catch ex As Exception
             WriteError("Sub CalcTrackFactors", ex)
