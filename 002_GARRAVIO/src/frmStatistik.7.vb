@@ -480,20 +480,20 @@ Partial Friend Class frmStatistik
     ''' </summary>
     Private Function Xstr(ByVal X As Double) As Single
 
-        Dim XXX As Double = 0.0
-        Dim Xxx2 As Single = 0.0F
+        Dim XScaled As Double = 0.0
+        Dim XPixel As Single = 0.0F
 
         Try
             ' Pixel x = (X - Xmin) * FaktorX + bx. Get_Inv_X is its inverse. On an exception 0 is
             ' returned.
-            XXX = (X - Xmin) * FaktorX
-            Xxx2 = CSng(XXX + bx)
+            XScaled = (X - Xmin) * FaktorX
+            XPixel = CSng(XScaled + bx)
 
         Catch ex As Exception
             WriteError("Function Xstr, X = " & X.ToString(CI) & " , F = " & FaktorX.ToString(CI), ex)
         End Try
 
-        Return Xxx2
+        Return XPixel
 
     End Function
 
@@ -503,20 +503,20 @@ Partial Friend Class frmStatistik
     ''' <param name="YY">Y-Wert</param>
     Private Function Ystr(ByVal YY As Double) As Single
        
-        Dim YYY As Double = 0.0
-        Dim Yyy2 As Single = 0.0F
+        Dim YScaled As Double = 0.0
+        Dim YPixel As Single = 0.0F
 
         Try
             ' Screen y grows downward, so the value is flipped against Höhe. For example, Ymin 0,
             ' FaktorY 100, Höhe 300, by 10 and Y 1 give 300 - 100 + 10 = 210.
-            YYY = (YY - Ymin) * FaktorY
-            Yyy2 = CSng(Höhe - YYY + by)
+            YScaled = (YY - Ymin) * FaktorY
+            YPixel = CSng(Höhe - YScaled + by)
 
         Catch ex As Exception
             WriteError("Function Ystr, YY = " & YY.ToString(CI) & " , FaktorY = " & FaktorY.ToString(CI), ex)
         End Try
 
-        Return Yyy2
+        Return YPixel
 
     End Function
 
