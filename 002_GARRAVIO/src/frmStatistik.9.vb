@@ -13,8 +13,8 @@ Partial Friend Class frmStatistik
     Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
 
         Dim temp_wert() As Double
-        Dim temp_datum As String
-        Dim temp_zeit As String
+        Dim temp_extinktion As String
+        Dim temp_konzentration As String
         Dim Punkte As Integer
         Dim WertP As String
         Dim MehrSeiten As Boolean
@@ -31,8 +31,8 @@ Partial Friend Class frmStatistik
 
         MehrSeiten = False
         Punkte = 0
-        temp_datum = String.Empty
-        temp_zeit = String.Empty
+        temp_extinktion = String.Empty
+        temp_konzentration = String.Empty
         WertP = String.Empty
 
         Dim [sTop], sTime, sBottom, sStart, sHeader, sToleranceMode As Single
@@ -413,14 +413,14 @@ Partial Friend Class frmStatistik
                                 ' breaks off. StartIndex must be 0 when the job starts, or page 2
                                 ' would skip standards.
                                 Punkte = 0
-                                temp_datum = String.Empty
-                                temp_zeit = String.Empty
+                                temp_extinktion = String.Empty
+                                temp_konzentration = String.Empty
                                 MehrSeiten = False
                                 For Punkte = StartIndex To (Me.Messpunkte - 1)
                                     ' Row column 1 is printed under the ShortExt heading and
                                     ' column 2 under the unit heading.
-                                    temp_datum = dt.Rows(Punkte).Item(1).ToString
-                                    temp_zeit = dt.Rows(Punkte).Item(2).ToString
+                                    temp_extinktion = dt.Rows(Punkte).Item(1).ToString
+                                    temp_konzentration = dt.Rows(Punkte).Item(2).ToString
                                     ' Column 3 tells whether the standard is used in the
                                     ' regression. A used standard that is flagged in Outlier
                                     ' prints "x", an unused one prints "-". CBool throws on a
@@ -437,9 +437,9 @@ Partial Friend Class frmStatistik
                                     sStart = 90
                                     e.Graphics.DrawString((Punkte + 1).ToString(CI), TextFonts, TextFontBrush, sStart, sBottom)
                                     sStart = 210
-                                    e.Graphics.DrawString(temp_datum, TextFonts, TextFontBrush, sStart, sBottom)
+                                    e.Graphics.DrawString(temp_extinktion, TextFonts, TextFontBrush, sStart, sBottom)
                                     sStart = 280
-                                    e.Graphics.DrawString(temp_zeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                    e.Graphics.DrawString(temp_konzentration, TextFonts, TextFontBrush, sStart, sBottom)
                                     sStart = 350
                                     e.Graphics.DrawString(WertP, TextFonts, TextFontBrush, sStart, sBottom)
                                     sBottom = sBottom + 1.1 * sTime
@@ -689,14 +689,14 @@ Partial Friend Class frmStatistik
             myrect = New System.Drawing.Rectangle
 
             ShortExt = String.Empty
-            temp_datum = String.Empty
-            temp_zeit = String.Empty
+            temp_extinktion = String.Empty
+            temp_konzentration = String.Empty
             WertP = String.Empty
             DatumZeit = String.Empty
 
             ShortExt = Nothing
-            temp_datum = Nothing
-            temp_zeit = Nothing
+            temp_extinktion = Nothing
+            temp_konzentration = Nothing
             WertP = Nothing
             DatumZeit = Nothing
             temp_wert = Nothing
