@@ -432,7 +432,7 @@ Partial Friend Class frmStatistik
 
     Private Sub cmdLoadFromFile_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdLoadFromFile.Click
         Try
-            CheckSaved(1)
+            CheckSaved(eCommand.BreakClick)
 
             Dim FileName As String = String.Empty
 
