@@ -22,7 +22,7 @@ Partial Friend Class frmStatistik
 
     Private Sub cmdCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCopy.Click
         Dim MyStb As New Text.StringBuilder(10000)
-        Dim Header As String
+        Dim Markierung As String
         Dim Faktor As String
         Dim Firma() As String
         Dim i As Integer
@@ -71,7 +71,7 @@ Partial Friend Class frmStatistik
             MyStb.Append(MyParent._lang.GetLangVal("PrintSM", "Standard") & ControlChars.Tab & ControlChars.Tab)
             MyStb.Append(MyParent._lang.GetLangVal("frmStatistik", "ShortExt") & ControlChars.Tab & ControlChars.Tab)
             MyStb.Append(lstEinheit.Text & ControlChars.NewLine)
-            Header = String.Empty
+            Markierung = String.Empty
 
 
             ' A point marked x is included but flagged as an outlier, * is included and valid, and
@@ -79,18 +79,18 @@ Partial Friend Class frmStatistik
             For i = 0 To Messpunkte - 1
                 If CBool(dt.Rows(i).Item(3)) = True Then
                     If Outlier(i) = True Then
-                        Header = "x"
+                        Markierung = "x"
                     Else
-                        Header = "*"
+                        Markierung = "*"
                     End If
                 Else
-                    Header = "-"
+                    Markierung = "-"
                 End If
 
                 MyStb.Append((i + 1).ToString(CI) & ControlChars.Tab & ControlChars.Tab)
                 MyStb.Append(dt.Rows(i).Item(1).ToString & ControlChars.Tab & ControlChars.Tab)
                 MyStb.Append(dt.Rows(i).Item(2).ToString & ControlChars.Tab & ControlChars.Tab)
-                MyStb.Append(Header & ControlChars.NewLine)
+                MyStb.Append(Markierung & ControlChars.NewLine)
             Next
 
             MyStb.Append(ControlChars.NewLine & ControlChars.NewLine)
