@@ -23,7 +23,7 @@ Partial Friend Class frmStatistik
     Private Sub cmdCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCopy.Click
         Dim MyStb As New Text.StringBuilder(10000)
         Dim Markierung As String
-        Dim Faktor As String
+        Dim ShortExt As String
         Dim Firma() As String
         Dim i As Integer
 
@@ -112,15 +112,15 @@ Partial Friend Class frmStatistik
 
             MyStb.Append(ControlChars.NewLine & ControlChars.NewLine)
             MyStb.Append(MyParent._lang.GetLangVal("frmStatistik", "Gleichung") & ControlChars.NewLine)
-            Faktor = MyParent._lang.GetLangVal("frmStatistik", "ShortExt")
+            ShortExt = MyParent._lang.GetLangVal("frmStatistik", "ShortExt")
 
             ' Each coefficient array holds one value per regression type, indexed like lstReg.
             ' Index 0 is linear, 1 quadratic, 2 cubic and 3 quartic.
             Select Case lstReg.SelectedIndex
                 Case 0
                     MyStb.Append("Y = B * x + A" & ControlChars.NewLine)
-                    MyStb.Append("A = " & Math.Round(A(0), 4).ToString(CI) & "  [" & Faktor & "]" & ControlChars.NewLine)
-                    MyStb.Append("B = " & Math.Round(B(0), 4).ToString(CI) & "  [" & Faktor & "/" & lstEinheit.Text & "]" & ControlChars.NewLine)
+                    MyStb.Append("A = " & Math.Round(A(0), 4).ToString(CI) & "  [" & ShortExt & "]" & ControlChars.NewLine)
+                    MyStb.Append("B = " & Math.Round(B(0), 4).ToString(CI) & "  [" & ShortExt & "/" & lstEinheit.Text & "]" & ControlChars.NewLine)
 
                     If A(0) <> 0 Then
                         ' Shows the intercept as a share of the largest signal. For example, A =
