@@ -227,9 +227,7 @@ Partial Friend Class frmStatistik
                 MyStb.Append("VB(1/2) = ±" & Format(VB1, "0.000") & " " & lstEinheit.Text & ControlChars.NewLine)
             End If
             If lstReg.SelectedIndex = 2 Then
-                Dim _tmp As String
-                _tmp = "VB(1/2) = ±" & Format(VB2, "0.000") & " " & lstEinheit.Text & ControlChars.NewLine
-                MyStb.Append(_tmp)
+                MyStb.Append("VB(1/2) = ±" & Format(VB2, "0.000") & " " & lstEinheit.Text & ControlChars.NewLine)
             End If
             MyStb.Append(Firma(0) & "    " & Firma(1) & ControlChars.NewLine)
             MyStb.Append(Firma(2) & ControlChars.NewLine)
