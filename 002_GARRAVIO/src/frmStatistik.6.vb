@@ -88,8 +88,8 @@ Partial Friend Class frmStatistik
 			D1 = DifX / 20
             FaktorX = Breite / DifX
             FaktorY = Höhe / DifY
-			bx = 10
-            by = 10
+			bx = MarginX
+            by = MarginY
 
 			If chkSchnittpunkt.Checked = False Then
                 ' The Integer target rounds the pixel spacing, e.g. Breite 480 with 7 points gives
