@@ -226,8 +226,8 @@ Partial Friend Class frmScan
         Enablen()
     End Sub
     Private Sub SinglePeak()
-        Dim xlc As Double = 0
-        Dim xrc As Double = 0
+        Dim LastIndex As Double = 0
+        Dim FirstX As Double = 0
         Dim m As Double = 0
         Dim ynull As Double = 0
         Dim c As Double = 0
@@ -248,11 +248,11 @@ Partial Friend Class frmScan
                 End If
                 Z = .IntegralCount - 1
                 'Transform SinglePeakPosition to Index
-                xlc = .XPoint.GetUpperBound(0)
-                xrc = .XPoint(0)
-                c = .XPoint(CInt(xlc))
-                m = xlc / (c - xrc)
-                ynull = xlc - m * c
+                LastIndex = .XPoint.GetUpperBound(0)
+                FirstX = .XPoint(0)
+                c = .XPoint(CInt(LastIndex))
+                m = LastIndex / (c - FirstX)
+                ynull = LastIndex - m * c
                 ' Example: 601 points from 200 to 800 give m = 1 and ynull = -200, so xs = 350
                 ' maps to index 150.
                 h = CInt(m * xs + ynull)
@@ -283,8 +283,8 @@ Partial Friend Class frmScan
         Catch ex As Exception
             WriteError("Sub SinglePeak", ex)
         Finally
-            xlc = Nothing
-            xrc = Nothing
+            LastIndex = Nothing
+            FirstX = Nothing
             m = Nothing
             ynull = Nothing
             c = Nothing
