@@ -105,13 +105,13 @@ Partial Friend Class frmUVIS
 			Else
 				_Geraet.intSeriennummer = GetIntSN()
 				If _Geraet.Seriennummer.IndexOf("UV", StringComparison.Ordinal) > -1 Then
-					_Geraet.ConnectionType = CType(0, CONNECTION_TYPE)
+					_Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS
 					_Geraet.AllowEnzymaticTests = True
 				End If
 				' This check runs after the "UV" check, so a serial containing both marks the
 				' device as VIS.
 				If _Geraet.Seriennummer.IndexOf("NVIS", StringComparison.Ordinal) > -1 Then
-					_Geraet.ConnectionType = CType(1, CONNECTION_TYPE)
+					_Geraet.ConnectionType = CONNECTION_TYPE.VIS
 					' Enzymatic tests on VIS units need a serial number above 355. A GetIntSN
 					' result of -99 (unreadable) always disables them.
 					If _Geraet.intSeriennummer > 355 Then
@@ -121,7 +121,7 @@ Partial Friend Class frmUVIS
 					End If
 				End If
 				' UV units scan from 190 nm and VIS units from 340 nm.
-				If _Geraet.ConnectionType = CType(0, CONNECTION_TYPE) Then
+				If _Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Then
 					_Geraet.minimaleWellenLaenge = 190
 					ToolStripStatusLabel13.Text = "UV/VIS"
 					mnBio.Visible = True
@@ -130,7 +130,7 @@ Partial Friend Class frmUVIS
 					ToolStripStatusLabel21.Text = _Com1.Com1.PortName
 					ToolStripStatusLabel21.Visible = True
 				End If
-				If _Geraet.ConnectionType = CType(1, CONNECTION_TYPE) Then
+				If _Geraet.ConnectionType = CONNECTION_TYPE.VIS Then
 					mnBio.Visible = False
 					mnBioScan.Visible = False
 					If _Geraet.AllowEnzymaticTests Then
@@ -197,13 +197,13 @@ Partial Friend Class frmUVIS
 			GetStreyCalibration()
 
 			'UV Photometer
-			If _Geraet.ConnectionType = CType(0, CONNECTION_TYPE) Then
+			If _Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Then
 				' Val reads only the leading number, so "6.2.0" gives 6.2.
 				If Val(_Geraet.PhotometerVersion) < 6 Then _Geraet.IsIncompatible = True
 				DisplayUV_Border()
 			End If
 			'VIS Photometer
-			If _Geraet.ConnectionType = CType(1, CONNECTION_TYPE) Then
+			If _Geraet.ConnectionType = CONNECTION_TYPE.VIS Then
 				GetVisHolmValues()
 				If Val(_Geraet.PhotometerVersion) < 4 Then _Geraet.IsIncompatible = True
 				' Val("3.1.1T4") reads 3.1, so the check above marks these builds incompatible.
