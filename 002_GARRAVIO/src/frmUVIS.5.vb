@@ -571,7 +571,7 @@ Partial Friend Class frmUVIS
                 If .Columns.Contains("ConnectionType") Then
                     _DB_Connection.ConnectionType = CType(MyDatarow("ConnectionType"), Integer)
                 Else
-                    _DB_Connection.ConnectionType = 1
+                    _DB_Connection.ConnectionType = ConnectionType.MSAccess
                 End If
 
                 If .Columns.Contains("Server_Name") Then
