@@ -585,7 +585,7 @@ Partial Friend Class frmUVIS
 
     Private Sub Initialize_DB_Connection()
         Try
-            _DB_Connection.ConnectionType = 0
+            _DB_Connection.ConnectionType = ConnectionType.SQLServer
             _DB_Connection.ConnectionString = String.Empty
             _DB_Connection.TableName = "measurements"
             _DB_Connection.DatabaseName = "quariria_uvvis"
