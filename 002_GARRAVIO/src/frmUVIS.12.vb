@@ -96,23 +96,23 @@ Partial Friend Class frmUVIS
                         Dim z As Integer = -99
                         Dim c As String = String.Empty
                         Dim gotguid As Boolean = False
-                        Dim willguid As String = String.Empty
+                        Dim fileguid As String = String.Empty
 
                         ' guid_0_0 is checked after guid_0, so it overrides guid_0 when both
                         ' exist. gotguid is set only if the trimmed text is non-empty.
                         If .CDF_HasAtt("guid_0", -1) Then
 
-                            willguid = .CDF_GetAttText(-1, "guid_0").Trim
+                            fileguid = .CDF_GetAttText(-1, "guid_0").Trim
 
                         End If
 
                         If .CDF_HasAtt("guid_0_0", -1) Then
 
-                            willguid = .CDF_GetAttText(-1, "guid_0_0").Trim
+                            fileguid = .CDF_GetAttText(-1, "guid_0_0").Trim
 
                         End If
 
-                        If Not (willguid = String.Empty) Then
+                        If Not (fileguid = String.Empty) Then
 
                             gotguid = True
 
