@@ -775,11 +775,11 @@ Partial Friend Class frmUVIS
 
                         ' Split LoadPath at its last backslash (or slash, as the file dialog gives
                         ' it under Mono) into file name and folder.
-                        Dim lenght As Integer = LoadPath.LastIndexOfAny(New Char() {"\"c, "/"c})
+                        Dim lastslash As Integer = LoadPath.LastIndexOfAny(New Char() {"\"c, "/"c})
 
-                        LetzteDatei = LoadPath.Substring(lenght + 1)
+                        LetzteDatei = LoadPath.Substring(lastslash + 1)
 
-                        LetzterPfad = LoadPath.Substring(0, lenght)
+                        LetzterPfad = LoadPath.Substring(0, lastslash)
 
                         ToolStripStatusLabel11.Text = _lang.GetLangVal("frmScan", "Radiobutton1")
 
