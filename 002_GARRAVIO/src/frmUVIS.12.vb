@@ -282,7 +282,7 @@ Partial Friend Class frmUVIS
 
 
                                 'Variable 
-                                fScale_Factor(scanexists) = CInt(.CDF_GetFloat(CInt(scalingidx(scanexists))))
+                                fScale_Factor(scanexists) = CInt(.CDF_GetFloat(scalingidx(scanexists)))
 
                                 'scan timestamp
                                 timestampidx = .CDF_GetVarID("time_stamp_" & scanexists.ToString(CI))
@@ -351,7 +351,7 @@ Partial Friend Class frmUVIS
                                 'Variable
                                 absidx(scanexists)(12) = .CDF_GetVarID("peak_descriptions_" & scanexists.ToString(CI))
                                 'Variable
-                                absidx(scanexists)(CInt(13)) = .CDF_GetVarID("draw_color_red_" & scanexists.ToString(CI))
+                                absidx(scanexists)(13) = .CDF_GetVarID("draw_color_red_" & scanexists.ToString(CI))
                                 'Variable
                                 absidx(scanexists)(14) = .CDF_GetVarID("draw_color_green_" & scanexists.ToString(CI))
                                 'Variable
