@@ -269,7 +269,7 @@ Partial Friend Class frmUVIS
                 tmp -= 1
             End If
 
-            I = Math.Round(CDbl(I + minus), tmp)
+            I = Math.Round(I + minus, tmp)
 
             Return "(±" & I.ToString(CI).Trim & ")"
 
