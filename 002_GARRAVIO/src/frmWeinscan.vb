@@ -666,7 +666,7 @@ Friend Class frmWeinscan
     ''' </summary>
     Private Shared Function GetIndex(ByVal start As Integer, ByVal wert As Integer) As Integer
         Dim Multi As Integer = 10
-        Return CInt(Multi * (wert - start))
+        Return Multi * (wert - start)
     End Function
 
     ''' <summary>
@@ -1133,7 +1133,7 @@ Friend Class frmWeinscan
                 fTextheight2 = e.Graphics.MeasureString("TEST", TextFont).Height
             Finally
                 If TextFont IsNot Nothing Then
-                    DirectCast(TextFont, IDisposable).Dispose()
+                    TextFont.Dispose()
                 End If
             End Try
 
@@ -1333,7 +1333,7 @@ Friend Class frmWeinscan
                 End Using
             Finally
                 If br IsNot Nothing Then
-                    DirectCast(br, IDisposable).Dispose()
+                    br.Dispose()
                 End If
             End Try
         Catch ex As Exception
