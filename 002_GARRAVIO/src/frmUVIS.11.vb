@@ -260,34 +260,34 @@ Partial Friend Class frmUVIS
                 'Peaks eintragen
                 Dim Text As String = _lang.GetLangVal("frmStatistik", "ShortExt")
                 If _Scans(ScanToPrint).PeakCount > 0 Then
-                    Dim TBIN As String = String.Empty
+                    Dim PeakText As String = String.Empty
                     ' Startwert lets a scan with many peaks carry on over several pages. It is 0
                     ' for the first page of each scan.
                     For j = Startwert To _Scans(ScanToPrint).PeakCount - 1
                         x = 60
 
-                        TBIN = "Peak " & (j + 1).ToString(CI) & ", "
-                        TBIN = TBIN & _Scans(ScanToPrint).Peaks(j).MaximumXValue.ToString(CI) & " nm / " & Format(_Scans(ScanToPrint).Peaks(j).MaximumYValue, "###0.000") & " " & Text & " :"
-                        e.Graphics.DrawString(TBIN, _Printer.Font9Normal, TextBrush, CSng(x), CSng(y))
+                        PeakText = "Peak " & (j + 1).ToString(CI) & ", "
+                        PeakText = PeakText & _Scans(ScanToPrint).Peaks(j).MaximumXValue.ToString(CI) & " nm / " & Format(_Scans(ScanToPrint).Peaks(j).MaximumYValue, "###0.000") & " " & Text & " :"
+                        e.Graphics.DrawString(PeakText, _Printer.Font9Normal, TextBrush, CSng(x), CSng(y))
 
                         y = y + 1.2 * PrintFontHeightNormal9
                         x = 60
-                        TBIN = Format(_Scans(ScanToPrint).Peaks(j).LeftXValue, "#####0.00") & " nm - " & Format(_Scans(ScanToPrint).Peaks(j).RightXValue, "#####0.00") & " nm ,  "
+                        PeakText = Format(_Scans(ScanToPrint).Peaks(j).LeftXValue, "#####0.00") & " nm - " & Format(_Scans(ScanToPrint).Peaks(j).RightXValue, "#####0.00") & " nm ,  "
                         ' A width or Gauss integral of 0 is printed as "---" instead of a number.
                         If _Scans(ScanToPrint).Peaks(j).Width = 0 Then
-                            TBIN = TBIN & _lang.GetLangVal("Print", "Peak4") & " --- ,  "
+                            PeakText = PeakText & _lang.GetLangVal("Print", "Peak4") & " --- ,  "
                         Else
-                            TBIN = TBIN & _lang.GetLangVal("Print", "Peak4") & " " & Format(_Scans(ScanToPrint).Peaks(j).Width, "#####0.0") & " ,  "
+                            PeakText = PeakText & _lang.GetLangVal("Print", "Peak4") & " " & Format(_Scans(ScanToPrint).Peaks(j).Width, "#####0.0") & " ,  "
                         End If
-                        TBIN = TBIN & _lang.GetLangVal("General", "Height") & " " & Format(_Scans(ScanToPrint).Peaks(j).MaximumYValue, "###0.000") & " ,  "
-                        TBIN = TBIN & _lang.GetLangVal("Print", "Peak2") & " " & Format(_Scans(ScanToPrint).Peaks(j).Integral, "#####0.0") & " ,  "
+                        PeakText = PeakText & _lang.GetLangVal("General", "Height") & " " & Format(_Scans(ScanToPrint).Peaks(j).MaximumYValue, "###0.000") & " ,  "
+                        PeakText = PeakText & _lang.GetLangVal("Print", "Peak2") & " " & Format(_Scans(ScanToPrint).Peaks(j).Integral, "#####0.0") & " ,  "
                         If _Scans(ScanToPrint).Peaks(j).GaussIntegral = 0 Then
-                            TBIN = TBIN & _lang.GetLangVal("Print", "Peak3") & " ---"
+                            PeakText = PeakText & _lang.GetLangVal("Print", "Peak3") & " ---"
                         Else
-                            TBIN = TBIN & _lang.GetLangVal("Print", "Peak3") & " " & Format(_Scans(ScanToPrint).Peaks(j).GaussIntegral, "#####0.0")
+                            PeakText = PeakText & _lang.GetLangVal("Print", "Peak3") & " " & Format(_Scans(ScanToPrint).Peaks(j).GaussIntegral, "#####0.0")
                         End If
 
-                        e.Graphics.DrawString(TBIN, _Printer.Font9Normal, TextBrush, CSng(x), CSng(y))
+                        e.Graphics.DrawString(PeakText, _Printer.Font9Normal, TextBrush, CSng(x), CSng(y))
                         y = y + 1.6 * PrintFontHeightNormal9
                         ' Stop once y reaches the margin height. The remaining peaks go on the
                         ' next page through Startwert.
