@@ -386,8 +386,8 @@ JP:
     ''' </summary>
     Friend Sub Set_Text()
         Try
-            Dim AID As Integer = Application.ProductVersion.LastIndexOf(".", StringComparison.Ordinal)
-            Dim V = Application.ProductVersion.Substring(0, AID)
+            Dim LastDot As Integer = Application.ProductVersion.LastIndexOf(".", StringComparison.Ordinal)
+            Dim V = Application.ProductVersion.Substring(0, LastDot)
             Me.Text = _lang.GetLangVal("frmUVIS", "Me.Text") & " " & V
             ' Any exception in the status bar block, for example _Com1 being Nothing or LeerString
             ' shorter than two characters, is swallowed. The remaining labels keep their old text,
