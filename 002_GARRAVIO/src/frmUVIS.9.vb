@@ -285,7 +285,7 @@ JP:
     Private Sub InitializeCustomer()
         Dim DR As DataRow = Nothing
         Dim Selected As Boolean
-        Dim NV As Integer = -99
+        Dim RowIndex As Integer = -99
         Selected = False
 
         Try
@@ -301,13 +301,13 @@ JP:
                 Using UseLogo As New DataColumn("UseLogo", System.Type.GetType("System.Boolean"))
                     dsAdresse.Tables.Item(0).Columns.Add(UseLogo)
                 End Using
-                For NV = 0 To dsAdresse.Tables.Item(0).Rows.Count - 1
-                    DR = dsAdresse.Tables.Item(0).Rows.Item(NV)
+                For RowIndex = 0 To dsAdresse.Tables.Item(0).Rows.Count - 1
+                    DR = dsAdresse.Tables.Item(0).Rows.Item(RowIndex)
                     DR.Item("UseLogo") = True
                 Next
             End If
-            For NV = 0 To dsAdresse.Tables.Item(0).Rows.Count - 1
-                DR = dsAdresse.Tables.Item(0).Rows.Item(NV)
+            For RowIndex = 0 To dsAdresse.Tables.Item(0).Rows.Count - 1
+                DR = dsAdresse.Tables.Item(0).Rows.Item(RowIndex)
                 ' Column 8 is Selected, and the first selected row wins. A DBNull in this cell
                 ' cannot be cast to Boolean, so it throws. The exception is logged and _Customer
                 ' keeps its previous values.
@@ -325,9 +325,9 @@ JP:
             ' stays.
             _Customer.Image = My.Resources.letter_head
             _Customer.Image_Name = "---"
-            ' NV is the 0-based row index kept by Exit For, so Index is 1-based. NV cannot reach
+            ' RowIndex is the 0-based row index kept by Exit For, so Index is 1-based. RowIndex cannot reach
             ' Rows.Count here, because the unselected case has already returned.
-            _Customer.Index = NV + 1
+            _Customer.Index = RowIndex + 1
             _Customer.Position = CType(DR.Item(7), Integer)
             _Customer.Z1L = DR.Item(1).ToString
             _Customer.Z1R = DR.Item(2).ToString
