@@ -223,12 +223,12 @@ Partial Friend Class frmUVIS
         drDel = Nothing
         Try
             Dim L As String = String.Empty
-            Dim iCol As Integer 'ColIndex
+            Dim iCheck As Integer 'MeasCheck index
             Dim iRow As Integer 'RowIndex
             Dim i As Integer
             _Software.Abbrechen = False
-            For iCol = 0 To MaxIndex
-                MeasCheck(iCol) = False
+            For iCheck = 0 To MaxIndex
+                MeasCheck(iCheck) = False
             Next
             _Software.ScanSampleListIsRunning = True
             For iRow = 0 To MaxIndex
