@@ -291,11 +291,7 @@ Partial Friend Class frmUVIS
 
         Try
 
-            Dim E As Double = 0
-
-            E = 10 * (1 / (W * PI3) * Math.Exp(-(Z ^ 2 / (2 * W ^ 2))))
-
-            Return E
+            Return 10 * (1 / (W * PI3) * Math.Exp(-(Z ^ 2 / (2 * W ^ 2))))
 
         Catch myException As Exception
             WriteError("clsUVIS_Tools2, Function GAUSS, Z = " & Z.ToString(CI) & ", W = " & W.ToString(CI), myException)
