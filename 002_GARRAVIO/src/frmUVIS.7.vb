@@ -317,8 +317,8 @@ Partial Friend Class frmUVIS
     ''' </summary>
     Private Sub frmUVIS_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         Dim sUpdaterFile As String
-        Dim dpixy As Single
-        Dim dpiy As Single
+        Dim scalepercent As Single
+        Dim dpisum As Single
         Dim message As String = String.Empty
         Dim Args() As String = Nothing
         Dim Company As String = String.Empty
@@ -364,20 +364,20 @@ Partial Friend Class frmUVIS
 
             Using graphic As Graphics = Me.CreateGraphics()
 
-                dpiy = graphic.DpiX + graphic.DpiY
+                dpisum = graphic.DpiX + graphic.DpiY
 
                 ' DpiX + DpiY is 192 only at 96 x 96 dpi, the standard 100 % scaling. Any
                 ' other pair shows the warning once, logs the real values and turns on font
                 ' resizing for this session.
-                If dpiy <> 192 Then
+                If dpisum <> 192 Then
                     ' 1.0417 is roughly 100 / 96, which turns dpi into a scaling percentage
                     ' for the message. Examples: 120 dpi gives 125.004, rounded to 125; 144
                     ' dpi gives 150.
-                    dpixy = 1.0417 * graphic.DpiX
-                    dpixy = System.Math.Round(dpixy, 0)
+                    scalepercent = 1.0417 * graphic.DpiX
+                    scalepercent = System.Math.Round(scalepercent, 0)
 
                     message = _lang.GetLangVal("General", "LargeFont0")
-                    message = message.Replace("XXXXX", dpixy.ToString(CI)) & vbCrLf
+                    message = message.Replace("XXXXX", scalepercent.ToString(CI)) & vbCrLf
                     message += _lang.GetLangVal("General", "LargeFont")
 
                     Using mb As New clsTopMostMessageBox
