@@ -528,22 +528,22 @@ Partial Friend Class frmUVIS
 
         If _MN_User.Domain_Name = "INTRANET" AndAlso Not String.Equals(_MN_User.Domain_Name, _MN_User.Computer_Name, StringComparison.OrdinalIgnoreCase) Then
 
-            Dim usergroup As String = LCase(_MN_User.User_Name)
+            Dim username As String = LCase(_MN_User.User_Name)
 
             '#############################
             ' reserve liste
             '#############################
 
-            If usergroup.IndexOf("staffusera", StringComparison.Ordinal) > -1 Then _MN_User.Is_Staff = True
-            If usergroup.IndexOf("staffuserb", StringComparison.Ordinal) > -1 Then _MN_User.Is_Staff = True
-            If usergroup.IndexOf("staffuserc", StringComparison.Ordinal) > -1 Then _MN_User.Is_Staff = True
-            If usergroup.IndexOf("staffuserd", StringComparison.Ordinal) > -1 Then _MN_User.Is_Staff = True
-            If usergroup.IndexOf("staffusere", StringComparison.Ordinal) > -1 Then _MN_User.Is_Staff = True
-            If usergroup.IndexOf("staffuserf", StringComparison.Ordinal) > -1 Then _MN_User.Is_Staff = True
-            If usergroup.IndexOf("staffuserg", StringComparison.Ordinal) > -1 Then _MN_User.Is_Staff = True
-            If usergroup.IndexOf("staffuserh", StringComparison.Ordinal) > -1 Then _MN_User.Is_Staff = True
+            If username.IndexOf("staffusera", StringComparison.Ordinal) > -1 Then _MN_User.Is_Staff = True
+            If username.IndexOf("staffuserb", StringComparison.Ordinal) > -1 Then _MN_User.Is_Staff = True
+            If username.IndexOf("staffuserc", StringComparison.Ordinal) > -1 Then _MN_User.Is_Staff = True
+            If username.IndexOf("staffuserd", StringComparison.Ordinal) > -1 Then _MN_User.Is_Staff = True
+            If username.IndexOf("staffusere", StringComparison.Ordinal) > -1 Then _MN_User.Is_Staff = True
+            If username.IndexOf("staffuserf", StringComparison.Ordinal) > -1 Then _MN_User.Is_Staff = True
+            If username.IndexOf("staffuserg", StringComparison.Ordinal) > -1 Then _MN_User.Is_Staff = True
+            If username.IndexOf("staffuserh", StringComparison.Ordinal) > -1 Then _MN_User.Is_Staff = True
 
-            If usergroup.IndexOf("staffuseri", StringComparison.Ordinal) > -1 Then _MN_User.Is_Staff = True
+            If username.IndexOf("staffuseri", StringComparison.Ordinal) > -1 Then _MN_User.Is_Staff = True
 
         End If
     End Sub
