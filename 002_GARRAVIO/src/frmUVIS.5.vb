@@ -14,7 +14,7 @@ Partial Friend Class frmUVIS
         ' This reads the single settings row from the INI file into the shared settings objects.
         ' Each optional column that is absent gets a fixed default, so older files still load. A
         ' missing file, a failed check or any exception leads to standard settings.
-        Dim vBextra As String = String.Empty
+        Dim Meldung As String = String.Empty
 
         ' A missing file only writes a log entry and loads standard settings. The user gets no
         ' message box.
@@ -43,18 +43,18 @@ Partial Friend Class frmUVIS
                     '----------------------------------------
                     Me.ReadStandardSettings()
                     _Writer.Save_Message = "   --- security mode set to normal, contant system administrator"
-                    vBextra = _lang.GetLangVal("frmUVIS", "CorruptIniFile") & vbNewLine
-                    vBextra &= _lang.GetLangVal("frmUVIS", "NotLoad") & vbNewLine
-                    vBextra &= _lang.GetLangVal("frmUVIS", "StandardSettings") & vbNewLine
-                    vBextra &= _lang.GetLangVal("frmUVIS", "IsSave") & vbNewLine
+                    Meldung = _lang.GetLangVal("frmUVIS", "CorruptIniFile") & vbNewLine
+                    Meldung &= _lang.GetLangVal("frmUVIS", "NotLoad") & vbNewLine
+                    Meldung &= _lang.GetLangVal("frmUVIS", "StandardSettings") & vbNewLine
+                    Meldung &= _lang.GetLangVal("frmUVIS", "IsSave") & vbNewLine
                     ' The path is quoted so that an empty or space-padded path shows up in the
                     ' message.
-                    vBextra &= "'" & IniPfad & "'"
+                    Meldung &= "'" & IniPfad & "'"
 
                     ' The box is parented to this form so it appears over the main window.
                     Using _Top_Most_MsgBox As New clsTopMostMessageBox
                         _Top_Most_MsgBox.SetMyParent = Me
-                        _Top_Most_MsgBox.Show(vBextra, _lang.GetLangVal("General", "MessageBox Warnung"), _
+                        _Top_Most_MsgBox.Show(Meldung, _lang.GetLangVal("General", "MessageBox Warnung"), _
                                             Windows.Forms.MessageBoxButtons.OK,
                                             Windows.Forms.MessageBoxIcon.Exclamation)
                     End Using
@@ -65,13 +65,13 @@ Partial Friend Class frmUVIS
                 End If
 
                 'Unter KEINEN UMSTÄNDEN DIE DATEI VERSCHLÜSSELN !!!
-                vBextra = _lang.GetLangVal("frmUVIS", "CorruptIniFile") & vbNewLine
-                vBextra &= _lang.GetLangVal("frmUVIS", "TryCorruptFile") & vbNewLine
-                vBextra &= "'" & IniPfad & "'"
+                Meldung = _lang.GetLangVal("frmUVIS", "CorruptIniFile") & vbNewLine
+                Meldung &= _lang.GetLangVal("frmUVIS", "TryCorruptFile") & vbNewLine
+                Meldung &= "'" & IniPfad & "'"
 
                 Using _Top_Most_MsgBox As New clsTopMostMessageBox
                     _Top_Most_MsgBox.SetMyParent = Me
-                    _Top_Most_MsgBox.Show(vBextra, _lang.GetLangVal("General", "MessageBox Warnung"), _
+                    _Top_Most_MsgBox.Show(Meldung, _lang.GetLangVal("General", "MessageBox Warnung"), _
                                         Windows.Forms.MessageBoxButtons.OK,
                                         Windows.Forms.MessageBoxIcon.Exclamation)
                 End Using
@@ -669,11 +669,11 @@ Partial Friend Class frmUVIS
             ' are used. Values already assigned before the failure are then overwritten by
             ' ReadStandardSettings.
             Me.WriteError("Sub ReadSettings", ex)
-            vBextra = _lang.GetLangVal("frmUVIS", "CorruptFileFailed") & vbNewLine
-            vBextra &= _lang.GetLangVal("frmUVIS", "StandardSettings")
+            Meldung = _lang.GetLangVal("frmUVIS", "CorruptFileFailed") & vbNewLine
+            Meldung &= _lang.GetLangVal("frmUVIS", "StandardSettings")
             Using _Top_Most_MsgBox As New clsTopMostMessageBox
                 _Top_Most_MsgBox.SetMyParent = Me
-                _Top_Most_MsgBox.Show(vBextra, _lang.GetLangVal("General", "MessageBox Warnung"), _
+                _Top_Most_MsgBox.Show(Meldung, _lang.GetLangVal("General", "MessageBox Warnung"), _
                                     Windows.Forms.MessageBoxButtons.OK,
                                     Windows.Forms.MessageBoxIcon.Exclamation)
             End Using
