@@ -889,7 +889,7 @@ Partial Friend Class frmUVIS
 
         Dim zeros As Integer = 0
         Dim zerox As Integer = 0
-        Dim zeroarrayd() As Double = Nothing
+        Dim zeroarrayx() As Double = Nothing
         Dim zeroarrayy() As Double = Nothing
 
         Try
@@ -906,7 +906,7 @@ Partial Friend Class frmUVIS
 
                     zerox = cdf.CDF_GetVarID("zero_point_x_" & Z.ToString(CI))
 
-                    zeroarrayd = cdf.CDF_GetFloat2(zerox, zeros)
+                    zeroarrayx = cdf.CDF_GetFloat2(zerox, zeros)
 
                     zerox = cdf.CDF_GetVarID("zero_point_y_" & Z.ToString(CI))
 
@@ -915,7 +915,7 @@ Partial Friend Class frmUVIS
 
                     For x As Integer = 0 To zeros - 1
 
-                        .ZeroLinePoints.X(x) = zeroarrayd(x)
+                        .ZeroLinePoints.X(x) = zeroarrayx(x)
                         .ZeroLinePoints.Y(x) = zeroarrayy(x)
 
                     Next
@@ -937,7 +937,7 @@ Partial Friend Class frmUVIS
             zeros = 0
             zerox = 0
 
-            zeroarrayd = Nothing
+            zeroarrayx = Nothing
             zeroarrayy = Nothing
 
         End Try
