@@ -441,38 +441,38 @@ Partial Friend Class frmUVIS
     End Sub
     Private Sub SetMenuLists()
         Try
-            Dim dummy As String = _lang.GetLangVal("ScanExport", "Schritte")
+            Dim Schritte As String = _lang.GetLangVal("ScanExport", "Schritte")
 
             ' Items.Add appends, so calling SetMenuLists twice would list every step twice.
-            tstlstScanExport1.Items.Add("0.10 nm " & dummy)
-            tstlstScanExport1.Items.Add("0.20 nm " & dummy)
-            tstlstScanExport1.Items.Add("0.50 nm " & dummy)
-            tstlstScanExport1.Items.Add("1 nm " & dummy)
-            tstlstScanExport1.Items.Add("2 nm " & dummy)
-            tstlstScanExport1.Items.Add("5 nm " & dummy)
-            tstlstScanExport1.Items.Add("10 nm " & dummy)
+            tstlstScanExport1.Items.Add("0.10 nm " & Schritte)
+            tstlstScanExport1.Items.Add("0.20 nm " & Schritte)
+            tstlstScanExport1.Items.Add("0.50 nm " & Schritte)
+            tstlstScanExport1.Items.Add("1 nm " & Schritte)
+            tstlstScanExport1.Items.Add("2 nm " & Schritte)
+            tstlstScanExport1.Items.Add("5 nm " & Schritte)
+            tstlstScanExport1.Items.Add("10 nm " & Schritte)
             ' Index 0 selects the 0.10 nm step, and DropDownList limits the choice to the seven
             ' listed entries.
             tstlstScanExport1.SelectedIndex = 0
             tstlstScanExport1.DropDownStyle = ComboBoxStyle.DropDownList
 
-            tstlstScanExport2.Items.Add("0.10 nm " & dummy)
-            tstlstScanExport2.Items.Add("0.20 nm " & dummy)
-            tstlstScanExport2.Items.Add("0.50 nm " & dummy)
-            tstlstScanExport2.Items.Add("1 nm " & dummy)
-            tstlstScanExport2.Items.Add("2 nm " & dummy)
-            tstlstScanExport2.Items.Add("5 nm " & dummy)
-            tstlstScanExport2.Items.Add("10 nm " & dummy)
+            tstlstScanExport2.Items.Add("0.10 nm " & Schritte)
+            tstlstScanExport2.Items.Add("0.20 nm " & Schritte)
+            tstlstScanExport2.Items.Add("0.50 nm " & Schritte)
+            tstlstScanExport2.Items.Add("1 nm " & Schritte)
+            tstlstScanExport2.Items.Add("2 nm " & Schritte)
+            tstlstScanExport2.Items.Add("5 nm " & Schritte)
+            tstlstScanExport2.Items.Add("10 nm " & Schritte)
             tstlstScanExport2.SelectedIndex = 0
             tstlstScanExport2.DropDownStyle = ComboBoxStyle.DropDownList
 
-            tstlstScanExport3.Items.Add("0.10 nm " & dummy)
-            tstlstScanExport3.Items.Add("0.20 nm " & dummy)
-            tstlstScanExport3.Items.Add("0.50 nm " & dummy)
-            tstlstScanExport3.Items.Add("1 nm " & dummy)
-            tstlstScanExport3.Items.Add("2 nm " & dummy)
-            tstlstScanExport3.Items.Add("5 nm " & dummy)
-            tstlstScanExport3.Items.Add("10 nm " & dummy)
+            tstlstScanExport3.Items.Add("0.10 nm " & Schritte)
+            tstlstScanExport3.Items.Add("0.20 nm " & Schritte)
+            tstlstScanExport3.Items.Add("0.50 nm " & Schritte)
+            tstlstScanExport3.Items.Add("1 nm " & Schritte)
+            tstlstScanExport3.Items.Add("2 nm " & Schritte)
+            tstlstScanExport3.Items.Add("5 nm " & Schritte)
+            tstlstScanExport3.Items.Add("10 nm " & Schritte)
             tstlstScanExport3.SelectedIndex = 0
             tstlstScanExport3.DropDownStyle = ComboBoxStyle.DropDownList
         Catch ex As Exception
