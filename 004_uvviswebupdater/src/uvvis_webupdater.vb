@@ -43,7 +43,6 @@ Public Class uvvis_webupdater
                 Call Wait(0.1)
             Loop While (found And Environment.TickCount <= t0 + 60000)
 
-            Dim proc As Integer = 0
             Call Wait(3)
             Dim f1 As String = "GARRAVIO.exe.update"
             Dim f2 As String = "GARRAVIO.exe"
