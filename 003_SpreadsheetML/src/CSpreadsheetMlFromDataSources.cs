@@ -120,10 +120,8 @@ namespace SpreadsheetML
                 }
             }
 
-            int RowCount = 0;
             foreach (DataRow row in tbl.Rows)
             {
-                RowCount++;
                 CSpreadsheetMlTableRow dre = ws.Tbl.AddRow();
                 // ColCount comes from the header loop, so every data row gets exactly one cell per
                 // column, in column order.
