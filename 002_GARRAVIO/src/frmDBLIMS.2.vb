@@ -72,19 +72,19 @@ Partial Friend Class frmDBLIMS
                 Me.GridLIMS1.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = String.Empty
             End If
             If Me.GridLIMS1.Rows(e.RowIndex).Cells(e.ColumnIndex).ValueType Is GetType(System.Single) Then
-                Me.GridLIMS1.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = CInt(0)
+                Me.GridLIMS1.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = 0
             End If
             If Me.GridLIMS1.Rows(e.RowIndex).Cells(e.ColumnIndex).ValueType Is GetType(System.Double) Then
-                Me.GridLIMS1.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = CInt(0)
+                Me.GridLIMS1.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = 0
             End If
             If Me.GridLIMS1.Rows(e.RowIndex).Cells(e.ColumnIndex).ValueType Is GetType(System.Int64) Then
-                Me.GridLIMS1.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = CInt(0)
+                Me.GridLIMS1.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = 0
             End If
             If Me.GridLIMS1.Rows(e.RowIndex).Cells(e.ColumnIndex).ValueType Is GetType(System.Int16) Then
-                Me.GridLIMS1.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = CInt(0)
+                Me.GridLIMS1.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = 0
             End If
             If Me.GridLIMS1.Rows(e.RowIndex).Cells(e.ColumnIndex).ValueType Is GetType(System.Boolean) Then
-                Me.GridLIMS1.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = CBool(False)
+                Me.GridLIMS1.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = False
             End If
 
         Catch ex As Exception
@@ -120,19 +120,19 @@ Partial Friend Class frmDBLIMS
                 Me.GridLIMS2.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = String.Empty
             End If
             If Me.GridLIMS2.Rows(e.RowIndex).Cells(e.ColumnIndex).ValueType Is GetType(System.Single) Then
-                Me.GridLIMS2.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = CInt(0)
+                Me.GridLIMS2.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = 0
             End If
             If Me.GridLIMS2.Rows(e.RowIndex).Cells(e.ColumnIndex).ValueType Is GetType(System.Double) Then
-                Me.GridLIMS2.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = CInt(0)
+                Me.GridLIMS2.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = 0
             End If
             If Me.GridLIMS2.Rows(e.RowIndex).Cells(e.ColumnIndex).ValueType Is GetType(System.Int64) Then
-                Me.GridLIMS2.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = CInt(0)
+                Me.GridLIMS2.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = 0
             End If
             If Me.GridLIMS2.Rows(e.RowIndex).Cells(e.ColumnIndex).ValueType Is GetType(System.Int16) Then
-                Me.GridLIMS2.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = CInt(0)
+                Me.GridLIMS2.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = 0
             End If
             If Me.GridLIMS2.Rows(e.RowIndex).Cells(e.ColumnIndex).ValueType Is GetType(System.Boolean) Then
-                Me.GridLIMS2.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = CBool(False)
+                Me.GridLIMS2.Rows(e.RowIndex).Cells(e.ColumnIndex).Value = False
             End If
 
         Catch ex As Exception
