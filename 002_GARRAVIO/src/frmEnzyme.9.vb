@@ -106,7 +106,7 @@ Partial Friend Class frmEnzyme
             'Einwaage
             If Grid1.Rows(Row).Cells(2).Value Is DBNull.Value Then Grid1.Rows(Row).Cells(2).Value = 0
             'Probenmengen
-            If Grid1.Rows(Row).Cells(3).Value Is DBNull.Value Then Grid1.Rows(Row).Cells(3).Value = CDbl(0.1)
+            If Grid1.Rows(Row).Cells(3).Value Is DBNull.Value Then Grid1.Rows(Row).Cells(3).Value = 0.1
 
             'Verdünnung
             If Grid1.Rows(Row).Cells(4).Value Is DBNull.Value Then Grid1.Rows(Row).Cells(4).Value = 1
@@ -689,55 +689,55 @@ Partial Friend Class frmEnzyme
                 If chkDoppel.Checked Then
                     Anfang = 2
                     Grid1.Rows.Item(0).Cells(1).Value = "Leerwert 0 (01234567890123456789)"
-                    Grid1.Rows.Item(0).Cells(5).Value = CDbl(0.222)
-                    Grid1.Rows.Item(0).Cells(6).Value = CDbl(0.177)
-                    Grid1.Rows.Item(0).Cells(7).Value = CDbl(0.111)
+                    Grid1.Rows.Item(0).Cells(5).Value = 0.222
+                    Grid1.Rows.Item(0).Cells(6).Value = 0.177
+                    Grid1.Rows.Item(0).Cells(7).Value = 0.111
 
                     Grid1.Rows.Item(1).Cells(1).Value = "Leerwert 1 (01234567890123456789)"
-                    Grid1.Rows.Item(1).Cells(5).Value = CDbl(0.201)
-                    Grid1.Rows.Item(1).Cells(6).Value = CDbl(0.145)
-                    Grid1.Rows.Item(1).Cells(7).Value = CDbl(0.105)
+                    Grid1.Rows.Item(1).Cells(5).Value = 0.201
+                    Grid1.Rows.Item(1).Cells(6).Value = 0.145
+                    Grid1.Rows.Item(1).Cells(7).Value = 0.105
                 Else
                     Grid1.Rows.Item(0).Cells(1).Value = "Leerwert 1 (01234567890123456789)"
-                    Grid1.Rows.Item(0).Cells(5).Value = CDbl(0.222)
-                    Grid1.Rows.Item(0).Cells(6).Value = CDbl(0.177)
-                    Grid1.Rows.Item(0).Cells(7).Value = CDbl(0.111)
+                    Grid1.Rows.Item(0).Cells(5).Value = 0.222
+                    Grid1.Rows.Item(0).Cells(6).Value = 0.177
+                    Grid1.Rows.Item(0).Cells(7).Value = 0.111
                 End If
 
                 For i As Integer = Anfang To Grid1.Rows.Count - 1
                     ' Only rows that already have a name get simulated sample values.
                     If Grid1.Rows.Item(i).Cells(1).Value.ToString <> String.Empty Then
                         Grid1.Rows.Item(i).Cells(1).Value = "Probe " & i.ToString(CI) & " (01234567890123456789)"
-                        Grid1.Rows.Item(i).Cells(5).Value = CDbl(1.135)
-                        Grid1.Rows.Item(i).Cells(6).Value = CDbl(0.675)
-                        Grid1.Rows.Item(i).Cells(7).Value = CDbl(0.141)
+                        Grid1.Rows.Item(i).Cells(5).Value = 1.135
+                        Grid1.Rows.Item(i).Cells(6).Value = 0.675
+                        Grid1.Rows.Item(i).Cells(7).Value = 0.141
                     End If
                 Next
             Else
                 If chkDoppel.Checked Then
                     Anfang = 2
                     Grid1.Rows.Item(0).Cells(1).Value = "Leerwert 0 (01234567890123456789)"
-                    Grid1.Rows.Item(0).Cells(5).Value = CDbl(0.111)
-                    Grid1.Rows.Item(0).Cells(6).Value = CDbl(0.177)
-                    Grid1.Rows.Item(0).Cells(7).Value = CDbl(0.222)
+                    Grid1.Rows.Item(0).Cells(5).Value = 0.111
+                    Grid1.Rows.Item(0).Cells(6).Value = 0.177
+                    Grid1.Rows.Item(0).Cells(7).Value = 0.222
 
                     Grid1.Rows.Item(1).Cells(1).Value = "Leerwert 1 (01234567890123456789)"
-                    Grid1.Rows.Item(1).Cells(5).Value = CDbl(0.105)
-                    Grid1.Rows.Item(1).Cells(6).Value = CDbl(0.145)
-                    Grid1.Rows.Item(1).Cells(7).Value = CDbl(0.201)
+                    Grid1.Rows.Item(1).Cells(5).Value = 0.105
+                    Grid1.Rows.Item(1).Cells(6).Value = 0.145
+                    Grid1.Rows.Item(1).Cells(7).Value = 0.201
                 Else
                     Grid1.Rows.Item(0).Cells(1).Value = "Leerwert 0 (01234567890123456789)"
-                    Grid1.Rows.Item(0).Cells(5).Value = CDbl(0.111)
-                    Grid1.Rows.Item(0).Cells(6).Value = CDbl(0.177)
-                    Grid1.Rows.Item(0).Cells(7).Value = CDbl(0.222)
+                    Grid1.Rows.Item(0).Cells(5).Value = 0.111
+                    Grid1.Rows.Item(0).Cells(6).Value = 0.177
+                    Grid1.Rows.Item(0).Cells(7).Value = 0.222
                 End If
 
                 For i As Integer = Anfang To Grid1.Rows.Count - 1
                     If Grid1.Rows.Item(i).Cells(1).Value.ToString <> String.Empty Then
                         Grid1.Rows.Item(i).Cells(1).Value = "Probe " & i.ToString(CI) & " (01234567890123456789)"
-                        Grid1.Rows.Item(i).Cells(5).Value = CDbl(0.141)
-                        Grid1.Rows.Item(i).Cells(6).Value = CDbl(0.675)
-                        Grid1.Rows.Item(i).Cells(7).Value = CDbl(1.135)
+                        Grid1.Rows.Item(i).Cells(5).Value = 0.141
+                        Grid1.Rows.Item(i).Cells(6).Value = 0.675
+                        Grid1.Rows.Item(i).Cells(7).Value = 1.135
                     End If
                 Next
             End If
