@@ -28,8 +28,8 @@ Friend Class frmEnzymeKontrolle
             Label2.Text = _E1.ToString(CI) & "  " & MyParent._lang.GetLangVal("frmStatistik", "ShortExt")
             ' This is new minus old, rounded to 3 places. For example, E0 0.512 and Ext 0.5251
             ' give 0.013. A lower new reading shows a negative value.
-            Dim dummy As Double = Math.Round(_E1 - _E0, 3)
-            lblDelta.Text = dummy.ToString(CI) & "  " & MyParent._lang.GetLangVal("frmStatistik", "ShortExt")
+            Dim Differenz As Double = Math.Round(_E1 - _E0, 3)
+            lblDelta.Text = Differenz.ToString(CI) & "  " & MyParent._lang.GetLangVal("frmStatistik", "ShortExt")
         End Set
     End Property
 
