@@ -627,13 +627,13 @@ Partial Friend Class frmEnzyme
         Me.cmdStartUhr.Enabled = False
         Me.cmdStopUhr.Visible = False
     End Sub
-    Private Sub CalculateResult(ByVal Pararameter As Integer)
+    Private Sub CalculateResult(ByVal ParameterWahl As Integer)
         Try
             ' A Formel outside 0 to 7 calculates nothing, but the flags are still reset and the
             ' range check still runs.
             Select Case Formel
                 Case 0
-                    Calculate_0(Pararameter)
+                    Calculate_0(ParameterWahl)
                 Case 1
                     Calculate_1()
                 Case 2
@@ -645,7 +645,7 @@ Partial Friend Class frmEnzyme
                 Case 5
                     Calculate_5()
                 Case 6
-                    Calculate_6(Pararameter)
+                    Calculate_6(ParameterWahl)
                 Case 7
                     Calculate_7()
             End Select
@@ -653,7 +653,7 @@ Partial Friend Class frmEnzyme
             IsPrinted = False
             Me.CheckOutOfRange()
         Catch ex As Exception
-            WriteError("Sub CalculateResultn Pararameter = " & Pararameter.ToString(CI), ex)
+            WriteError("Sub CalculateResultn Pararameter = " & ParameterWahl.ToString(CI), ex)
         End Try
     End Sub
     Private Sub CheckOutOfRange()
@@ -776,12 +776,12 @@ Partial Friend Class frmEnzyme
         End Try
         Return tmpRow
     End Function
-    Private Sub Calculate_0(ByVal Pararameter As Integer)
+    Private Sub Calculate_0(ByVal ParameterWahl As Integer)
         Dim Probe As Integer = 0, Parameter As Integer = 0
 
         ' -99 means every parameter. For each parameter, the call without a sample runs before the
         ' per-sample calls.
-        If Pararameter = -99 Then
+        If ParameterWahl = -99 Then
             For Parameter = 0 To AnzahlParameter - 1
                 Formel_0(Parameter)
                 For Probe = 0 To AnzahlProben - 1
@@ -789,9 +789,9 @@ Partial Friend Class frmEnzyme
                 Next
             Next
         Else
-            Formel_0(Pararameter)
+            Formel_0(ParameterWahl)
             For Probe = 0 To AnzahlProben - 1
-                Formel_0(Probe, Pararameter)
+                Formel_0(Probe, ParameterWahl)
             Next
         End If
     End Sub
@@ -837,14 +837,14 @@ Partial Friend Class frmEnzyme
             Next
         Next
     End Sub
-    Private Sub Calculate_6(ByVal Pararameter As Integer)
+    Private Sub Calculate_6(ByVal ParameterWahl As Integer)
         Dim Probe As Integer = 0, Parameter As Integer = 0
 
-        ' Formel_6(Pararameter) sets the blank differences (-99 or 0) and those of the first
+        ' Formel_6(ParameterWahl) sets the blank differences (-99 or 0) and those of the first
         ' sample block (-99 or 1). Parameter 0 then stores dESacc per sample, which parameter 1
         ' needs, so -99 runs the parameters in ascending order.
-        Formel_6(Pararameter)
-        If Pararameter = -99 Then
+        Formel_6(ParameterWahl)
+        If ParameterWahl = -99 Then
             For Parameter = 0 To AnzahlParameter - 1
                 For Probe = 0 To AnzahlProben - 1
                     Formel_6(Probe, Parameter)
@@ -852,7 +852,7 @@ Partial Friend Class frmEnzyme
             Next
         Else
             For Probe = 0 To AnzahlProben - 1
-                Formel_6(Probe, Pararameter)
+                Formel_6(Probe, ParameterWahl)
             Next
         End If
     End Sub
