@@ -177,7 +177,7 @@ Friend Class frmEinstellungen
 
             Dim Sprachen() As String
             Dim Anzahl As Integer
-            Dim Val As String
+            Dim Sprache As String
             Dim D_Sprache As String = String.Empty
 
             LanguageChanges = True
@@ -258,16 +258,16 @@ Friend Class frmEinstellungen
             lblStatistikPath.Text = MyParent._lang.GetLangVal("frmEinstellungen", "lblStatistikPath")
 
             Sprachen = MyParent._lang.LangList
-            ' Keeps the selected language across the refill. If Val is no longer in LangList,
+            ' Keeps the selected language across the refill. If Sprache is no longer in LangList,
             ' lstSprache ends up with no selection.
-            Val = lstSprache.Text
+            Sprache = lstSprache.Text
 
             lstSprache.Items.Clear()
             For Anzahl = 0 To Sprachen.Length - 1
                 lstSprache.Items.Add(Sprachen(Anzahl))
             Next
 
-            lstSprache.Text = Val
+            lstSprache.Text = Sprache
             ' Must only be reset after the refill. If this happened earlier, the item changes
             ' would fire a language switch from inside Set_Text.
             LanguageChanges = False
