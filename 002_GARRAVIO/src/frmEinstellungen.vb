@@ -178,7 +178,7 @@ Friend Class frmEinstellungen
             Dim Sprachen() As String
             Dim Anzahl As Integer
             Dim Sprache As String
-            Dim D_Sprache As String = String.Empty
+            Dim TipText As String = String.Empty
 
             LanguageChanges = True
             Text = MyParent._lang.GetLangVal("frmEinstellungen", "Me.Text")
@@ -196,21 +196,21 @@ Friend Class frmEinstellungen
                 rbtOOXML.Text = "LibreOffice XML-Spreadsheet"
                 chkOOAuto.Text = MyParent._lang.GetLangVal("frmEinstellungen", "AutoOpen")
                 chkOOAuto.Text = chkOOAuto.Text.Replace("XXXXX", "LibreOffice")
-                D_Sprache = MyParent._lang.GetLangVal("frmEinstellungen", "ToolTip rbtXML")
-                D_Sprache = D_Sprache.Replace("XXXXX", "LibreOffice")
-                ToolTip1.SetToolTip(rbtOOXML, D_Sprache)
-                D_Sprache = MyParent._lang.GetLangVal("frmEinstellungen", "ToolTip rbtNoXML")
-                D_Sprache = D_Sprache.Replace("XXXXX", "LibreOffice")
-                D_Sprache = D_Sprache.Replace("YYYYY", "*.ods")
-                ToolTip1.SetToolTip(rbtOOods, D_Sprache)
+                TipText = MyParent._lang.GetLangVal("frmEinstellungen", "ToolTip rbtXML")
+                TipText = TipText.Replace("XXXXX", "LibreOffice")
+                ToolTip1.SetToolTip(rbtOOXML, TipText)
+                TipText = MyParent._lang.GetLangVal("frmEinstellungen", "ToolTip rbtNoXML")
+                TipText = TipText.Replace("XXXXX", "LibreOffice")
+                TipText = TipText.Replace("YYYYY", "*.ods")
+                ToolTip1.SetToolTip(rbtOOods, TipText)
             Else
-                D_Sprache = MyParent._lang.GetLangVal("frmEinstellungen", "ToolTip rbtXML")
-                D_Sprache = D_Sprache.Replace("XXXXX", "OpenOffice")
-                ToolTip1.SetToolTip(rbtOOXML, D_Sprache)
-                D_Sprache = MyParent._lang.GetLangVal("frmEinstellungen", "ToolTip rbtNoXML")
-                D_Sprache = D_Sprache.Replace("XXXXX", "OpenOffice")
-                D_Sprache = D_Sprache.Replace("YYYYY", "*.ods")
-                ToolTip1.SetToolTip(rbtOOods, D_Sprache)
+                TipText = MyParent._lang.GetLangVal("frmEinstellungen", "ToolTip rbtXML")
+                TipText = TipText.Replace("XXXXX", "OpenOffice")
+                ToolTip1.SetToolTip(rbtOOXML, TipText)
+                TipText = MyParent._lang.GetLangVal("frmEinstellungen", "ToolTip rbtNoXML")
+                TipText = TipText.Replace("XXXXX", "OpenOffice")
+                TipText = TipText.Replace("YYYYY", "*.ods")
+                ToolTip1.SetToolTip(rbtOOods, TipText)
             End If
             GroupBox1.Text = "MS EXCEL"
             GroupBox3.Text = MyParent._lang.GetLangVal("frmEinstellungen", "GroupBox3")
@@ -239,13 +239,13 @@ Friend Class frmEinstellungen
             ToolTip1.SetToolTip(cmdPath, MyParent._lang.GetLangVal("frmEinstellungen", "ToolTip cmdPath"))
             ToolTip1.SetToolTip(rbtHoch, MyParent._lang.GetLangVal("frmEinstellungen", "ToolTip rbtHoch"))
             ToolTip1.SetToolTip(rbtNormal, MyParent._lang.GetLangVal("frmEinstellungen", "ToolTip rbtNormal"))
-            D_Sprache = MyParent._lang.GetLangVal("frmEinstellungen", "ToolTip rbtXML")
-            D_Sprache = D_Sprache.Replace("XXXXX", "MS EXCEL")
-            ToolTip1.SetToolTip(rbtEXCELXML, D_Sprache)
-            D_Sprache = MyParent._lang.GetLangVal("frmEinstellungen", "ToolTip rbtNoXML")
-            D_Sprache = D_Sprache.Replace("XXXXX", "MS EXCEL")
-            D_Sprache = D_Sprache.Replace("YYYYY", "*.xls/*.xlsx")
-            ToolTip1.SetToolTip(rbtExcelXLS, D_Sprache)
+            TipText = MyParent._lang.GetLangVal("frmEinstellungen", "ToolTip rbtXML")
+            TipText = TipText.Replace("XXXXX", "MS EXCEL")
+            ToolTip1.SetToolTip(rbtEXCELXML, TipText)
+            TipText = MyParent._lang.GetLangVal("frmEinstellungen", "ToolTip rbtNoXML")
+            TipText = TipText.Replace("XXXXX", "MS EXCEL")
+            TipText = TipText.Replace("YYYYY", "*.xls/*.xlsx")
+            ToolTip1.SetToolTip(rbtExcelXLS, TipText)
 
             lblScanPath.Text = MyParent._lang.GetLangVal("frmEinstellungen", "lblScanPath")
             lblOriginalPath.Text = MyParent._lang.GetLangVal("frmEinstellungen", "lblOriginalPath")
