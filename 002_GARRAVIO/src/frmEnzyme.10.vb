@@ -411,7 +411,7 @@ Partial Friend Class frmEnzyme
     ''' </summary>
     Private Sub CheckDifference(ByVal Ext As Double, ByVal Zeile As Integer)     'zeile ist immer die zeile mit leerwert und die darauf folgende zeile
         Dim ekv As Double
-        Dim ShowDialogBox As Boolean
+        Dim ReplaceValue As Boolean
 
 
         Try
@@ -443,7 +443,7 @@ Partial Friend Class frmEnzyme
             End Using
 
             ' GetControleResult is read after the dialog closes; this method does not set it.
-            ShowDialogBox = True
+            ReplaceValue = True
 
             ' Results 1 and 3 keep the row flagged for control, and 2 and 4 clear it. Results 1
             ' and 2 also replace the stored extinction with the control value, while 3 and 4 keep
@@ -455,13 +455,13 @@ Partial Friend Class frmEnzyme
                     Grid1.Rows(Zeile).Cells("UseControl").Value = False
                 Case 3
                     Grid1.Rows(Zeile).Cells("UseControl").Value = True
-                    ShowDialogBox = False
+                    ReplaceValue = False
                 Case 4
                     Grid1.Rows(Zeile).Cells("UseControl").Value = False
-                    ShowDialogBox = False
+                    ReplaceValue = False
             End Select
 
-            If ShowDialogBox = True Then Grid1.Rows(Zeile).Cells(5).Value = Ext
+            If ReplaceValue = True Then Grid1.Rows(Zeile).Cells(5).Value = Ext
             Grid1.Invalidate()
             Grid1.Refresh()
         Catch ex As Exception
@@ -477,7 +477,7 @@ Partial Friend Class frmEnzyme
     ''' </summary>
     Private Sub CheckDifference2(ByVal Ext As Double, ByVal Zeile As Integer, ByVal Parameter As Integer) 'zeile ist immer die zeile mit leerwert und die darauf folgende zeile
         Dim ekv As Double
-        Dim ShowDialogBox As Boolean
+        Dim ReplaceValue As Boolean
 
         Try
             ekv = CDbl(Grid1.Rows(Zeile).Cells(6).Value)
@@ -503,7 +503,7 @@ Partial Friend Class frmEnzyme
                 dlg.ShowDialog()
             End Using
 
-            ShowDialogBox = True
+            ReplaceValue = True
 
             Select Case GetControleResult
                 Case 1
@@ -512,13 +512,13 @@ Partial Friend Class frmEnzyme
                     Grid1.Rows(Zeile).Cells("UseControl").Value = False
                 Case 3
                     Grid1.Rows(Zeile).Cells("UseControl").Value = True
-                    ShowDialogBox = False
+                    ReplaceValue = False
                 Case 4
                     Grid1.Rows(Zeile).Cells("UseControl").Value = False
-                    ShowDialogBox = False
+                    ReplaceValue = False
             End Select
 
-            If ShowDialogBox = True Then Grid1.Rows(Zeile).Cells(6).Value = Ext
+            If ReplaceValue = True Then Grid1.Rows(Zeile).Cells(6).Value = Ext
             Grid1.Invalidate()
             Grid1.Refresh()
         Catch ex As Exception
