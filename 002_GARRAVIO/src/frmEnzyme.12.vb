@@ -20,7 +20,7 @@ Partial Friend Class frmEnzyme
         Dim TestLeitung As Double
         Dim Anz As Integer
         Dim WFormel As Integer
-        Dim q As Boolean
+        Dim Name1Gesetzt As Boolean
         Dim x() As String
         Dim y() As String
         Dim SV As Double
@@ -1247,7 +1247,7 @@ Partial Friend Class frmEnzyme
                 yPos = yPos + 50
 
                 xPos = 60
-                q = False
+                Name1Gesetzt = False
                 Testname = "V"
                 e.Graphics.DrawString(Testname, Font9, Pinsel, xPos, yPos)
                 xPos = xPos + 18
@@ -1269,13 +1269,13 @@ Partial Friend Class frmEnzyme
                 If ProbV(1) <> 0 Then
                     Testname = Testname & " (" & drTestDaten("Name_1_EN").ToString & ") , "
                     Testname = Testname & Format(ProbV(1), "#0.0##") & " (" & drTestDaten("Name_2_EN").ToString & ")"
-                    ' q records that Name_1_EN is already attached, so a nonzero V3 does not add
+                    ' Name1Gesetzt records that Name_1_EN is already attached, so a nonzero V3 does not add
                     ' it a second time.
-                    q = True
+                    Name1Gesetzt = True
                 End If
 
                 If ProbV(2) <> 0 Then
-                    If q = True Then
+                    If Name1Gesetzt = True Then
                         Testname = Testname & " , " & Format(ProbV(2), "#0.0##")
                         Testname = Testname & " (" & drTestDaten("Name_3_EN").ToString & ")"
                     Else
@@ -1284,9 +1284,9 @@ Partial Friend Class frmEnzyme
                     End If
                 End If
 
-                ' Must be reset before the molar-mass list. Otherwise a set q from the volumes
+                ' Must be reset before the molar-mass list. Otherwise a set Name1Gesetzt from the volumes
                 ' would leave M1 without its name when only M3 is nonzero.
-                q = False
+                Name1Gesetzt = False
                 e.Graphics.DrawString(Testname, Font9, Pinsel, xPos, yPos)
                 yPos = yPos + Zeile10 * 1.1
 
@@ -1322,11 +1322,11 @@ Partial Friend Class frmEnzyme
                 If ProbM(1) <> 0 Then
                     Testname = Testname & " (" & drTestDaten("Name_1_EN").ToString & ") , "
                     Testname = Testname & Format(ProbM(1), "#0.0##") & " (" & drTestDaten("Name_2_EN").ToString & ")"
-                    q = True
+                    Name1Gesetzt = True
                 End If
 
                 If ProbM(2) <> 0 Then
-                    If q = True Then
+                    If Name1Gesetzt = True Then
                         Testname = Testname & " , " & Format(ProbM(2), "#0.0##")
                         Testname = Testname & " (" & drTestDaten("Name_3_EN").ToString & ")"
                     Else
