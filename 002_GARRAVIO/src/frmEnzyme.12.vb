@@ -21,8 +21,8 @@ Partial Friend Class frmEnzyme
         Dim Anz As Integer
         Dim WFormel As Integer
         Dim Name1Gesetzt As Boolean
-        Dim x() As String
-        Dim y() As String
+        Dim Testnamen() As String
+        Dim Substanz() As String
         Dim SV As Double
 
         Try
@@ -89,12 +89,12 @@ Partial Friend Class frmEnzyme
                 If TestID = 20 Or TestID = 25 Then
                     ' For TestIDs 20 and 25 the list text holds two names separated by '/'.
                     ' EnzymTestFaktor = 1 prints the first and any other value prints the second.
-                    ' A text without '/' makes x(1) out of range, and the Catch stops the page.
-                    x = lstTest.Text.Split("/")
+                    ' A text without '/' makes Testnamen(1) out of range, and the Catch stops the page.
+                    Testnamen = lstTest.Text.Split("/")
                     If MyParent._Messungen.EnzymTestFaktor = 1 Then
-                        e.Graphics.DrawString(Testname & " : " & x(0), Font16Bold, Pinsel, xPos, yPos)
+                        e.Graphics.DrawString(Testname & " : " & Testnamen(0), Font16Bold, Pinsel, xPos, yPos)
                     Else
-                        e.Graphics.DrawString(Testname & " : " & x(1), Font16Bold, Pinsel, xPos, yPos)
+                        e.Graphics.DrawString(Testname & " : " & Testnamen(1), Font16Bold, Pinsel, xPos, yPos)
                     End If
                 Else
                     e.Graphics.DrawString(Testname & " : " & lstTest.Text, Font16Bold, Pinsel, xPos, yPos)
@@ -374,13 +374,13 @@ Partial Friend Class frmEnzyme
                     Case 1 'D-FRucose/L-Lactat
                         ' TestID 3 labels the two results "D-Glu"/"D-FRu"; every other TestID
                         ' under this formula gets "D-Lac"/"L-Lac".
-                        ReDim y(1)
+                        ReDim Substanz(1)
                         If TestID = 3 Then
-                            y(0) = "D-Glu"
-                            y(1) = "D-FRu"
+                            Substanz(0) = "D-Glu"
+                            Substanz(1) = "D-FRu"
                         Else
-                            y(0) = "D-Lac"
-                            y(1) = "L-Lac"
+                            Substanz(0) = "D-Lac"
+                            Substanz(1) = "L-Lac"
                         End If
 
 
@@ -394,7 +394,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
-                        Testname = y(0)
+                        Testname = Substanz(0)
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
@@ -457,7 +457,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
-                        Testname = y(1)
+                        Testname = Substanz(1)
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
