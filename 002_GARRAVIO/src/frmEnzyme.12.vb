@@ -10,7 +10,7 @@ Partial Friend Class frmEnzyme
     Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
 
         Dim Testname As String
-        Dim Testname1 As String
+        Dim ShortExt As String
         Dim xPos As Double
         Dim yPos As Double
         Dim returnPos() As Double
@@ -304,7 +304,7 @@ Partial Friend Class frmEnzyme
                 yPos = yPos + 60
 
                 xPos = 60
-                Testname1 = MyParent._lang.GetLangVal("frmStatistik", "ShortExt")
+                ShortExt = MyParent._lang.GetLangVal("frmStatistik", "ShortExt")
 
                 ' Formel selects the absorbance-difference line(s). A value outside 0 to 6 draws
                 ' nothing here, and the legend below follows directly.
@@ -322,7 +322,7 @@ Partial Friend Class frmEnzyme
                         ' letter is measured with Font12Bold, not with the Greek font it is drawn
                         ' in.
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
-                        Testname = Testname1 & "  =  (" & Testname1
+                        Testname = ShortExt & "  =  (" & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -330,7 +330,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  -  " & Testname1
+                        Testname = "  -  " & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -346,7 +346,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  -  (" & Testname1
+                        Testname = "  -  (" & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -354,7 +354,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  -  " & Testname1
+                        Testname = "  -  " & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -390,7 +390,7 @@ Partial Friend Class frmEnzyme
                         Testname = "D"
                         e.Graphics.DrawString(Testname, Font12BoldGreek, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
-                        Testname = Testname1
+                        Testname = ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -398,7 +398,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  =  (" & Testname1
+                        Testname = "  =  (" & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -406,7 +406,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  -  " & Testname1
+                        Testname = "  -  " & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -422,7 +422,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  -  (" & Testname1
+                        Testname = "  -  (" & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -430,7 +430,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  -  " & Testname1
+                        Testname = "  -  " & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -453,7 +453,7 @@ Partial Friend Class frmEnzyme
                         Testname = "D"
                         e.Graphics.DrawString(Testname, Font12BoldGreek, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
-                        Testname = Testname1
+                        Testname = ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -461,7 +461,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  =  (" & Testname1
+                        Testname = "  =  (" & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -469,7 +469,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  -  " & Testname1
+                        Testname = "  -  " & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -485,7 +485,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  -  (" & Testname1
+                        Testname = "  -  (" & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -493,7 +493,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  -  " & Testname1
+                        Testname = "  -  " & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -521,7 +521,7 @@ Partial Friend Class frmEnzyme
                         Testname = "D"
                         e.Graphics.DrawString(Testname, Font12BoldGreek, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
-                        Testname = Testname1 & " =  "
+                        Testname = ShortExt & " =  "
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + (e.Graphics.MeasureString(Testname, Font12Bold).Width + 5)
 
@@ -535,7 +535,7 @@ Partial Friend Class frmEnzyme
                         SV = yPos
 
                         xPos = xPos + 5
-                        Testname = "(" & Testname1
+                        Testname = "(" & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -543,7 +543,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = " - " & Testname1
+                        Testname = " - " & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -568,7 +568,7 @@ Partial Friend Class frmEnzyme
                         myDown = xPos
                         YDown = yPos
                         yPos = yPos - 20
-                        Testname = "(" & Testname1
+                        Testname = "(" & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -579,7 +579,7 @@ Partial Friend Class frmEnzyme
                         ' where it would without them.
                         xPos = xPos + (e.Graphics.MeasureString(Testname, Font8).Width - 4)
                         yPos = yPos - 10
-                        Testname = " - " & Testname1
+                        Testname = " - " & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + (e.Graphics.MeasureString(Testname, Font12Bold).Width + 4)
                         yPos = yPos + 10
@@ -606,7 +606,7 @@ Partial Friend Class frmEnzyme
 
                         yPos = yPos + 20
                         xPos = myDown
-                        Testname = "(" & Testname1
+                        Testname = "(" & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -614,7 +614,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = " - " & Testname1
+                        Testname = " - " & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -646,7 +646,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawLine(blackPen3, CSng(xPos), CSng(yPos + 50), CSng(xPos + 15), CSng(yPos + 50))
                         SV = yPos
                         xPos = xPos + 5
-                        Testname = "(" & Testname1
+                        Testname = "(" & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -654,7 +654,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + (e.Graphics.MeasureString(Testname, Font8).Width - 4)
                         yPos = yPos - 10
-                        Testname = " - " & Testname1
+                        Testname = " - " & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + (e.Graphics.MeasureString(Testname, Font12Bold).Width + 4)
                         yPos = yPos + 10
@@ -676,7 +676,7 @@ Partial Friend Class frmEnzyme
                         myDown = xPos
                         YDown = yPos
                         yPos = yPos - 20
-                        Testname = "(" & Testname1
+                        Testname = "(" & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -684,7 +684,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = " - " & Testname1
+                        Testname = " - " & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + (e.Graphics.MeasureString(Testname, Font12Bold).Width + 10)
                         yPos = yPos + 10
@@ -706,7 +706,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawLine(blackPen3, CSng(myDown), CSng(yPos + 10), CSng(xPos), CSng(yPos + 10))
                         yPos = yPos + 20
                         xPos = myDown
-                        Testname = "(" & Testname1
+                        Testname = "(" & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -714,7 +714,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  -  " & Testname1
+                        Testname = "  -  " & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -745,7 +745,7 @@ Partial Friend Class frmEnzyme
                         Testname = "D"
                         e.Graphics.DrawString(Testname, Font12BoldGreek, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
-                        Testname = Testname1 & " =  (" & Testname1
+                        Testname = ShortExt & " =  (" & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -753,7 +753,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  -  " & Testname1
+                        Testname = "  -  " & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -769,7 +769,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  -  2  x  (" & Testname1
+                        Testname = "  -  2  x  (" & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -777,7 +777,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  -  " & Testname1
+                        Testname = "  -  " & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -801,7 +801,7 @@ Partial Friend Class frmEnzyme
                         Testname = "D"
                         e.Graphics.DrawString(Testname, Font12BoldGreek, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
-                        Testname = Testname1 & " =  (" & Testname1
+                        Testname = ShortExt & " =  (" & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -809,7 +809,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  -  " & Testname1
+                        Testname = "  -  " & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -825,7 +825,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  -  (" & Testname1
+                        Testname = "  -  (" & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -833,7 +833,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  -  " & Testname1
+                        Testname = "  -  " & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -856,7 +856,7 @@ Partial Friend Class frmEnzyme
                         Testname = "D"
                         e.Graphics.DrawString(Testname, Font12BoldGreek, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
-                        Testname = Testname1 & "  =  " & Testname1
+                        Testname = ShortExt & "  =  " & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -864,7 +864,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  -  " & Testname1
+                        Testname = "  -  " & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -882,7 +882,7 @@ Partial Friend Class frmEnzyme
                         Testname = "D"
                         e.Graphics.DrawString(Testname, Font12BoldGreek, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
-                        Testname = Testname1
+                        Testname = ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -890,7 +890,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  =  (" & Testname1
+                        Testname = "  =  (" & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -898,7 +898,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  -  " & Testname1
+                        Testname = "  -  " & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -914,7 +914,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  -  (" & Testname1
+                        Testname = "  -  (" & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -922,7 +922,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  -  " & Testname1
+                        Testname = "  -  " & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -945,7 +945,7 @@ Partial Friend Class frmEnzyme
                         Testname = "D"
                         e.Graphics.DrawString(Testname, Font12BoldGreek, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
-                        Testname = Testname1
+                        Testname = ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -953,7 +953,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  =  (" & Testname1
+                        Testname = "  =  (" & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -961,7 +961,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  -  " & Testname1
+                        Testname = "  -  " & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -977,7 +977,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  -  (" & Testname1
+                        Testname = "  -  (" & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -985,7 +985,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  -  " & Testname1
+                        Testname = "  -  " & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -1008,7 +1008,7 @@ Partial Friend Class frmEnzyme
                         Testname = "D"
                         e.Graphics.DrawString(Testname, Font12BoldGreek, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
-                        Testname = Testname1
+                        Testname = ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -1016,7 +1016,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  =  (" & Testname1
+                        Testname = "  =  (" & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -1024,7 +1024,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  -  " & Testname1
+                        Testname = "  -  " & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -1040,7 +1040,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  -  (" & Testname1
+                        Testname = "  -  (" & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -1048,7 +1048,7 @@ Partial Friend Class frmEnzyme
                         e.Graphics.DrawString(Testname, Font8, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font8).Width
                         yPos = yPos - 10
-                        Testname = "  -  " & Testname1
+                        Testname = "  -  " & ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -1070,7 +1070,7 @@ Partial Friend Class frmEnzyme
                         Testname = "D"
                         e.Graphics.DrawString(Testname, Font12BoldGreek, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
-                        Testname = Testname1
+                        Testname = ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -1084,7 +1084,7 @@ Partial Friend Class frmEnzyme
                         Testname = "D"
                         e.Graphics.DrawString(Testname, Font12BoldGreek, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12BoldGreek).Width
-                        Testname = Testname1
+                        Testname = ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -1098,7 +1098,7 @@ Partial Friend Class frmEnzyme
                         Testname = "D"
                         e.Graphics.DrawString(Testname, Font12BoldGreek, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12BoldGreek).Width
-                        Testname = Testname1
+                        Testname = ShortExt
                         e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                         xPos = xPos + e.Graphics.MeasureString(Testname, Font12Bold).Width
                         yPos = yPos + 10
@@ -1114,7 +1114,7 @@ Partial Friend Class frmEnzyme
                 yPos = yPos + Zeile10 * 2
 
                 xPos = 60
-                e.Graphics.DrawString(Testname1, Font9, Pinsel, xPos, yPos)
+                e.Graphics.DrawString(ShortExt, Font9, Pinsel, xPos, yPos)
                 ' Symbol, "=" and text sit in fixed 18-unit steps. A localized extinction label
                 ' wider than 18 units overlaps the "=".
                 xPos = xPos + 18
