@@ -90,7 +90,7 @@ Partial Friend Class frmEnzyme
         Dim startrow As Integer = GetEmptyRowIndex(Parameter)
         Dim vB, dE, dE1 As Double
         Dim Faktor As Double
-        Dim Hinweis, Formseite As String
+        Dim Hinweis, ErgebnisText As String
         Dim dEProbe As Double
         Dim drBlind As DataRow
         Dim pos As Integer
@@ -201,31 +201,31 @@ Partial Friend Class frmEnzyme
                             drMessErgebnis("Result_4") = dE.ToString(CI) & " " & rbtUnit4.Text & Hinweis
                         End If
 
-                        Formseite = String.Empty
+                        ErgebnisText = String.Empty
                         ' Test 23 shows two results per row as "a / b": the selected factor
                         ' applied to the measured value first, F2 applied to the same measured
                         ' value second.
                         If TestID = 23 Then
                             Faktor = F2
                             dE1 = Math.Round(Verdünnung * Faktor * dE1 / ((Epsilon * 0.1 * Volumen) / ProbeVolumen(Parameter)), 4)
-                            Formseite = dE.ToString(CI)
-                            Formseite = Formseite & " / " & dE1.ToString(CI)
-                            Formseite = Formseite & " " & rbtUnit3.Text
-                            drMessErgebnis("Result_3") = Formseite
+                            ErgebnisText = dE.ToString(CI)
+                            ErgebnisText = ErgebnisText & " / " & dE1.ToString(CI)
+                            ErgebnisText = ErgebnisText & " " & rbtUnit3.Text
+                            drMessErgebnis("Result_3") = ErgebnisText
                             dE = dE / 10.0R
                             dE1 = dE1 / 10.0R
                             If Einwaage > 0.0R Then
                                 dE = Math.Round(dE / Einwaage * 100.0R, 4)
                                 dE1 = Math.Round(dE1 / Einwaage * 100.0R, 4)
                             End If
-                            Formseite = dE.ToString(CI)
-                            Formseite = Formseite & " / " & dE1.ToString(CI)
-                            Formseite = Formseite & " "
-                            drMessErgebnis("Result_1") = Formseite & " " & rbtUnit1.Text
-                            drMessErgebnis("Result_2") = Formseite & " " & rbtUnit2.Text
+                            ErgebnisText = dE.ToString(CI)
+                            ErgebnisText = ErgebnisText & " / " & dE1.ToString(CI)
+                            ErgebnisText = ErgebnisText & " "
+                            drMessErgebnis("Result_1") = ErgebnisText & " " & rbtUnit1.Text
+                            drMessErgebnis("Result_2") = ErgebnisText & " " & rbtUnit2.Text
                         Else
-                            Formseite = dE.ToString(CI) & " " & rbtUnit3.Text & Hinweis
-                            drMessErgebnis("Result_3") = Formseite
+                            ErgebnisText = dE.ToString(CI) & " " & rbtUnit3.Text & Hinweis
+                            drMessErgebnis("Result_3") = ErgebnisText
                             ' Result_1 and Result_2 carry the same number under two unit labels.
                             ' The number is the test concentration divided by 10, then taken per
                             ' 100 units of Einwaage when Einwaage is above 0. Example: 2.5 becomes
@@ -235,7 +235,7 @@ Partial Friend Class frmEnzyme
                             If Einwaage > 0.0R Then
                                 dE = Math.Round(dE / Einwaage * 100.0R, 4)
                             End If
-                            Formseite = dE.ToString(CI) & " " & rbtUnit3.Text & Hinweis
+                            ErgebnisText = dE.ToString(CI) & " " & rbtUnit3.Text & Hinweis
                             drMessErgebnis("Result_1") = dE.ToString(CI) & " " & rbtUnit1.Text & Hinweis
                             drMessErgebnis("Result_2") = dE.ToString(CI) & " " & rbtUnit2.Text & Hinweis
                         End If
