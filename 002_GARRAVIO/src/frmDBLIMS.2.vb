@@ -149,10 +149,7 @@ Partial Friend Class frmDBLIMS
     Private Function GetOldValue(ByVal Row As Integer, ByVal Col As Integer, ByRef dtr As DataTable) As Integer
 
         Try
-            Dim iOld As Integer
-            iOld = CInt(dtr.Rows(Row).Item(Col))
-
-            Return iOld
+            Return CInt(dtr.Rows(Row).Item(Col))
 
         Catch ex As Exception
             WriteError("Function GetOldValue, Row = " _
