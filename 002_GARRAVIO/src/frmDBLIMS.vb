@@ -16,7 +16,6 @@ Partial Friend Class frmDBLIMS
             Dim DR As DataRow
             Dim x As Integer
             Dim i As Integer
-            Dim errTXT As String
 
             Try
 
@@ -269,8 +268,7 @@ Partial Friend Class frmDBLIMS
 
                 Return True
             Catch ex As Exception
-                errTXT = "Sub SaveSettings"
-                Me.WriteError(errTXT, ex)
+                Me.WriteError("Sub SaveSettings", ex)
 
                 Return False
             End Try
@@ -290,7 +288,6 @@ Partial Friend Class frmDBLIMS
             Dim anzahl2 As Integer
             Dim x As Integer
             Dim i As Integer
-            Dim errTXT As String
             Try
 
                 Dim fParent As frmUVIS = MyParent
@@ -483,8 +480,7 @@ Partial Friend Class frmDBLIMS
                 End If
 
             Catch ex As Exception
-                errTXT = "Sub SetSettings"
-                Me.WriteError(errTXT, ex)
+                Me.WriteError("Sub SetSettings", ex)
 
             End Try
 
@@ -500,8 +496,7 @@ Partial Friend Class frmDBLIMS
             GridLIMS2.DataSource = dtLIMS2
             GridLIMS2.Refresh()
         Catch ex As Exception
-            Dim errtxt As String = "Sub ClearDataGrid2"
-            Me.WriteError(errtxt, ex)
+            Me.WriteError("Sub ClearDataGrid2", ex)
         End Try
     End Sub
 
@@ -530,8 +525,7 @@ Partial Friend Class frmDBLIMS
 
             GridLIMS2.Refresh()
         Catch ex As Exception
-            Dim errtxt As String = "Sub SetDataGrid2"
-            Me.WriteError(errtxt, ex)
+            Me.WriteError("Sub SetDataGrid2", ex)
         Finally
             DR = Nothing
         End Try
@@ -583,8 +577,7 @@ Partial Friend Class frmDBLIMS
             End Using
 
         Catch ex As Exception
-            Dim errtxt As String = "Sub ActualizeDataGrids"
-            Me.WriteError(errtxt, ex)
+            Me.WriteError("Sub ActualizeDataGrids", ex)
         Finally
             DR = Nothing
         End Try
