@@ -185,7 +185,7 @@ Partial Friend Class frmEnzyme
                 End If
 
                 yTextposition = yTextposition + Zeile10 * 1.5
-                Dim c As Double = 0
+                Dim Faktor As Double = 0
 
                 xTextposition = 60
 
@@ -194,12 +194,12 @@ Partial Friend Class frmEnzyme
                 e.Graphics.DrawString(Zeile, Font10, Pinsel, xTextposition, yTextposition)
                 xTextposition = startleft(0)
 
-                ' c is reused for F1 and F2. The stored value is printed multiplied by 10 with
+                ' Faktor is reused for F1 and F2. The stored value is printed multiplied by 10 with
                 ' two to four decimals. For example, 0.1234 prints as "1.234" and 0.2 prints
                 ' as "2.00".
-                c = drTestDaten(8)
+                Faktor = drTestDaten(8)
 
-                Zeile = Format((10 * c), "#0.00##")
+                Zeile = Format((10 * Faktor), "#0.00##")
                 e.Graphics.DrawString(Zeile, Font10, Pinsel, xTextposition, yTextposition)
 
                 ' F2 appears only when column 9 is nonzero, in the same way as the second time
@@ -212,9 +212,9 @@ Partial Friend Class frmEnzyme
 
                     xTextposition = startleft(2)
 
-                    c = drTestDaten(9)
+                    Faktor = drTestDaten(9)
 
-                    Zeile = Format((10 * c), "#0.00##")
+                    Zeile = Format((10 * Faktor), "#0.00##")
                     e.Graphics.DrawString(Zeile, Font10, Pinsel, xTextposition, yTextposition)
                 End If
 
