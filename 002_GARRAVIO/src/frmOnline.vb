@@ -1351,8 +1351,8 @@ Friend Class frmOnline
         Dim SollwertMinus As Double
         Dim SollwertPlus As Double
         Dim RElement As DataGridViewRow
-        Dim BVat As Integer
-        Dim BVbt As Integer
+        Dim TruebungGemessen As Integer
+        Dim TruebungSoll As Integer
 
         Dim ex As Exception
 
@@ -1371,14 +1371,14 @@ Friend Class frmOnline
 
 
                 If Grid1.Columns.Count > 23 Then
-                    BVat = 0
-                    BVbt = 0
-                    If RElement.Cells(22).Value IsNot System.DBNull.Value Then BVat = CInt(RElement.Cells(22).Value)
-                    If RElement.Cells(23).Value IsNot System.DBNull.Value Then BVbt = CInt(RElement.Cells(23).Value)
+                    TruebungGemessen = 0
+                    TruebungSoll = 0
+                    If RElement.Cells(22).Value IsNot System.DBNull.Value Then TruebungGemessen = CInt(RElement.Cells(22).Value)
+                    If RElement.Cells(23).Value IsNot System.DBNull.Value Then TruebungSoll = CInt(RElement.Cells(23).Value)
                     ' Orange marks rows where column 22 exceeds column 23. The range check further
                     ' down colours the row again, so orange stays only on rows that skip that
                     ' check (columns 16 or 17 blank or "-99").
-                    If BVat > BVbt Then SetRowRed(i, Color.DarkOrange)
+                    If TruebungGemessen > TruebungSoll Then SetRowRed(i, Color.DarkOrange)
                 End If
 
                 Wert = RElement.Cells(16).Value.ToString.Trim
@@ -2626,8 +2626,8 @@ naechstesElement:
         Dim ProtokollTitle() As String
         Dim Tableheader As String
 
-        Dim maxbvat As Integer
-        Dim maxbvbt As Integer
+        Dim TruebungGemessen As Integer
+        Dim TruebungSoll As Integer
         Dim Zeilennummer As Integer
         Dim i As Integer
         Dim CheckTestno As Boolean
@@ -2692,9 +2692,9 @@ naechstesElement:
                 AktSollwert = Nothing
                 AktSollwert.von = -99.0
                 AktSollwert.bis = -99.0
-                maxbvat = CInt(RElement.Cells(XMLnames(22)).Value)
-                maxbvbt = CInt(RElement.Cells(XMLnames(23)).Value)
-                If maxbvat > maxbvbt Then
+                TruebungGemessen = CInt(RElement.Cells(XMLnames(22)).Value)
+                TruebungSoll = CInt(RElement.Cells(XMLnames(23)).Value)
+                If TruebungGemessen > TruebungSoll Then
                     Wert = Wert & "T"
                 End If
 
