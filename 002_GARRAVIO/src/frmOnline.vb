@@ -1346,7 +1346,7 @@ Friend Class frmOnline
         Dim i As Integer
         Dim Wert As String
         Dim SollwertGemessen As Double
-        Dim Sollwert101 As Double
+        Dim Sollwert As Double
         Dim SollwertHalb As Double
         Dim SollwertMinus As Double
         Dim SollwertPlus As Double
@@ -1360,7 +1360,7 @@ Friend Class frmOnline
             If Grid1.Rows.Count < 1 Then Exit Sub
 
             SollwertGemessen = 0.0
-            Sollwert101 = 0.0
+            Sollwert = 0.0
             SollwertHalb = 0.0
             SollwertMinus = 0.0
             SollwertPlus = 0.0
@@ -1394,10 +1394,10 @@ Friend Class frmOnline
 
                 ' The target range is column 14 ± column 15. Example: 10 ± 2 gives 8 … 12; a
                 ' measured 12 is still green because both bounds are inclusive.
-                Sollwert101 = CDbl(RElement.Cells(14).Value)
+                Sollwert = CDbl(RElement.Cells(14).Value)
                 SollwertHalb = CDbl(RElement.Cells(15).Value)
-                SollwertMinus = Sollwert101 - SollwertHalb
-                SollwertPlus = Sollwert101 + SollwertHalb
+                SollwertMinus = Sollwert - SollwertHalb
+                SollwertPlus = Sollwert + SollwertHalb
 
                 If SollwertGemessen >= SollwertMinus And SollwertGemessen <= SollwertPlus Then ' oder Werte sind gleich
                     SetRowGreen(i)
