@@ -2727,9 +2727,9 @@ naechstesElement:
                     ' range. Example: von 2, bis 10 gives a middle of 6 and Diff = (8 × 0.8 + 2) −
                     ' 6 = 2.4, so values outside 3.6 … 8.4 are marked. "20" is only appended when
                     ' no "R" is present yet.
-                    Dim AktSollMidlle As Double = ((AktSollwert.bis - AktSollwert.von) / 2) + AktSollwert.von
-                    Dim Diff As Double = (((AktSollwert.bis - AktSollwert.von) * 0.8) + AktSollwert.von) - AktSollMidlle
-                    If WertZ < AktSollMidlle - Diff Or WertZ > AktSollMidlle + Diff Then
+                    Dim AktSollMitte As Double = ((AktSollwert.bis - AktSollwert.von) / 2) + AktSollwert.von
+                    Dim Diff As Double = (((AktSollwert.bis - AktSollwert.von) * 0.8) + AktSollwert.von) - AktSollMitte
+                    If WertZ < AktSollMitte - Diff Or WertZ > AktSollMitte + Diff Then
                         If Wert.IndexOf("R", StringComparison.Ordinal) < 0 Then Wert = Wert & "20"
                     End If
 
