@@ -397,8 +397,8 @@ Partial Friend Class frmKennlinien
                 Dim WL360(9) As Double
                 Dim WL487(9) As Double
                 Dim WL536(9) As Double
-                Dim PR01(3) As Double
-                Dim PR02(3) As Double
+                Dim Maxima(3) As Double
+                Dim Minima(3) As Double
                 Überschrift2 = "LabCo QUARIRIA® VIS : " & MyParent._lang.GetLangVal("frmKennlinien", "Repro")
                 MyParent.SetFormLanguage()
                 SetAutomaticTrue()
@@ -448,22 +448,22 @@ Partial Friend Class frmKennlinien
                     AllAverage(3) = AllAverage(3) / 10
                     WL(0) = WL(0) / 10
                     WL(1) = WL(1) / 10
-                    PR01(0) = 0 : PR01(1) = 0 : PR01(2) = 0 : PR01(3) = 0
+                    Maxima(0) = 0 : Maxima(1) = 0 : Maxima(2) = 0 : Maxima(3) = 0
                     ' The minimum starts at 9999 and the maximum at 0, so only readings between
                     ' those bounds are tracked correctly.
-                    PR02(0) = 9999 : PR02(1) = 9999 : PR02(2) = 9999 : PR02(3) = 9999
+                    Minima(0) = 9999 : Minima(1) = 9999 : Minima(2) = 9999 : Minima(3) = 9999
                     For i2 = 0 To 9 'find max/min difference
-                        If WL291(i2) > PR01(0) Then PR01(0) = WL291(i2)
-                        If WL291(i2) < PR02(0) Then PR02(0) = WL291(i2)
+                        If WL291(i2) > Maxima(0) Then Maxima(0) = WL291(i2)
+                        If WL291(i2) < Minima(0) Then Minima(0) = WL291(i2)
 
-                        If WL360(i2) > PR01(1) Then PR01(1) = WL360(i2)
-                        If WL360(i2) < PR02(1) Then PR02(1) = WL360(i2)
+                        If WL360(i2) > Maxima(1) Then Maxima(1) = WL360(i2)
+                        If WL360(i2) < Minima(1) Then Minima(1) = WL360(i2)
 
-                        If WL487(i2) > PR01(2) Then PR01(2) = WL487(i2)
-                        If WL487(i2) < PR02(2) Then PR02(2) = WL487(i2)
+                        If WL487(i2) > Maxima(2) Then Maxima(2) = WL487(i2)
+                        If WL487(i2) < Minima(2) Then Minima(2) = WL487(i2)
 
-                        If WL536(i2) > PR01(3) Then PR01(3) = WL536(i2)
-                        If WL536(i2) < PR02(3) Then PR02(3) = WL536(i2)
+                        If WL536(i2) > Maxima(3) Then Maxima(3) = WL536(i2)
+                        If WL536(i2) < Minima(3) Then Minima(3) = WL536(i2)
                     Next
                     ' These arrays start at zero because numeric array elements are
                     ' zero-initialised.
@@ -505,7 +505,7 @@ Partial Friend Class frmKennlinien
                     WL(0) = Math.Round(WL(0), 3)
                     WL(1) = Math.Round(WL(1), 3)
 
-                    MakeRepructivity_Data(PRT, AllAverage, standardS, WL, standardS2, PR01, PR02)
+                    MakeRepructivity_Data(PRT, AllAverage, standardS, WL, standardS2, Maxima, Minima)
 
                     Me.cmdDrucken.Enabled = True
                     LastProtocol = 4
