@@ -624,7 +624,7 @@ Partial Friend Class frmKennlinien
 
             MyParent._Nano_Anzeige_Fenster.ProgressBar1.Visible = False
 
-            Dim xxWL As Double
+            Dim Toleranz As Double
             Dim yyHigh As Double
             Dim yyLow As Double
 
@@ -632,14 +632,14 @@ Partial Friend Class frmKennlinien
             ' Get upper limit of arrays
             For i = 0 To NanoNull.GetUpperBound(0)
                 'Kanal1
-                xxWL = MyParent._Ref_Test_Values.NanoTolerance1(i)
+                Toleranz = MyParent._Ref_Test_Values.NanoTolerance1(i)
                 ' A slot passes when its reading lies within NanoExt plus or minus NanoTolerance,
                 ' both ends included. Example: NanoExt1 = 0.500 and NanoTolerance1 = 0.020 give
                 ' 0.480 to 0.520; 0.520 passes, 0.521 fails. The loop runs to the upper bound of
                 ' NanoNull, not to the first empty wavelength. Every array indexed here must
                 ' therefore be at least that long.
-                yyLow = MyParent._Ref_Test_Values.NanoExt1(i) - xxWL
-                yyHigh = yyLow + (2 * xxWL)
+                yyLow = MyParent._Ref_Test_Values.NanoExt1(i) - Toleranz
+                yyHigh = yyLow + (2 * Toleranz)
 
                 'Check, if value is within range
                 'first assume the worst - then check for OK
@@ -647,11 +647,11 @@ Partial Friend Class frmKennlinien
                 If NanoE1(i) < yyLow Or NanoE1(i) > yyHigh Then NanoRes1(i) = False
 
                 'Kanal2
-                xxWL = MyParent._Ref_Test_Values.NanoTolerance2(i)
+                Toleranz = MyParent._Ref_Test_Values.NanoTolerance2(i)
                 ' Channel 2 is judged with its own nominal value and tolerance. The two channels
                 ' of a slot pass or fail independently.
-                yyLow = MyParent._Ref_Test_Values.NanoExt2(i) - xxWL
-                yyHigh = yyLow + (2 * xxWL)
+                yyLow = MyParent._Ref_Test_Values.NanoExt2(i) - Toleranz
+                yyHigh = yyLow + (2 * Toleranz)
 
                 NanoRes2(i) = True
                 If NanoE2(i) < yyLow Or NanoE2(i) > yyHigh Then NanoRes2(i) = False
