@@ -1683,7 +1683,7 @@ naechstesElement:
         Dim MyResult As Integer
         Dim MyResultStr As String
         Dim myFields() As String
-        Dim HF As Double
+        Dim Exportdauer As Double
         Dim I As Integer
         Dim StopS As Integer
         Dim ex As Exception
@@ -1871,14 +1871,14 @@ naechstesElement:
 
                         StopS = Environment.TickCount - StopS
                         ' Elapsed milliseconds to seconds. Example: 1234 ms gives 1.234 s.
-                        HF = Math.Round(CDbl(StopS) / 1000, 4)
+                        Exportdauer = Math.Round(CDbl(StopS) / 1000, 4)
                         If Not ._LIMS.SendSingleDataRows Then ._LIMS_Writer.SendAllRecords()
                         If ._LIMS.Type = GUI_PARA.clsGUILIMS.enumExport.database Then
                             MyResultStr = " --- user " & MyParent._MN_User.User_Name & " saved QUARIRIA® data to SQL database system"
                         Else
                             MyResultStr = " --- user " & ._MN_User.User_Name & " saved QUARIRIA® data to LIS system"
                         End If
-                        MyResultStr = " --- time for export = " & HF.ToString(CI) & " s"
+                        MyResultStr = " --- time for export = " & Exportdauer.ToString(CI) & " s"
                         ._Log_Writer.WriteLog(MyResultStr, 3, 2000)
                         ' IsSaved is never set to True in this method, so TryDelete sees no saved
                         ' entries and offers to delete the instrument memory.
