@@ -2779,7 +2779,7 @@ naechstesElement:
 
     Private Sub FillUserName()
         Dim DefindUserList As Hashtable = Nothing
-        Dim AktUsername As String
+        Dim Anwenderspalte As String
         Dim I As Integer
         Dim User As String
         Dim myLang As String
@@ -2792,17 +2792,17 @@ naechstesElement:
             DefindUserList = New Hashtable
             lstFillUserName.Items.Clear()
 
-            AktUsername = XMLnames(10)
+            Anwenderspalte = XMLnames(10)
             ' When the grid does not use the XML column name, the user column is looked up by its
             ' header in the database language.
-            If Not Grid1.Columns.Contains(AktUsername) Then
+            If Not Grid1.Columns.Contains(Anwenderspalte) Then
                 myLang = MyParent._Quariria_DB_Manager.Get_Database_Language
-                AktUsername = MyParent._lang.GetLangVal("XML_Photometer", "Anwender", myLang)
+                Anwenderspalte = MyParent._lang.GetLangVal("XML_Photometer", "Anwender", myLang)
             End If
 
             For I = 0 To Grid1.Rows.Count - 1
                 Try
-                    User = Grid1.Rows(I).Cells(AktUsername).Value.ToString.Trim
+                    User = Grid1.Rows(I).Cells(Anwenderspalte).Value.ToString.Trim
                     If User <> String.Empty AndAlso Not DefindUserList.ContainsValue(User) Then
                         DefindUserList.Add(I, User)
                         lstFillUserName.Items.Add(User)
