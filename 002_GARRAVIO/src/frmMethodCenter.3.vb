@@ -56,8 +56,7 @@ Partial Friend Class frmMethodCenter
             Next
             DataGrid1.Refresh()
             SaveDatabase()
-            Dim T As String = "  --- deleted database entries recovered by " & MyParent._MN_User.User_Name
-            MyParent._Writer.Save_Message = T
+            MyParent._Writer.Save_Message = "  --- deleted database entries recovered by " & MyParent._MN_User.User_Name
         Catch W As Exception
             WriteError("Sub RestoreDeleted", W)
         End Try
