@@ -519,7 +519,7 @@ Partial Friend Class frmMethodCenter
 
     Private Sub Print_Method(ByVal Side As Integer)
 
-        Dim CL As Boolean
+        Dim ShowPreview As Boolean
 
         Try
 
@@ -528,12 +528,12 @@ Partial Friend Class frmMethodCenter
             If Not Protokoll = String.Empty Then
                 ' Holding Ctrl while printing passes True to Print_Protocol.
                 If Control.ModifierKeys = Keys.Control Then
-                    CL = True
+                    ShowPreview = True
                 Else
-                    CL = False
+                    ShowPreview = False
                 End If
 
-                MyParent.Print_Protocol(Protokoll, Me.Text, CL)
+                MyParent.Print_Protocol(Protokoll, Me.Text, ShowPreview)
             End If
 
         Catch ex As Exception
