@@ -142,7 +142,7 @@ Partial Friend Class frmMethodCenter
         Dim NewRow As Boolean = False
         Dim i As Integer
         Dim j As Integer
-        Dim fehler As Integer = -99
+        Dim Treffer As Integer = -99
 
         ' Starts as "False" so that any exception leaves the failure answer in place.
         AntwortSenden = "False"
@@ -159,7 +159,7 @@ Partial Friend Class frmMethodCenter
                         ' Column 0 holds Method_ID. A matching row is edited in place; if none
                         ' matches, or the view is empty, a new row is added.
                         If CInt(r(0)) = LastMethodIndex Then
-                            fehler = j
+                            Treffer = j
                             Exit For
                         End If
                     Next j
@@ -170,7 +170,7 @@ Partial Friend Class frmMethodCenter
 
             End If
 
-            If fehler < 0 Or (Not WasEdited) Then
+            If Treffer < 0 Or (Not WasEdited) Then
                 r = dt1.NewRow()
                 NewRow = True
             End If
