@@ -15,7 +15,7 @@ Partial Friend Class frmMethodCenter
 
         strMethodNumber = Nummer.ToString(CI).Trim
 
-        head = MyParent._Com1.GetMet(strMethodNumber.ToString().Trim)
+        head = MyParent._Com1.GetMet(strMethodNumber.Trim)
         ary = head.Split(teiler)
 
         Try
