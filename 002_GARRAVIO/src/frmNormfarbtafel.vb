@@ -2277,8 +2277,8 @@ Friend Class frmNormfarbtafel
                 MyParent.SetProtocolLanguage()
 
                 Using myBrush1 As New SolidBrush(Color.Black)
-                    Dim tmpTopMargin As Double = 0.0
                     Dim tmpLeftMargin As Double = 0.0
+                    Dim tmpTopMargin As Double = 0.0
                     Dim Img_Width As Integer = CInt(787 * MyParent._Customer.ImageSize / 100.0#)
                     Dim Img_Height As Integer = CInt(MyParent._Customer.Image.Height / MyParent._Customer.Image.Width * 787 * MyParent._Customer.ImageSize / 100.0#)
 
@@ -2294,16 +2294,16 @@ Friend Class frmNormfarbtafel
                         End If
 
 
-                        tmpTopMargin = CSng(myCoord(0))
-                        tmpLeftMargin = CSng(myCoord(1))
+                        tmpLeftMargin = CSng(myCoord(0))
+                        tmpTopMargin = CSng(myCoord(1))
 
                         'Software Infos oberer Bildrand 
-                        tmpTopMargin += 40
-                        tmpLeftMargin += 60
+                        tmpLeftMargin += 40
+                        tmpTopMargin += 60
                         Img_Width = PictureBox1.Image.Width
                         Img_Height = PictureBox1.Image.Height
 
-                        ImageRect = New Rectangle(CInt(tmpTopMargin), CInt(tmpLeftMargin), Img_Width, Img_Height)
+                        ImageRect = New Rectangle(CInt(tmpLeftMargin), CInt(tmpTopMargin), Img_Width, Img_Height)
 
                         MyParent.ScaleImage(e.Graphics, PictureBox1.Image, ImageRect)
 
