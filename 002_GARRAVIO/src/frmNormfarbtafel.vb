@@ -1006,13 +1006,13 @@ Friend Class frmNormfarbtafel
                 PosX = 330
             End If
 
-            btgr.DrawString(MyParent.Get_Date_String, Font12, Brushes.Black, CInt(PosX), CInt(PosY))
+            btgr.DrawString(MyParent.Get_Date_String, Font12, Brushes.Black, PosX, PosY)
             PosY += 18
-            btgr.DrawString(MessLicht & " / " & Beobachter, Font12, Brushes.Black, CInt(PosX), CInt(PosY))
+            btgr.DrawString(MessLicht & " / " & Beobachter, Font12, Brushes.Black, PosX, PosY)
             PosY += 18
 
             If Probe <> String.Empty Then
-                btgr.DrawString(Probe, Font12, Brushes.Black, CInt(PosX), CInt(PosY))
+                btgr.DrawString(Probe, Font12, Brushes.Black, PosX, PosY)
                 PosY += 18
             End If
 
@@ -1022,12 +1022,12 @@ Friend Class frmNormfarbtafel
             ' The RGB text has "(white)" removed because the reference white is printed on a line
             ' of its own just below.
             tmpText = tmpText.Replace(tmpTextL, String.Empty)
-            btgr.DrawString(tmpText, Font12, Brushes.Black, CInt(PosX), CInt(PosY))
+            btgr.DrawString(tmpText, Font12, Brushes.Black, PosX, PosY)
             PosY += 18
 
-            btgr.DrawString("(Reference white " & RGBLicht & ")", Font12, Brushes.Black, CInt(PosX), CInt(PosY))
+            btgr.DrawString("(Reference white " & RGBLicht & ")", Font12, Brushes.Black, PosX, PosY)
             PosY += 18
-            btgr.DrawString("Ymax = " & MaxValY.ToString(CI), Font12, Brushes.Black, CInt(PosX), CInt(PosY))
+            btgr.DrawString("Ymax = " & MaxValY.ToString(CI), Font12, Brushes.Black, PosX, PosY)
             PosY += 18
 
             If Not (Messungen Is Nothing) Then
@@ -1039,22 +1039,22 @@ Friend Class frmNormfarbtafel
                         If rdbCIE1976.Checked Then
 
                             '   --> Messungen
-                            btgr.DrawString("u' / v' / Y (" & RGBLicht & ") : " & Ergebnis2, Font12, Brushes.Black, CInt(PosX), CInt(PosY))
+                            btgr.DrawString("u' / v' / Y (" & RGBLicht & ") : " & Ergebnis2, Font12, Brushes.Black, PosX, PosY)
                             PosY += 18
                             ' Ergebnis1 holds the measured values as given and Ergebnis2 the
                             ' values passed through CorrectPoint. The first is printed only when
                             ' the measuring light and the RGB white differ.
                             If MessLicht.Trim <> RGBLicht.Trim Then
-                                btgr.DrawString("u' / v' / Y (" & MessLicht & ") : " & Ergebnis1, Font12, Brushes.Black, CInt(PosX), CInt(PosY))
+                                btgr.DrawString("u' / v' / Y (" & MessLicht & ") : " & Ergebnis1, Font12, Brushes.Black, PosX, PosY)
                             End If
                             '   --> bei CIE1931
                         Else
 
                             '   --> Messungen
-                            btgr.DrawString("x / y / Y (" & RGBLicht & ") : " & Ergebnis2, Font12, Brushes.Black, CInt(PosX), CInt(PosY))
+                            btgr.DrawString("x / y / Y (" & RGBLicht & ") : " & Ergebnis2, Font12, Brushes.Black, PosX, PosY)
                             PosY += 18
                             If MessLicht.Trim <> RGBLicht.Trim Then
-                                btgr.DrawString("x / y / Y (" & MessLicht & ") : " & Ergebnis1, Font12, Brushes.Black, CInt(PosX), CInt(PosY))
+                                btgr.DrawString("x / y / Y (" & MessLicht & ") : " & Ergebnis1, Font12, Brushes.Black, PosX, PosY)
                             End If
                         End If
                     End If
