@@ -821,19 +821,19 @@ Friend Class frmNormfarbtafel
             Dim y1 As Integer = Ystr(myNorm(0)(1))
             Dim x2 As Integer
             Dim y2 As Integer
-            Dim MaxY1 As Integer = -99
-            Dim Maxy2 As Double = -99
+            Dim MaxXIndex As Integer = -99
+            Dim MaxX As Double = -99
 
-            ' With 300 rows or fewer, MaxY1 stays -99. Reading row -99 below then throws, and the
+            ' With 300 rows or fewer, MaxXIndex stays -99. Reading row -99 below then throws, and the
             ' outline is left unclosed.
             For I As Integer = 300 To myNorm.GetUpperBound(0)
-                If myNorm(I)(0) > Maxy2 Then
-                    Maxy2 = myNorm(I)(0)
-                    MaxY1 = I
+                If myNorm(I)(0) > MaxX Then
+                    MaxX = myNorm(I)(0)
+                    MaxXIndex = I
                 End If
             Next
 
-            For a As Integer = 0 To MaxY1
+            For a As Integer = 0 To MaxXIndex
 
                 x2 = Xstr(myNorm(a)(0))
                 y2 = Ystr(myNorm(a)(1))
@@ -844,8 +844,8 @@ Friend Class frmNormfarbtafel
 
             x1 = Xstr(myNorm(0)(0))
             y1 = Ystr(myNorm(0)(1))
-            x2 = Xstr(myNorm(MaxY1)(0))
-            y2 = Ystr(myNorm(MaxY1)(1))
+            x2 = Xstr(myNorm(MaxXIndex)(0))
+            y2 = Ystr(myNorm(MaxXIndex)(1))
             btgr.DrawLine(RStift, x1, y1, x2, y2)
             Me.Refresh()
         Catch ex As Exception
