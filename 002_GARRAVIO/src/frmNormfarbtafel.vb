@@ -1321,7 +1321,7 @@ Friend Class frmNormfarbtafel
                     btgr.DrawLine(GrStift, x1 - 2, y1 - 2, x1 + 2, y1 + 2)
                     btgr.DrawLine(GrStift, x1 - 2, y1 + 2, x1 + 2, y1 - 2)
 
-                    btgr.DrawString(MessLicht, Font9, Brushes.DarkGreen, CInt(x1 + 2), CInt(y1 + 4))
+                    btgr.DrawString(MessLicht, Font9, Brushes.DarkGreen, x1 + 2, y1 + 4)
                     lblLightZero.Text = MessLicht & " : Light Zero Point"
                     lblLightZero.ForeColor = Color.DarkGreen
 
@@ -1348,7 +1348,7 @@ Friend Class frmNormfarbtafel
                                         btgr.DrawLine(BStift, x2 - 2, y2 - 2, x2 + 2, y2 + 2)
                                         btgr.DrawLine(BStift, x2 - 2, y2 + 2, x2 + 2, y2 - 2)
 
-                                        btgr.DrawString(CInt(1 + Messungen(I).Index).ToString(CI), Font9, Brushes.Blue, CInt(x2 + 2), CInt(y2 + 4))
+                                        btgr.DrawString(CInt(1 + Messungen(I).Index).ToString(CI), Font9, Brushes.Blue, x2 + 2, y2 + 4)
                                         lblMeasurePoint.Text = "S : Measure Point"
                                         lblMeasurePoint.ForeColor = Color.Blue
                                     End If
@@ -1393,7 +1393,7 @@ Friend Class frmNormfarbtafel
                                         btgr.DrawLine(BStift, x2 - 2, y2 - 2, x2 + 2, y2 + 2)
                                         btgr.DrawLine(BStift, x2 - 2, y2 + 2, x2 + 2, y2 - 2)
 
-                                        btgr.DrawString("S", Font9, Brushes.Blue, CInt(x2 + 2), CInt(y2 + 4))
+                                        btgr.DrawString("S", Font9, Brushes.Blue, x2 + 2, y2 + 4)
                                         lblMeasurePoint.Text = "S : Measure Point"
                                         lblMeasurePoint.ForeColor = Color.Blue
                                     End If
@@ -1417,7 +1417,7 @@ Friend Class frmNormfarbtafel
                         btgr.DrawLine(BlackStift, x1 - 2, y1 - 2, x1 + 2, y1 + 2)
                         btgr.DrawLine(BlackStift, x1 - 2, y1 + 2, x1 + 2, y1 - 2)
 
-                        btgr.DrawString("R", Font9, Brushes.Black, CInt(x1 + 2), CInt(y1 + 4))
+                        btgr.DrawString("R", Font9, Brushes.Black, x1 + 2, y1 + 4)
                         lblReferencePoint.Text = "R : Color Reference"
                         lblReferencePoint.ForeColor = Color.Black
                     End If
@@ -1436,7 +1436,7 @@ Friend Class frmNormfarbtafel
                         y1 = Ystr(myVal(1))
                         btgr.DrawLine(FStift, x1 - 2, y1 - 2, x1 + 2, y1 + 2)
                         btgr.DrawLine(FStift, x1 - 2, y1 + 2, x1 + 2, y1 - 2)
-                        btgr.DrawString(RGBLicht, Font9, Brushes.Fuchsia, CInt(x1 + 2), CInt(y1 + 4))
+                        btgr.DrawString(RGBLicht, Font9, Brushes.Fuchsia, x1 + 2, y1 + 4)
                         lblRGBZero.Text = RGBLicht & " : RGB Zero Point"
                         lblRGBZero.ForeColor = Color.Fuchsia
                     End If
@@ -2502,73 +2502,73 @@ Friend Class frmNormfarbtafel
                     If T = 2000 Then
                         btgr.DrawLine(SStift, IntX - 3, Inty - 3, IntX + 3, Inty + 3)
                         btgr.DrawLine(SStift, IntX - 3, Inty + 3, IntX + 3, Inty - 3)
-                        btgr.DrawString("2000 K", Font8, Brushes.Black, CInt(IntX + 2), CInt(Inty + 1))
+                        btgr.DrawString("2000 K", Font8, Brushes.Black, IntX + 2, Inty + 1)
                     End If
 
                     If T = 2500 Then
                         btgr.DrawLine(SStift, IntX - 3, Inty - 3, IntX + 3, Inty + 3)
                         btgr.DrawLine(SStift, IntX - 3, Inty + 3, IntX + 3, Inty - 3)
-                        btgr.DrawString("2500 K", Font8, Brushes.Black, CInt(IntX - 40), CInt(Inty - 15))
+                        btgr.DrawString("2500 K", Font8, Brushes.Black, IntX - 40, Inty - 15)
                     End If
 
                     If T = 3000 Then
                         btgr.DrawLine(SStift, IntX - 3, Inty - 3, IntX + 3, Inty + 3)
                         btgr.DrawLine(SStift, IntX - 3, Inty + 3, IntX + 3, Inty - 3)
-                        btgr.DrawString("3000 K", Font8, Brushes.Black, CInt(IntX + 2), CInt(Inty + 1))
+                        btgr.DrawString("3000 K", Font8, Brushes.Black, IntX + 2, Inty + 1)
                     End If
 
                     If T = 3500 Then
                         btgr.DrawLine(SStift, IntX - 3, Inty - 3, IntX + 3, Inty + 3)
                         btgr.DrawLine(SStift, IntX - 3, Inty + 3, IntX + 3, Inty - 3)
-                        btgr.DrawString("3500 K", Font8, Brushes.Black, CInt(IntX - 40), CInt(Inty - 15))
+                        btgr.DrawString("3500 K", Font8, Brushes.Black, IntX - 40, Inty - 15)
                     End If
 
                     If T = 4000 Then
                         btgr.DrawLine(SStift, IntX - 3, Inty - 3, IntX + 3, Inty + 3)
                         btgr.DrawLine(SStift, IntX - 3, Inty + 3, IntX + 3, Inty - 3)
-                        btgr.DrawString("4000", Font8, Brushes.Black, CInt(IntX + 2), CInt(Inty + 1))
+                        btgr.DrawString("4000", Font8, Brushes.Black, IntX + 2, Inty + 1)
                     End If
 
                     If T = 4500 Then
                         btgr.DrawLine(SStift, IntX - 3, Inty - 3, IntX + 3, Inty + 3)
                         btgr.DrawLine(SStift, IntX - 3, Inty + 3, IntX + 3, Inty - 3)
-                        btgr.DrawString("4500 K", Font8, Brushes.Black, CInt(IntX - 40), CInt(Inty - 15))
+                        btgr.DrawString("4500 K", Font8, Brushes.Black, IntX - 40, Inty - 15)
                     End If
 
                     If T = 5000 Then
                         btgr.DrawLine(SStift, IntX - 3, Inty - 3, IntX + 3, Inty + 3)
                         btgr.DrawLine(SStift, IntX - 3, Inty + 3, IntX + 3, Inty - 3)
-                        btgr.DrawString("5000 K", Font8, Brushes.Black, CInt(IntX + 2), CInt(Inty + 1))
+                        btgr.DrawString("5000 K", Font8, Brushes.Black, IntX + 2, Inty + 1)
                     End If
 
                     If T = 5500 Then
                         btgr.DrawLine(SStift, IntX - 3, Inty - 3, IntX + 3, Inty + 3)
                         btgr.DrawLine(SStift, IntX - 3, Inty + 3, IntX + 3, Inty - 3)
-                        btgr.DrawString("5500 K", Font8, Brushes.Black, CInt(IntX - 40), CInt(Inty - 15))
+                        btgr.DrawString("5500 K", Font8, Brushes.Black, IntX - 40, Inty - 15)
                     End If
 
                     If T = 6000 Then
                         btgr.DrawLine(SStift, IntX - 3, Inty - 3, IntX + 3, Inty + 3)
                         btgr.DrawLine(SStift, IntX - 3, Inty + 3, IntX + 3, Inty - 3)
-                        btgr.DrawString("6000 K", Font8, Brushes.Black, CInt(IntX + 2), CInt(Inty + 1))
+                        btgr.DrawString("6000 K", Font8, Brushes.Black, IntX + 2, Inty + 1)
                     End If
 
                     If T = 6500 Then
                         btgr.DrawLine(SStift, IntX - 3, Inty - 3, IntX + 3, Inty + 3)
                         btgr.DrawLine(SStift, IntX - 3, Inty + 3, IntX + 3, Inty - 3)
-                        btgr.DrawString("6500 K", Font8, Brushes.Black, CInt(IntX - 40), CInt(Inty - 15))
+                        btgr.DrawString("6500 K", Font8, Brushes.Black, IntX - 40, Inty - 15)
                     End If
 
                     If T = 7000 Then
                         btgr.DrawLine(SStift, IntX - 3, Inty - 3, IntX + 3, Inty + 3)
                         btgr.DrawLine(SStift, IntX - 3, Inty + 3, IntX + 3, Inty - 3)
-                        btgr.DrawString("7000 K", Font8, Brushes.Black, CInt(IntX + 2), CInt(Inty + 1))
+                        btgr.DrawString("7000 K", Font8, Brushes.Black, IntX + 2, Inty + 1)
                     End If
 
                     If T = 7500 Then
                         btgr.DrawLine(SStift, IntX - 3, Inty - 3, IntX + 3, Inty + 3)
                         btgr.DrawLine(SStift, IntX - 3, Inty + 3, IntX + 3, Inty - 3)
-                        btgr.DrawString("7500 K", Font8, Brushes.Black, CInt(IntX - 40), CInt(Inty - 15))
+                        btgr.DrawString("7500 K", Font8, Brushes.Black, IntX - 40, Inty - 15)
                     End If
 
                     If T = 8000 Then
