@@ -1348,7 +1348,7 @@ Friend Class frmNormfarbtafel
                                         btgr.DrawLine(BStift, x2 - 2, y2 - 2, x2 + 2, y2 + 2)
                                         btgr.DrawLine(BStift, x2 - 2, y2 + 2, x2 + 2, y2 - 2)
 
-                                        btgr.DrawString(CInt(1 + Messungen(I).Index).ToString(CI), Font9, Brushes.Blue, x2 + 2, y2 + 4)
+                                        btgr.DrawString((1 + Messungen(I).Index).ToString(CI), Font9, Brushes.Blue, x2 + 2, y2 + 4)
                                         lblMeasurePoint.Text = "S : Measure Point"
                                         lblMeasurePoint.ForeColor = Color.Blue
                                     End If
