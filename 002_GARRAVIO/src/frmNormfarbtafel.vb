@@ -1833,21 +1833,21 @@ Friend Class frmNormfarbtafel
             c = b - (Lab(2) / 200)
 
             If b > 0.20689655172413793 Then
-                XYZ(1) = CDbl(100 * b ^ 3)
+                XYZ(1) = 100 * b ^ 3
             Else
-                XYZ(1) = CDbl((b - 0.13793103448275862) * 3 * 0.04280618311533888 * 100)
+                XYZ(1) = (b - 0.13793103448275862) * 3 * 0.04280618311533888 * 100
             End If
 
             If a > 0.20689655172413793 Then
-                XYZ(0) = CDbl(XYZn(0) * a ^ 3)
+                XYZ(0) = XYZn(0) * a ^ 3
             Else
-                XYZ(0) = CDbl((a - 0.13793103448275862) * 3 * 0.04280618311533888 * NormXZ(0))
+                XYZ(0) = (a - 0.13793103448275862) * 3 * 0.04280618311533888 * NormXZ(0)
             End If
 
             If c > 0.20689655172413793 Then
-                XYZ(2) = CDbl(XYZn(2) * c ^ 3)
+                XYZ(2) = XYZn(2) * c ^ 3
             Else
-                XYZ(2) = CDbl((c - 0.13793103448275862) * 3 * 0.04280618311533888 * NormXZ(1))
+                XYZ(2) = (c - 0.13793103448275862) * 3 * 0.04280618311533888 * NormXZ(1)
             End If
 
             ' Negative XYZ are set to 0. If all three end at 0, x and y become NaN.
@@ -1987,9 +1987,9 @@ Friend Class frmNormfarbtafel
         Dim returnWert As Double = -9999
         Try
             If A > 0.0088564516 Then
-                returnWert = CDbl(A ^ (1 / 3))
+                returnWert = A ^ (1 / 3)
             Else
-                returnWert = CDbl(7.787 * A + 0.13793103448275862)
+                returnWert = 7.787 * A + 0.13793103448275862
             End If
         Catch ex As Exception
             WriteError("Function FormelLAB, A = " & A.ToString(CI), ex)
@@ -2114,9 +2114,9 @@ Friend Class frmNormfarbtafel
             myXYZ.Initialize()
 
             If Lab(0) > 0.0088564516 Then
-                myXYZ(1) = CDbl(((Lab(0) + 16) / 116) ^ 3)
+                myXYZ(1) = ((Lab(0) + 16) / 116) ^ 3
             Else
-                myXYZ(1) = CDbl(Lab(0) / 903.3)
+                myXYZ(1) = Lab(0) / 903.3
             End If
 
             Dim uss As Double = 4 * XYZn(0) / (XYZn(0) + 15 * XYZn(1) + 3 * XYZn(2))
