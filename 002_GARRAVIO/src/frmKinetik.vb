@@ -1026,7 +1026,7 @@ Friend Class frmKinetik
             Using aFont As New Font("Arial", 7, FontStyle.Regular)
 
                 For Zaehler = 0 To 10             'Striche Y-Achse
-                    Y1 = CInt(15 + (Zaehler * StrichabstandY))
+                    Y1 = 15 + (Zaehler * StrichabstandY)
                     btgr.DrawLine(SStift, Margin_X, Y1, 11, Y1)
                 Next
 
@@ -1036,12 +1036,12 @@ Friend Class frmKinetik
                     Wert = Ymax - (Zaehler * DifY / 10)
                     Wert = Math.Round(Wert, 3)
                     Text = Wert.ToString(CI)
-                    Y1 = CInt(15 + (Zaehler * StrichabstandY)) - 3
+                    Y1 = 15 + (Zaehler * StrichabstandY) - 3
                     btgr.DrawString(Text, aFont, Brushes.Black, 19, Y1)
                 Next
 
                 For Zaehler = 0 To 10             'Striche X-Achse
-                    X1 = CInt(15 + (Zaehler * StrichabstandX))
+                    X1 = 15 + (Zaehler * StrichabstandX)
                     btgr.DrawLine(SStift, X1, CSng(Höhe + Margin_Y), X1, CSng(Höhe + 15 + 4))
                 Next
 
@@ -1049,7 +1049,7 @@ Friend Class frmKinetik
                     ' X labels are rounded to whole seconds.
                     Wert = CInt(Zaehler * DifX / 10)
                     Text = Wert.ToString(CI)
-                    X1 = CInt(15 + (Zaehler * StrichabstandX)) + 2
+                    X1 = 15 + (Zaehler * StrichabstandX) + 2
                     Y1 = CInt(Margin_Y + Höhe) + 1
                     btgr.DrawString(Text, aFont, Brushes.Black, X1, Y1)
                 Next
