@@ -1020,13 +1020,13 @@ Friend Class frmKinetik
             If Not (btgr Is Nothing) Then btgr.Dispose()
             btgr = Graphics.FromImage(Picture1.Image)
 
-            btgr.DrawLine(SStift, 15, CSng((Höhe + Margin_Y)), CSng((Breite + Margin_X)), CSng((Höhe + Margin_Y)))
-            btgr.DrawLine(SStift, 15, 15, 15, CSng((Höhe + Margin_Y)))
+            btgr.DrawLine(SStift, Margin_X, CSng((Höhe + Margin_Y)), CSng((Breite + Margin_X)), CSng((Höhe + Margin_Y)))
+            btgr.DrawLine(SStift, Margin_X, Margin_Y, Margin_X, CSng((Höhe + Margin_Y)))
 
             Using aFont As New Font("Arial", 7, FontStyle.Regular)
 
                 For Zaehler = 0 To 10             'Striche Y-Achse
-                    Y1 = 15 + (Zaehler * StrichabstandY)
+                    Y1 = Margin_Y + (Zaehler * StrichabstandY)
                     btgr.DrawLine(SStift, Margin_X, Y1, 11, Y1)
                 Next
 
@@ -1036,12 +1036,12 @@ Friend Class frmKinetik
                     Wert = Ymax - (Zaehler * DifY / 10)
                     Wert = Math.Round(Wert, 3)
                     Text = Wert.ToString(CI)
-                    Y1 = 15 + (Zaehler * StrichabstandY) - 3
+                    Y1 = Margin_Y + (Zaehler * StrichabstandY) - 3
                     btgr.DrawString(Text, aFont, Brushes.Black, 19, Y1)
                 Next
 
                 For Zaehler = 0 To 10             'Striche X-Achse
-                    X1 = 15 + (Zaehler * StrichabstandX)
+                    X1 = Margin_X + (Zaehler * StrichabstandX)
                     btgr.DrawLine(SStift, X1, CSng(Höhe + Margin_Y), X1, CSng(Höhe + 15 + 4))
                 Next
 
@@ -1049,7 +1049,7 @@ Friend Class frmKinetik
                     ' X labels are rounded to whole seconds.
                     Wert = CInt(Zaehler * DifX / 10)
                     Text = Wert.ToString(CI)
-                    X1 = 15 + (Zaehler * StrichabstandX) + 2
+                    X1 = Margin_X + (Zaehler * StrichabstandX) + 2
                     Y1 = CInt(Margin_Y + Höhe) + 1
                     btgr.DrawString(Text, aFont, Brushes.Black, X1, Y1)
                 Next
