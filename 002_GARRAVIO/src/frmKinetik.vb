@@ -1454,7 +1454,7 @@ Friend Class frmKinetik
                         Text = MyParent._lang.GetLangVal("General", "PhotometerSN")
                         Text &= " : " & MyParent._Geraet.Seriennummer
                         e.Graphics.DrawString(Text, Schriftwerk, Pinsel, X, Y)
-                        Y = CSng(Y + (2 * Höhe))
+                        Y = Y + (2 * Höhe)
                         X = CSng(Werte(0))
                         Text = MyParent._lang.GetLangVal("General", "Probe")
                         Text &= " : " & MyParent._tData.SampleComments
@@ -1468,7 +1468,7 @@ Friend Class frmKinetik
                         Text &= " [mm]: " & MyParent._tData.CuvetteString
                         e.Graphics.DrawString(Text, Schriftwerk, Pinsel, X, Y)
                         X = CSng(Werte(0))
-                        Y = CSng(Y + (2 * Höhe))
+                        Y = Y + (2 * Höhe)
                         Text = MyParent._lang.GetLangVal("frmCreateMethod", "lblTime2")
                         Text &= " [min]: " & MyParent._tData.Time.ToString(CI)
                         e.Graphics.DrawString(Text, Schriftwerk, Pinsel, X, Y)
@@ -1477,7 +1477,7 @@ Friend Class frmKinetik
                         Text &= " : " & MyParent._tData.Interval.ToString(CI)
                         e.Graphics.DrawString(Text, Schriftwerk, Pinsel, X, Y)
                         X = CSng(Werte(0))
-                        Y = CSng(Y + (2 * Höhe))
+                        Y = Y + (2 * Höhe)
                         Text = MyParent._lang.GetLangVal("General", "AuswertungNach")
 
                         If RadioButton1.Checked = True Then
@@ -1497,15 +1497,15 @@ Friend Class frmKinetik
                         End If
 
                         e.Graphics.DrawString(Text, Schriftwerk, Pinsel, X, Y)
-                        Y = CSng(Y + (2 * Höhe))
+                        Y = Y + (2 * Höhe)
                         Text = MyParent._lang.GetLangVal("frmKinetik", "Factor")
                         Text &= " " & Konstante.ToString(CI) & " [1/s]"
                         e.Graphics.DrawString(Text, Schriftwerk, Pinsel, X, Y)
-                        Y = CSng(Y + (2 * Höhe))
+                        Y = Y + (2 * Höhe)
                         Text = MyParent._lang.GetLangVal("frmKinetik", "T12")
                         Text &= " " & Halbwertszeit.ToString(CI)
                         e.Graphics.DrawString(Text, Schriftwerk, Pinsel, X, Y)
-                        Y = CSng(Y + (2 * Höhe))
+                        Y = Y + (2 * Höhe)
                         Text = MyParent._lang.GetLangVal("PrintSM", "R")
                         Text &= " " & R2.ToString(CI)
                         e.Graphics.DrawString(Text, Schriftwerk, Pinsel, X, Y)
