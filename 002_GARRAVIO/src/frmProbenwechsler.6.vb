@@ -315,7 +315,7 @@ Partial Class frmProbenwechsler
 
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click, Button23.Click
 
-        Dim startBeep As Boolean = False
+        Dim TrennenWarAktiv As Boolean = False
         Try
             ' OK is ignored while the parent reports a pause.
             If MyParent._Software.PauseType > 0 Then Exit Sub
@@ -472,10 +472,10 @@ Partial Class frmProbenwechsler
                     End If
                 End If
 
-                ' Disconnect is blocked while measuring. startBeep records that it was enabled so
+                ' Disconnect is blocked while measuring. TrennenWarAktiv records that it was enabled so
                 ' it can be restored afterwards.
                 If MyParent.btnTrennen.Enabled Then
-                    startBeep = True
+                    TrennenWarAktiv = True
                     MyParent.btnTrennen.Enabled = False
                     MyParent.mnTrennen.Enabled = False
                 End If
@@ -488,9 +488,9 @@ Partial Class frmProbenwechsler
                 Me.DisableButtons()
 
                 ' If the block above already disabled btnTrennen, this check is False and
-                ' startBeep keeps its earlier value.
+                ' TrennenWarAktiv keeps its earlier value.
                 If MyParent.btnTrennen.Enabled Then
-                    startBeep = True
+                    TrennenWarAktiv = True
                     MyParent.btnTrennen.Enabled = False
                     MyParent.mnTrennen.Enabled = False
                 End If
@@ -540,7 +540,7 @@ Partial Class frmProbenwechsler
         ' Exit Sub inside the Try skips this block, so buttons are re-enabled here only after a
         ' measurement ran or an exception was caught. btnTrennen is restored only if this call
         ' disabled it.
-        If startBeep Then
+        If TrennenWarAktiv Then
             MyParent.btnTrennen.Enabled = True
             MyParent.mnTrennen.Enabled = True
         End If
