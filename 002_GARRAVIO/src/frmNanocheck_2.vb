@@ -20,7 +20,7 @@ Friend Class frmNanocheck_2
     Private LoadIsReady As Boolean = False
     Private UsedLOT As String = String.Empty
 
-    Private IsActiveted As Boolean = False
+    Private IsActivated As Boolean = False
 
     Private D As Double = 0
     Private T As String = String.Empty
@@ -92,7 +92,7 @@ Friend Class frmNanocheck_2
             Zentrum2 = Nothing
 
             LoadIsReady = False
-            IsActiveted = False
+            IsActivated = False
             D = 0
             UsedLOT = String.Empty
             T = String.Empty
@@ -124,9 +124,9 @@ Friend Class frmNanocheck_2
     Private Sub frmNanocheck_2_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
         ' Shown normally fires once; the flag keeps the LOT from being appended twice. A later
         ' Set_Text call replaces the whole title, including the LOT.
-        If Not IsActiveted Then
+        If Not IsActivated Then
             Text &= " " & UsedLOT
-            IsActiveted = True
+            IsActivated = True
         End If
     End Sub
     ''' <summary>
