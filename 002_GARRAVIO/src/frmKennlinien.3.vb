@@ -94,9 +94,9 @@ Partial Friend Class frmKennlinien
 
                         ' The third argument is the 1-based run number (1 to 10). A False return
                         ' ends the series at once.
-                        Dim RepTestRunning As Boolean = Lampenlinie(1, True, cntr + 1, True)
+                        Dim ErfolgreichGewesen As Boolean = Lampenlinie(1, True, cntr + 1, True)
 
-                        If RepTestRunning = True Then
+                        If ErfolgreichGewesen = True Then
                             ' HubReproduzierbarkeit is read after every run, so each Lampenlinie
                             ' call must leave this run's value in it.
                             tmp(cntr) = HubReproduzierbarkeit
@@ -513,8 +513,8 @@ Partial Friend Class frmKennlinien
                     MyParent._Perform_Scan = True
                     cntr = 0
                     Do
-                        Dim RepTestRunning As Boolean = Lampenlinie(2, True, cntr + 1, True)
-                        If RepTestRunning = True Then
+                        Dim ErfolgreichGewesen As Boolean = Lampenlinie(2, True, cntr + 1, True)
+                        If ErfolgreichGewesen = True Then
                             ' Index (k)(1) is this run's measured value for channel k. Channels 0,
                             ' 1 and 2 fill tmpOD, tmpWert1 and tmpWert2.
                             tmpOD(cntr) = Reproduzierbarkeit(0)(1)
