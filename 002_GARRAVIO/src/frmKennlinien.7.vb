@@ -69,7 +69,7 @@ Partial Friend Class frmKennlinien
             ' Tol1 and the range strings already come from Format with the current culture. The
             ' target and wavelength values are formatted with CI, so the columns can differ in
             ' decimal separator if the two cultures differ.
-            OriginalData.Append(Tol1(0).ToString(CI) & ";")
+            OriginalData.Append(Tol1(0) & ";")
             OriginalData.Append(ExtMin1(0) & " - " & ExtMax1(0) & ";")
             OriginalData.Append(Format(NanoE1(0), "0.000") & ";")
             ' The pass or fail text comes from the stored NanoRes1 flag. It is not recalculated
@@ -82,7 +82,7 @@ Partial Friend Class frmKennlinien
 
             OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(1).ToString(CI) & ";")
             OriginalData.Append(MyParent._Ref_Test_Values.NanoExt1(1).ToString(CI) & ";")
-            OriginalData.Append(Tol1(1).ToString(CI) & ";")
+            OriginalData.Append(Tol1(1) & ";")
             OriginalData.Append(ExtMin1(1) & " - " & ExtMax1(1) & ";")
             OriginalData.Append(Format(NanoE1(1), "0.000") & ";")
             If NanoRes1(1) Then
@@ -93,7 +93,7 @@ Partial Friend Class frmKennlinien
 
             OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(2).ToString(CI) & ";")
             OriginalData.Append(MyParent._Ref_Test_Values.NanoExt1(2).ToString(CI) & ";")
-            OriginalData.Append(Tol1(2).ToString(CI) & ";")
+            OriginalData.Append(Tol1(2) & ";")
             OriginalData.Append(ExtMin1(2) & " - " & ExtMax1(2) & ";")
             OriginalData.Append(Format(NanoE1(2), "0.000") & ";")
             If NanoRes1(2) Then
@@ -104,7 +104,7 @@ Partial Friend Class frmKennlinien
 
             OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(3).ToString(CI) & ";")
             OriginalData.Append(MyParent._Ref_Test_Values.NanoExt1(3).ToString(CI) & ";")
-            OriginalData.Append(Tol1(3).ToString(CI) & ";")
+            OriginalData.Append(Tol1(3) & ";")
             OriginalData.Append(ExtMin1(3) & " - " & ExtMax1(3) & ";")
             OriginalData.Append(Format(NanoE1(3), "0.000") & ";")
             If NanoRes1(3) Then
@@ -115,7 +115,7 @@ Partial Friend Class frmKennlinien
 
             OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(4).ToString(CI) & ";")
             OriginalData.Append(MyParent._Ref_Test_Values.NanoExt1(4).ToString(CI) & ";")
-            OriginalData.Append(Tol1(4).ToString(CI) & ";")
+            OriginalData.Append(Tol1(4) & ";")
             OriginalData.Append(ExtMin1(4) & " - " & ExtMax1(4) & ";")
             OriginalData.Append(Format(NanoE1(4), "0.000") & ";")
             If NanoRes1(4) Then
@@ -126,7 +126,7 @@ Partial Friend Class frmKennlinien
 
             OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(5).ToString(CI) & ";")
             OriginalData.Append(MyParent._Ref_Test_Values.NanoExt1(5).ToString(CI) & ";")
-            OriginalData.Append(Tol1(5).ToString(CI) & ";")
+            OriginalData.Append(Tol1(5) & ";")
             OriginalData.Append(ExtMin1(5) & " - " & ExtMax1(5) & ";")
             OriginalData.Append(Format(NanoE1(5), "0.000") & ";")
             If NanoRes1(5) Then
@@ -137,7 +137,7 @@ Partial Friend Class frmKennlinien
 
             OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(6).ToString(CI) & ";")
             OriginalData.Append(MyParent._Ref_Test_Values.NanoExt1(6).ToString(CI) & ";")
-            OriginalData.Append(Tol1(6).ToString(CI) & ";")
+            OriginalData.Append(Tol1(6) & ";")
             OriginalData.Append(ExtMin1(6) & " - " & ExtMax1(6) & ";")
             OriginalData.Append(Format(NanoE1(6), "0.000") & ";")
             If NanoRes1(6) Then
@@ -158,7 +158,7 @@ Partial Friend Class frmKennlinien
 
             OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(0).ToString(CI) & ";")
             OriginalData.Append(MyParent._Ref_Test_Values.NanoExt2(0).ToString(CI) & ";")
-            OriginalData.Append(Tol2(0).ToString(CI) & ";")
+            OriginalData.Append(Tol2(0) & ";")
             OriginalData.Append(ExtMin2(0) & " - " & ExtMax2(0) & ";")
             OriginalData.Append(Format(NanoE2(0), "0.000") & ";")
             If NanoRes2(0) Then
@@ -169,7 +169,7 @@ Partial Friend Class frmKennlinien
 
             OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(1).ToString(CI) & ";")
             OriginalData.Append(MyParent._Ref_Test_Values.NanoExt2(1).ToString(CI) & ";")
-            OriginalData.Append(Tol2(1).ToString(CI) & ";")
+            OriginalData.Append(Tol2(1) & ";")
             OriginalData.Append(ExtMin2(1) & " - " & ExtMax2(1) & ";")
             OriginalData.Append(Format(NanoE2(1), "0.000") & ";")
             If NanoRes2(1) Then
@@ -180,7 +180,7 @@ Partial Friend Class frmKennlinien
 
             OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(2).ToString(CI) & ";")
             OriginalData.Append(MyParent._Ref_Test_Values.NanoExt2(2).ToString(CI) & ";")
-            OriginalData.Append(Tol2(2).ToString(CI) & ";")
+            OriginalData.Append(Tol2(2) & ";")
             OriginalData.Append(ExtMin2(2) & " - " & ExtMax2(2) & ";")
             OriginalData.Append(Format(NanoE2(2), "0.000") & ";")
             If NanoRes2(2) Then
@@ -191,7 +191,7 @@ Partial Friend Class frmKennlinien
 
             OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(3).ToString(CI) & ";")
             OriginalData.Append(MyParent._Ref_Test_Values.NanoExt2(3).ToString(CI) & ";")
-            OriginalData.Append(Tol2(3).ToString(CI) & ";")
+            OriginalData.Append(Tol2(3) & ";")
             OriginalData.Append(ExtMin2(3) & " - " & ExtMax2(3) & ";")
             OriginalData.Append(Format(NanoE2(3), "0.000") & ";")
             If NanoRes2(3) Then
@@ -202,7 +202,7 @@ Partial Friend Class frmKennlinien
 
             OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(4).ToString(CI) & ";")
             OriginalData.Append(MyParent._Ref_Test_Values.NanoExt2(4).ToString(CI) & ";")
-            OriginalData.Append(Tol2(4).ToString(CI) & ";")
+            OriginalData.Append(Tol2(4) & ";")
             OriginalData.Append(ExtMin2(4) & " - " & ExtMax2(4) & ";")
             OriginalData.Append(Format(NanoE2(4), "0.000") & ";")
             If NanoRes2(4) Then
@@ -213,7 +213,7 @@ Partial Friend Class frmKennlinien
 
             OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(5).ToString(CI) & ";")
             OriginalData.Append(MyParent._Ref_Test_Values.NanoExt2(5).ToString(CI) & ";")
-            OriginalData.Append(Tol2(5).ToString(CI) & ";")
+            OriginalData.Append(Tol2(5) & ";")
             OriginalData.Append(ExtMin2(5) & " - " & ExtMax2(5) & ";")
             OriginalData.Append(Format(NanoE2(5), "0.000") & ";")
             If NanoRes2(5) Then
@@ -224,7 +224,7 @@ Partial Friend Class frmKennlinien
 
             OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(6).ToString(CI) & ";")
             OriginalData.Append(MyParent._Ref_Test_Values.NanoExt2(6).ToString(CI) & ";")
-            OriginalData.Append(Tol2(6).ToString(CI) & ";")
+            OriginalData.Append(Tol2(6) & ";")
             OriginalData.Append(ExtMin2(6) & " - " & ExtMax2(6) & ";")
             OriginalData.Append(Format(NanoE2(6), "0.000") & ";")
             If NanoRes2(6) Then
