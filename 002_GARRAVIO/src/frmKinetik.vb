@@ -1161,14 +1161,14 @@ Friend Class frmKinetik
     Private Sub cmdDrucken_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdDrucken.Click
         Try
             Dim Dr As DialogResult
-            Dim Shift As Boolean = False
+            Dim ShowPreview As Boolean = False
 
             ' Only Ctrl on its own counts; Ctrl+Shift does not set the flag.
             If (Control.ModifierKeys = Keys.Control) Then
-                Shift = True
+                ShowPreview = True
             End If
 
-            Using Dlg As New clsPrintDialog(False, MyParent._lang.GetLangVal("frmKinetik", "PrintLabel1"), Shift)
+            Using Dlg As New clsPrintDialog(False, MyParent._lang.GetLangVal("frmKinetik", "PrintLabel1"), ShowPreview)
                 Dlg.SetMyParent = MyParent
                 Dlg.Print_Document = PrintDocument1
                 Dr = Dlg.Print_Result
