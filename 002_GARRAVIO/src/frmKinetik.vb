@@ -935,7 +935,7 @@ Friend Class frmKinetik
     End Sub
 
     Private Sub Picture1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Picture1.MouseMove
-        Dim ointRectangleTopLeft As Point
+        Dim RectangleTopLeft As Point
 
         Try
             If (e.Button = Windows.Forms.MouseButtons.Left) Then
@@ -950,13 +950,13 @@ Friend Class frmKinetik
                     Exit Sub
                 End If
 
-                ointRectangleTopLeft = New Point
+                RectangleTopLeft = New Point
                 ' Mouse positions are relative to Picture1. Adding its location gives form
                 ' coordinates for PointToScreen.
-                ointRectangleTopLeft.X = ptsStart.X + KorX
-                ointRectangleTopLeft.Y = ptsStart.Y + KorY
+                RectangleTopLeft.X = ptsStart.X + KorX
+                RectangleTopLeft.Y = ptsStart.Y + KorY
 
-                ControlPaint.DrawReversibleFrame(New Rectangle(Me.PointToScreen(ointRectangleTopLeft), New Size(e.X - ptsStart.X, e.Y - ptsStart.Y)), Color.Transparent, FrameStyle.Dashed)
+                ControlPaint.DrawReversibleFrame(New Rectangle(Me.PointToScreen(RectangleTopLeft), New Size(e.X - ptsStart.X, e.Y - ptsStart.Y)), Color.Transparent, FrameStyle.Dashed)
             End If
 
             If RadioButton1.Checked = True Then
