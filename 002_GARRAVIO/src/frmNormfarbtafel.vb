@@ -2230,12 +2230,12 @@ Friend Class frmNormfarbtafel
     ''' </summary>
     Private Sub Print_Document()
         Try
-            Dim IsShift As Boolean = False
+            Dim ShowPreview As Boolean = False
             If Control.ModifierKeys = Keys.Control Then
-                IsShift = True
+                ShowPreview = True
             End If
 
-            Using PrintDialog1 As New clsPrintDialog(False, "CIE Standard Color Chart", IsShift)
+            Using PrintDialog1 As New clsPrintDialog(False, "CIE Standard Color Chart", ShowPreview)
 
                 PrintDialog1.SetMyParent = MyParent
 
