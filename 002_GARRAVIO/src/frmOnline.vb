@@ -1968,7 +1968,7 @@ naechstesElement:
     Private Function OpenSaveDialog(ByVal Source As Integer) As Integer ' Excel = 0, xml = 1, text = 2
         Dim SaveFile As frmUVIS.OpenPathResult
         Dim Antwort As Integer
-        Dim Titel As String
+        Dim Meldung As String
         Dim ExcelApp() As System.Diagnostics.Process
         Dim Saver As System.Diagnostics.Process
         Dim IsOpen As Integer = -1
@@ -1985,8 +1985,8 @@ naechstesElement:
                 ' the file dialog and goes straight to an append call. No falls through to the
                 ' normal save dialog.
                 If IsOpen > -1 Then
-                    Titel = MyParent._lang.GetLangVal("frmOnline", "EXCELAPPOpen")
-                    Antwort = MessageBox.Show(Titel, MyParent._lang.GetLangVal("General", "MessageBox Hinweis"), System.Windows.Forms.MessageBoxButtons.YesNo, System.Windows.Forms.MessageBoxIcon.Information)
+                    Meldung = MyParent._lang.GetLangVal("frmOnline", "EXCELAPPOpen")
+                    Antwort = MessageBox.Show(Meldung, MyParent._lang.GetLangVal("General", "MessageBox Hinweis"), System.Windows.Forms.MessageBoxButtons.YesNo, System.Windows.Forms.MessageBoxIcon.Information)
                     If Antwort = System.Windows.Forms.DialogResult.No Then IsOpen = -1
                 End If
             End If
@@ -2050,8 +2050,8 @@ naechstesElement:
                         End If
 
                         If System.IO.File.Exists(SaveFile.Path) Then
-                            Titel = MyParent._lang.GetLangVal("frmOnline", "MessageBox XLSFileExists")
-                            Antwort = MessageBox.Show(Titel, MyParent._lang.GetLangVal("General", "MessageBox Warnung"), System.Windows.Forms.MessageBoxButtons.YesNoCancel, System.Windows.Forms.MessageBoxIcon.Exclamation)
+                            Meldung = MyParent._lang.GetLangVal("frmOnline", "MessageBox XLSFileExists")
+                            Antwort = MessageBox.Show(Meldung, MyParent._lang.GetLangVal("General", "MessageBox Warnung"), System.Windows.Forms.MessageBoxButtons.YesNoCancel, System.Windows.Forms.MessageBoxIcon.Exclamation)
                             If Antwort = System.Windows.Forms.DialogResult.Cancel Then
                                 Return 0
                             ElseIf Antwort = System.Windows.Forms.DialogResult.Yes Then
@@ -2077,8 +2077,8 @@ naechstesElement:
                     ' XML is never appended or overwritten. An existing file ends the export with
                     ' 0 rows.
                     If System.IO.File.Exists(SaveFile.Path) Then
-                        Titel = MyParent._lang.GetLangVal("frmOnline", "MessageBox XMLFileExists")
-                        MessageBox.Show(Titel, MyParent._lang.GetLangVal("General", "MessageBox Warnung"), System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Exclamation)
+                        Meldung = MyParent._lang.GetLangVal("frmOnline", "MessageBox XMLFileExists")
+                        MessageBox.Show(Meldung, MyParent._lang.GetLangVal("General", "MessageBox Warnung"), System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Exclamation)
                         Return 0
                     End If
                     OpenSaveDialog = SaveXML(SaveFile.Path)
@@ -2086,8 +2086,8 @@ naechstesElement:
                     Errpos = 9
                     If SaveFile.Path.Substring(SaveFile.Path.Length - 4) <> ".txt" Then SaveFile.Path = SaveFile.Path & ".txt"
                     If System.IO.File.Exists(SaveFile.Path) Then
-                        Titel = MyParent._lang.GetLangVal("frmOnline", "MessageBox TXTFileExists")
-                        Antwort = MessageBox.Show(Titel, MyParent._lang.GetLangVal("General", "MessageBox Warnung"), System.Windows.Forms.MessageBoxButtons.YesNoCancel, System.Windows.Forms.MessageBoxIcon.Exclamation)
+                        Meldung = MyParent._lang.GetLangVal("frmOnline", "MessageBox TXTFileExists")
+                        Antwort = MessageBox.Show(Meldung, MyParent._lang.GetLangVal("General", "MessageBox Warnung"), System.Windows.Forms.MessageBoxButtons.YesNoCancel, System.Windows.Forms.MessageBoxIcon.Exclamation)
                         If Antwort = System.Windows.Forms.DialogResult.Cancel Then
                             Return 0
                         ElseIf Antwort = System.Windows.Forms.DialogResult.Yes Then
@@ -2110,8 +2110,8 @@ naechstesElement:
                     End If
                     If SaveFile.Path.Substring(SaveFile.Path.Length - 4) <> ".ods" Then SaveFile.Path = SaveFile.Path & ".ods"
                     If System.IO.File.Exists(SaveFile.Path) Then
-                        Titel = MyParent._lang.GetLangVal("frmOnline", "MessageBox OPENFileExists")
-                        Antwort = MessageBox.Show(Titel, MyParent._lang.GetLangVal("General", "MessageBox Warnung"), System.Windows.Forms.MessageBoxButtons.YesNoCancel, System.Windows.Forms.MessageBoxIcon.Exclamation)
+                        Meldung = MyParent._lang.GetLangVal("frmOnline", "MessageBox OPENFileExists")
+                        Antwort = MessageBox.Show(Meldung, MyParent._lang.GetLangVal("General", "MessageBox Warnung"), System.Windows.Forms.MessageBoxButtons.YesNoCancel, System.Windows.Forms.MessageBoxIcon.Exclamation)
                         If Antwort = System.Windows.Forms.DialogResult.Cancel Then
                             Return 0
                         ElseIf Antwort = System.Windows.Forms.DialogResult.Yes Then
