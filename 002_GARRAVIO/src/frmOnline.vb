@@ -2196,11 +2196,9 @@ naechstesElement:
     Private Function SaveText(ByVal Pfad As String, ByVal Append As Boolean) As Integer
         SaveText = 0
         Dim myindex As Integer
-        Dim I As Integer
 
         Try
-            I = MyParent.GetFirstTrue(chkInverse.Checked, Grid1)
-            myindex = I
+            myindex = MyParent.GetFirstTrue(chkInverse.Checked, Grid1)
 
             ' −99 from GetFirstTrue ends the text export with 0 rows written.
             If myindex = -99 Then Return SaveText
