@@ -1386,9 +1386,8 @@ Friend Class frmKinetik
 
     Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
         Dim PrintImage As System.Drawing.Image = Picture1.Image
-        ' This local Werte hides the jagged field Werte inside PrintPage. It holds the start
-        ' position from PreparePrintA: (0) is X and (1) is Y.
-        Dim Werte() As Double = Nothing
+        ' StartPos holds the start position from PreparePrintA: (0) is X and (1) is Y.
+        Dim StartPos() As Double = Nothing
         Dim BildRect As New Rectangle
         Dim strLenge As Single = 0
         Dim Höhe As Single = 0
@@ -1426,13 +1425,13 @@ Friend Class frmKinetik
                         If (MyParent._Printer.UseGUID = True) Then
                             ' The overload is chosen by UseGUID. Both return the start position
                             ' for the body text.
-                            Werte = MyParent.PreparePrintA(PrintDocument1, e, "Kinetic", String.Empty, Seite, 1, String.Empty, True)
+                            StartPos = MyParent.PreparePrintA(PrintDocument1, e, "Kinetic", String.Empty, Seite, 1, String.Empty, True)
                         Else
-                            Werte = MyParent.PreparePrintA(PrintDocument1, e, String.Empty, Seite, 1, String.Empty, True)
+                            StartPos = MyParent.PreparePrintA(PrintDocument1, e, String.Empty, Seite, 1, String.Empty, True)
                         End If
 
-                        X = CSng(Werte(0))
-                        Y = CSng(Werte(1))
+                        X = CSng(StartPos(0))
+                        Y = CSng(StartPos(1))
 
                         Text = MyParent._lang.GetLangVal("frmKinetik", "PrintLabel1")
 
@@ -1446,37 +1445,37 @@ Friend Class frmKinetik
                         Text &= " : " & MyParent._MN_User.User_Name
                         e.Graphics.DrawString(Text, Schriftwerk, Pinsel, X, Y)
                         ' Offsets of 250 and 500 form three columns from the left start position.
-                        X = CSng(Werte(0)) + 250
+                        X = CSng(StartPos(0)) + 250
                         Text = MyParent._lang.GetLangVal("General", "Computer")
                         Text &= " : " & MyParent._MN_User.Computer_Name
                         e.Graphics.DrawString(Text, Schriftwerk, Pinsel, X, Y)
-                        X = CSng(Werte(0)) + 500
+                        X = CSng(StartPos(0)) + 500
                         Text = MyParent._lang.GetLangVal("General", "PhotometerSN")
                         Text &= " : " & MyParent._Geraet.Seriennummer
                         e.Graphics.DrawString(Text, Schriftwerk, Pinsel, X, Y)
                         Y = Y + (2 * Höhe)
-                        X = CSng(Werte(0))
+                        X = CSng(StartPos(0))
                         Text = MyParent._lang.GetLangVal("General", "Probe")
                         Text &= " : " & MyParent._tData.SampleComments
                         e.Graphics.DrawString(Text, Schriftwerk, Pinsel, X, Y)
-                        X = CSng(Werte(0)) + 250
+                        X = CSng(StartPos(0)) + 250
                         Text = MyParent._lang.GetLangVal("frmCreateMethod", "WL")
                         Text &= " [nm]: " & MyParent._tData.W1.ToString(CI)
                         e.Graphics.DrawString(Text, Schriftwerk, Pinsel, X, Y)
-                        X = CSng(Werte(0)) + 500
+                        X = CSng(StartPos(0)) + 500
                         Text = MyParent._lang.GetLangVal("frmScandaten", "Label2")
                         Text &= " [mm]: " & MyParent._tData.CuvetteString
                         e.Graphics.DrawString(Text, Schriftwerk, Pinsel, X, Y)
-                        X = CSng(Werte(0))
+                        X = CSng(StartPos(0))
                         Y = Y + (2 * Höhe)
                         Text = MyParent._lang.GetLangVal("frmCreateMethod", "lblTime2")
                         Text &= " [min]: " & MyParent._tData.Time.ToString(CI)
                         e.Graphics.DrawString(Text, Schriftwerk, Pinsel, X, Y)
-                        X = CSng(Werte(0)) + 250
+                        X = CSng(StartPos(0)) + 250
                         Text = MyParent._lang.GetLangVal("frmSimpleKinetik", "Interval")
                         Text &= " : " & MyParent._tData.Interval.ToString(CI)
                         e.Graphics.DrawString(Text, Schriftwerk, Pinsel, X, Y)
-                        X = CSng(Werte(0))
+                        X = CSng(StartPos(0))
                         Y = Y + (2 * Höhe)
                         Text = MyParent._lang.GetLangVal("General", "AuswertungNach")
 
@@ -1527,31 +1526,31 @@ Friend Class frmKinetik
 
                         'WEK
                         If MyParent._MN_User.Is_Staff = True Then
-                            X = CSng(Werte(0))
+                            X = CSng(StartPos(0))
                             Y += 2 * Höhe
                             Text = "E(max) = " & WEKMax.ToString(CI) & " E"
                             e.Graphics.DrawString(Text, Schriftwerk, Pinsel, X, Y)
 
-                            X = CSng(Werte(0)) + 250
+                            X = CSng(StartPos(0)) + 250
                             Text = "E(min) = " & WEKMin.ToString(CI) & " E"
                             e.Graphics.DrawString(Text, Schriftwerk, Pinsel, X, Y)
-                            X = CSng(Werte(0)) + 500
+                            X = CSng(StartPos(0)) + 500
                             Text = "Delta = " & WEKDelta.ToString(CI) & " E"
                             e.Graphics.DrawString(Text, Schriftwerk, Pinsel, X, Y)
 
                             Y = CSng(Y + 1.5 * Höhe)
-                            X = CSng(Werte(0))
+                            X = CSng(StartPos(0))
                             Text = "N = " & WEKCount.ToString(CI)
                             e.Graphics.DrawString(Text, Schriftwerk, Pinsel, X, Y)
-                            X = CSng(Werte(0)) + 250
+                            X = CSng(StartPos(0)) + 250
                             Text = "Mittelwert = " & WEKMed.ToString(CI) & " E"
                             e.Graphics.DrawString(Text, Schriftwerk, Pinsel, X, Y)
-                            X = CSng(Werte(0)) + 500
+                            X = CSng(StartPos(0)) + 500
                             Text = "Sigma = " & WEKSigma.ToString(CI)
                             e.Graphics.DrawString(Text, Schriftwerk, Pinsel, X, Y)
 
                             Y = CSng(Y + 1.5 * Höhe)
-                            X = CSng(Werte(0))
+                            X = CSng(StartPos(0))
                             Text = "Dauer = " & WEKTime.ToString(CI) & "sec."
                             e.Graphics.DrawString(Text, Schriftwerk, Pinsel, X, Y)
                         End If
@@ -1567,8 +1566,8 @@ Friend Class frmKinetik
             e.HasMorePages = False
         Finally
             PrintImage = Nothing
-            Werte = Nothing
-            Werte = Nothing
+            StartPos = Nothing
+            StartPos = Nothing
             BildRect = New Rectangle
             strLenge = 0
             Höhe = 0
