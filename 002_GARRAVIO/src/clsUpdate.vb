@@ -539,7 +539,7 @@ Friend Class clsUpdate
 
     Private Sub CopyExe()
         Dim strMessage As String = String.Empty
-        Dim lngDummi As Integer = 0
+        Dim intAnswer As Integer = 0
         Dim objExePro As System.Diagnostics.Process = Nothing
 
         Try
@@ -548,9 +548,9 @@ Friend Class clsUpdate
 
             MyParent._MNMessage.Hide()
             strMessage = MyParent._lang.GetLangVal("clsUpdate", "CloseApplication")
-            lngDummi = CInt(MessageBox.Show(strMessage, MyParent._lang.GetLangVal("General", "MessageBox Hinweis"), MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation))
+            intAnswer = CInt(MessageBox.Show(strMessage, MyParent._lang.GetLangVal("General", "MessageBox Hinweis"), MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation))
 
-            If lngDummi = DialogResult.Yes Then
+            If intAnswer = DialogResult.Yes Then
                 Dim Exepfad As String = System.IO.Path.Combine(Application.StartupPath, "uvvis_webupdater.exe")
 
                 If System.IO.File.Exists(Exepfad) Then
@@ -582,7 +582,7 @@ Friend Class clsUpdate
         Finally
             strMessage = String.Empty
             strMessage = Nothing
-            lngDummi = 0
+            intAnswer = 0
             objExePro = Nothing
         End Try
 
