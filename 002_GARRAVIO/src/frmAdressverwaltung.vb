@@ -1131,7 +1131,7 @@ Friend Class frmAdressverwaltung
             Dim Width As Single = 0.0!, Text As String
 
             Text = lstZ1L.Text
-            y = CSng(Pic.Image.Height - 4.0! * btgr.MeasureString(Text, Font8Bold).Height)
+            y = Pic.Image.Height - 4.0! * btgr.MeasureString(Text, Font8Bold).Height
             If chkLeft.Checked Then x = 5.0!
             If chkCenter.Checked Then
                 Text = lstZ1L.Text & " "
@@ -1149,7 +1149,7 @@ Friend Class frmAdressverwaltung
                 Width += btgr.MeasureString(Text, Font8Normal).Width
                 ' Right alignment keeps a 5 px margin from the right edge, matching x = 5 for left
                 ' alignment.
-                Width = CSng(Pic.Image.Width - 5 - Width)
+                Width = Pic.Image.Width - 5 - Width
                 x = Width
             End If
             Text = lstZ1L.Text
@@ -1173,13 +1173,13 @@ Friend Class frmAdressverwaltung
             If chkRight.Checked Then
                 Text = txtZ2.Text
                 Width = btgr.MeasureString(Text, Font8Normal).Width
-                Width = CSng(Pic.Image.Width - 5 - Width)
+                Width = Pic.Image.Width - 5 - Width
                 x = Width
             End If
             Text = txtZ2.Text
             btgr.DrawString(Text, Font8Normal, brush, x, y) 'Zeile 2
 
-            y = CSng(Pic.Image.Height - btgr.MeasureString(Text, Font8Bold).Height)
+            y = Pic.Image.Height - btgr.MeasureString(Text, Font8Bold).Height
 
             If chkLeft.Checked Then x = 5.0!
             If chkCenter.Checked Then
@@ -1191,7 +1191,7 @@ Friend Class frmAdressverwaltung
             If chkRight.Checked Then
                 Text = txtZ3.Text
                 Width = btgr.MeasureString(Text, Font8BoldItalic).Width
-                Width = CSng(Pic.Image.Width - 5 - Width)
+                Width = Pic.Image.Width - 5 - Width
                 x = Width
             End If
             Text = txtZ3.Text
