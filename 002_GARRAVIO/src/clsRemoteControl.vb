@@ -381,7 +381,7 @@ Friend Class clsRemoteControl
         End Try
     End Sub
 
-    Private Function IsPortAvailable2(ByVal Name As String) As Boolean
+    Private Function IsPortAvailable(ByVal Name As String) As Boolean
         Try
             Dim coms() As String = System.IO.Ports.SerialPort.GetPortNames
             Dim Element As String = String.Empty
