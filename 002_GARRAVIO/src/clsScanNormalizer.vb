@@ -458,11 +458,8 @@ Friend Class clsScanNormalizer
     ''' 1.596.
     ''' </summary>
     Private Function GAUSS(ByVal Z As Integer, ByVal W As Double) As Double
-        Dim R As Double
         Try
-            R = 0
-            R = (10 * (1 / (W * PI3)) * Math.Exp(-((Z ^ 2) / (2 * (W ^ 2)))))
-            Return R
+            Return (10 * (1 / (W * PI3)) * Math.Exp(-((Z ^ 2) / (2 * (W ^ 2)))))
         Catch ex As System.Exception
             WriteError("Function GAUSS, Z = " & Z.ToString(CI) & _
             ", W = " & W.ToString(CI), ex)
