@@ -33,7 +33,7 @@ Friend Class clsSprachverwaltung
     Private path As String = String.Empty
     Private langTbl As DataTable = Nothing
     Private isoTbl As DataTable = Nothing
-    Private sprachdatei As Boolean = False
+    Private SpracheGefunden As Boolean = False
     Private SprachIndex As Integer = -99
     Private ErrorCounter As Integer = 0
     '-----------------------------------------------------------------------------------------------
@@ -81,10 +81,10 @@ Friend Class clsSprachverwaltung
             SprachIndex = langTbl.Columns.IndexOf(Value) - 2
 
             ' On failure lng falls back to English, but SprachIndex stays negative and
-            ' sprachdatei keeps its old value. Get_ISO_Code then logs the error and returns
+            ' SpracheGefunden keeps its old value. Get_ISO_Code then logs the error and returns
             ' empty.
             If SprachIndex > -1 Then
-                sprachdatei = True
+                SpracheGefunden = True
                 lng = Value
             Else
                 lng = "English"
@@ -94,7 +94,7 @@ Friend Class clsSprachverwaltung
     End Property
     Friend ReadOnly Property AllOk() As Boolean
         Get
-            Return sprachdatei
+            Return SpracheGefunden
         End Get
     End Property
     Friend ReadOnly Property IsDisposed() As Boolean
@@ -202,7 +202,7 @@ Friend Class clsSprachverwaltung
             isoTbl = langDS.Tables("lang_iso_code")
             '-------------- von CreateLoadedFile ---------------------
             If langTbl.Columns.IndexOf(lng) > 0 Then
-                sprachdatei = True
+                SpracheGefunden = True
             End If
             ' Composite key on form and control name is what lets Rows.Find take the
             ' two-element array in GetLangVal2. Duplicate name pairs make this assignment
