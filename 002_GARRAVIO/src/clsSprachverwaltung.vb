@@ -240,7 +240,7 @@ Friend Class clsSprachverwaltung
         End Try
     End Function
     Private Function GetLangVal2(ByVal frm As String, ByVal cont As String) As String
-        Dim searc(1) As String
+        Dim FindKey(1) As String
         Dim iDR As DataRow = Nothing
         Dim rText As String = "NV"
         Try
@@ -248,9 +248,9 @@ Friend Class clsSprachverwaltung
             ' never found. A Nothing argument throws and yields "NV".
             frm = frm.Trim
             cont = cont.Trim
-            searc(0) = frm
-            searc(1) = cont
-            iDR = langTbl.Rows.Find(searc)
+            FindKey(0) = frm
+            FindKey(1) = cont
+            iDR = langTbl.Rows.Find(FindKey)
 
             If iDR IsNot Nothing Then
                 ' An empty or blank cell in the current language falls back to the English
@@ -278,8 +278,8 @@ Friend Class clsSprachverwaltung
             WriteError("Function GetLangVal2, frm = " & frm & ", cont = " & cont, ex)
             Return "NV"
         Finally
-            Erase searc
-            searc = Nothing
+            Erase FindKey
+            FindKey = Nothing
             iDR = Nothing
         End Try
         Return rText
