@@ -38,7 +38,7 @@ Friend Class clsSendToLIMS
     Private Thread_Gestartet As Boolean
     Private Ende As Boolean
     Private LastReceived As String
-    Private tr As String
+    Private Trennzeichen As String
 #End Region
 
 #Region "Properties"
@@ -250,7 +250,7 @@ Friend Class clsSendToLIMS
         Thread_Gestartet = False
         Ende = False
         LastReceived = String.Empty
-        tr = String.Empty
+        Trennzeichen = String.Empty
         disposed = False
     End Sub
 
@@ -391,19 +391,19 @@ Friend Class clsSendToLIMS
             a = MyParent._LIMS.SepChar
             Select Case a
                 Case 19
-                    tr = "@"
+                    Trennzeichen = "@"
                 Case 20
-                    tr = "~"
+                    Trennzeichen = "~"
                 Case 21
-                    tr = "#"
+                    Trennzeichen = "#"
                 Case 22
-                    tr = ","
+                    Trennzeichen = ","
                 Case 23
-                    tr = ";"
+                    Trennzeichen = ";"
                 Case Else
                     ' Codes 19 to 23 are fixed printable separators. Any other code is sent as the
                     ' character one above it. Example: SepChar 8 gives Chr(9), a tab.
-                    tr = Chr(a + 1)
+                    Trennzeichen = Chr(a + 1)
             End Select
 
             ' The trim and truncation are done in place in the caller's array. A size of 0 means
@@ -515,7 +515,7 @@ Friend Class clsSendToLIMS
                 ' sent.
                 If Not S(c) = "@" Then
                     If S(c) <> "@@" Then
-                        DataString.Append(S(c) & tr)
+                        DataString.Append(S(c) & Trennzeichen)
                     End If
                 End If
             Next
@@ -539,10 +539,10 @@ Friend Class clsSendToLIMS
             TempString = DataString.ToString.Trim
             ' Every appended field carries a trailing separator. At most two trailing separators
             ' are stripped, with a trim between them.
-            If TempString.Substring(TempString.Length - 1, 1) = tr Then
+            If TempString.Substring(TempString.Length - 1, 1) = Trennzeichen Then
                 TempString = TempString.Substring(0, TempString.Length - 1)
                 TempString = TempString.Trim
-                If TempString.Substring(TempString.Length - 1, 1) = tr Then
+                If TempString.Substring(TempString.Length - 1, 1) = Trennzeichen Then
                     TempString = TempString.Substring(0, TempString.Length - 1)
                     TempString = TempString.Trim
                 End If
@@ -577,7 +577,7 @@ Friend Class clsSendToLIMS
                 If MyParent._LIMS.CheckSumPos = 0 Then
                     ' With CheckSumPos 0 the output is separator, checksum, end character. Any
                     ' other value gives end character, checksum.
-                    ReturnString.Append(tr & CheckSum & EndZeichen)
+                    ReturnString.Append(Trennzeichen & CheckSum & EndZeichen)
                 Else
                     ReturnString.Append(EndZeichen & CheckSum)
                 End If
