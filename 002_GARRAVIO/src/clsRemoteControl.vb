@@ -905,12 +905,12 @@ Friend Class clsRemoteControl
                         Me.STAT = False
                         Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
                     End If
-                    IndexSTX7 = Me.ComEingang.ToString.IndexOf(Me.SEP)
+                    IndexSTX7 = Me.ComEingang.IndexOf(Me.SEP)
                     ' Drops everything up to and including the first ';', so "R;TRUE" becomes
                     ' "TRUE". "U" replies skip this step, so the serial-number reply keeps its
                     ' semicolons for the caller to split.
                     If IndexSTX7 > -1 And Me.ComAbr <> "U" Then
-                        Me.ComEingang = Me.ComEingang.ToString.Substring(IndexSTX7 + 1)
+                        Me.ComEingang = Me.ComEingang.Substring(IndexSTX7 + 1)
                     End If
 
                 End If
@@ -1129,7 +1129,7 @@ Friend Class clsRemoteControl
             Me.ComAbr = "B"
             Me.Command = Me.STX & "i" & Me.SEP & "g" & Me.ETX
             Me.Clear()
-            Dim result As String = Me.ComEingang.ToString.Trim
+            Dim result As String = Me.ComEingang.Trim
             ' A leading "S" and then a leading ";" are removed. The next four fields are divided
             ' by ten, so "5461" becomes 546.1. With fewer than four fields the indexing throws,
             ' and the remaining entries stay 0.
