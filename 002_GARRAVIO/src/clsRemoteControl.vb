@@ -967,11 +967,9 @@ Friend Class clsRemoteControl
             End If
 
             Dim EingangOK As Boolean
-            ' This local shadows the SuchZähler field, so the frame search here does not affect
-            ' the error-logging counter in SetPhotometer.
-            Dim SuchZähler As Integer = Me.strbldUhrEingang.ToString.IndexOf(Me.STX)
-            Dim SuchZähler2 As Integer = Me.strbldUhrEingang.ToString.IndexOf(Me.ETX)
-            If SuchZähler > -1 And SuchZähler2 > SuchZähler Then
+            Dim IndexSTX As Integer = Me.strbldUhrEingang.ToString.IndexOf(Me.STX)
+            Dim IndexETX As Integer = Me.strbldUhrEingang.ToString.IndexOf(Me.ETX)
+            If IndexSTX > -1 And IndexETX > IndexSTX Then
                 EingangOK = True
             Else
                 EingangOK = False
@@ -997,8 +995,8 @@ Friend Class clsRemoteControl
                     ' becomes "0.123". The line goes to the parent only while the online or
                     ' statistics window is open.
                     If Eingang2.IndexOf(Me.STX & "R" & Me.SEP, StringComparison.Ordinal) > -1 Then
-                        SuchZähler = Eingang2.IndexOf(Me.STX)
-                        If SuchZähler > 0 Then Eingang2 = Eingang2.Substring(SuchZähler)
+                        IndexSTX = Eingang2.IndexOf(Me.STX)
+                        If IndexSTX > 0 Then Eingang2 = Eingang2.Substring(IndexSTX)
                         Eingang2 = Eingang2.Substring(3, Eingang2.Length - 4)
                         Me.UhrEingang = Me.CorrectCharacters(Eingang2)
                         If Me.MyParent.CheckOpenWindow("frmOnline") > -99 Or _
