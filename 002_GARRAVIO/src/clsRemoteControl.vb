@@ -1160,7 +1160,7 @@ Friend Class clsRemoteControl
             Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
             Me.ComEingang = "ERROR"
         End Try
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function StartBarCode() As String
@@ -1174,7 +1174,7 @@ Friend Class clsRemoteControl
             Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
             Me.ComEingang = "ERROR"
         End Try
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function StopBarCode() As String
@@ -1188,7 +1188,7 @@ Friend Class clsRemoteControl
             Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
             Me.ComEingang = "ERROR"
         End Try
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function DelMem() As String
@@ -1202,7 +1202,7 @@ Friend Class clsRemoteControl
             Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
             Me.ComEingang = "ERROR"
         End Try
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function DelMessungProbeNummer(ByVal ProbeNummer As String) As String
@@ -1220,7 +1220,7 @@ Friend Class clsRemoteControl
             Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
             Me.ComEingang = "ERROR"
         End Try
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function DelMessungUser(ByVal User As String) As String
@@ -1235,7 +1235,7 @@ Friend Class clsRemoteControl
             Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
             Me.ComEingang = "ERROR"
         End Try
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function DelMessungProbeort(ByVal Ort As String) As String
@@ -1250,7 +1250,7 @@ Friend Class clsRemoteControl
             Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
             Me.ComEingang = "ERROR"
         End Try
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function DelMet(ByVal MethodNumber As String) As String
@@ -1268,7 +1268,7 @@ Friend Class clsRemoteControl
             Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
             Me.ComEingang = "ERROR"
         End Try
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function GoToW(ByVal WaveLength1 As String, ByVal ShowMessage As Boolean, _
@@ -1312,7 +1312,7 @@ Friend Class clsRemoteControl
             Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
             Me.ComEingang = "ERROR"
         End Try
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function GetZero() As String
@@ -1326,7 +1326,7 @@ Friend Class clsRemoteControl
             Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
             Me.ComEingang = "ERROR"
         End Try
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function GetUVBorder() As String
@@ -1340,7 +1340,7 @@ Friend Class clsRemoteControl
             Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
             Me.ComEingang = "ERROR"
         End Try
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function GetStrey() As String
@@ -1357,7 +1357,7 @@ Friend Class clsRemoteControl
         ' All semicolons are removed, also from "ERROR" replies and from replies with several
         ' fields.
         Me.ComEingang = Me.ComEingang.Replace(";", String.Empty)
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function GetNewRefRawValue() As Int32
@@ -1473,7 +1473,7 @@ Friend Class clsRemoteControl
             Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
             Me.ComEingang = "ERROR"
         End Try
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function GetScanRawValue() As String
@@ -1487,7 +1487,7 @@ Friend Class clsRemoteControl
             Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
             Me.ComEingang = "ERROR"
         End Try
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function GetZeroScan(ByVal WaveLength1 As String, ByVal WaveLength2 As String, ByVal Lampe As Char) As String
@@ -1518,7 +1518,7 @@ Friend Class clsRemoteControl
             Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
             Me.ComEingang = "ERROR"
         End Try
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function GetExt() As String
@@ -1535,7 +1535,7 @@ Friend Class clsRemoteControl
             Me.ComEingang = "ERROR"
         End Try
 
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function GetScan() As String
@@ -1552,7 +1552,7 @@ Friend Class clsRemoteControl
             Me.ComEingang = "ERROR"
         End Try
 
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function GetHolmScan() As String
@@ -1579,7 +1579,7 @@ Friend Class clsRemoteControl
             Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
             Me.ComEingang = "ERROR"
         End Try
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function HalLampOn() As String
@@ -1596,7 +1596,7 @@ Friend Class clsRemoteControl
             Me.ComEingang = "ERROR"
         End Try
 
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function HalLampOff() As String
@@ -1613,7 +1613,7 @@ Friend Class clsRemoteControl
             Me.ComEingang = "ERROR"
         End Try
 
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function DLampOn() As String
@@ -1630,7 +1630,7 @@ Friend Class clsRemoteControl
             Me.ComEingang = "ERROR"
         End Try
 
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function DLampOff() As String
@@ -1647,7 +1647,7 @@ Friend Class clsRemoteControl
             Me.ComEingang = "ERROR"
         End Try
 
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function GetKin(ByVal IntervalSec As String, ByVal Minutes As String) As String
@@ -1666,7 +1666,7 @@ Friend Class clsRemoteControl
             Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
             Me.ComEingang = "ERROR"
         End Try
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function GetMemAll() As String
@@ -1680,7 +1680,7 @@ Friend Class clsRemoteControl
             Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
             Me.ComEingang = "ERROR"
         End Try
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function GetMemFilt(ByVal MethodNumber As String) As String
@@ -1698,7 +1698,7 @@ Friend Class clsRemoteControl
             Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
             Me.ComEingang = "ERROR"
         End Try
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function GetMet(ByVal MethodNumber As String) As String
@@ -1717,7 +1717,7 @@ Friend Class clsRemoteControl
             Me.ComEingang = "ERROR"
         End Try
 
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     ''' <summary>
@@ -1895,7 +1895,7 @@ Friend Class clsRemoteControl
             Me.ComEingang = "ERROR"
         End Try
 
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function GetMetList() As String
@@ -1909,7 +1909,7 @@ Friend Class clsRemoteControl
             Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
             Me.ComEingang = "ERROR"
         End Try
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function GetStreyCal() As String
@@ -1925,7 +1925,7 @@ Friend Class clsRemoteControl
         End Try
         ' An empty reply is reported as "ERROR", so callers never see an empty string here.
         If Me.ComEingang = String.Empty Then Me.ComEingang = "ERROR"
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function IsMetFree(ByVal MethodNumber As String) As String
@@ -1943,7 +1943,7 @@ Friend Class clsRemoteControl
             Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
             Me.ComEingang = "ERROR"
         End Try
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function GetUserName() As String
@@ -1957,7 +1957,7 @@ Friend Class clsRemoteControl
             Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
             Me.ComEingang = "ERROR"
         End Try
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function GetSer() As String
@@ -1973,7 +1973,7 @@ Friend Class clsRemoteControl
             Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
             Me.ComEingang = "ERROR"
         End Try
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function GetCuvette() As String
@@ -1989,10 +1989,10 @@ Friend Class clsRemoteControl
         End Try
         If Me.ComEingang = String.Empty Then Me.ComEingang = "ERROR"
         ' On a 2 mm setup, a "10" reply is reported as "2".
-        If Me.ComEingang.ToString = "10" And Me.MyParent._Is_2_mm Then
+        If Me.ComEingang = "10" And Me.MyParent._Is_2_mm Then
             Return "2"
         Else
-            Return Me.ComEingang.ToString
+            Return Me.ComEingang
         End If
     End Function
 
@@ -2009,7 +2009,7 @@ Friend Class clsRemoteControl
             Me.ComEingang = "ERROR"
             Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
         End Try
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Friend Function StartRemote() As String
@@ -2024,7 +2024,7 @@ Friend Class clsRemoteControl
             Me.ComEingang = "ERROR"
             Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
         End Try
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Private Function StopRemote() As String
@@ -2041,7 +2041,7 @@ Friend Class clsRemoteControl
             Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
         End Try
 
-        Return Me.ComEingang.ToString
+        Return Me.ComEingang
     End Function
 
     Private Function CorrectCharacters(ByVal myEingang As String) As String
