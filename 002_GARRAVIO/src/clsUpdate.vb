@@ -307,7 +307,7 @@ Friend Class clsUpdate
 
             ULog.Append(" - decompression suuccessfull" & ControlChars.NewLine)
 
-            CoypNewFiles(DecompressPath, IsSecondUpdate)
+            CopyNewFiles(DecompressPath, IsSecondUpdate)
 
         Catch ex As Exception
 
@@ -381,7 +381,7 @@ Friend Class clsUpdate
     ''' 
 
 
-    Private Sub CoypNewFiles(ByVal UpdatePfad As String, ByVal IsSecondUpdate As Boolean)
+    Private Sub CopyNewFiles(ByVal UpdatePfad As String, ByVal IsSecondUpdate As Boolean)
 
         Try
             ULog.Append(ControlChars.NewLine)
