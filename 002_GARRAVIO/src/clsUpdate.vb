@@ -211,9 +211,9 @@ Friend Class clsUpdate
             If wResponse.ContentLength >= 0 Then MyParent.ToolStripProgressBar1.Maximum = CInt(wResponse.ContentLength)
 
             'works with System.Net 1.0
-            Using filestrea As New System.IO.FileStream(TmpPath, IO.FileMode.Create)
+            Using fsOutFile As New System.IO.FileStream(TmpPath, IO.FileMode.Create)
                 Dim fsInFile As New System.IO.BinaryReader(wResponse.GetResponseStream)
-                Dim fsOutBinaryWriter As New System.IO.BinaryWriter(filestrea)
+                Dim fsOutBinaryWriter As New System.IO.BinaryWriter(fsOutFile)
 
                 Do
                     lngLen = fsInFile.Read(Buff, 0, 1024)
