@@ -501,25 +501,25 @@ Friend Class clsWriteXMLSpreadSheet
         Return style
     End Function
     Private Function GetDocInfo() As CDocumentInfo
-        Dim inIn As CDocumentInfo = New CDocumentInfo
+        Dim DocInfo As CDocumentInfo = New CDocumentInfo
         Try
-            inIn.Author = MyParent._MN_User.User_Name
-            inIn.Title = FileTitle
+            DocInfo.Author = MyParent._MN_User.User_Name
+            DocInfo.Title = FileTitle
             ' An empty title uses a fixed key for the document GUID.
             If FileTitle = String.Empty Then
-                inIn.Guid = MyParent.WriteGUID("MN_EXCEL_XML_SPREADSHEET", "WriteXMLSpreadSheet")
+                DocInfo.Guid = MyParent.WriteGUID("MN_EXCEL_XML_SPREADSHEET", "WriteXMLSpreadSheet")
             Else
-                inIn.Guid = MyParent.WriteGUID(FileTitle, "WriteXMLSpreadSheet")
+                DocInfo.Guid = MyParent.WriteGUID(FileTitle, "WriteXMLSpreadSheet")
             End If
-            inIn.Description = FileDescription
-            inIn.Created = MyParent.Get_Date_String
-            inIn.Company = MyParent._MN_User.Company_Name
-            inIn.AppName = Application.ProductVersion
+            DocInfo.Description = FileDescription
+            DocInfo.Created = MyParent.Get_Date_String
+            DocInfo.Company = MyParent._MN_User.Company_Name
+            DocInfo.AppName = Application.ProductVersion
         Catch ex As Exception
             WriteError("Function GetDocInfo", ex)
             Application.UseWaitCursor = False
         End Try
-        Return inIn
+        Return DocInfo
     End Function
     ''' <summary>
     ''' The values match the StyleType codes passed to GetStyle.
