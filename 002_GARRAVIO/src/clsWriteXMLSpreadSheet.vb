@@ -472,7 +472,7 @@ Friend Class clsWriteXMLSpreadSheet
             End If
             style.Font = font
             style.HoriAlignement = eStyleAlignmentHorizontal.Left
-        Catch exSHF As Exception
+        Catch ex As Exception
             Dim strI(15) As String
             strI(0) = "Function GetStyle, ID = "
             strI(1) = ID
@@ -491,7 +491,7 @@ Friend Class clsWriteXMLSpreadSheet
             strI(14) = ", Digits = "
             strI(15) = Digits.ToString(CI)
             Dim strThrown As String = String.Concat(strI)
-            WriteError(strThrown, exSHF)
+            WriteError(strThrown, ex)
             Application.UseWaitCursor = False
         Finally
             If Not font Is Nothing Then
