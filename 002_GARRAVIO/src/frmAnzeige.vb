@@ -242,9 +242,7 @@ Friend Class frmAnzeige
                 If Not txtAnzeige.Text = String.Empty And Not Inhalt = String.Empty Then
                     Dim sText As String = Inhalt
                     If MyParent._Printer.UseGUID Then
-                        Dim GUID As String = String.Empty
-                        GUID = MyParent.WriteGUID("ViewWindowToClipboard", String.Empty)
-                        sText &= vbNewLine & "Document ID : " & GUID
+                        sText &= vbNewLine & "Document ID : " & MyParent.WriteGUID("ViewWindowToClipboard", String.Empty)
                     End If
 
                     If sText.Length > 0 Then Clipboard.SetText(sText)
