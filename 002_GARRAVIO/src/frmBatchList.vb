@@ -326,20 +326,20 @@ Friend Class frmBatchList
                 Return False
             End If
 
-            Dim b1 As String
+            Dim Probenname As String
             Dim Verd As Double
 
             Dim i As Integer
 
-            Dim bx As Boolean
-            Dim d1, d2 As Double
+            Dim IsStandard As Boolean
+            Dim Sollwert, Toleranz As Double
 
             ' The last grid row is the new-row placeholder whose cells hold no values, so it is
             ' skipped; reading its name cell would throw and make the check fail.
             For i = 0 To DGV.Rows.Count - 2
                 row = DGV.Rows(i)
-                b1 = row.Cells(1).Value.ToString.Trim ' Probenname 
-                If b1 = String.Empty Then ' Probenname 
+                Probenname = row.Cells(1).Value.ToString.Trim ' Probenname 
+                If Probenname = String.Empty Then ' Probenname 
                     row.Cells(1).Selected = True
                     System.Media.SystemSounds.Hand.Play()
                     Return False
@@ -359,17 +359,17 @@ Friend Class frmBatchList
 
 
                 ' Check thickness & concentration
-                bx = CBool(row.Cells(4).Value)
+                IsStandard = CBool(row.Cells(4).Value)
 
-                If bx Then
-                    d1 = CDbl(row.Cells(5).Value)
-                    d2 = CDbl(row.Cells(6).Value)
-                    If d1 = 0 Then
+                If IsStandard Then
+                    Sollwert = CDbl(row.Cells(5).Value)
+                    Toleranz = CDbl(row.Cells(6).Value)
+                    If Sollwert = 0 Then
                         row.Cells(5).Selected = True
                         System.Media.SystemSounds.Hand.Play()
                         Return False
                     End If
-                    If d2 = 0 Then
+                    If Toleranz = 0 Then
                         row.Cells(6).Selected = True
                         System.Media.SystemSounds.Hand.Play()
                         Return False
