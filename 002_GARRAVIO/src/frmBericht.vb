@@ -220,11 +220,9 @@ Friend Class frmBericht
             If Not txtBericht.Text = String.Empty Then
                 ' Ganzer Inhalt
                 If MyParent._Printer.UseGUID Then
-                    Dim guid As String = String.Empty
-                    guid = MyParent.WriteGUID("ReportWindowToClipboard", String.Empty)
                     ' For the whole text, the ID is appended to the window itself. Every copy adds
                     ' another line, and it ends up in the saved Report.
-                    txtBericht.Text &= vbNewLine & "Document ID : " & guid
+                    txtBericht.Text &= vbNewLine & "Document ID : " & MyParent.WriteGUID("ReportWindowToClipboard", String.Empty)
                 End If
                 If txtBericht.Text.Length > 0 Then Clipboard.SetText(txtBericht.Text)
             End If
