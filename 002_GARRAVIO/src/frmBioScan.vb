@@ -922,10 +922,8 @@ Friend Class frmBioScan
                 End If
                 If MyParent._Printer.UseGUID Then
                     dr = ndt.NewRow
-                    Dim Guid As String = String.Empty
-                    Guid = MyParent.WriteGUID("BioScan", MyParent._Scans(0).SampleName)
                     dr.Item(0) = "GUID ="
-                    dr.Item(2) = Guid
+                    dr.Item(2) = MyParent.WriteGUID("BioScan", MyParent._Scans(0).SampleName)
                     ndt.Rows.Add(dr)
                 End If
                 nds.Tables.Add(ndt)
