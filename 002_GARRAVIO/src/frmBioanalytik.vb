@@ -642,10 +642,7 @@ Friend Class frmBioanalytik
             Protokoll = GetProtocol()
 
             If (MyParent._Printer.UseGUID = True) Then
-                Dim guid As String = String.Empty
-                guid = MyParent.WriteGUID("BioanalysisToClipboard", String.Empty)
-                Protokoll &= vbCrLf & "Document ID : " & guid
-                guid = String.Empty
+                Protokoll &= vbCrLf & "Document ID : " & MyParent.WriteGUID("BioanalysisToClipboard", String.Empty)
             End If
 
             If (Protokoll <> String.Empty) Then
