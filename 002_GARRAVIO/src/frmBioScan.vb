@@ -197,7 +197,7 @@ Friend Class frmBioScan
             Dim Lower_X_Value, Higher_X_Value As Integer
             Dim i As Integer
             Dim ID As String
-            Dim A260, A280, AL, A320 As Double
+            Dim A230, A260, A280, A320 As Double
             Dim IND230, IND260, IND280, IND320 As Integer
             For i = 0 To MyParent._Scans.GetUpperBound(0)
                 ID = MyParent._Scans(i).SampleName
@@ -209,7 +209,7 @@ Friend Class frmBioScan
                 IND260 = GetIndex(Lower_X_Value, 260)
                 IND280 = GetIndex(Lower_X_Value, 280)
                 IND320 = GetIndex(Lower_X_Value, ZeroWL)
-                A260 = -99 : A280 = -99 : AL = -99 : A320 = -99
+                A230 = -99 : A260 = -99 : A280 = -99 : A320 = -99
                 ' Only scans that cover at least 230 to 320 nm get a row. The -99 placeholders
                 ' above are therefore never written to the table. A scan that fails this test is
                 ' skipped silently, and the message below appears only when no scan passed.
@@ -217,22 +217,19 @@ Friend Class frmBioScan
                     ' Raw data reads EPoint, otherwise GPoint. The protocol and export list the
                     ' smooth factor only in the second case.
                     If chkRaw.Checked Then
-                        A260 = MyParent._Scans(i).EPoint(IND230)
-                        A280 = MyParent._Scans(i).EPoint(IND260)
-                        AL = MyParent._Scans(i).EPoint(IND280)
+                        A230 = MyParent._Scans(i).EPoint(IND230)
+                        A260 = MyParent._Scans(i).EPoint(IND260)
+                        A280 = MyParent._Scans(i).EPoint(IND280)
                         A320 = MyParent._Scans(i).EPoint(IND320)
                     Else
-                        A260 = MyParent._Scans(i).GPoint(IND230)
-                        A280 = MyParent._Scans(i).GPoint(IND260)
-                        AL = MyParent._Scans(i).GPoint(IND280)
+                        A230 = MyParent._Scans(i).GPoint(IND230)
+                        A260 = MyParent._Scans(i).GPoint(IND260)
+                        A280 = MyParent._Scans(i).GPoint(IND280)
                         A320 = MyParent._Scans(i).GPoint(IND320)
                     End If
                     Found = True
-                    ' The local names do not match what they hold: A260 holds the 230 nm reading,
-                    ' A280 the 260 nm reading and AL the 280 nm reading. This argument order maps
-                    ' them back, so the row's A260 gets the 260 nm value, A280 gets 280 nm, and AL
-                    ' gets the 230 nm value with Lamda set to 230.
-                    CreateDataRow(ID, Custom_Date_Value, Custom_Time_Value, A280, AL, 230, A260, A320, i)
+                    ' Lamda is 230, so the row's AL (the reading at Lamda) gets the 230 nm value.
+                    CreateDataRow(ID, Custom_Date_Value, Custom_Time_Value, A260, A280, 230, A230, A320, i)
                 End If
             Next i
             If Not Found Then
