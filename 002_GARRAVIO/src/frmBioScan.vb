@@ -550,26 +550,26 @@ Friend Class frmBioScan
     ''' </summary>
     Private Sub SetNewLambda(ByVal RowIndex As Integer)
         Try
-            Dim a260, zwert As Double
+            Dim a260, ALamda As Double
             Dim nr As Integer = CInt(dt.Rows(RowIndex)(16))
             Dim low As Integer = CInt(MyParent._Scans(nr).Minimum_X_Value)
-            Dim L, neu As Integer
-            L = -99 : neu = -99 : zwert = -99!
+            Dim L, INDL As Integer
+            L = -99 : INDL = -99 : ALamda = -99!
             L = CInt(dt.Rows(RowIndex)(11)) 'Lamda
             If L < low Or L > CInt(MyParent._Scans(nr).Maximum_X_Value) Then
                 Grid1.Rows(RowIndex).Cells(11).Value = 230
                 Exit Sub
             End If
             a260 = CDbl(dt.Rows(RowIndex)(6)) 'A 260
-            neu = GetIndex(low, L)
+            INDL = GetIndex(low, L)
             If chkRaw.Checked Then
-                zwert = MyParent._Scans(nr).EPoint(neu)
+                ALamda = MyParent._Scans(nr).EPoint(INDL)
             Else
-                zwert = MyParent._Scans(nr).GPoint(neu)
+                ALamda = MyParent._Scans(nr).GPoint(INDL)
             End If
-            a260 = a260 / zwert
+            a260 = a260 / ALamda
             dt.Rows(RowIndex)(11) = L 'Lamda
-            dt.Rows(RowIndex)(12) = Math.Round(zwert, 3) 'A (Lamda)
+            dt.Rows(RowIndex)(12) = Math.Round(ALamda, 3) 'A (Lamda)
             dt.Rows(RowIndex)(9) = Math.Round(a260, 3) 'A 260/A(L)
             ' The header becomes generic as soon as any row uses a wavelength other than 230.
             ' CheckGridTitle restores the A260/A230 header only when every row is back at 230.
