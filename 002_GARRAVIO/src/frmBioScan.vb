@@ -435,7 +435,6 @@ Friend Class frmBioScan
     Private Function GetProtocolText() As String
         Dim sb As New StringBuilder(5000)
         Dim i, j As Integer
-        Dim Guid As String
         Try
             MyParent.SetProtocolLanguage()
             If MyParent._Customer.Z1L <> String.Empty Then
@@ -474,10 +473,8 @@ Friend Class frmBioScan
                 sb.Append(vbCrLf)
             Next
             If MyParent._Printer.UseGUID Then
-                Guid = String.Empty
-                Guid = MyParent.WriteGUID("BioScanToClipboard", MyParent._Scans(0).ExperimentTitle)
                 sb.Append(vbCrLf)
-                sb.Append(vbCrLf & "Document ID : " & Guid)
+                sb.Append(vbCrLf & "Document ID : " & MyParent.WriteGUID("BioScanToClipboard", MyParent._Scans(0).ExperimentTitle))
             End If
         Catch ex As Exception
             WriteError("Function GetProtocolText", ex)
