@@ -500,7 +500,7 @@ Friend Class frmBioanalytik
                 msg = MyParent._lang.GetLangVal("frmBioanalytik", "MethodExists")
                 box = MessageBox.Show(msg, MyParent._lang.GetLangVal("General", "MessageBox Warnung"), MessageBoxButtons.YesNo, MessageBoxIcon.Warning)
 
-                If (box = vbYes) Then
+                If (box = Windows.Forms.DialogResult.Yes) Then
                     daten = MyParent._Com1.DelMet("299")
                     daten = MyParent._Com1.SetMet(BioMethod)
                 Else
