@@ -1026,7 +1026,7 @@ Friend Class frmBioanalytik
 
     Private Sub BioTest()
         Dim Value As String
-        Dim Doppelwert As Integer
+        Dim LetzterWLIndex As Integer
         Dim i As Integer
 
         Try
@@ -1039,7 +1039,7 @@ Friend Class frmBioanalytik
 
             Value = String.Empty
             i = 0
-            Doppelwert = 2
+            LetzterWLIndex = 2
             ProgressBar1.Minimum = 0
             ' The local bar advances 1, 2, 5, 7, then one step per sample wavelength, then 12. Its
             ' maximum of 13 leaves room for all three wavelengths.
@@ -1068,10 +1068,10 @@ Friend Class frmBioanalytik
                 Sleep(200)
                 ProgressBar1.Value = 2
                 FirstCuvette = MyParent._Com1.GetCuvette
-                ' Blank mode reads WL(0) and WL(1) only. Reference mode keeps Doppelwert at 2, so
+                ' Blank mode reads WL(0) and WL(1) only. Reference mode keeps LetzterWLIndex at 2, so
                 ' the sample loop also reads WL(2), the reference wavelength.
-                Doppelwert = 1
-                For i = 0 To Doppelwert
+                LetzterWLIndex = 1
+                For i = 0 To LetzterWLIndex
                     GetZeroValue(WL(i), i)
                 Next
 
@@ -1094,7 +1094,7 @@ Friend Class frmBioanalytik
 
             If (RadioButton3.Checked = True) Then
                 ' mit Referenz
-                Doppelwert = 2
+                LetzterWLIndex = 2
             End If
 
             If MyParent.InsertSampleCuvetteInPhotometer() = False Then
@@ -1117,7 +1117,7 @@ Friend Class frmBioanalytik
             ProgressBar1.Value = 7
             ' Each index reads the wavelength WL(i) into RawExtNull(i) and RawExt(i). The index
             ' order must match Ext(0), Ext(1) and the reference index 2 used in CalcRefResult.
-            For i = 0 To Doppelwert
+            For i = 0 To LetzterWLIndex
                 GetExtValue(WL(i), i)
                 If (ProgressBar1.Value < ProgressBar1.Maximum) Then
                     ProgressBar1.Value += 1
