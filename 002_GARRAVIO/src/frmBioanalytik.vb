@@ -1152,7 +1152,7 @@ Friend Class frmBioanalytik
 
     Private Function GetProtocol() As String
         Dim sb As New StringBuilder(5000)
-        Dim L7 As String
+        Dim ExtinktionText As String
 
         Try
             ' Before any calculation the protocol is empty, so copy, print and save do nothing.
@@ -1177,12 +1177,12 @@ Friend Class frmBioanalytik
             sb.Append(lblID.Text & " : " & txtID.Text & vbCrLf)
             sb.Append(lblBezeichnung.Text & " : " & txtBezeichnung.Text & vbCrLf)
             sb.Append(lblFaktor.Text & " : " & txtFaktor.Text & vbCrLf)
-            L7 = MyParent._lang.GetLangVal("General", "Extinktion")
-            sb.Append("WL 1 : " & txtWL1.Text & " nm, " & L7 & " = " & Math.Round(Ext(0), 3).ToString(CI) & vbCrLf)
+            ExtinktionText = MyParent._lang.GetLangVal("General", "Extinktion")
+            sb.Append("WL 1 : " & txtWL1.Text & " nm, " & ExtinktionText & " = " & Math.Round(Ext(0), 3).ToString(CI) & vbCrLf)
             If (Warnung(0) <> String.Empty) Then
                 sb.Append(Warnung(0) & vbCrLf)
             End If
-            sb.Append("WL 2 : " & lstWL2.Text & " nm, " & L7 & " = " & Math.Round(Ext(1), 3).ToString(CI) & vbCrLf)
+            sb.Append("WL 2 : " & lstWL2.Text & " nm, " & ExtinktionText & " = " & Math.Round(Ext(1), 3).ToString(CI) & vbCrLf)
             If (Warnung(1) <> String.Empty) Then
                 sb.Append(Warnung(1) & vbCrLf)
             End If
