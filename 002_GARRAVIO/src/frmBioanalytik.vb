@@ -1007,8 +1007,8 @@ Friend Class frmBioanalytik
             End If
             ' This follows the same retry rule as GetZeroValue. The reference counts read here are
             ' the denominator of Korrekturfaktor in blank mode.
-            RawExtNull(Pos) = Val(MyParent._Com1.GetNewRefRawValue())
-            If (RawExtNull(Pos) < 1) Then Sleep(500) : RawExtNull(Pos) = Val(MyParent._Com1.GetNewRefRawValue())
+            RawExtNull(Pos) = MyParent._Com1.GetNewRefRawValue()
+            If (RawExtNull(Pos) < 1) Then Sleep(500) : RawExtNull(Pos) = MyParent._Com1.GetNewRefRawValue()
             If (RawExtNull(Pos) < 1) Then MyParent._Geraet.OutOfRange = True
 
             RawExt(Pos) = MyParent._Com1.GetNewMeasRawValue()
