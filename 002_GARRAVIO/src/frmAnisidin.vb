@@ -345,8 +345,7 @@ Friend Class frmAnisidin
             ' protocol.
             If MyParent._Printer.UseGUID Then
                 Protokoll &= vbNewLine
-                Dim strGUID As String = MyParent.WriteGUID("Anisidinzahl", txtBezeichnung.Text)
-                Protokoll &= "Document ID : " & strGUID
+                Protokoll &= "Document ID : " & MyParent.WriteGUID("Anisidinzahl", txtBezeichnung.Text)
             End If
             ' Empty when nothing has been measured. Clipboard.SetText throws on an empty string.
             If Protokoll.Trim.Length > 0 Then
