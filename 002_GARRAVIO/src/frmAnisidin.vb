@@ -1085,7 +1085,7 @@ Friend Class frmAnisidin
         MyParent.SetProtocolLanguage()
         Dim Result As New System.Text.StringBuilder(50000)
         Dim z As Integer
-        Dim M As DataRow = Nothing
+        Dim dr As DataRow = Nothing
         Try
             Result.Append("MN - QUARIRIA® Anisidinzahl" & vbNewLine)
             Result.Append(MyParent._lang.GetLangVal("frmFarbe", "CIE According") & " ")
@@ -1113,18 +1113,18 @@ Friend Class frmAnisidin
                 Result.Append(ExTable.Columns(4).ColumnName & ChrW(9))
                 Result.Append(ExTable.Columns(5).ColumnName & ChrW(9))
                 Result.Append(ExTable.Columns(9).ColumnName & vbNewLine)
-                M = Nothing
+                dr = Nothing
 
                 For z = 0 To ExTable.Rows.Count - 1
 
-                    M = ExTable.Rows(z)
-                    Result.Append(M(0).ToString & ChrW(9))
-                    Result.Append(M(7).ToString & ChrW(9) & ChrW(9))
-                    Result.Append(M(3).ToString & ChrW(9))
-                    Result.Append(M(2).ToString & ChrW(9) & ChrW(9))
-                    Result.Append(M(4).ToString & ChrW(9))
-                    Result.Append(M(5).ToString & ChrW(9))
-                    Result.Append(M(9).ToString & vbNewLine)
+                    dr = ExTable.Rows(z)
+                    Result.Append(dr(0).ToString & ChrW(9))
+                    Result.Append(dr(7).ToString & ChrW(9) & ChrW(9))
+                    Result.Append(dr(3).ToString & ChrW(9))
+                    Result.Append(dr(2).ToString & ChrW(9) & ChrW(9))
+                    Result.Append(dr(4).ToString & ChrW(9))
+                    Result.Append(dr(5).ToString & ChrW(9))
+                    Result.Append(dr(9).ToString & vbNewLine)
                 Next
             Catch ex As Exception
                 Result.Append("Error reading export database!" & vbNewLine)
