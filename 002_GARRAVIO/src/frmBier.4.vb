@@ -507,7 +507,7 @@ Partial Friend Class frmBier
     ''' holding two values.
     ''' </summary>
     Private Sub GetSpecialReport(ByVal Küvette As String, ByVal ShowFactor As Boolean, _
-    ByVal unid As String, ByVal Test As Integer)
+    ByVal Unit As String, ByVal Test As Integer)
 
         Dim Index As Integer
 
@@ -534,20 +534,20 @@ Partial Friend Class frmBier
                 Case 1
                     'Cyclamat
                     For Index = 0 To 3
-                        txtErgebnis.Text &= Cyclamat(Index)(0).ToString(CI) & " " & unid & " = " & Cyclamat(Index)(1).ToString(CI) & vbCrLf
+                        txtErgebnis.Text &= Cyclamat(Index)(0).ToString(CI) & " " & Unit & " = " & Cyclamat(Index)(1).ToString(CI) & vbCrLf
                     Next
                     txtErgebnis.Text &= lblEx11.Text & vbCrLf
                 Case 2
                     'Eisen
                     For Index = 0 To 3
-                        txtErgebnis.Text &= Eisen(Index)(0).ToString(CI) & " " & unid & " = " & Eisen(Index)(1).ToString(CI) & vbCrLf
+                        txtErgebnis.Text &= Eisen(Index)(0).ToString(CI) & " " & Unit & " = " & Eisen(Index)(1).ToString(CI) & vbCrLf
                     Next
                     txtErgebnis.Text &= lblEx11.Text & " " & lblEx12.Text & " ,  "
                     txtErgebnis.Text &= lblEx21.Text & " " & lblEx22.Text & vbCrLf
                 Case 3
                     'Kupfer
                     For Index = 0 To 5
-                        txtErgebnis.Text &= Kupfer(Index)(0).ToString(CI) & " " & unid & " = " & Kupfer(Index)(1).ToString(CI) & vbCrLf
+                        txtErgebnis.Text &= Kupfer(Index)(0).ToString(CI) & " " & Unit & " = " & Kupfer(Index)(1).ToString(CI) & vbCrLf
                     Next
                     txtErgebnis.Text &= lblEx11.Text & " ,  "
                     txtErgebnis.Text &= lblEx21.Text & vbCrLf
@@ -577,7 +577,7 @@ Partial Friend Class frmBier
 
         Catch ex As Exception
             WriteError("Sub GetSpecialReport, Küvette = " & Küvette & _
-            ", ShowFactor = " & ShowFactor.ToString & ", unid = " & unid & ", Test = " & Test.ToString(CI), ex)
+            ", ShowFactor = " & ShowFactor.ToString & ", unid = " & Unit & ", Test = " & Test.ToString(CI), ex)
         End Try
 
         MyParent.SetFormLanguage()
