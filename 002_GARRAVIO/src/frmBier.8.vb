@@ -394,7 +394,7 @@ Partial Friend Class frmBier
 		If Not TestIsMeasured Then Exit Sub
 
 		Dim ValueOutput As String
-		Dim ValueInt As Double = 0
+		Dim ValueNumber As Double = 0
 
 		ValueOutput = String.Empty
 		' Val only reads "." as the decimal separator, whatever the culture, so "1,25" would
@@ -404,11 +404,11 @@ Partial Friend Class frmBier
 			'Trennung nach Wert und Kennzeichen
 			If Value.IndexOf("<", StringComparison.Ordinal) > -1 Or Value.IndexOf(">", StringComparison.Ordinal) > -1 Or Val(Value) < 0 Then
 				ValueOutput = Value
-				ValueInt = 0
+				ValueNumber = 0
 				Decimals = 1
 			Else
 				ValueOutput = String.Empty
-				ValueInt = Val(Value)
+				ValueNumber = Val(Value)
 				Decimals = MyParent.GetDecimals(Value)
 			End If
 
@@ -431,7 +431,7 @@ Partial Friend Class frmBier
 			ExportRow(3) = arr2(0) 'Analysendatum
 			ExportRow(4) = MyParent.Get_Time_String 'Analysenzeit
 			ExportRow(5) = TestZähler 'Messwiederholung
-			ExportRow(6) = ValueInt 'Messwert
+			ExportRow(6) = ValueNumber 'Messwert
 			ExportRow(7) = Unit 'Masseinheit
 			ExportRow(8) = ValueOutput 'Probenkennung
 			' A dilution set from the sample list takes precedence over the MyVerdünnung argument.
