@@ -426,9 +426,9 @@ Partial Friend Class frmBier
 			ExportRow(0) = lstTest.Text.Substring(0, 3) '3-stellige Methoden-ID
 			ExportRow(1) = lstTest.Text.Substring(6).Trim 'Methodenname
 			ExportRow(2) = MyParent._lang.GetLangVal("XML_Photometer", "Ort")     'Standort
-			Dim arr2() As String = MyParent.GetCreationDate(False, True)
-			arr2(0) = arr2(0).Replace("#", String.Empty)
-			ExportRow(3) = arr2(0) 'Analysendatum
+			Dim CreationDate() As String = MyParent.GetCreationDate(False, True)
+			CreationDate(0) = CreationDate(0).Replace("#", String.Empty)
+			ExportRow(3) = CreationDate(0) 'Analysendatum
 			ExportRow(4) = MyParent.Get_Time_String 'Analysenzeit
 			ExportRow(5) = TestZähler 'Messwiederholung
 			ExportRow(6) = ValueNumber 'Messwert
