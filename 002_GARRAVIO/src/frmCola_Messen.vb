@@ -539,7 +539,7 @@ Friend Class frmCola_Messen
         Dim Extinktion As Double = Nothing
 
         Dim ErrMsg As String = String.Empty
-        Dim Start As Integer = Nothing
+        Dim LetzteProbe As Integer = Nothing
 
         Try
             If Not MyParent.CheckConnection(New Object, New EventArgs) Then
@@ -662,13 +662,13 @@ Friend Class frmCola_Messen
                 End If
             End If
 
-            Start = 0
+            LetzteProbe = 0
             Abweichung = 0
 
             ' With duplicate determination the loop reads two cuvettes into ProbeExtinktion(0) and
             ' (1). Otherwise it reads only slot 0.
-            If chkDoppel.Checked Then Start = 1
-            For Cnt As Integer = 0 To Start
+            If chkDoppel.Checked Then LetzteProbe = 1
+            For Cnt As Integer = 0 To LetzteProbe
                 ' The bar shows 1 for the first cuvette and 3 for the second, and returns to 2
                 ' after each reading. The maximum is 4.
                 ProgressBar1.Value = 2 * Cnt + 1
