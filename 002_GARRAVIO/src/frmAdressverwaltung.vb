@@ -255,7 +255,7 @@ Friend Class frmAdressverwaltung
     ''' otherwise the size of the newly loaded logo, so the preview keeps the same proportions. It
     ''' replaces the bmp and btgr fields.
     ''' </summary>
-    Private Sub InitialzeEmptyImage(IsLoad As Boolean)
+    Private Sub InitializeEmptyImage(IsLoad As Boolean)
         Try
             If IsLoad Then
                 bmp = New Bitmap(300, 50)
@@ -288,7 +288,7 @@ Friend Class frmAdressverwaltung
         If Not MyParent.Runs_On_Vista Then Me.Height += 12
 
         Try
-            InitialzeEmptyImage(True)
+            InitializeEmptyImage(True)
 
             Set_Text()
 
@@ -432,7 +432,7 @@ Friend Class frmAdressverwaltung
             End If
             FullImage = LoadImageFile(myImagePath)
 
-            InitialzeEmptyImage(False)
+            InitializeEmptyImage(False)
 
             MyParent._Customer.Image = FullImage
             ' A logo at least as wide as the preview goes to page width, and a smaller one is
