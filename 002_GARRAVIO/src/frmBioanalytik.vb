@@ -949,7 +949,7 @@ Friend Class frmBioanalytik
         Dim msg As String = String.Empty
         Dim returnvalue As Boolean = True
         Try
-            BioInput = MyParent._Com1.GoToW(Wellenlänge.ToString, True, True)
+            BioInput = MyParent._Com1.GoToW(Wellenlänge, True, True)
             ' The wait of 3 s gives the instrument time to reach the wavelength before the status
             ' is read. A reply of "EMPTY" or a false Status makes this function return False.
             Sleep(3000)
