@@ -69,9 +69,7 @@ Friend Class frmHash
         Try
             ' Empty input keeps the previous hash unchanged.
             If txtEingabe.Text <> String.Empty Then
-                Dim hs As String = MyParent.CreateHash(txtEingabe.Text)
-
-                txtHash.Text = hs
+                txtHash.Text = MyParent.CreateHash(txtEingabe.Text)
             End If
         Catch ex As Exception
             WriteError("Sub cmdOK_Click, txtEingabe.Text = " & txtEingabe.Text, ex)
