@@ -92,22 +92,22 @@ Partial Friend Class frmIQK
         Try
             ' -99 means every required cell has a value. If several cells are null, the last
             ' failing check wins, so Name (80) is reported ahead of Number (70) and the rest.
-            Dim DBNull As Integer = -99
+            Dim NullPosition As Integer = -99
             If row Is Nothing Then
                 Exit Sub
             End If
             ' The two LOT cells and the concentration are only required in IQK mode.
             If IsIQK Then
-                If CBool(row.Cells(10).Value Is System.DBNull.Value) Then DBNull = 10
-                If CBool(row.Cells(9).Value Is System.DBNull.Value) Then DBNull = 20
-                If CBool(row.Cells(7).Value Is System.DBNull.Value) Then DBNull = 30
+                If CBool(row.Cells(10).Value Is System.DBNull.Value) Then NullPosition = 10
+                If CBool(row.Cells(9).Value Is System.DBNull.Value) Then NullPosition = 20
+                If CBool(row.Cells(7).Value Is System.DBNull.Value) Then NullPosition = 30
             End If
-            If CBool(row.Cells(6).Value Is System.DBNull.Value) Then DBNull = 40
-            If CBool(row.Cells(5).Value Is System.DBNull.Value) Then DBNull = 50
-            If CBool(row.Cells(4).Value Is System.DBNull.Value) Then DBNull = 60
-            If CBool(row.Cells(0).Value Is System.DBNull.Value) Then DBNull = 70
-            If CBool(row.Cells(1).Value Is System.DBNull.Value) Then DBNull = 80
-            If DBNull < 0 Then
+            If CBool(row.Cells(6).Value Is System.DBNull.Value) Then NullPosition = 40
+            If CBool(row.Cells(5).Value Is System.DBNull.Value) Then NullPosition = 50
+            If CBool(row.Cells(4).Value Is System.DBNull.Value) Then NullPosition = 60
+            If CBool(row.Cells(0).Value Is System.DBNull.Value) Then NullPosition = 70
+            If CBool(row.Cells(1).Value Is System.DBNull.Value) Then NullPosition = 80
+            If NullPosition < 0 Then
                 Methodennummer = row.Cells(0).Value.ToString.Trim
                 Methodenname = row.Cells(1).Value.ToString.Trim
 
@@ -212,7 +212,7 @@ Partial Friend Class frmIQK
 
             Else
                 Dim NullText As String = String.Empty
-                Select Case DBNull
+                Select Case NullPosition
                     Case 10
                         NullText = "LOT_ST"
                     Case 20
@@ -231,7 +231,7 @@ Partial Friend Class frmIQK
                         NullText = "Name"
                 End Select
                 Dim cText As String = "frmIQK, Sub FillWindow" & vbCrLf
-                cText &= " - datarow field " & NullText & " is dbnull in position " & DBNull.ToString(CI)
+                cText &= " - datarow field " & NullText & " is dbnull in position " & NullPosition.ToString(CI)
                 WriteError("Sub FillWindow, " & cText, Nothing)
             End If
         Catch ex As Exception
