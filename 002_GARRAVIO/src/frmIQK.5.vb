@@ -98,15 +98,15 @@ Partial Friend Class frmIQK
             End If
             ' The two LOT cells and the concentration are only required in IQK mode.
             If IsIQK Then
-                If CBool(row.Cells(10).Value Is System.DBNull.Value) Then NullPosition = 10
-                If CBool(row.Cells(9).Value Is System.DBNull.Value) Then NullPosition = 20
-                If CBool(row.Cells(7).Value Is System.DBNull.Value) Then NullPosition = 30
+                If row.Cells(10).Value Is System.DBNull.Value Then NullPosition = 10
+                If row.Cells(9).Value Is System.DBNull.Value Then NullPosition = 20
+                If row.Cells(7).Value Is System.DBNull.Value Then NullPosition = 30
             End If
-            If CBool(row.Cells(6).Value Is System.DBNull.Value) Then NullPosition = 40
-            If CBool(row.Cells(5).Value Is System.DBNull.Value) Then NullPosition = 50
-            If CBool(row.Cells(4).Value Is System.DBNull.Value) Then NullPosition = 60
-            If CBool(row.Cells(0).Value Is System.DBNull.Value) Then NullPosition = 70
-            If CBool(row.Cells(1).Value Is System.DBNull.Value) Then NullPosition = 80
+            If row.Cells(6).Value Is System.DBNull.Value Then NullPosition = 40
+            If row.Cells(5).Value Is System.DBNull.Value Then NullPosition = 50
+            If row.Cells(4).Value Is System.DBNull.Value Then NullPosition = 60
+            If row.Cells(0).Value Is System.DBNull.Value Then NullPosition = 70
+            If row.Cells(1).Value Is System.DBNull.Value Then NullPosition = 80
             If NullPosition < 0 Then
                 Methodennummer = row.Cells(0).Value.ToString.Trim
                 Methodenname = row.Cells(1).Value.ToString.Trim
@@ -116,7 +116,7 @@ Partial Friend Class frmIQK
                     row.Cells(16).Value = MethodenDigits
                 End If
                 lbltxtMethode.Text = Methodenname & " - " & Methodennummer
-                If CBool(row.Cells(3).Value Is System.DBNull.Value) Then
+                If row.Cells(3).Value Is System.DBNull.Value Then
                     Datum = String.Empty
                 Else
                     Datum = row.Cells(3).Value.ToString.Trim
@@ -130,10 +130,10 @@ Partial Friend Class frmIQK
                 Seriennummer = row.Cells(6).Value.ToString.Trim
                 ' Null concentration and tolerance cells are set to 0 so the CSng conversions
                 ' below cannot fail.
-                If CBool(row.Cells(7).Value Is System.DBNull.Value) Then
+                If row.Cells(7).Value Is System.DBNull.Value Then
                     row.Cells(7).Value = 0
                 End If
-                If CBool(row.Cells(8).Value Is System.DBNull.Value) Then
+                If row.Cells(8).Value Is System.DBNull.Value Then
                     row.Cells(8).Value = 0
                 End If
 
