@@ -324,12 +324,12 @@ Partial Friend Class frmIQK
                 Dim h As Integer
                 For h = 0 To dv_MN_Teste.Count - 1
                     Dim r As System.Data.DataRow = dv_MN_Teste.Item(h).Row
-                    Dim Dummy As String = r(LangRowName).ToString
-                    Dummy = Dummy.Trim
+                    Dim TestName As String = r(LangRowName).ToString
+                    TestName = TestName.Trim
                     Dim sText As String = String.Empty
                     ' A blank entry is added even for a test with no name in the current language,
                     ' so the list index h stays the same as the view row index.
-                    If Dummy = String.Empty Then
+                    If TestName = String.Empty Then
                         sText = "      "
                     Else
                         sText = r(3).ToString & " " & r(LangRowName).ToString & " " & r(7).ToString & " " & r(6).ToString & " " & r(5).ToString & " mm"
