@@ -305,11 +305,9 @@ Partial Friend Class frmIQK
     End Function
 
     Private Shared Function MakeDateFromString(ByVal Datum As String, ByVal DatumFormat As String) As DateTime
-        Dim cultureJAhr As System.Globalization.CultureInfo = System.Globalization.CultureInfo.InvariantCulture
-
         ' ParseExact with the invariant culture throws if the text does not match DatumFormat
         ' exactly.
-        Return DateTime.ParseExact(Datum, DatumFormat, cultureJAhr)
+        Return DateTime.ParseExact(Datum, DatumFormat, System.Globalization.CultureInfo.InvariantCulture)
     End Function
 
     Private Sub FillTestLists()
