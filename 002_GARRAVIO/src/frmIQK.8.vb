@@ -478,8 +478,8 @@ Partial Friend Class frmIQK
 
         Dim Probewählen As String = String.Empty
         Dim Auswerten As String = String.Empty
-        Dim WaveAbsLo As Integer = -99
-        Dim WaveAbsHi As Integer = -99
+        Dim NTU As Integer = -99
+        Dim SetNTU As Integer = -99
         Dim x As Integer = -99
         Dim y As Integer = -99
         Dim s As Integer = -1
@@ -536,14 +536,14 @@ Partial Friend Class frmIQK
 
                                     Dim brushcolor As Brush = brush1
                                     Fstring = String.Empty
-                                    WaveAbsLo = CInt(dv1.Item(k).Row.Item(XMLNames(22)))
-                                    WaveAbsHi = CInt(dv1.Item(k).Row.Item(XMLNames(23)))
+                                    NTU = CInt(dv1.Item(k).Row.Item(XMLNames(22)))
+                                    SetNTU = CInt(dv1.Item(k).Row.Item(XMLNames(23)))
                                     Probewählen = dv1.Item(k).Row.Item(XMLNames(4)).ToString
-                                    ' When WaveAbsLo is higher than WaveAbsHi the value prints
-                                    ' orange with flag T, and the WaveAbsLo reading with "NTU" is
+                                    ' When NTU is higher than SetNTU the value prints
+                                    ' orange with flag T, and the NTU reading with "NTU" is
                                     ' added beside it. Any red condition below replaces the orange
                                     ' brush but keeps the T.
-                                    If WaveAbsLo > WaveAbsHi Then
+                                    If NTU > SetNTU Then
                                         brushcolor = brush4
                                         Fstring = Fstring & "T"
                                     End If
@@ -646,9 +646,9 @@ Partial Friend Class frmIQK
                                     y = L(0) - 42
                                     Using myFont As New Font("Arial", 7, FontStyle.Regular)
 
-                                        If WaveAbsLo > WaveAbsHi Then
+                                        If NTU > SetNTU Then
                                             e.Graphics.DrawString(myValue, myFont, brushcolor, x - 6, y, verticalFormat)
-                                            e.Graphics.DrawString(WaveAbsLo.ToString(CI) & " " & "NTU", myFont, brushcolor, x + 6, y, verticalFormat)
+                                            e.Graphics.DrawString(NTU.ToString(CI) & " " & "NTU", myFont, brushcolor, x + 6, y, verticalFormat)
                                         Else
                                             e.Graphics.DrawString(myValue, myFont, brushcolor, x, y, verticalFormat)
                                         End If
@@ -713,8 +713,8 @@ Partial Friend Class frmIQK
 
             Probewählen = Nothing
             Auswerten = Nothing
-            WaveAbsLo = Nothing
-            WaveAbsHi = Nothing
+            NTU = Nothing
+            SetNTU = Nothing
             x = Nothing
             y = Nothing
             s = Nothing
