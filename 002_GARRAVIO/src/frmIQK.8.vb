@@ -474,10 +474,10 @@ Partial Friend Class frmIQK
         Dim Fstring As String = String.Empty
         Dim Warn1 As String = String.Empty
         Dim Warn2 As String = String.Empty
-        Dim Kontrollstandard As String = String.Empty
+        Dim AnwenderName As String = String.Empty
 
-        Dim Probewählen As String = String.Empty
-        Dim Auswerten As String = String.Empty
+        Dim Zeit As String = String.Empty
+        Dim Messdatum As String = String.Empty
         Dim NTU As Integer = -99
         Dim SetNTU As Integer = -99
         Dim x As Integer = -99
@@ -538,7 +538,7 @@ Partial Friend Class frmIQK
                                     Fstring = String.Empty
                                     NTU = CInt(dv1.Item(k).Row.Item(XMLNames(22)))
                                     SetNTU = CInt(dv1.Item(k).Row.Item(XMLNames(23)))
-                                    Probewählen = dv1.Item(k).Row.Item(XMLNames(4)).ToString
+                                    Zeit = dv1.Item(k).Row.Item(XMLNames(4)).ToString
                                     ' When NTU is higher than SetNTU the value prints
                                     ' orange with flag T, and the NTU reading with "NTU" is
                                     ' added beside it. Any red condition below replaces the orange
@@ -616,7 +616,7 @@ Partial Friend Class frmIQK
                                         End If
                                     End If
 
-                                    Auswerten = dv1.Item(k).Row.Item(3).ToString
+                                    Messdatum = dv1.Item(k).Row.Item(3).ToString
 
                                     '============
                                     If IsIQK Then
@@ -634,7 +634,7 @@ Partial Friend Class frmIQK
                                         Warn1 = dv1.Item(k).Row.Item(2).ToString
                                         Warn2 = String.Empty
                                     End If
-                                    Kontrollstandard = dv1.Item(k).Row.Item(5).ToString
+                                    AnwenderName = dv1.Item(k).Row.Item(5).ToString
 
                                     ' Column s starts at the left edge of its cell in the
                                     ' half-slot-shifted lower box from PrintPartFour, plus 10.
@@ -654,8 +654,8 @@ Partial Friend Class frmIQK
                                         End If
                                         y = L(1) - 55
 
-                                        e.Graphics.DrawString(Auswerten, myFont, brushcolor, x - 6, y, verticalFormat)
-                                        e.Graphics.DrawString(Probewählen, myFont, brushcolor, x + 6, y, verticalFormat)
+                                        e.Graphics.DrawString(Messdatum, myFont, brushcolor, x - 6, y, verticalFormat)
+                                        e.Graphics.DrawString(Zeit, myFont, brushcolor, x + 6, y, verticalFormat)
 
                                         'Umbruch möglich
                                         y = L(2) - 40
@@ -669,7 +669,7 @@ Partial Friend Class frmIQK
 
                                         ' Umbruch möglich
                                         y = L(4) - 105
-                                        e.Graphics.DrawString(Kontrollstandard, myFont, brushcolor, x, y, verticalFormat)
+                                        e.Graphics.DrawString(AnwenderName, myFont, brushcolor, x, y, verticalFormat)
 
                                         y = L(4) + 4
                                         ' A value with no flag is labelled "ok" below the last
@@ -699,20 +699,20 @@ Partial Friend Class frmIQK
             Warn1 = String.Empty
             Warn2 = String.Empty
 
-            Kontrollstandard = String.Empty
+            AnwenderName = String.Empty
 
-            Probewählen = String.Empty
-            Auswerten = String.Empty
+            Zeit = String.Empty
+            Messdatum = String.Empty
 
             myValue = Nothing
             Fstring = Nothing
             Warn1 = Nothing
             Warn2 = Nothing
 
-            Kontrollstandard = Nothing
+            AnwenderName = Nothing
 
-            Probewählen = Nothing
-            Auswerten = Nothing
+            Zeit = Nothing
+            Messdatum = Nothing
             NTU = Nothing
             SetNTU = Nothing
             x = Nothing
