@@ -28,8 +28,8 @@ Partial Friend Class frmIQK
             Using brush1 As New SolidBrush(Color.Black)
                 Stringvalue = MyParent._lang.GetLangVal("frmIQK", "Bereich") & " :"
                 ' The line height comes from 9 pt regular text and sets all spacing below.
-                Using Fontzzz As New Font("Arial", 9, FontStyle.Regular) 'wegen Zeilenabstand
-                    Dim Zeilengröße As SizeF = e.Graphics.MeasureString("TEST", Fontzzz)
+                Using Font9Normal As New Font("Arial", 9, FontStyle.Regular) 'wegen Zeilenabstand
+                    Dim Zeilengröße As SizeF = e.Graphics.MeasureString("TEST", Font9Normal)
                     Zeilenabstand = Zeilengröße.Height
                 End Using
                 Using myFont As New Font("Arial", 9, FontStyle.Bold)
@@ -270,9 +270,9 @@ Partial Friend Class frmIQK
             y = y + 55
             Using brush1 As New SolidBrush(Color.Black)
                 Using myFont As New Font("Arial", 9, FontStyle.Bold)
-                    Using Fontzzz As New Font("Arial", 9, FontStyle.Regular) 'Damit der Abstand richtig ist
+                    Using Font9Normal As New Font("Arial", 9, FontStyle.Regular) 'Damit der Abstand richtig ist
 
-                        Dim Zeilengröße As SizeF = e.Graphics.MeasureString("TEST", Fontzzz)
+                        Dim Zeilengröße As SizeF = e.Graphics.MeasureString("TEST", Font9Normal)
                         Zeilenabstand = Zeilengröße.Height
                         Stringvalue = MyParent._lang.GetLangVal("General", "Werte") & " :"
                         e.Graphics.DrawString(Stringvalue, myFont, brush1, X, 408)
@@ -280,7 +280,7 @@ Partial Friend Class frmIQK
                         ' instead.
                         y = y + Zeilenabstand
                         Stringvalue = lbltxtEinheit.Text & " " & Kenngröße
-                        e.Graphics.DrawString(Stringvalue, Fontzzz, brush1, X, 423)
+                        e.Graphics.DrawString(Stringvalue, Font9Normal, brush1, X, 423)
                         y = y - Zeilenabstand
 
                         '================================================================
