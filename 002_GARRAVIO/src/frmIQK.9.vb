@@ -83,7 +83,7 @@ Partial Friend Class frmIQK
             ' midline. With iy 40 and Delta 1 that is 252 px, R = 42 px per unit and Schritt = 42
             ' px, one Delta. iy must stay below 292 for a positive height. Delta must not be 0,
             ' because Single division then gives Infinity instead of throwing.
-            R = CType((352 - iy - 60) / (6 * Delta), Single)
+            R = (352 - iy - 60) / (6 * Delta)
             g = CType(SpaceTop + ((352 - iy - 60) / 2) - (Sollwert * R), Single)
             PunktY = 0.0F
             Schritt = CType((352 - iy - 60) / 6, Single)
