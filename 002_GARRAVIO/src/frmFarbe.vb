@@ -107,11 +107,9 @@ Partial Friend Class frmFarbe
             ' once its text is complete. If the header fails before that point, the flag stays
             ' False and the next call tries again.
             If HeaderIsWritten(0)(ColorMode) = False Then
-                Dim LiText As String
                 ' GetReportHeader switches to the protocol language and switches back to the form
                 ' language before it returns.
-                LiText = Me.GetReportHeader(VarPos, ColorMode)
-                FilterReport.Append(LiText)
+                FilterReport.Append(Me.GetReportHeader(VarPos, ColorMode))
             End If
             ' Sample data and CIELab values are always added, in this order, whatever scale is
             ' selected. The scale-specific section follows them.
