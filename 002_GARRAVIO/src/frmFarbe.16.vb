@@ -653,8 +653,8 @@ Partial Class frmFarbe
             Kuerzel = String.Empty
             pFarbe = String.Empty
             mFarbe = String.Empty
-            ex5 = String.Empty
-            ex6 = String.Empty
+            TristimulusPrefix = String.Empty
+            ChromaticityPrefix = String.Empty
             StartWL = String.Empty
             AlterName = String.Empty
             FirstCuvette = String.Empty
@@ -666,8 +666,8 @@ Partial Class frmFarbe
             Kuerzel = Nothing
             pFarbe = Nothing
             mFarbe = Nothing
-            ex5 = Nothing
-            ex6 = Nothing
+            TristimulusPrefix = Nothing
+            ChromaticityPrefix = Nothing
             StartWL = Nothing
             AlterName = Nothing
             FirstCuvette = Nothing

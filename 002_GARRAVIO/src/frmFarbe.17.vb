@@ -230,8 +230,8 @@ Partial Friend Class frmFarbe
     Dim Kuerzel As String = String.Empty
     Dim pFarbe As String = String.Empty
     Dim mFarbe As String = String.Empty
-    Dim ex5 As String = String.Empty
-    Dim ex6 As String = String.Empty
+    Dim TristimulusPrefix As String = String.Empty
+    Dim ChromaticityPrefix As String = String.Empty
     Dim StartWL As String = String.Empty
     Dim AlterName As String = String.Empty
 

@@ -39,7 +39,7 @@ Partial Friend Class frmFarbe
             End If
             If lstFarbmessung.SelectedIndex = 2 Or ColorMode > 0 Then
                 FehlerText = MyParent.GetError(fFF(0)(0)(KuevettenIndex))
-                addonText.Append(ex5 & "  X" & Kuerzel & tmp & ": " & MyParent.SFN(FF(0)(0)(KuevettenIndex)) & " " & FehlerText)
+                addonText.Append(TristimulusPrefix & "  X" & Kuerzel & tmp & ": " & MyParent.SFN(FF(0)(0)(KuevettenIndex)) & " " & FehlerText)
                 FehlerText = MyParent.GetError(fFF(1)(0)(KuevettenIndex))
                 addonText.Append(" ; Y" & Kuerzel & tmp & ": " & MyParent.SFN(FF(1)(0)(KuevettenIndex)) & " " & FehlerText)
                 FehlerText = MyParent.GetError(fFF(2)(0)(KuevettenIndex))
@@ -71,7 +71,7 @@ Partial Friend Class frmFarbe
             End If
             If lstFarbmessung.SelectedIndex = 3 Or ColorMode > 1 Then
                 FehlerText = MyParent.GetError(fFn(0)(0)(KuevettenIndex))
-                addonText.Append(ex6 & "  x" & Kuerzel & tmp & ": " & MyParent.SFN(Fn(0)(0)(KuevettenIndex)) & " " & FehlerText)
+                addonText.Append(ChromaticityPrefix & "  x" & Kuerzel & tmp & ": " & MyParent.SFN(Fn(0)(0)(KuevettenIndex)) & " " & FehlerText)
                 FehlerText = MyParent.GetError(fFn(1)(0)(KuevettenIndex))
                 addonText.Append(" ; y" & Kuerzel & tmp & ": " & MyParent.SFN(Fn(1)(0)(KuevettenIndex)) & " " & FehlerText)
                 FehlerText = MyParent.GetError(fFn(2)(0)(KuevettenIndex))
@@ -153,7 +153,7 @@ Partial Friend Class frmFarbe
             If (Dif = 1) And Not RefIsSelected Then
                 If lstFarbmessung.SelectedIndex = 2 Or ColorMode > 0 Then
                     FehlerText = MyParent.GetError(fFF(0)(1)(KuevettenIndex))
-                    addonText.Append(ex5 & "  X" & Kuerzel & tmp & ": " & MyParent.SFN(FF(0)(1)(KuevettenIndex)) & " " & FehlerText)
+                    addonText.Append(TristimulusPrefix & "  X" & Kuerzel & tmp & ": " & MyParent.SFN(FF(0)(1)(KuevettenIndex)) & " " & FehlerText)
                     FehlerText = MyParent.GetError(fFF(1)(1)(KuevettenIndex))
                     addonText.Append(" ; Y" & Kuerzel & tmp & ": " & MyParent.SFN(FF(1)(1)(KuevettenIndex)) & " " & FehlerText)
                     FehlerText = MyParent.GetError(fFF(2)(1)(KuevettenIndex))
@@ -167,7 +167,7 @@ Partial Friend Class frmFarbe
                 End If
                 If lstFarbmessung.SelectedIndex = 3 Or ColorMode > 1 Then
                     FehlerText = MyParent.GetError(fFn(0)(1)(KuevettenIndex))
-                    addonText.Append(ex6 & "  x" & Kuerzel & tmp & ": " & MyParent.SFN(Fn(0)(1)(KuevettenIndex)) & " " & FehlerText)
+                    addonText.Append(ChromaticityPrefix & "  x" & Kuerzel & tmp & ": " & MyParent.SFN(Fn(0)(1)(KuevettenIndex)) & " " & FehlerText)
                     FehlerText = MyParent.GetError(fFn(1)(1)(KuevettenIndex))
                     addonText.Append(" ; y" & Kuerzel & tmp & ": " & MyParent.SFN(Fn(1)(1)(KuevettenIndex)) & " " & FehlerText)
                     FehlerText = MyParent.GetError(fFn(2)(1)(KuevettenIndex))
