@@ -633,7 +633,7 @@ Friend Class frmExperiment
             Dim i As Int32 = 0
             Dim AktScan As frmUVIS.Scan = Nothing
             Dim LastScanNo As Integer = 0
-            Dim MinXWert As Double = -99
+            Dim MaxXWert As Double = -99
             Dim startWert As Double = 3000
 
             'Header_Data
@@ -642,7 +642,7 @@ Friend Class frmExperiment
                 dtall.Locale = CI
 
 
-                MyParent.Set_Min_Max_WL(startWert, MinXWert)
+                MyParent.Set_Min_Max_WL(startWert, MaxXWert)
                 Dim Points As Integer = -99
                 MyParent.Set_Count(Points)
 
