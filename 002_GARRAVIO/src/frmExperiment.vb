@@ -1051,7 +1051,7 @@ Friend Class frmExperiment
         Dim XDim As Int32
         Dim NetVer As String = String.Empty
         Dim PresentScan As Integer
-        Dim DateString As String = String.Empty
+        Dim AdminComments As String = String.Empty
         Dim HashTime As String = String.Empty
         Dim TimeString As String = String.Empty
 
@@ -1111,12 +1111,12 @@ Friend Class frmExperiment
                 cdf.CDF_DefDim("peak_number", MyParent._Scans(PresentScan).PeakCount)
                 Counter(8) = cdf.DIM_ID
 
-                DateString = "scan_scaling_factor = " & MyParent._Scans(PresentScan).ScalingFactor.ToString(CI)
-                DateString &= " , wavelength_start = " & MyParent._Scans(PresentScan).Minimum_X_Value.ToString(CI)
-                DateString &= " , evaluation_software_version = " & Windows.Forms.Application.ProductVersion
-                DateString &= " , data_hash_code = " & MyParent._Scans(PresentScan).HashCode
-                DateString &= " , evaluation_software_copyright = Dr. Jane Example, Example Instruments GmbH & Co. KG, 2006-2007"
-                If MyParent._Printer.UseGUID Then DateString &= ", GUID : " & MyParent._Scans(PresentScan).GUID
+                AdminComments = "scan_scaling_factor = " & MyParent._Scans(PresentScan).ScalingFactor.ToString(CI)
+                AdminComments &= " , wavelength_start = " & MyParent._Scans(PresentScan).Minimum_X_Value.ToString(CI)
+                AdminComments &= " , evaluation_software_version = " & Windows.Forms.Application.ProductVersion
+                AdminComments &= " , data_hash_code = " & MyParent._Scans(PresentScan).HashCode
+                AdminComments &= " , evaluation_software_copyright = Dr. Jane Example, Example Instruments GmbH & Co. KG, 2006-2007"
+                If MyParent._Printer.UseGUID Then AdminComments &= ", GUID : " & MyParent._Scans(PresentScan).GUID
 
                 ' Produces year, month, day, hour, minute and second digits followed by the
                 ' offset, for example "20240115093012+0100".
@@ -1124,7 +1124,7 @@ Friend Class frmExperiment
                 Format(Date.Now, "HH") & Format(Date.Now, "mm") & Format(Date.Now, "ss") & HashTime
 
                 cdf.VAR_ID = -1
-                cdf.CDF_PutTextATT(DateString, "administrative_comments")
+                cdf.CDF_PutTextATT(AdminComments, "administrative_comments")
                 cdf.CDF_PutTextATT("UVVIS", "company_method_id")
                 If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Then
                     cdf.CDF_PutTextATT("QUARIRIA® UV/VIS", "company_method_name")
