@@ -1052,7 +1052,7 @@ Friend Class frmExperiment
         Dim NetVer As String = String.Empty
         Dim PresentScan As Integer
         Dim AdminComments As String = String.Empty
-        Dim HashTime As String = String.Empty
+        Dim ZoneOffset As String = String.Empty
         Dim TimeString As String = String.Empty
 
 
@@ -1070,14 +1070,14 @@ Friend Class frmExperiment
 
                 Company = SystemInformation.ComputerName & "\" & SystemInformation.UserDomainName & "\" & SystemInformation.UserName & "\ Company = " & txtFirma.Text
                 PresentScan = MyParent._Scan_Values.PresentScan
-                HashTime = String.Empty
+                ZoneOffset = String.Empty
 
                 ' The offset appended to the timestamps depends only on whether today is in
                 ' daylight saving time, not on the machine's time zone.
                 If Date.Today.IsDaylightSavingTime Then
-                    HashTime = "+0200"
+                    ZoneOffset = "+0200"
                 Else
-                    HashTime = "+0100"
+                    ZoneOffset = "+0100"
                 End If
 
                 NetVer = cdf.DLL_Version
@@ -1121,7 +1121,7 @@ Friend Class frmExperiment
                 ' Produces year, month, day, hour, minute and second digits followed by the
                 ' offset, for example "20240115093012+0100".
                 TimeString = Format(Date.Now, "yyyy") & Format(Date.Now, "MM") & Format(Date.Now, "dd") & _
-                Format(Date.Now, "HH") & Format(Date.Now, "mm") & Format(Date.Now, "ss") & HashTime
+                Format(Date.Now, "HH") & Format(Date.Now, "mm") & Format(Date.Now, "ss") & ZoneOffset
 
                 cdf.VAR_ID = -1
                 cdf.CDF_PutTextATT(AdminComments, "administrative_comments")
@@ -1234,7 +1234,7 @@ Friend Class frmExperiment
                 cdf.CDF_PutTextATT("not applicable", "peak_processing_results_comments")
                 cdf.CDF_PutTextATT("automatic integration", "peak_processing_method_name")
 
-                TimeString = Format(Date.Now, "yyyy") & Format(Date.Now, "MM") & Format(Date.Now, "dd") & Format(Date.Now, "HH") & Format(Date.Now, "mm") & Format(Date.Now, "ss") & HashTime
+                TimeString = Format(Date.Now, "yyyy") & Format(Date.Now, "MM") & Format(Date.Now, "dd") & Format(Date.Now, "HH") & Format(Date.Now, "mm") & Format(Date.Now, "ss") & ZoneOffset
 
                 cdf.CDF_PutTextATT(TimeString, "peak_processing_date_time_stamp")
                 cdf.DIM_ID = Counter(8)
