@@ -1514,7 +1514,7 @@ Friend Class frmExperiment
         Dim VariablenID_lblIDisabsorption()() As Int32 = Nothing
         Dim VariablenID_lblIDfx()() As Int32 = Nothing
         Dim VariablenID_lblIDfy()() As Int32 = Nothing
-        Dim infoDLL As String = String.Empty
+        Dim AdminComments As String = String.Empty
         Dim NetVersion As String = String.Empty
         Dim LastIndex As Int32 = -99
 
@@ -1603,8 +1603,8 @@ Friend Class frmExperiment
                     File.Delete(Path)
                 End If
 
-                infoDLL = "evaluation_software_version = " & Windows.Forms.Application.ProductVersion
-                infoDLL &= " , evaluation_software_copyright = Dr. Jane Example, Example Instruments GmbH & Co. KG, 2006-2011"
+                AdminComments = "evaluation_software_version = " & Windows.Forms.Application.ProductVersion
+                AdminComments &= " , evaluation_software_copyright = Dr. Jane Example, Example Instruments GmbH & Co. KG, 2006-2011"
 
                 NetVersion = cdf.DLL_Version
 
@@ -1702,7 +1702,7 @@ Friend Class frmExperiment
                 ' defined before CDF_EndDef. Only after it can values be written through
                 ' SaveUVVIS_6 to SaveUVVIS_9. Moving a definition below CDF_EndDef breaks the
                 ' file.
-                SaveUVIS_2(cdf, VariablenID, PresentScan, TransID, tmp, NetVersion, infoDLL, DataOwner, DataOrigin)
+                SaveUVIS_2(cdf, VariablenID, PresentScan, TransID, tmp, NetVersion, AdminComments, DataOwner, DataOrigin)
 
                 For i As Integer = 0 To MyParent._Scans.GetUpperBound(0)
                     PresentScan = MyParent._Scans(i)
@@ -1792,7 +1792,7 @@ Friend Class frmExperiment
     ''' slots 0 to 8, and TransID receives the ID of show_as_transmission. Must run before
     ''' CDF_EndDef.
     ''' </summary>
-    Private Sub SaveUVIS_2(ByRef cdf As clsNetCDF, ByRef VariablenID() As Int32, ByRef PScan As frmUVIS.Scan, ByRef TransID As Int32, ByVal Exx As String, ByVal netVersion As String, ByVal AD As String, ByVal Dataowner As String, ByVal DataOrigin As String)
+    Private Sub SaveUVIS_2(ByRef cdf As clsNetCDF, ByRef VariablenID() As Int32, ByRef PScan As frmUVIS.Scan, ByRef TransID As Int32, ByVal Exx As String, ByVal netVersion As String, ByVal AdminComments As String, ByVal Dataowner As String, ByVal DataOrigin As String)
 
         Dim tD() As String = MyParent.GetCreationDate(False, False)
 
@@ -1800,7 +1800,7 @@ Friend Class frmExperiment
 
             cdf.VAR_ID = -1
             cdf.CDF_PutTextATT(netVersion, "netcdf_revision")
-            cdf.CDF_PutTextATT(AD, "administrative_comments")
+            cdf.CDF_PutTextATT(AdminComments, "administrative_comments")
             cdf.CDF_PutTextATT(Dataowner, "dataset_owner")
             cdf.CDF_PutTextATT(DataOrigin, "dataset_origin")
             cdf.CDF_PutTextATT(tD(0), "dataset_date_time_stamp")
