@@ -1858,24 +1858,24 @@ Friend Class frmExperiment
     ''' </summary>
     Private Sub SaveUVVIS_3(ByRef cdf As clsNetCDF, ByRef PScan As frmUVIS.Scan, ByRef VariablenID2()() As Int32, ByRef VariablenID3()() As Int32, ByRef SettingID()() As Int32, ByRef SettingID2()() As Int32, ByRef HashID() As Int32, ByRef ResolutionID() As Int32, ByRef DimID() As Int32, ByRef ZeroDimID() As Int32, ByVal scan As Integer)
 
-        Dim Eindung As String = String.Empty
-        Eindung = "_" & scan.ToString(CI)
+        Dim Endung As String = String.Empty
+        Endung = "_" & scan.ToString(CI)
 
         Try
 
             cdf.VAR_ID = -1
-            cdf.CDF_PutTextATT(PScan.ExperimentTitle, "experiment_title" & Eindung)
-            cdf.CDF_PutTextATT(PScan.SampleComments, "sample_id_comments" & Eindung)
-            cdf.CDF_PutTextATT(PScan.SampleID, "sample_id" & Eindung)
-            cdf.CDF_PutTextATT(PScan.SampleName, "sample_name" & Eindung)
-            cdf.CDF_PutTextATT(PScan.SampleAmount, "sample_amount" & Eindung)
-            cdf.CDF_PutTextATT(PScan.Software_Version, "software_version" & Eindung)
-            cdf.CDF_PutTextATT(PScan.ParentScan, "parent_scan" & Eindung)
-            cdf.CDF_PutTextATT(PScan.Derivation.ToString(CI), "derivation" & Eindung)
+            cdf.CDF_PutTextATT(PScan.ExperimentTitle, "experiment_title" & Endung)
+            cdf.CDF_PutTextATT(PScan.SampleComments, "sample_id_comments" & Endung)
+            cdf.CDF_PutTextATT(PScan.SampleID, "sample_id" & Endung)
+            cdf.CDF_PutTextATT(PScan.SampleName, "sample_name" & Endung)
+            cdf.CDF_PutTextATT(PScan.SampleAmount, "sample_amount" & Endung)
+            cdf.CDF_PutTextATT(PScan.Software_Version, "software_version" & Endung)
+            cdf.CDF_PutTextATT(PScan.ParentScan, "parent_scan" & Endung)
+            cdf.CDF_PutTextATT(PScan.Derivation.ToString(CI), "derivation" & Endung)
             cdf.X_Type = 5
             cdf.DIM_ID = 0
             cdf.Dimensions = 0
-            cdf.CDF_DefVar("data_hash_code" & Eindung)
+            cdf.CDF_DefVar("data_hash_code" & Endung)
             HashID(scan) = cdf.VAR_ID
 
             ' The stored HashCode is written only if it still matches a hash freshly computed from
@@ -1887,50 +1887,50 @@ Friend Class frmExperiment
                 cdf.CDF_PutTextATT(MyParent.CreateHash(PScan.XPoint, PScan.EPoint), "hash_string")
             End If
 
-            cdf.CDF_DefVar("scan_scaling_factor" & Eindung)
+            cdf.CDF_DefVar("scan_scaling_factor" & Endung)
             VariablenID2(0)(scan) = cdf.VAR_ID
-            cdf.CDF_DefVar("wavelength_start" & Eindung)
+            cdf.CDF_DefVar("wavelength_start" & Endung)
             VariablenID2(1)(scan) = cdf.VAR_ID
-            cdf.CDF_DefVar("actual_run_time_length" & Eindung)
+            cdf.CDF_DefVar("actual_run_time_length" & Endung)
             VariablenID2(2)(scan) = cdf.VAR_ID
-            cdf.CDF_DefVar("time_stamp" & Eindung)
+            cdf.CDF_DefVar("time_stamp" & Endung)
             VariablenID2(5)(scan) = cdf.VAR_ID
-            cdf.CDF_DefVar("peak_min_height" & Eindung)
+            cdf.CDF_DefVar("peak_min_height" & Endung)
             SettingID(0)(scan) = cdf.VAR_ID
-            cdf.CDF_DefVar("peak_de" & Eindung)
+            cdf.CDF_DefVar("peak_de" & Endung)
             SettingID(1)(scan) = cdf.VAR_ID
-            cdf.CDF_DefVar("peak_edge" & Eindung)
+            cdf.CDF_DefVar("peak_edge" & Endung)
             SettingID(2)(scan) = cdf.VAR_ID
 
-            cdf.CDF_DefVar("x_shift" & Eindung)
+            cdf.CDF_DefVar("x_shift" & Endung)
             SettingID2(0)(scan) = cdf.VAR_ID
-            cdf.CDF_DefVar("y_shift" & Eindung)
+            cdf.CDF_DefVar("y_shift" & Endung)
             SettingID2(1)(scan) = cdf.VAR_ID
-            cdf.CDF_DefVar("y_multiplicator" & Eindung)
+            cdf.CDF_DefVar("y_multiplicator" & Endung)
             SettingID2(2)(scan) = cdf.VAR_ID
-            cdf.CDF_DefVar("peak_marks" & Eindung)
+            cdf.CDF_DefVar("peak_marks" & Endung)
             SettingID2(3)(scan) = cdf.VAR_ID
-            cdf.CDF_DefVar("valley_marks" & Eindung)
+            cdf.CDF_DefVar("valley_marks" & Endung)
             SettingID2(4)(scan) = cdf.VAR_ID
-            cdf.CDF_DefVar("smooth" & Eindung)
+            cdf.CDF_DefVar("smooth" & Endung)
             SettingID2(5)(scan) = cdf.VAR_ID
-            cdf.CDF_DefVar("smooth_factor" & Eindung)
+            cdf.CDF_DefVar("smooth_factor" & Endung)
             SettingID2(6)(scan) = cdf.VAR_ID
 
-            cdf.CDF_DefVar("grid_x" & Eindung)
+            cdf.CDF_DefVar("grid_x" & Endung)
             SettingID2(7)(scan) = cdf.VAR_ID
-            cdf.CDF_DefVar("grid_y" & Eindung)
+            cdf.CDF_DefVar("grid_y" & Endung)
             SettingID2(8)(scan) = cdf.VAR_ID
-            cdf.CDF_DefVar("x_resolution" & Eindung)
+            cdf.CDF_DefVar("x_resolution" & Endung)
             ResolutionID(scan) = cdf.VAR_ID
-            cdf.CDF_DefVar("peak_descriptions" & Eindung)
+            cdf.CDF_DefVar("peak_descriptions" & Endung)
             SettingID2(9)(scan) = cdf.VAR_ID
 
-            cdf.CDF_DefVar("draw_color_red" & Eindung)
+            cdf.CDF_DefVar("draw_color_red" & Endung)
             SettingID2(10)(scan) = cdf.VAR_ID
-            cdf.CDF_DefVar("draw_color_green" & Eindung)
+            cdf.CDF_DefVar("draw_color_green" & Endung)
             SettingID2(11)(scan) = cdf.VAR_ID
-            cdf.CDF_DefVar("draw_color_blue" & Eindung)
+            cdf.CDF_DefVar("draw_color_blue" & Endung)
             SettingID2(12)(scan) = cdf.VAR_ID
 
             ' Absorbance and ordinate arrays use this scan's point_number dimension. Zero-line
@@ -1938,24 +1938,24 @@ Friend Class frmExperiment
             ' Null_Is_Calculated is set.
             cdf.DIM_ID = DimID(scan)
             cdf.Dimensions = 1
-            cdf.CDF_DefVar("abs_values" & Eindung)
+            cdf.CDF_DefVar("abs_values" & Endung)
             VariablenID2(3)(scan) = cdf.VAR_ID
-            cdf.CDF_DefVar("ordinate_values" & Eindung)
+            cdf.CDF_DefVar("ordinate_values" & Endung)
             VariablenID2(4)(scan) = cdf.VAR_ID
 
             If MyParent._Scans(scan).Null_Is_Calculated Then
                 cdf.DIM_ID = ZeroDimID(scan)
                 cdf.Dimensions = 1
-                cdf.CDF_DefVar("zero_point_x" & Eindung)
+                cdf.CDF_DefVar("zero_point_x" & Endung)
                 VariablenID3(0)(scan) = cdf.VAR_ID
-                cdf.CDF_DefVar("zero_point_y" & Eindung)
+                cdf.CDF_DefVar("zero_point_y" & Endung)
                 VariablenID3(1)(scan) = cdf.VAR_ID
             End If
 
         Catch ex As Exception
             WriteError("Sub SaveUVVIS_3", ex)
         Finally
-            Eindung = String.Empty
+            Endung = String.Empty
         End Try
 
     End Sub
