@@ -62,9 +62,9 @@ Partial Friend Class frmFarbe
                 ' comparison is made, the second sample's values and the dE are exported further
                 ' down.
                 If (Dif < 1) And WriteResult Then
-                    sXYZ = "[" & MyParent.SFN(FF(0)(0)(KuevettenIndex)).ToString
-                    sXYZ = sXYZ & "/" & MyParent.SFN(FF(1)(0)(KuevettenIndex)).ToString
-                    sXYZ = sXYZ & "/" & MyParent.SFN(FF(2)(0)(KuevettenIndex)).ToString & "]"
+                    sXYZ = "[" & MyParent.SFN(FF(0)(0)(KuevettenIndex))
+                    sXYZ = sXYZ & "/" & MyParent.SFN(FF(1)(0)(KuevettenIndex))
+                    sXYZ = sXYZ & "/" & MyParent.SFN(FF(2)(0)(KuevettenIndex)) & "]"
                     ' If an export row is already set, it is not overwritten.
                     If Not ExportRowIsSet Then SaveExportDataset(sXYZ, "XYZ")
                 End If
@@ -83,9 +83,9 @@ Partial Friend Class frmFarbe
                 lblErgebnis1.Text = lblErgebnis1.Text & "y" & Kuerzel & "= " & Format$(Fn(1)(0)(KuevettenIndex), "###0.0000") & "; "
                 lblErgebnis1.Text = lblErgebnis1.Text & "z" & Kuerzel & "= " & Format$(Fn(2)(0)(KuevettenIndex), "###0.0000")
                 If (Dif < 1) And WriteResult Then
-                    sxyzKoord = "[" & MyParent.SFN(Fn(0)(0)(KuevettenIndex)).ToString
-                    sxyzKoord = sxyzKoord & "/" & MyParent.SFN(Fn(1)(0)(KuevettenIndex)).ToString
-                    sxyzKoord = sxyzKoord & "/" & MyParent.SFN(Fn(2)(0)(KuevettenIndex)).ToString & "]"
+                    sxyzKoord = "[" & MyParent.SFN(Fn(0)(0)(KuevettenIndex))
+                    sxyzKoord = sxyzKoord & "/" & MyParent.SFN(Fn(1)(0)(KuevettenIndex))
+                    sxyzKoord = sxyzKoord & "/" & MyParent.SFN(Fn(2)(0)(KuevettenIndex)) & "]"
                     If Not ExportRowIsSet Then SaveExportDataset(sxyzKoord, "xyz")
                 End If
             End If
@@ -120,11 +120,11 @@ Partial Friend Class frmFarbe
                 lblErgebnis1.Text = lblErgebnis1.Text & "b*" & Kuerzel & "= " & MyParent.SFN(bStern(0)(KuevettenIndex))
                 If (Dif < 1) And WriteResult Then
                     FehlerText = MyParent.GetError(fL(0)(KuevettenIndex))
-                    s = "[" & MyParent.SFN(LStern(0)(KuevettenIndex)).ToString
+                    s = "[" & MyParent.SFN(LStern(0)(KuevettenIndex))
                     FehlerText = MyParent.GetError(fa(0)(KuevettenIndex))
-                    s = s & "/" & MyParent.SFN(aStern(0)(KuevettenIndex)).ToString
+                    s = s & "/" & MyParent.SFN(aStern(0)(KuevettenIndex))
                     FehlerText = MyParent.GetError(fb(0)(KuevettenIndex))
-                    s = s & "/" & MyParent.SFN(bStern(0)(KuevettenIndex)).ToString & "]"
+                    s = s & "/" & MyParent.SFN(bStern(0)(KuevettenIndex)) & "]"
                     If Not ExportRowIsSet Then SaveExportDataset(s, "L*a*b*")
                 End If
             End If
@@ -229,22 +229,22 @@ Partial Friend Class frmFarbe
                 If lstFarbmessung.SelectedIndex = 0 And WriteResult Then
                     ' Comparison exports use CI formatting and ";" between the L*a*b* values, and
                     ' append the chosen formula name and its dE.
-                    sLab = "[" & MyParent.SFN(LStern(1)(KuevettenIndex)).ToString(CI)
-                    sLab = sLab & ";" & MyParent.SFN(aStern(1)(KuevettenIndex)).ToString(CI)
-                    sLab = sLab & ";" & MyParent.SFN(bStern(1)(KuevettenIndex)).ToString(CI) & "]" & " " & lstDE.Text & " DE = " & dE(lstDE.SelectedIndex).ToString(CI)
+                    sLab = "[" & MyParent.SFN(LStern(1)(KuevettenIndex))
+                    sLab = sLab & ";" & MyParent.SFN(aStern(1)(KuevettenIndex))
+                    sLab = sLab & ";" & MyParent.SFN(bStern(1)(KuevettenIndex)) & "]" & " " & lstDE.Text & " DE = " & dE(lstDE.SelectedIndex).ToString(CI)
                     If Not ExportRowIsSet Then SaveExportDataset(sLab, "L*a*b*")
                 End If
 
                 If lstFarbmessung.SelectedIndex = 2 And WriteResult Then
-                    sXYZ = "[" & MyParent.SFN(FF(0)(1)(KuevettenIndex)).ToString(CI)
-                    sXYZ = sXYZ & "/" & MyParent.SFN(FF(1)(1)(KuevettenIndex)).ToString(CI)
-                    sXYZ = sXYZ & "/" & MyParent.SFN(FF(2)(1)(KuevettenIndex)).ToString(CI) & "]" & " " & lstDE.Text & " DE = " & dE(lstDE.SelectedIndex).ToString(CI)
+                    sXYZ = "[" & MyParent.SFN(FF(0)(1)(KuevettenIndex))
+                    sXYZ = sXYZ & "/" & MyParent.SFN(FF(1)(1)(KuevettenIndex))
+                    sXYZ = sXYZ & "/" & MyParent.SFN(FF(2)(1)(KuevettenIndex)) & "]" & " " & lstDE.Text & " DE = " & dE(lstDE.SelectedIndex).ToString(CI)
                     If Not ExportRowIsSet Then SaveExportDataset(sXYZ, "XYZ")
                 End If
                 If lstFarbmessung.SelectedIndex = 3 And WriteResult Then
-                    sxyzKoord = "[" & MyParent.SFN(Fn(0)(1)(KuevettenIndex)).ToString(CI)
-                    sxyzKoord = sxyzKoord & "/" & MyParent.SFN(Fn(1)(1)(KuevettenIndex)).ToString(CI)
-                    sxyzKoord = sxyzKoord & "/" & MyParent.SFN(Fn(2)(1)(KuevettenIndex)).ToString(CI) & "]" & " " & lstDE.Text & " DE = " & dE(lstDE.SelectedIndex).ToString(CI)
+                    sxyzKoord = "[" & MyParent.SFN(Fn(0)(1)(KuevettenIndex))
+                    sxyzKoord = sxyzKoord & "/" & MyParent.SFN(Fn(1)(1)(KuevettenIndex))
+                    sxyzKoord = sxyzKoord & "/" & MyParent.SFN(Fn(2)(1)(KuevettenIndex)) & "]" & " " & lstDE.Text & " DE = " & dE(lstDE.SelectedIndex).ToString(CI)
                     If Not ExportRowIsSet Then SaveExportDataset(sxyzKoord, "xyz")
                 End If
 
