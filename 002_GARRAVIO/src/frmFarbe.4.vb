@@ -69,9 +69,9 @@ Partial Friend Class frmFarbe
             DifText = "(1)"
             Dim syntax As String = String.Empty
             If Dif < 1 Then
-                syntax = "[" & MyParent.SFN(LStern(0)(KuevettenIndex)).ToString
-                syntax += ";" & MyParent.SFN(ustern(0)).ToString
-                syntax += ";" & MyParent.SFN(vstern(0)).ToString & "]"
+                syntax = "[" & MyParent.SFN(LStern(0)(KuevettenIndex))
+                syntax += ";" & MyParent.SFN(ustern(0))
+                syntax += ";" & MyParent.SFN(vstern(0)) & "]"
                 ' Export rows are written only while ExportRowIsSet is False.
                 If ExportRowIsSet = False Then Me.SaveExportDataset(syntax, "L*u*v*")
             End If
@@ -98,9 +98,9 @@ Partial Friend Class frmFarbe
                     Buffer = MyParent.GetError(fSuv(1))
                     stb.Append("Su,v" & Kuerzel & DifText & " : " & MyParent.SFN(Suv(1)) & " " & Buffer & vbNewLine)
                 End If
-                syntax = "[" & MyParent.SFN(LStern(1)(KuevettenIndex)).ToString
-                syntax += ";" & MyParent.SFN(ustern(1)).ToString
-                syntax += ";" & MyParent.SFN(vstern(1)).ToString & "]"
+                syntax = "[" & MyParent.SFN(LStern(1)(KuevettenIndex))
+                syntax += ";" & MyParent.SFN(ustern(1))
+                syntax += ";" & MyParent.SFN(vstern(1)) & "]"
                 If ExportRowIsSet = False Then SaveExportDataset(syntax, "L*u*v*")
 
 
@@ -258,9 +258,9 @@ Partial Friend Class frmFarbe
                 stb.Append(vbNewLine)
 
                 If Dif < 1 Then
-                    Dim syntax As String = "[" & MyParent.SFN(L99(0)).ToString
-                    syntax += ";" & MyParent.SFN(a99(0)).ToString
-                    syntax += ";" & MyParent.SFN(b99(0)).ToString & "]"
+                    Dim syntax As String = "[" & MyParent.SFN(L99(0))
+                    syntax += ";" & MyParent.SFN(a99(0))
+                    syntax += ";" & MyParent.SFN(b99(0)) & "]"
                     If Me.ExportRowIsSet = False Then Me.SaveExportDataset(syntax, "DIN99Lab")
                 End If
                 DifText = "(1)"
@@ -283,9 +283,9 @@ Partial Friend Class frmFarbe
                         End If
                     End If
                     stb.Append(vbNewLine)
-                    Dim syntax As String = "[" & MyParent.SFN(L99(1)).ToString
-                    syntax += ";" & MyParent.SFN(a99(1)).ToString
-                    syntax += ";" & MyParent.SFN(b99(1)).ToString & "]"
+                    Dim syntax As String = "[" & MyParent.SFN(L99(1))
+                    syntax += ";" & MyParent.SFN(a99(1))
+                    syntax += ";" & MyParent.SFN(b99(1)) & "]"
                     If Me.ExportRowIsSet = False Then Me.SaveExportDataset(syntax, "DIN99Lab")
 
                     da = Round(a99(1) - a99(0), 2)
@@ -370,9 +370,9 @@ Partial Friend Class frmFarbe
                 stb.Append(vbNewLine)
 
                 If Dif < 1 Then
-                    Dim syntax As String = "[" & MyParent.SFN(DXYZ(0)(0)).ToString
-                    syntax += ";" & MyParent.SFN(DXYZ(1)(0)).ToString
-                    syntax += ";" & MyParent.SFN(DXYZ(2)(0)).ToString & "]"
+                    Dim syntax As String = "[" & MyParent.SFN(DXYZ(0)(0))
+                    syntax += ";" & MyParent.SFN(DXYZ(1)(0))
+                    syntax += ";" & MyParent.SFN(DXYZ(2)(0)) & "]"
                     If Me.ExportRowIsSet = False Then Me.SaveExportDataset(syntax, "Density DXYZ")
                 End If
 
@@ -386,9 +386,9 @@ Partial Friend Class frmFarbe
                     Buffer = MyParent.GetError(dDXYZ(2)(1))
                     stb.Append("DZ" & Kuerzel & DifText & " : " & MyParent.SFN(DXYZ(2)(1)) & Buffer & vbNewLine)
 
-                    Dim syntax As String = "[" & MyParent.SFN(DXYZ(0)(1)).ToString
-                    syntax += ";" & MyParent.SFN(DXYZ(1)(1)).ToString
-                    syntax += ";" & MyParent.SFN(DXYZ(2)(1)).ToString & "]"
+                    Dim syntax As String = "[" & MyParent.SFN(DXYZ(0)(1))
+                    syntax += ";" & MyParent.SFN(DXYZ(1)(1))
+                    syntax += ";" & MyParent.SFN(DXYZ(2)(1)) & "]"
                     If Me.ExportRowIsSet = False Then Me.SaveExportDataset(syntax, "Density DXYZ")
 
                     Dim dDx, dDY, dDz As Double
