@@ -77,9 +77,9 @@ Partial Friend Class frmFarbe
 			' sample's row is exported further down. Both steps run only while ExportRowIsSet is
 			' false.
 			If (Dif < 1) Then
-				Dim szExport1 As String = "[" & MyParent.SFN(HunterL(0)).ToString
-				szExport1 &= ";" & MyParent.SFN(Huntera(0)).ToString
-				szExport1 &= ";" & MyParent.SFN(Hunterb(0)).ToString
+				Dim szExport1 As String = "[" & MyParent.SFN(HunterL(0))
+				szExport1 &= ";" & MyParent.SFN(Huntera(0))
+				szExport1 &= ";" & MyParent.SFN(Hunterb(0))
 				If Not ExportRowIsSet Then
 					SaveExportDataset(szExport1, "Hunter Lab")
 				End If
@@ -106,9 +106,9 @@ Partial Friend Class frmFarbe
 					Protocol.Append("h" & DifText & " : " & (MyParent.SFN(HunterH(1))) & " " & ErrorString & vbCrLf)
 				End If
 
-				Dim szExport99 As String = "[" & MyParent.SFN(L99(1)).ToString
-				szExport99 &= ";" & MyParent.SFN(Huntera(1)).ToString
-				szExport99 &= ";" & MyParent.SFN(Hunterb(1)).ToString & "]"
+				Dim szExport99 As String = "[" & MyParent.SFN(L99(1))
+				szExport99 &= ";" & MyParent.SFN(Huntera(1))
+				szExport99 &= ";" & MyParent.SFN(Hunterb(1)) & "]"
 				If Not ExportRowIsSet Then
 					SaveExportDataset(szExport99, "Hunter Lab")
 				End If
