@@ -366,7 +366,7 @@ Friend Class frmFarbspektrum
                             x = 4
                             y = CInt(i - 14.0)
                             ' Labels count up by 10 from the bottom, one per tick.
-                            label = CInt(Nr * 10).ToString(CI)
+                            label = (Nr * 10).ToString(CI)
                             Me.btGR.DrawString(label, f2, osb, x, y)
                             Nr += 1
                             If Wert > Maxy Then Maxy = Wert
@@ -869,7 +869,7 @@ Leave_Sub:
         Try
 
             ' Inverse of the x mapping. Clicking at e.X = 235 reads 560 nm.
-            x = CInt(360 + e.X - Me.MarginX).ToString(CI)
+            x = (360 + e.X - Me.MarginX).ToString(CI)
             label = " nm / "
             ' Inverse of ClearImage's y mapping. With Ymax = 130, e.Y = 200 gives (200 - 475) /
             ' -3.385 = 81.25. The "%" suffix is shown for every curve.
