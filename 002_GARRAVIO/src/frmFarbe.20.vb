@@ -54,9 +54,9 @@ Partial Friend Class frmFarbe
             ' Val returns 0 for a reply that does not start with a number, so such a reply never
             ' triggers the prompt. The prompt appears only for integration index 0 or 5 to 12;
             ' indexes 1 to 4 and 13 or higher skip it.
-            Dim dummy As Integer = CInt(Val(MyParent._Com1.GetUVBorder()))
+            Dim UVGrenze As Integer = CInt(Val(MyParent._Com1.GetUVBorder()))
             Dim indx As Integer = lstIntegration.SelectedIndex
-            If (indx = 0 Or (indx > 4 And indx < 13)) And dummy > 360 Then
+            If (indx = 0 Or (indx > 4 And indx < 13)) And UVGrenze > 360 Then
                 Dim Warning_07 As String = MyParent._lang.GetLangVal("frmFarbe", "UVLampe")
                 Dim result = MessageBox.Show(Warning_07, MyParent._lang.GetLangVal("General", "MessageBox Hinweis"), MessageBoxButtons.YesNo, MessageBoxIcon.Information)
                 If result = Windows.Forms.DialogResult.No Then Exit Sub
@@ -373,7 +373,7 @@ Partial Friend Class frmFarbe
                 End If
                 ' The selected name is read before FillRefList and the clearing below, because the
                 ' log message needs it.
-                Dim dummy As String = lstRef.Text
+                Dim RefText As String = lstRef.Text
                 rowRef = dvRef(GetRowIndex(delRow)).Row
                 ' The reference stays in the table and is only flagged with who deleted it and
                 ' when. FillRefList then rebuilds the list.
@@ -384,7 +384,7 @@ Partial Friend Class frmFarbe
                 RefIsSelected = False
                 lstRef.Text = String.Empty
                 lblSelRef.Text = String.Empty
-                MyParent._Writer.Save_Message = "   --- color reference " & dummy & " deleted by user " & MyParent._MN_User.User_Name
+                MyParent._Writer.Save_Message = "   --- color reference " & RefText & " deleted by user " & MyParent._MN_User.User_Name
                 Exit Sub
             Else
                 System.Media.SystemSounds.Hand.Play()
