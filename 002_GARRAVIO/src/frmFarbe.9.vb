@@ -170,8 +170,7 @@ Partial Friend Class frmFarbe
 
                     ComWait = MyParent._lang.GetLangVal("General", ComWait)
                     Antwort = MessageBox.Show(ComWait, MyParent._lang.GetLangVal("General", "MessageBox Hinweis"), MessageBoxButtons.YesNo, MessageBoxIcon.Information)
-                    ' MessageBox.Show returns DialogResult.No, which has the same value 7 as vbNo.
-                    If Antwort = vbNo Then
+                    If Antwort = DialogResult.No Then
                         MyParent.HaltMeasurement(True)
                         MyParent.mnScannen.Enabled = True
                         SetStartCondition(0)
