@@ -535,13 +535,13 @@ Partial Friend Class frmFarbe
         Fehlertext = String.Empty
         ' This text is fetched before SetProtocolLanguage, so it comes in whatever language is
         ' active on entry.
-        Dim NO As String = MyParent._lang.GetLangVal("frmMultiWL", "Methode")
+        Dim MethodeText As String = MyParent._lang.GetLangVal("frmMultiWL", "Methode")
 
         Try
             MyParent.SetProtocolLanguage()
 
             Report.Append(MyParent._lang.GetLangVal("frmFarbe", "wahreFaerbung") & " ")
-            Report.Append(MyParent._lang.GetLangVal("frmFarbe", "CIE According") & " EN ISO 7887:2012-04 (5) " & NO & " B" & vbNewLine)
+            Report.Append(MyParent._lang.GetLangVal("frmFarbe", "CIE According") & " EN ISO 7887:2012-04 (5) " & MethodeText & " B" & vbNewLine)
 
             lblErgebnis1.Text = String.Empty
             ' The export string collects all four values separated by two spaces, for example
@@ -594,7 +594,7 @@ Partial Friend Class frmFarbe
 
             Report.Append(vbNewLine)
             Report.Append(MyParent._lang.GetLangVal("frmFarbe", "wahreFaerbung") & " ")
-            Report.Append(MyParent._lang.GetLangVal("frmFarbe", "CIE According") & " EN ISO 7887:2012-04 (6) " & NO & " C" & vbNewLine)
+            Report.Append(MyParent._lang.GetLangVal("frmFarbe", "CIE According") & " EN ISO 7887:2012-04 (6) " & MethodeText & " C" & vbNewLine)
 
             If Faerbung(Dif)(3) > -99 Then
 
