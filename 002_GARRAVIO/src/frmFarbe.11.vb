@@ -140,7 +140,7 @@ Partial Friend Class frmFarbe
 
         'Description: Calculates the integral specified by the filter
         Dim dblRueck As Double = 0
-        Dim dbleins As Double
+        Dim dblExtinktion As Double
         Dim dblE As Double
         Dim nt As Integer
         Dim KlettRange() As Integer
@@ -150,7 +150,7 @@ Partial Friend Class frmFarbe
         Try
 
             dblE = 0
-            dbleins = 0
+            dblExtinktion = 0
             dblTrans = 0
 
 
@@ -175,9 +175,9 @@ Partial Friend Class frmFarbe
                 End If
                 dblTrans = Trans2(j)(4) * dblE
                 ' This is log10(1/T), the absorbance of the weighted transmission.
-                dbleins = System.Math.Log(1 / dblTrans, 10)
-                dbleins = dbleins * Farbrechner.Get_Trans_Correction_Factor(j + 360)
-                dblRueck = dblRueck + dbleins
+                dblExtinktion = System.Math.Log(1 / dblTrans, 10)
+                dblExtinktion = dblExtinktion * Farbrechner.Get_Trans_Correction_Factor(j + 360)
+                dblRueck = dblRueck + dblExtinktion
             Next
 
             ' Worked example: a summed value of 20 gives 5.596 here, then 5.596*8.5735 - 28.6 =
