@@ -21,7 +21,7 @@ Partial Class frmFarbe
         Dim x1 As Double = 0
         Dim y1 As Double = 0
         Dim i As Integer = 0
-        Dim Messwert As Double
+        Dim Dicke As Double
         Dim j As Integer
 
         ActPos = Dif ' Aktuelle Position
@@ -92,11 +92,11 @@ Partial Class frmFarbe
             Next
 
             'Faktorisierung der Strahlung bei Küvetten größer 10mm
-            Messwert = MyParent._Color_Settings.RGBThickness
-            If Messwert = 0 Then
-                Messwert = Val(Me.FirstCuvette)
+            Dicke = MyParent._Color_Settings.RGBThickness
+            If Dicke = 0 Then
+                Dicke = Val(Me.FirstCuvette)
             Else
-                Messwert = Messwert + 10
+                Dicke = Dicke + 10
             End If
 
             'Prüfen auf Messung mit und ohne KM Referenz
@@ -109,13 +109,13 @@ Partial Class frmFarbe
 
 
             ' Column 6 of Trans2 and fTrans2 is overwritten here with values derived from the
-            ' KuevettenIndex column and the path in Messwert. Its own measured data is lost, and
+            ' KuevettenIndex column and the path in Dicke. Its own measured data is lost, and
             ' the cuvette loops below integrate this derived column instead. The error keeps the
             ' relative error of the source: a source of 0.5 with error 0.01 and a derived value of
             ' 0.25 give 0.005. A source of exactly 0 avoids the division, and its error is copied
             ' unscaled.
             For i = Startwert To Endwert  'WellenlängenSchleife
-                Me.Trans2(i)(6) = Me.GetRadiation(Me.Trans2(i)(KuevettenIndex), Messwert)
+                Me.Trans2(i)(6) = Me.GetRadiation(Me.Trans2(i)(KuevettenIndex), Dicke)
                 If Me.Trans2(i)(KuevettenIndex) <> 0 Then
                     Me.fTrans2(i)(6) = Me.Trans2(i)(6) / Me.Trans2(i)(KuevettenIndex) * Me.fTrans2(i)(KuevettenIndex) 'berechnung rel. Fehler
                 Else
