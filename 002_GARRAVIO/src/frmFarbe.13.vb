@@ -434,33 +434,33 @@ Partial Friend Class frmFarbe
     Private Sub CalculateDINFärbung(ByVal Dif As Integer)
         Try
             'Meaning of variables:
-            'extinkcija  = absorbance
+            'Extinktion  = absorbance
 
-            Dim Extinkcija As Double = Math.Log((1 / Trans2(76)(KuevettenIndex)), 10) * Farbrechner.Get_Trans_Correction_Factor(436)   ' At 436 nm
-            If Extinkcija < 0.003 Then Extinkcija = 0
+            Dim Extinktion As Double = Math.Log((1 / Trans2(76)(KuevettenIndex)), 10) * Farbrechner.Get_Trans_Correction_Factor(436)   ' At 436 nm
+            If Extinktion < 0.003 Then Extinktion = 0
             ' Absorbance per path length times 1000. With FirstCuvette in mm this is per metre.
             ' Example: E 0.25 in 10 mm gives 25.0.
-            Faerbung(Dif)(0) = Math.Round((Extinkcija / Val(FirstCuvette)) * 1000, 1)   'MGProLiter simple
+            Faerbung(Dif)(0) = Math.Round((Extinktion / Val(FirstCuvette)) * 1000, 1)   'MGProLiter simple
             ' Up to 0.501, the error is a fixed 0.003 absorbance rather than G_Error; above that,
             ' 1 % of the absorbance.
-            If Extinkcija <= 0.501 Then fFaerbung(Dif)(0) = (0.003 / Val(FirstCuvette)) * 1000 Else fFaerbung(Dif)(0) = (0.01 * Extinkcija / Val(FirstCuvette)) * 1000
+            If Extinktion <= 0.501 Then fFaerbung(Dif)(0) = (0.003 / Val(FirstCuvette)) * 1000 Else fFaerbung(Dif)(0) = (0.01 * Extinktion / Val(FirstCuvette)) * 1000
 
-            Extinkcija = Math.Log((1 / Trans2(165)(KuevettenIndex)), 10)    ' At 525 nm
-            If Extinkcija < 0.003 Then Extinkcija = 0
-            Faerbung(Dif)(1) = Math.Round((Extinkcija / Val(FirstCuvette)) * 1000, 1)
-            If Extinkcija <= 0.501 Then fFaerbung(Dif)(1) = (0.003 / Val(FirstCuvette)) * 1000 Else fFaerbung(Dif)(1) = (0.01 * Extinkcija / Val(FirstCuvette)) * 1000
+            Extinktion = Math.Log((1 / Trans2(165)(KuevettenIndex)), 10)    ' At 525 nm
+            If Extinktion < 0.003 Then Extinktion = 0
+            Faerbung(Dif)(1) = Math.Round((Extinktion / Val(FirstCuvette)) * 1000, 1)
+            If Extinktion <= 0.501 Then fFaerbung(Dif)(1) = (0.003 / Val(FirstCuvette)) * 1000 Else fFaerbung(Dif)(1) = (0.01 * Extinktion / Val(FirstCuvette)) * 1000
 
-            Extinkcija = Math.Log((1 / Trans2(260)(KuevettenIndex)), 10)    ' At 620 nm
-            If Extinkcija < 0.003 Then Extinkcija = 0
-            Faerbung(Dif)(2) = Math.Round((Extinkcija / Val(FirstCuvette)) * 1000, 1)
-            If Extinkcija <= 0.501 Then fFaerbung(Dif)(2) = (0.003 / Val(FirstCuvette)) * 1000 Else fFaerbung(Dif)(2) = (0.01 * Extinkcija / Val(FirstCuvette)) * 1000
+            Extinktion = Math.Log((1 / Trans2(260)(KuevettenIndex)), 10)    ' At 620 nm
+            If Extinktion < 0.003 Then Extinktion = 0
+            Faerbung(Dif)(2) = Math.Round((Extinktion / Val(FirstCuvette)) * 1000, 1)
+            If Extinktion <= 0.501 Then fFaerbung(Dif)(2) = (0.003 / Val(FirstCuvette)) * 1000 Else fFaerbung(Dif)(2) = (0.01 * Extinktion / Val(FirstCuvette)) * 1000
 
-            Extinkcija = Math.Log((1 / Trans2(50)(KuevettenIndex)), 10) * Farbrechner.Get_Trans_Correction_Factor(410)    ' At 410 nm
-            If Extinkcija < 0.003 Then Extinkcija = 0
+            Extinktion = Math.Log((1 / Trans2(50)(KuevettenIndex)), 10) * Farbrechner.Get_Trans_Correction_Factor(410)    ' At 410 nm
+            If Extinktion < 0.003 Then Extinktion = 0
             ' Dividing by path × 0.0000462 gives, for a 10 mm cuvette, E × 2164.5. Example: E 0.05
             ' gives 108.2, rounded to 108.
-            Faerbung(Dif)(3) = Math.Round(Extinkcija / (Val(FirstCuvette) * 0.0000462), 1)
-            If Extinkcija <= 0.501 Then fFaerbung(Dif)(3) = (0.003 / (Val(FirstCuvette) * 0.0000462)) Else fFaerbung(Dif)(3) = (0.01 * Extinkcija / (Val(FirstCuvette) * 0.0000462))
+            Faerbung(Dif)(3) = Math.Round(Extinktion / (Val(FirstCuvette) * 0.0000462), 1)
+            If Extinktion <= 0.501 Then fFaerbung(Dif)(3) = (0.003 / (Val(FirstCuvette) * 0.0000462)) Else fFaerbung(Dif)(3) = (0.01 * Extinktion / (Val(FirstCuvette) * 0.0000462))
             ' Values from 2 to 250 are rounded to whole numbers. Values under 2 end up as 0.
             If Faerbung(Dif)(3) >= 2.0 And Faerbung(Dif)(3) <= 250.0 Then Faerbung(Dif)(3) = Math.Round(Faerbung(Dif)(3), 0)
             If Faerbung(Dif)(3) > 250 Then
