@@ -505,9 +505,8 @@ Partial Friend Class frmFarbe
                 Farbtafel.txtA.Text = "0.00"
                 Farbtafel.txtB.Text = "0.00"
             Else
-                Dim tmpMeasurements() As frmUVIS.ColorMeasurement = Messung
                 ' The latest measurement is the last element of Messung.
-                With tmpMeasurements(Messung.GetUpperBound(0))
+                With Messung(Messung.GetUpperBound(0))
                     Farbtafel.txtGY.Text = .Y.ToString("##0.00", CI)
                     Farbtafel.txtX.Text = .xx.ToString("##0.0000", CI)
                     Farbtafel.txtY.Text = .yy.ToString("##0.0000", CI)
