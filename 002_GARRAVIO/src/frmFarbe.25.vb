@@ -336,7 +336,7 @@ Partial Friend Class frmFarbe
             End If
 
         Catch ex As Exception
-            WriteError("Sub frmFarbe_KeyDown, e.KeyCode = " & CType(e.KeyCode, System.Enum).ToString, ex)
+            WriteError("Sub frmFarbe_KeyDown, e.KeyCode = " & e.KeyCode.ToString, ex)
         End Try
 
     End Sub
@@ -355,7 +355,7 @@ Partial Friend Class frmFarbe
             End If
 
         Catch ex As Exception
-            WriteError("Sub frmFarbe_KeyUp, e.KeyCode = " & CType(e.KeyCode, System.Enum).ToString, ex)
+            WriteError("Sub frmFarbe_KeyUp, e.KeyCode = " & e.KeyCode.ToString, ex)
         End Try
 
     End Sub
@@ -379,7 +379,7 @@ Partial Friend Class frmFarbe
             End If
 
         Catch ex As Exception
-            WriteError("Sub txtProbe_KeyUp, e.KeyCode = " & CType(e.KeyCode, System.Enum).ToString, ex)
+            WriteError("Sub txtProbe_KeyUp, e.KeyCode = " & e.KeyCode.ToString, ex)
         End Try
 
     End Sub
