@@ -333,12 +333,12 @@ Partial Friend Class frmIQK
           ' it.
           PrintY = PrintHeightMM - SplitArray(1)
           PrintX = 700
-          Using Fontr12B As New System.Drawing.Font("Arial", 9, Drawing.FontStyle.Bold)
-            e.Graphics.DrawString(Pr_Text, Fontr12B, EXTBrush, PrintX, PrintY + 5)
+          Using FontR9B As New System.Drawing.Font("Arial", 9, Drawing.FontStyle.Bold)
+            e.Graphics.DrawString(Pr_Text, FontR9B, EXTBrush, PrintX, PrintY + 5)
             If chkUnterschrift.Checked Then
               PrintX = 180
               Pr_Text = MyParent._lang.GetLangVal("frmIQK", "Anwenderunterschrift") & " : ____________________________"
-              e.Graphics.DrawString(Pr_Text, Fontr12B, EXTBrush, PrintX, PrintY + 5)
+              e.Graphics.DrawString(Pr_Text, FontR9B, EXTBrush, PrintX, PrintY + 5)
               PrintX = 700
             End If
           End Using
@@ -348,11 +348,11 @@ Partial Friend Class frmIQK
           ' ---------------------------TEXT für IQK ----------------------------------------------
           ' ---------------------------------------------------------------------------
 
-          Using Fontr9N As New System.Drawing.Font("Arial", 7, Drawing.FontStyle.Regular)
+          Using FontR7N As New System.Drawing.Font("Arial", 7, Drawing.FontStyle.Regular)
             ' The IQK standard note is printed only for IQK charts in German.
             If (IsIQK And MyParent._lang.Sprache = "Deutsch") Then
               Pr_Text = MyParent._lang.GetLangVal("frmFarbe", "CIE According") & " DWA - A 704"
-              e.Graphics.DrawString(Pr_Text, Fontr9N, EXTBrush, PrintX, PrintY)
+              e.Graphics.DrawString(Pr_Text, FontR7N, EXTBrush, PrintX, PrintY)
             End If
           End Using
 
@@ -419,33 +419,33 @@ Partial Friend Class frmIQK
 
     Try
       Using p_Brush As New System.Drawing.SolidBrush(Color.Black)
-        Using Fontr22 As New System.Drawing.Font("Arial", 14, Drawing.FontStyle.Bold Or Drawing.FontStyle.Italic)
+        Using FontR14BI As New System.Drawing.Font("Arial", 14, Drawing.FontStyle.Bold Or Drawing.FontStyle.Italic)
           ' QUARIRIA schreiben
-          e.Graphics.DrawString("QUARIRIA", Fontr22, p_Brush, X, Y)
+          e.Graphics.DrawString("QUARIRIA", FontR14BI, p_Brush, X, Y)
           ' The small negative offsets pull the pieces of the logo together. UV is drawn 5 units
           ' higher and VIS 5 units lower than the base line, so they stand on each side of the
           ' slash.
-          X = ix + e.Graphics.MeasureString("QUARIRIA", Fontr22).Width - 4
+          X = ix + e.Graphics.MeasureString("QUARIRIA", FontR14BI).Width - 4
           ' den SpektraType aktualisieren
           Pr_Text = Text.Replace("MN UV/VIS", MyParent._lang.GetLangVal("General", "Spektrometer"))
 
-          Using FontR20 As New System.Drawing.Font("Arial", 12, Drawing.FontStyle.Bold Or Drawing.FontStyle.Italic)
-            e.Graphics.DrawString("®  UV", FontR20, p_Brush, X, Y - 5) ' UV oben
-            X = X + e.Graphics.MeasureString("®  UV", FontR20).Width - 7
+          Using FontR12BI As New System.Drawing.Font("Arial", 12, Drawing.FontStyle.Bold Or Drawing.FontStyle.Italic)
+            e.Graphics.DrawString("®  UV", FontR12BI, p_Brush, X, Y - 5) ' UV oben
+            X = X + e.Graphics.MeasureString("®  UV", FontR12BI).Width - 7
 
             ' Einzeichnen: "/"
-            e.Graphics.DrawString("/", Fontr22, p_Brush, X, Y) ' Slash
-            Using FontR22B As New System.Drawing.Font("Arial", 14, Drawing.FontStyle.Bold)
+            e.Graphics.DrawString("/", FontR14BI, p_Brush, X, Y) ' Slash
+            Using FontR14B As New System.Drawing.Font("Arial", 14, Drawing.FontStyle.Bold)
               ' The slash is drawn italic but measured with the upright bold font.
-              X = X + e.Graphics.MeasureString("/", FontR22B).Width - 2
+              X = X + e.Graphics.MeasureString("/", FontR14B).Width - 2
             End Using
 
             ' Einzeichnen: "VIS"
-            e.Graphics.DrawString("VIS", FontR20, p_Brush, X, Y + 5)
-            X = X + e.Graphics.MeasureString("VIS", FontR20).Width + 15
+            e.Graphics.DrawString("VIS", FontR12BI, p_Brush, X, Y + 5)
+            X = X + e.Graphics.MeasureString("VIS", FontR12BI).Width + 15
 
             ' SpektraType einzeichnen
-            e.Graphics.DrawString(Pr_Text, Fontr22, p_Brush, X, Y)
+            e.Graphics.DrawString(Pr_Text, FontR14BI, p_Brush, X, Y)
           End Using
         End Using
       End Using
@@ -473,9 +473,9 @@ Partial Friend Class frmIQK
           Hoch1 = e.Graphics.MeasureString("TEST", p_Sfont).Height
         End Using
 
-        Using FontR14 As New System.Drawing.Font("Arial", 12, Drawing.FontStyle.Bold)
+        Using FontR12B As New System.Drawing.Font("Arial", 12, Drawing.FontStyle.Bold)
           progText = MyParent._lang.GetLangVal("frmIQK", "Kenngroeße") & " :"
-          e.Graphics.DrawString(progText, FontR14, p_brush, X, y)
+          e.Graphics.DrawString(progText, FontR12B, p_brush, X, y)
 
           y = y + Hoch1
           X = ix
@@ -484,24 +484,24 @@ Partial Friend Class frmIQK
           If Not txtAnlage.Text = "XXXXX" Then
             progText = progText & txtAnlage.Text.Trim
           End If
-          e.Graphics.DrawString(progText, FontR14, p_brush, X, y)
+          e.Graphics.DrawString(progText, FontR12B, p_brush, X, y)
 
           X = 900
           ' The wavelength is added in brackets only when no standard is selected.
           If lstStandard2.SelectedIndex > -1 Then
             progText = lbltxtEinheit.Text & " " & Kenngröße
-            e.Graphics.DrawString(progText, FontR14, p_brush, X, y)
+            e.Graphics.DrawString(progText, FontR12B, p_brush, X, y)
           Else
             progText = lbltxtEinheit.Text & " " & Kenngröße & " (" & Wellenlänge & ")"
-            e.Graphics.DrawString(progText, FontR14, p_brush, X, y)
+            e.Graphics.DrawString(progText, FontR12B, p_brush, X, y)
           End If
         End Using
         X = 20
         y = y + Hoch1 * 2
 
         progText = MyParent._lang.GetLangVal("frmIQK", "Betriebsmethode") & " :"
-        Using FontR10 As New System.Drawing.Font("Arial", 9, Drawing.FontStyle.Regular)
-          Hoch2 = e.Graphics.MeasureString("TEST", FontR10).Height
+        Using FontR9N As New System.Drawing.Font("Arial", 9, Drawing.FontStyle.Regular)
+          Hoch2 = e.Graphics.MeasureString("TEST", FontR9N).Height
         End Using
 
         Using FontR9B As New System.Drawing.Font("Arial", 9, Drawing.FontStyle.Bold)
