@@ -38,7 +38,7 @@ Partial Friend Class frmStatistik
         Dim [sTop], sTime, sBottom, sStart, sHeader, sToleranceMode As Single
         sHeader = 0 : [sTop] = 0 : sTime = 0
         sStart = 0 : sBottom = 0 : sToleranceMode = 0
-        Dim DatumZeit As String = String.Empty
+        Dim DruckZeile As String = String.Empty
 
         Try
             PrintDocument1.DocumentName = MyParent._lang.GetLangVal("PrintSM", "Title")
@@ -98,86 +98,86 @@ Partial Friend Class frmStatistik
                                 sStart = 560
 
                                 Using TheFont As New Font("Arial", 9, FontStyle.Regular)
-                                    DatumZeit = MyParent._lang.GetLangVal("frmCola_Faktor", "ErstelltAm") & " : " & _Ersteller.CreationDate & "   " & _Ersteller.CreationTime
-                                    e.Graphics.DrawString(DatumZeit, TheFont, TextFontBrush, sStart, sBottom)
+                                    DruckZeile = MyParent._lang.GetLangVal("frmCola_Faktor", "ErstelltAm") & " : " & _Ersteller.CreationDate & "   " & _Ersteller.CreationTime
+                                    e.Graphics.DrawString(DruckZeile, TheFont, TextFontBrush, sStart, sBottom)
                                     sStart = 60
                                     ' Left column content starts at x 60. The y skips one 16pt and
                                     ' one 12pt line below the date.
                                     sBottom = sBottom + sHeader + [sTop]
                                 End Using
 
-                                DatumZeit = MyParent._lang.GetLangVal("Photometer", "Name") & " : "
-                                DatumZeit = DatumZeit & " " & Me.txtMethodenName.Text
-                                e.Graphics.DrawString(DatumZeit, TextFonts12B, TextFontBrush, sStart, sBottom)
+                                DruckZeile = MyParent._lang.GetLangVal("Photometer", "Name") & " : "
+                                DruckZeile = DruckZeile & " " & Me.txtMethodenName.Text
+                                e.Graphics.DrawString(DruckZeile, TextFonts12B, TextFontBrush, sStart, sBottom)
                                 sBottom = sBottom + 2 * sTime
 
-                                DatumZeit = MyParent._lang.GetLangVal("frmMethodCenter", "GroupBox2") & " : "
-                                DatumZeit = DatumZeit & " " & MyParent._Geraet.Seriennummer
-                                e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                DruckZeile = MyParent._lang.GetLangVal("frmMethodCenter", "GroupBox2") & " : "
+                                DruckZeile = DruckZeile & " " & MyParent._Geraet.Seriennummer
+                                e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                 ' Second column of the details block is at x 350, on the same y as
                                 ' the first.
                                 sStart = 350
-                                DatumZeit = MyParent._lang.GetLangVal("General", "Operator") & " : "
-                                DatumZeit = DatumZeit & " " & MyParent._MN_User.User_Name
-                                e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                DruckZeile = MyParent._lang.GetLangVal("General", "Operator") & " : "
+                                DruckZeile = DruckZeile & " " & MyParent._MN_User.User_Name
+                                e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                 sBottom = sBottom + 1.3 * sTime
                                 ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
                                 sStart = 60
-                                DatumZeit = MyParent._lang.GetLangVal("PrintSM", "Anzahl")
-                                DatumZeit = DatumZeit & " " & GetAllPoints.ToString(CI)
-                                e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                DruckZeile = MyParent._lang.GetLangVal("PrintSM", "Anzahl")
+                                DruckZeile = DruckZeile & " " & GetAllPoints.ToString(CI)
+                                e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                 sStart = 350
-                                DatumZeit = MyParent._lang.GetLangVal("frmCreateMethod", "WL") & " : "
-                                DatumZeit = DatumZeit & " " & Me.lstWellenlänge.Text & " nm"
-                                e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                DruckZeile = MyParent._lang.GetLangVal("frmCreateMethod", "WL") & " : "
+                                DruckZeile = DruckZeile & " " & Me.lstWellenlänge.Text & " nm"
+                                e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                 sBottom = sBottom + 1.3 * sTime
                                 ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
                                 sStart = 60
-                                DatumZeit = MyParent._lang.GetLangVal("PrintSM", "Unit")
-                                DatumZeit = DatumZeit & " " & Me.lstEinheit.Text
-                                e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                DruckZeile = MyParent._lang.GetLangVal("PrintSM", "Unit")
+                                DruckZeile = DruckZeile & " " & Me.lstEinheit.Text
+                                e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                 sStart = 350
-                                DatumZeit = MyParent._lang.GetLangVal("PrintSM", "Reg")
-                                DatumZeit = DatumZeit & " " & Me.lstReg.Text
-                                e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                DruckZeile = MyParent._lang.GetLangVal("PrintSM", "Reg")
+                                DruckZeile = DruckZeile & " " & Me.lstReg.Text
+                                e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                 sBottom = sBottom + 1.3 * sTime
                                 ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
                                 sStart = 60
                                 ' The simulation note is only printed when the checkbox is set,
                                 ' and it pushes all following lines down by 1.3 12pt lines.
                                 If chkSimulation.Checked = True Then
-                                    DatumZeit = MyParent._lang.GetLangVal("frmStatistik", "SimulationMode")
-                                    e.Graphics.DrawString(DatumZeit, TextFonts12B, TextFontBrush, sStart, sBottom)
+                                    DruckZeile = MyParent._lang.GetLangVal("frmStatistik", "SimulationMode")
+                                    e.Graphics.DrawString(DruckZeile, TextFonts12B, TextFontBrush, sStart, sBottom)
                                     sBottom = sBottom + 1.3 * [sTop]
                                 End If
-                                DatumZeit = MyParent._lang.GetLangVal("PrintSM", "Typ") & " "
+                                DruckZeile = MyParent._lang.GetLangVal("PrintSM", "Typ") & " "
                                 If Me.optWater.Checked = True Then
-                                    DatumZeit = DatumZeit & MyParent._lang.GetLangVal("PrintSM", "Blind1")
+                                    DruckZeile = DruckZeile & MyParent._lang.GetLangVal("PrintSM", "Blind1")
                                 Else
-                                    DatumZeit = DatumZeit & MyParent._lang.GetLangVal("PrintSM", "Blind2")
+                                    DruckZeile = DruckZeile & MyParent._lang.GetLangVal("PrintSM", "Blind2")
                                 End If
-                                e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                 sStart = 350
-                                DatumZeit = MyParent._lang.GetLangVal("frmScandaten", "Label2")
+                                DruckZeile = MyParent._lang.GetLangVal("frmScandaten", "Label2")
                                 ' Throws if no cuvette is selected. The Catch below then ends the
                                 ' print job.
-                                DatumZeit = DatumZeit & " : " & Me.lstKüvette.SelectedItem.ToString() & " mm"
-                                e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                DruckZeile = DruckZeile & " : " & Me.lstKüvette.SelectedItem.ToString() & " mm"
+                                e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                 sStart = 60
                                 ' Both branches end at the same base gap before the graph heading
                                 ' plus the note line: 1.3 + 4.7 = 6 sTime with the note, 5 sTime
                                 ' without.
                                 If Me.chkNull.Checked = True Then
                                     sBottom = sBottom + 1.3 * sTime
-                                    DatumZeit = MyParent._lang.GetLangVal("frmStatistik", "chkNull2")
-                                    e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                    DruckZeile = MyParent._lang.GetLangVal("frmStatistik", "chkNull2")
+                                    e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                     sBottom = sBottom + 4.7 * sTime
                                 Else
                                     sBottom = sBottom + 5 * sTime
                                 End If
 
-                                DatumZeit = MyParent._lang.GetLangVal("PrintSM", "Title2")
-                                e.Graphics.DrawString(DatumZeit, TextFonts12B, TextFontBrush, sStart, sBottom)
+                                DruckZeile = MyParent._lang.GetLangVal("PrintSM", "Title2")
+                                e.Graphics.DrawString(DruckZeile, TextFonts12B, TextFontBrush, sStart, sBottom)
                                 sBottom = sBottom + 2 * sTime
 
                                 ' The graph is drawn in a fixed 295 x 295 square at x 412,
@@ -186,8 +186,8 @@ Partial Friend Class frmStatistik
                                 ' 412.
                                 myrect = New System.Drawing.Rectangle(412, CInt(sBottom), 295, 295)
                                 MyParent.ScaleImage(e.Graphics, img_graf, myrect)
-                                DatumZeit = " "
-                                e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                DruckZeile = " "
+                                e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                 sBottom = sBottom + 2 * sTime
 
                                 ' All regression arrays are indexed by the selected regression
@@ -195,35 +195,35 @@ Partial Friend Class frmStatistik
                                 ' equation texts on page 2 show. A value under 0.0001 formats as
                                 ' 0.0000 with four decimals, so the label switches to "<".
                                 If V(lstReg.SelectedIndex) < 0.0001 Then
-                                    DatumZeit = MyParent._lang.GetLangVal("PrintSM", "Varianz") & " Va < "
+                                    DruckZeile = MyParent._lang.GetLangVal("PrintSM", "Varianz") & " Va < "
                                 Else
-                                    DatumZeit = MyParent._lang.GetLangVal("PrintSM", "Varianz") & " Va = "
+                                    DruckZeile = MyParent._lang.GetLangVal("PrintSM", "Varianz") & " Va = "
                                 End If
-                                DatumZeit = DatumZeit & Format(V(lstReg.SelectedIndex), "0.0000")
-                                e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                DruckZeile = DruckZeile & Format(V(lstReg.SelectedIndex), "0.0000")
+                                e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                 sBottom = sBottom + 1.4 * sTime
 
-                                DatumZeit = MyParent._lang.GetLangVal("PrintSM", "R") & " R^2 = "
-                                DatumZeit = DatumZeit & " " & Format(K(lstReg.SelectedIndex), "0.0000")
-                                e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                DruckZeile = MyParent._lang.GetLangVal("PrintSM", "R") & " R^2 = "
+                                DruckZeile = DruckZeile & " " & Format(K(lstReg.SelectedIndex), "0.0000")
+                                e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                 sBottom = sBottom + 1.4 * sTime
 
                                 If Sy0(lstReg.SelectedIndex) < 0.0001 Then
-                                    DatumZeit = MyParent._lang.GetLangVal("PrintSM", "Restst") & " Sy,x < "
+                                    DruckZeile = MyParent._lang.GetLangVal("PrintSM", "Restst") & " Sy,x < "
                                 Else
-                                    DatumZeit = MyParent._lang.GetLangVal("PrintSM", "Restst") & " Sy,x = "
+                                    DruckZeile = MyParent._lang.GetLangVal("PrintSM", "Restst") & " Sy,x = "
                                 End If
-                                DatumZeit = DatumZeit & " " & Format(Sy0(lstReg.SelectedIndex), "0.0000") & " " & ShortExt
-                                e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                DruckZeile = DruckZeile & " " & Format(Sy0(lstReg.SelectedIndex), "0.0000") & " " & ShortExt
+                                e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                 sBottom = sBottom + 1.4 * sTime
 
                                 ' In DIN mode, fixed reference figures are printed under the
                                 ' computed ones for comparison. They do not depend on the measured
                                 ' data.
                                 If IsDINMode Then
-                                    DatumZeit = MyParent._lang.GetLangVal("PrintSM", "Restst") & " S(DIN) = 0.192"
-                                    DatumZeit = DatumZeit & " " & ShortExt
-                                    e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                    DruckZeile = MyParent._lang.GetLangVal("PrintSM", "Restst") & " S(DIN) = 0.192"
+                                    DruckZeile = DruckZeile & " " & ShortExt
+                                    e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                     sBottom = sBottom + 1.4 * sTime
                                 End If
 
@@ -231,79 +231,79 @@ Partial Friend Class frmStatistik
                                 ' only for the linear regression.
                                 If lstReg.SelectedIndex = 0 Then
                                     If SF0(0) < 0.0001 Then
-                                        DatumZeit = MyParent._lang.GetLangVal("PrintSM", "Stv") & " a S(F0) < "
+                                        DruckZeile = MyParent._lang.GetLangVal("PrintSM", "Stv") & " a S(F0) < "
                                     Else
-                                        DatumZeit = MyParent._lang.GetLangVal("PrintSM", "Stv") & " a S(F0) = "
+                                        DruckZeile = MyParent._lang.GetLangVal("PrintSM", "Stv") & " a S(F0) = "
                                     End If
-                                    DatumZeit = DatumZeit & " " & Format(SF0(0), "0.0000") & ShortExt
-                                    e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                    DruckZeile = DruckZeile & " " & Format(SF0(0), "0.0000") & ShortExt
+                                    e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                     sBottom = sBottom + 1.4 * sTime
 
                                     If SF1(0) < 0.0001 Then
-                                        DatumZeit = MyParent._lang.GetLangVal("PrintSM", "Stv") & " b S(F1) < "
+                                        DruckZeile = MyParent._lang.GetLangVal("PrintSM", "Stv") & " b S(F1) < "
                                     Else
-                                        DatumZeit = MyParent._lang.GetLangVal("PrintSM", "Stv") & " b S(F1) = "
+                                        DruckZeile = MyParent._lang.GetLangVal("PrintSM", "Stv") & " b S(F1) = "
                                     End If
-                                    DatumZeit = DatumZeit & " " & Format(SF1(0), "0.0000") & " " & ShortExt & "/" & lstEinheit.Text.Trim
-                                    e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                    DruckZeile = DruckZeile & " " & Format(SF1(0), "0.0000") & " " & ShortExt & "/" & lstEinheit.Text.Trim
+                                    e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                     sBottom = sBottom + 1.4 * sTime
                                 End If
 
                                 If verfSt(lstReg.SelectedIndex) < 0.0001 Then
-                                    DatumZeit = MyParent._lang.GetLangVal("PrintSM", "VerfSt") & " s(x0) < "
+                                    DruckZeile = MyParent._lang.GetLangVal("PrintSM", "VerfSt") & " s(x0) < "
                                 Else
-                                    DatumZeit = MyParent._lang.GetLangVal("PrintSM", "VerfSt") & " s(x0) = "
+                                    DruckZeile = MyParent._lang.GetLangVal("PrintSM", "VerfSt") & " s(x0) = "
                                 End If
-                                DatumZeit = DatumZeit & " " & Format(verfSt(lstReg.SelectedIndex), "0.0000") & " " & lstEinheit.Text.Trim
-                                e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                DruckZeile = DruckZeile & " " & Format(verfSt(lstReg.SelectedIndex), "0.0000") & " " & lstEinheit.Text.Trim
+                                e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                 sBottom = sBottom + 1.4 * sTime
 
                                 If IsDINMode Then
-                                    DatumZeit = MyParent._lang.GetLangVal("PrintSM", "VerfSt") & " s(DIN) = 0.0199"
-                                    DatumZeit = DatumZeit & " " & lstEinheit.Text.Trim
-                                    e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                    DruckZeile = MyParent._lang.GetLangVal("PrintSM", "VerfSt") & " s(DIN) = 0.0199"
+                                    DruckZeile = DruckZeile & " " & lstEinheit.Text.Trim
+                                    e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                     sBottom = sBottom + 1.4 * sTime
                                 End If
 
                                 If verfVarKo(lstReg.SelectedIndex) < 0.0001 Then
-                                    DatumZeit = MyParent._lang.GetLangVal("PrintSM", "VerfVar") & " V(x0) < "
+                                    DruckZeile = MyParent._lang.GetLangVal("PrintSM", "VerfVar") & " V(x0) < "
                                 Else
-                                    DatumZeit = MyParent._lang.GetLangVal("PrintSM", "VerfVar") & " V(x0) = "
+                                    DruckZeile = MyParent._lang.GetLangVal("PrintSM", "VerfVar") & " V(x0) = "
                                 End If
-                                DatumZeit = DatumZeit & " " & Format(verfVarKo(lstReg.SelectedIndex), "0.0000") & " %"
-                                e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                DruckZeile = DruckZeile & " " & Format(verfVarKo(lstReg.SelectedIndex), "0.0000") & " %"
+                                e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                 sBottom = sBottom + 1.4 * sTime
 
                                 If IsDINMode Then
-                                    DatumZeit = MyParent._lang.GetLangVal("PrintSM", "VerfVar") & " V(DIN) = 7.2364 %"
-                                    e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                    DruckZeile = MyParent._lang.GetLangVal("PrintSM", "VerfVar") & " V(DIN) = 7.2364 %"
+                                    e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                     sBottom = sBottom + 1.4 * sTime
                                 End If
 
-                                DatumZeit = "Sx = "
-                                DatumZeit = DatumZeit & Format(Sx(lstReg.SelectedIndex), "0.0000") & " " & lstEinheit.Text.Trim
-                                e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                DruckZeile = "Sx = "
+                                DruckZeile = DruckZeile & Format(Sx(lstReg.SelectedIndex), "0.0000") & " " & lstEinheit.Text.Trim
+                                e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                 sBottom = sBottom + 1.4 * sTime
 
-                                DatumZeit = "Sy = "
-                                DatumZeit = DatumZeit & Format(Sy(lstReg.SelectedIndex), "0.0000") & " " & ShortExt
-                                e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                DruckZeile = "Sy = "
+                                DruckZeile = DruckZeile & Format(Sy(lstReg.SelectedIndex), "0.0000") & " " & ShortExt
+                                e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                 sBottom = sBottom + 1.4 * sTime
 
-                                DatumZeit = "Sxy = "
-                                DatumZeit = DatumZeit & Format(Sxy(lstReg.SelectedIndex), "0.0000")
-                                e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                DruckZeile = "Sxy = "
+                                DruckZeile = DruckZeile & Format(Sxy(lstReg.SelectedIndex), "0.0000")
+                                e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                 sBottom = sBottom + 1.4 * sTime
 
-                                DatumZeit = MyParent._lang.GetLangVal("PrintSM", "KritischerWert") & " = "
-                                DatumZeit = DatumZeit & Format(Det.Critical_Y_Value, "0.0000") & " " & ShortExt
-                                e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                DruckZeile = MyParent._lang.GetLangVal("PrintSM", "KritischerWert") & " = "
+                                DruckZeile = DruckZeile & Format(Det.Critical_Y_Value, "0.0000") & " " & ShortExt
+                                e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                 sBottom = sBottom + 1.4 * sTime
 
                                 If IsDINMode Then
-                                    DatumZeit = MyParent._lang.GetLangVal("PrintSM", "KritischerWert") & " = 3.154"
-                                    DatumZeit = DatumZeit & " " & ShortExt
-                                    e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                    DruckZeile = MyParent._lang.GetLangVal("PrintSM", "KritischerWert") & " = 3.154"
+                                    DruckZeile = DruckZeile & " " & ShortExt
+                                    e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                     sBottom = sBottom + 1.4 * sTime
                                 End If
 
@@ -342,9 +342,9 @@ Partial Friend Class frmStatistik
                                     Case 5 : PerText = "95%"
                                 End Select
 
-                                DatumZeit = MyParent._lang.GetLangVal("Photometer", "Name") & " : "
-                                DatumZeit = DatumZeit & " " & Me.txtMethodenName.Text
-                                e.Graphics.DrawString(DatumZeit, TextFonts12B, TextFontBrush, sStart, sBottom)
+                                DruckZeile = MyParent._lang.GetLangVal("Photometer", "Name") & " : "
+                                DruckZeile = DruckZeile & " " & Me.txtMethodenName.Text
+                                e.Graphics.DrawString(DruckZeile, TextFonts12B, TextFontBrush, sStart, sBottom)
                                 sBottom = sBottom + 1.3 * sTime
 
                                 ' Limits and confidence bands appear only on page 2. Later pages
@@ -354,49 +354,49 @@ Partial Friend Class frmStatistik
                                     ' The detection, capture and quantification limits are printed
                                     ' only for the linear regression.
                                     If Me.lstReg.SelectedIndex = 0 Then
-                                        DatumZeit = MyParent._lang.GetLangVal("frmStatistik", "Nachweisgrenze") & " (DIN 32645, "
-                                        DatumZeit = DatumZeit & "P: " & PerText & ") = "
-                                        DatumZeit = DatumZeit & " " & Format(Nachweisgrenze, "0.0000") & " " & lstEinheit.Text.Trim
-                                        If IsDINMode Then DatumZeit = DatumZeit & "   (DIN = 0.070 " & lstEinheit.Text.Trim & ")"
-                                        e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                        DruckZeile = MyParent._lang.GetLangVal("frmStatistik", "Nachweisgrenze") & " (DIN 32645, "
+                                        DruckZeile = DruckZeile & "P: " & PerText & ") = "
+                                        DruckZeile = DruckZeile & " " & Format(Nachweisgrenze, "0.0000") & " " & lstEinheit.Text.Trim
+                                        If IsDINMode Then DruckZeile = DruckZeile & "   (DIN = 0.070 " & lstEinheit.Text.Trim & ")"
+                                        e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                         sBottom = sBottom + 1.3 * sTime
 
-                                        DatumZeit = MyParent._lang.GetLangVal("frmStatistik", "Erfassungsgrenze") & " (DIN 32645, "
-                                        DatumZeit = DatumZeit & "P: " & PerText & ") = "
-                                        DatumZeit = DatumZeit & " " & Format(Erfassungsgrenze, "0.0000") & " " & lstEinheit.Text.Trim
-                                        If IsDINMode Then DatumZeit = DatumZeit & "   (DIN = 0.13 " & lstEinheit.Text.Trim & ")"
-                                        e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                        DruckZeile = MyParent._lang.GetLangVal("frmStatistik", "Erfassungsgrenze") & " (DIN 32645, "
+                                        DruckZeile = DruckZeile & "P: " & PerText & ") = "
+                                        DruckZeile = DruckZeile & " " & Format(Erfassungsgrenze, "0.0000") & " " & lstEinheit.Text.Trim
+                                        If IsDINMode Then DruckZeile = DruckZeile & "   (DIN = 0.13 " & lstEinheit.Text.Trim & ")"
+                                        e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                         sBottom = sBottom + 1.3 * sTime
 
-                                        DatumZeit = MyParent._lang.GetLangVal("frmStatistik", "Bestimmungsgrenze") & " (DIN 32645, "
-                                        DatumZeit = DatumZeit & "P: " & PerText & ", k=3) = "
-                                        DatumZeit = DatumZeit & " " & Format(Bestimmungsgrenze, "0.0000") & " " & lstEinheit.Text.Trim
-                                        If IsDINMode Then DatumZeit = DatumZeit & "   (DIN = 0.21 " & lstEinheit.Text.Trim & ")"
-                                        e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                        DruckZeile = MyParent._lang.GetLangVal("frmStatistik", "Bestimmungsgrenze") & " (DIN 32645, "
+                                        DruckZeile = DruckZeile & "P: " & PerText & ", k=3) = "
+                                        DruckZeile = DruckZeile & " " & Format(Bestimmungsgrenze, "0.0000") & " " & lstEinheit.Text.Trim
+                                        If IsDINMode Then DruckZeile = DruckZeile & "   (DIN = 0.21 " & lstEinheit.Text.Trim & ")"
+                                        e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                         sBottom = sBottom + 1.3 * sTime
 
-                                        DatumZeit = "VB(1/2) ="
-                                        DatumZeit = DatumZeit & " ±" & Format(VB1, "0.000") & " " & lstEinheit.Text
-                                        e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                        DruckZeile = "VB(1/2) ="
+                                        DruckZeile = DruckZeile & " ±" & Format(VB1, "0.000") & " " & lstEinheit.Text
+                                        e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                         sBottom = sBottom + 4 * sTime
                                     End If
 
                                     ' For the cubic regression only the band value VB2 is printed.
                                     ' The quadratic and fourth-order types print none here.
                                     If Me.lstReg.SelectedIndex = 2 Then
-                                        DatumZeit = "VB(1/2) ="
-                                        DatumZeit = DatumZeit & " ±" & Format(VB2, "0.000") & " " & lstEinheit.Text
-                                        e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom)
+                                        DruckZeile = "VB(1/2) ="
+                                        DruckZeile = DruckZeile & " ±" & Format(VB2, "0.000") & " " & lstEinheit.Text
+                                        e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom)
                                         sBottom = sBottom + 4 * sTime
                                     End If
 
                                 End If
-                                DatumZeit = MyParent._lang.GetLangVal("General", "Werte")
+                                DruckZeile = MyParent._lang.GetLangVal("General", "Werte")
                                 ' Remembers the y of the values heading, so the right column
                                 ' (equation, factors, remarks) at x 400 starts level with the
                                 ' standards table.
                                 sToleranceMode = sBottom
-                                e.Graphics.DrawString(DatumZeit, TextFonts12B, TextFontBrush, sStart, sBottom)
+                                e.Graphics.DrawString(DruckZeile, TextFonts12B, TextFontBrush, sStart, sBottom)
                                 sBottom = sBottom + 2.3 * sTime
 
                                 ' The column x positions 90, 210, 280 and 350 must match those
@@ -455,20 +455,20 @@ Partial Friend Class frmStatistik
                                     End If
                                 Next
                                 sStart = 60
-                                DatumZeit = "* : OK, - : " & MyParent._lang.GetLangVal("frmStatistik", "Entfernt")
-                                DatumZeit = DatumZeit & ", x : " & MyParent._lang.GetLangVal("frmStatistik", "InvalidValue")
-                                DatumZeit = DatumZeit & " (" & PerText & ")"
+                                DruckZeile = "* : OK, - : " & MyParent._lang.GetLangVal("frmStatistik", "Entfernt")
+                                DruckZeile = DruckZeile & ", x : " & MyParent._lang.GetLangVal("frmStatistik", "InvalidValue")
+                                DruckZeile = DruckZeile & " (" & PerText & ")"
                                 ' The legend sits 0.4 lines below the last row. Its wording must
                                 ' match the "*", "-" and "x" marks set in the loop.
-                                e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sBottom + 0.4 * sTime)
+                                e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom + 0.4 * sTime)
 
                                 ' The equation, factors and remarks are drawn only on page 2, in
                                 ' the right column at x 400, advancing sToleranceMode rather than
                                 ' sBottom.
                                 If Seite = 2 Then
                                     sStart = 400
-                                    DatumZeit = MyParent._lang.GetLangVal("frmStatistik", "Gleichung")
-                                    e.Graphics.DrawString(DatumZeit, TextFonts12B, TextFontBrush, sStart, sToleranceMode)
+                                    DruckZeile = MyParent._lang.GetLangVal("frmStatistik", "Gleichung")
+                                    e.Graphics.DrawString(DruckZeile, TextFonts12B, TextFontBrush, sStart, sToleranceMode)
                                     sToleranceMode = sToleranceMode + 2 * sTime
 
                                     ' Each case prints the coefficients of the fitted polynomial
@@ -476,107 +476,107 @@ Partial Friend Class frmStatistik
                                     ' invariant culture CI. Only the linear case adds units.
                                     Select Case lstReg.SelectedIndex
                                         Case 0
-                                            DatumZeit = "Y = B * x + A"
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "Y = B * x + A"
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + 1.2 * sTime
 
-                                            DatumZeit = "A = " & Math.Round(Me.A(0), 4).ToString(CI) & "        " & ShortExt
-                                            If IsDINMode Then DatumZeit = DatumZeit & "   (DIN = 2.481 " & ShortExt & ")"
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "A = " & Math.Round(Me.A(0), 4).ToString(CI) & "        " & ShortExt
+                                            If IsDINMode Then DruckZeile = DruckZeile & "   (DIN = 2.481 " & ShortExt & ")"
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + 1.2 * sTime
 
-                                            DatumZeit = "B = " & Math.Round(Me.B(0), 4).ToString(CI) & "        " & ShortExt & "/" & lstEinheit.Text
-                                            If IsDINMode Then DatumZeit = DatumZeit & "   (DIN = 9.662 " & ShortExt & "/" & lstEinheit.Text & ")"
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "B = " & Math.Round(Me.B(0), 4).ToString(CI) & "        " & ShortExt & "/" & lstEinheit.Text
+                                            If IsDINMode Then DruckZeile = DruckZeile & "   (DIN = 9.662 " & ShortExt & "/" & lstEinheit.Text & ")"
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + 2 * sTime
 
                                             ' The share of the intercept in the largest signal is
                                             ' printed only when A is non-zero. For example, A =
                                             ' 0.05 with Ymax = 2.5 gives 100 * 0.05 / 2.5 = 2 %.
                                             If A(0) <> 0 Then
-                                                DatumZeit = "A * 100 / Y(max) = " & Math.Round(100 * Math.Abs(A(0)) / Ymax, 3).ToString(CI) & " %"
-                                                e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                                DruckZeile = "A * 100 / Y(max) = " & Math.Round(100 * Math.Abs(A(0)) / Ymax, 3).ToString(CI) & " %"
+                                                e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                                 sBottom = sToleranceMode + 1.2 * sTime
                                             End If
 
                                         Case 1
-                                            DatumZeit = "Y = C *x^2 + B1 * x + A"
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "Y = C *x^2 + B1 * x + A"
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + 1.2 * sTime
 
-                                            DatumZeit = "A = " & Math.Round(Me.A(1), 4).ToString(CI)
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "A = " & Math.Round(Me.A(1), 4).ToString(CI)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + 1.2 * sTime
 
-                                            DatumZeit = "B = " & Math.Round(Me.B(1), 4).ToString(CI)
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "B = " & Math.Round(Me.B(1), 4).ToString(CI)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + 1.2 * sTime
 
-                                            DatumZeit = "C = " & Math.Round(Me.C(1), 4).ToString(CI)
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "C = " & Math.Round(Me.C(1), 4).ToString(CI)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + 2 * sTime
 
                                             If A(1) <> 0 Then
-                                                DatumZeit = "A * 100 / Y(max) = " & Math.Round(100 * Math.Abs(A(1)) / Ymax, 3).ToString(CI) & " %"
-                                                e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                                DruckZeile = "A * 100 / Y(max) = " & Math.Round(100 * Math.Abs(A(1)) / Ymax, 3).ToString(CI) & " %"
+                                                e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                                 sBottom = sToleranceMode + 1.2 * sTime
                                             End If
 
                                         Case 2
-                                            DatumZeit = "Y = D * x^3 + C *x^2 + B * x + A"
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "Y = D * x^3 + C *x^2 + B * x + A"
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + 1.2 * sTime
 
-                                            DatumZeit = "A = " & Math.Round(Me.A(2), 4).ToString(CI)
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "A = " & Math.Round(Me.A(2), 4).ToString(CI)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + 1.2 * sTime
 
-                                            DatumZeit = "B = " & Math.Round(Me.B(2), 4).ToString(CI)
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "B = " & Math.Round(Me.B(2), 4).ToString(CI)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + 1.2 * sTime
 
-                                            DatumZeit = "C = " & Math.Round(Me.C(2), 4).ToString(CI)
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "C = " & Math.Round(Me.C(2), 4).ToString(CI)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + 1.2 * sTime
 
-                                            DatumZeit = "D = " & Math.Round(Me.D(2), 4).ToString(CI)
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "D = " & Math.Round(Me.D(2), 4).ToString(CI)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + 2 * sTime
 
                                             If A(2) <> 0 Then
-                                                DatumZeit = "A * 100 / Y(max) = " & Math.Round(100 * Math.Abs(A(2) / Ymax), 3).ToString(CI) & " %"
-                                                e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                                DruckZeile = "A * 100 / Y(max) = " & Math.Round(100 * Math.Abs(A(2) / Ymax), 3).ToString(CI) & " %"
+                                                e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                                 sBottom = sToleranceMode + 1.2 * sTime
                                             End If
 
                                         Case 3
-                                            DatumZeit = "Y = E * x^4 + D * x^3 + C *x^2 + B * x + A"
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "Y = E * x^4 + D * x^3 + C *x^2 + B * x + A"
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + 1.2 * sTime
 
-                                            DatumZeit = "A = " & Math.Round(Me.A(3), 4).ToString(CI)
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "A = " & Math.Round(Me.A(3), 4).ToString(CI)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + 1.2 * sTime
 
-                                            DatumZeit = "B = " & Math.Round(Me.B(3), 4).ToString(CI)
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "B = " & Math.Round(Me.B(3), 4).ToString(CI)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + 1.2 * sTime
 
-                                            DatumZeit = "C = " & Math.Round(Me.C(3), 4).ToString(CI)
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "C = " & Math.Round(Me.C(3), 4).ToString(CI)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + 1.2 * sTime
 
-                                            DatumZeit = "D = " & Math.Round(Me.D(3), 4).ToString(CI)
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "D = " & Math.Round(Me.D(3), 4).ToString(CI)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + 1.2 * sTime
 
-                                            DatumZeit = "E = " & Math.Round(Me.E(3), 4).ToString(CI)
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "E = " & Math.Round(Me.E(3), 4).ToString(CI)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + 2 * sTime
 
                                             If A(3) <> 0 Then
-                                                DatumZeit = "A * 100 / Y(max) = " & Math.Round(100 * Math.Abs(A(3) / Ymax), 3).ToString(CI) & " %"
-                                                e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                                DruckZeile = "A * 100 / Y(max) = " & Math.Round(100 * Math.Abs(A(3) / Ymax), 3).ToString(CI) & " %"
+                                                e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                                 sBottom = sToleranceMode + 1.2 * sTime
                                             End If
 
@@ -585,8 +585,8 @@ Partial Friend Class frmStatistik
                                     ' line, whether or not the intercept share line was drawn.
                                     sToleranceMode = sToleranceMode + 4 * sTime
                                     sStart = 400
-                                    DatumZeit = MyParent._lang.GetLangVal("PrintSM", "Faktoren")
-                                    e.Graphics.DrawString(DatumZeit, TextFonts12B, TextFontBrush, sStart, sToleranceMode)
+                                    DruckZeile = MyParent._lang.GetLangVal("PrintSM", "Faktoren")
+                                    e.Graphics.DrawString(DruckZeile, TextFonts12B, TextFontBrush, sStart, sToleranceMode)
                                     sToleranceMode = sToleranceMode + 2 * sTime
 
                                     ' FFaktor is indexed first by regression type, then by factor
@@ -597,50 +597,50 @@ Partial Friend Class frmStatistik
                                             ' Only the linear factors carry units, which are the
                                             ' inverse of those of the coefficients: F0 in the
                                             ' concentration unit and F1 in unit per ShortExt.
-                                            DatumZeit = "F0 = " & Math.Round(Me.FFaktor(0)(0), 4).ToString(CI) & "        " & lstEinheit.Text
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "F0 = " & Math.Round(Me.FFaktor(0)(0), 4).ToString(CI) & "        " & lstEinheit.Text
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + 1.2 * sTime
-                                            DatumZeit = "F1 = " & Math.Round(Me.FFaktor(0)(1), 4).ToString(CI) & "        " & lstEinheit.Text & "/" & ShortExt
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "F1 = " & Math.Round(Me.FFaktor(0)(1), 4).ToString(CI) & "        " & lstEinheit.Text & "/" & ShortExt
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
 
                                         Case 1
-                                            DatumZeit = "F0 = " & Math.Round(Me.FFaktor(1)(0), 4).ToString(CI)
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "F0 = " & Math.Round(Me.FFaktor(1)(0), 4).ToString(CI)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + 1.2 * sTime
-                                            DatumZeit = "F1 = " & Math.Round(Me.FFaktor(1)(1), 4).ToString(CI)
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "F1 = " & Math.Round(Me.FFaktor(1)(1), 4).ToString(CI)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + 1.2 * sTime
-                                            DatumZeit = "F2 = " & Math.Round(Me.FFaktor(1)(2), 4).ToString(CI)
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "F2 = " & Math.Round(Me.FFaktor(1)(2), 4).ToString(CI)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
 
                                         Case 2
-                                            DatumZeit = "F0 = " & Math.Round(Me.FFaktor(2)(0), 4).ToString(CI)
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "F0 = " & Math.Round(Me.FFaktor(2)(0), 4).ToString(CI)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + 1.2 * sTime
-                                            DatumZeit = "F1 = " & Math.Round(Me.FFaktor(2)(1), 4).ToString(CI)
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "F1 = " & Math.Round(Me.FFaktor(2)(1), 4).ToString(CI)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + 1.2 * sTime
-                                            DatumZeit = "F2 = " & Math.Round(Me.FFaktor(2)(2), 4).ToString(CI)
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "F2 = " & Math.Round(Me.FFaktor(2)(2), 4).ToString(CI)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + 1.2 * sTime
-                                            DatumZeit = "F3 = " & Math.Round(Me.FFaktor(2)(3), 4).ToString(CI)
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "F3 = " & Math.Round(Me.FFaktor(2)(3), 4).ToString(CI)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
 
                                         Case 3
-                                            DatumZeit = "F0 = " & Math.Round(Me.FFaktor(3)(0), 4).ToString(CI)
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "F0 = " & Math.Round(Me.FFaktor(3)(0), 4).ToString(CI)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + 1.2 * sTime
-                                            DatumZeit = "F1 = " & Math.Round(Me.FFaktor(3)(1), 4).ToString(CI)
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "F1 = " & Math.Round(Me.FFaktor(3)(1), 4).ToString(CI)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + 1.2 * sTime
-                                            DatumZeit = "F2 = " & Math.Round(Me.FFaktor(3)(2), 4).ToString(CI)
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "F2 = " & Math.Round(Me.FFaktor(3)(2), 4).ToString(CI)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + 1.2 * sTime
-                                            DatumZeit = "F3 = " & Math.Round(Me.FFaktor(3)(3), 4).ToString(CI)
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "F3 = " & Math.Round(Me.FFaktor(3)(3), 4).ToString(CI)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + 1.2 * sTime
-                                            DatumZeit = "F4 = " & Math.Round(Me.FFaktor(3)(4), 4).ToString(CI)
-                                            e.Graphics.DrawString(DatumZeit, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = "F4 = " & Math.Round(Me.FFaktor(3)(4), 4).ToString(CI)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
 
                                     End Select
 
@@ -658,8 +658,8 @@ Partial Friend Class frmStatistik
                                         s = txtBemerkung.Text.Trim.Split(ControlChars.Cr)
                                         Dim i As Integer
                                         For i = 0 To s.GetUpperBound(0)
-                                            DatumZeit = s(i).Replace(ControlChars.Lf, String.Empty)
-                                            e.Graphics.DrawString(DatumZeit, TextFonts, TextFontBrush, sStart, sToleranceMode)
+                                            DruckZeile = s(i).Replace(ControlChars.Lf, String.Empty)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sToleranceMode)
                                             sToleranceMode = sToleranceMode + sTime
                                         Next
                                     End If
@@ -692,13 +692,13 @@ Partial Friend Class frmStatistik
             temp_extinktion = String.Empty
             temp_konzentration = String.Empty
             WertP = String.Empty
-            DatumZeit = String.Empty
+            DruckZeile = String.Empty
 
             ShortExt = Nothing
             temp_extinktion = Nothing
             temp_konzentration = Nothing
             WertP = Nothing
-            DatumZeit = Nothing
+            DruckZeile = Nothing
             temp_wert = Nothing
             temp_wert = Nothing
             MehrSeiten = False
