@@ -163,9 +163,9 @@ Friend Class clsCopyXML
                 Return con
             End If
             Application.UseWaitCursor = True
+            Dim step1 As Integer = 0
             Dim first As Integer = 0
             Dim last As Integer = 0
-            Dim step1 As Integer = 0
             Dim i As Integer
             Dim col As String
             Dim k As Integer
@@ -174,18 +174,18 @@ Friend Class clsCopyXML
             MyParent.ToolStripProgressBar1.Value = 0
             MyParent.ToolStripProgressBar1.Visible = True
             MyParent.StatusStrip1.Refresh()
-            ' The loop runs from last to step1 with step first. With 5 rows, inverse gives
+            ' The loop runs from first to last with step step1. With 5 rows, inverse gives
             ' 4,3,2,1,0 and otherwise 0,1,2,3,4.
             If IstInverse Then
-                first = -1
-                last = dgv.Rows.Count - 1
-                step1 = 0
-            Else
-                first = 1
+                step1 = -1
+                first = dgv.Rows.Count - 1
                 last = 0
-                step1 = dgv.Rows.Count - 1
+            Else
+                step1 = 1
+                first = 0
+                last = dgv.Rows.Count - 1
             End If
-            For i = last To step1 Step first
+            For i = first To last Step step1
                 col = String.Empty
                 ' The table name joins the sort key values with "_", so "A" and "B" give "A_B".
                 ' Slots set to -1 are skipped.
