@@ -167,7 +167,7 @@ Friend Class clsCopyXML
             Dim first As Integer = 0
             Dim last As Integer = 0
             Dim i As Integer
-            Dim col As String
+            Dim TabName As String
             Dim k As Integer
             MyParent.ToolStripProgressBar1.Minimum = 0
             MyParent.ToolStripProgressBar1.Maximum = dgv.Rows.Count
@@ -186,22 +186,22 @@ Friend Class clsCopyXML
                 last = dgv.Rows.Count - 1
             End If
             For i = first To last Step step1
-                col = String.Empty
+                TabName = String.Empty
                 ' The table name joins the sort key values with "_", so "A" and "B" give "A_B".
                 ' Slots set to -1 are skipped.
                 For k = 0 To 2
                     If SortierSpalte(k) > -1 Then
-                        If col = String.Empty Then
-                            col += dgv.Rows(i).Cells(SortierSpalte(k)).Value.ToString
+                        If TabName = String.Empty Then
+                            TabName += dgv.Rows(i).Cells(SortierSpalte(k)).Value.ToString
                         Else
-                            col += "_" + dgv.Rows(i).Cells(SortierSpalte(k)).Value.ToString
+                            TabName += "_" + dgv.Rows(i).Cells(SortierSpalte(k)).Value.ToString
                         End If
                     End If
                 Next
-                col = MyParent.CheckTabname(col)
+                TabName = MyParent.CheckTabname(TabName)
                 ' Only flagged rows are copied, but every row advances the progress bar.
                 If CBool(dgv.Rows(i).Cells(13).Value) Then
-                    dt = GetTable(col)
+                    dt = GetTable(TabName)
                     dr = dt.NewRow
                     Dim j As Integer
                     ' Cells are copied by position for each reference column, so the grid's first
