@@ -70,8 +70,8 @@ Friend Class clsCopySemikolon
     Private Sub WriteError(ByVal Caller As String, ByVal e As System.Exception)
         ' Schreibt Fehler in Datei
         Try
-            Dim Command As String = "Class clsCopySemikolon, " + Caller + ControlChars.CrLf + e.ToString
-            MyParent.WriteErrorM(Command, e)
+            Dim ErrorMessage As String = "Class clsCopySemikolon, " + Caller + ControlChars.CrLf + e.ToString
+            MyParent.WriteErrorM(ErrorMessage, e)
         Catch
         End Try
     End Sub

@@ -83,8 +83,8 @@ Friend Class clsCopyXML
     Private Sub WriteError(ByVal Caller As String, ByVal e As System.Exception)
         ' Schreibt Fehler in Datei
         Try
-            Dim Command As String = "Class clsCopyXML, " + Caller + ControlChars.CrLf + e.ToString
-            MyParent.WriteErrorM(Command, e)
+            Dim ErrorMessage As String = "Class clsCopyXML, " + Caller + ControlChars.CrLf + e.ToString
+            MyParent.WriteErrorM(ErrorMessage, e)
         Catch
         End Try
     End Sub
