@@ -585,17 +585,17 @@ Friend Class clsRegression
     ''' so the report is lost rather than rethrown.
     ''' </summary>
     Private Sub WriteError(ByVal Caller As String, ByVal e As Exception)
-        Dim DLabel As String = "Class clsRegression, " & Caller
+        Dim ErrorMessage As String = "Class clsRegression, " & Caller
         Try
 
             If e Is Nothing Then
-                DLabel &= vbNewLine
-                MyParent.WriteErrorM(DLabel, Nothing)
+                ErrorMessage &= vbNewLine
+                MyParent.WriteErrorM(ErrorMessage, Nothing)
                 Exit Sub
             End If
-            DLabel &= vbNewLine & e.ToString
+            ErrorMessage &= vbNewLine & e.ToString
 
-            MyParent.WriteErrorM(DLabel, e)
+            MyParent.WriteErrorM(ErrorMessage, e)
 
         Catch ex As Exception
 
