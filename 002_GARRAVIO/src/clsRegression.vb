@@ -1548,12 +1548,12 @@ Friend Class clsRegression
 
     Private Function Get_T_Value(ByVal F As Integer, ByVal Seite As Integer) As Double
         Dim dT As Double = 1
-        Dim f_ As Integer = 0
+        Dim Spalte As Integer = 0
         Try
-            f_ = 0
+            Spalte = 0
             ' For 6 ≤ F ≤ 30 the value comes from t_values row F − 5; otherwise it comes from the
             ' polynomials, rounded to 4 decimals. Signifikanz is matched exactly. Any other value
-            ' leaves f_ at 0, so column 0 is read.
+            ' leaves Spalte at 0, so column 0 is read.
             If F < 31 And F > 5 Then
 
                 ' Two-sided reads the column one to the right of the one-sided column for the same
@@ -1562,32 +1562,32 @@ Friend Class clsRegression
                 If Seite = 2 Then
                     Select Case Signifikanz
                         Case 0.1
-                            f_ = 1
+                            Spalte = 1
                         Case 0.05
-                            f_ = 2
+                            Spalte = 2
                         Case 0.01
-                            f_ = 3
+                            Spalte = 3
                         Case 0.005
-                            f_ = 4
+                            Spalte = 4
                         Case 0.001
                             dT = Math.Round(Get_T2_Value(F), 4)
                             Return dT
                     End Select
-                    dT = t_values(F - 5)(f_)
+                    dT = t_values(F - 5)(Spalte)
                 Else
                     Select Case Signifikanz
                         Case 0.1
-                            f_ = 0
+                            Spalte = 0
                         Case 0.05
-                            f_ = 1
+                            Spalte = 1
                         Case 0.01
-                            f_ = 2
+                            Spalte = 2
                         Case 0.005
-                            f_ = 3
+                            Spalte = 3
                         Case 0.001
-                            f_ = 4
+                            Spalte = 4
                     End Select
-                    dT = t_values(F - 5)(f_)
+                    dT = t_values(F - 5)(Spalte)
                 End If
             Else
 
