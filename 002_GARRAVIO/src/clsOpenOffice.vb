@@ -142,9 +142,7 @@ Partial Friend Class clsOpenOffice
     End Sub
 
     Friend Sub SaveAs(ByVal Path As String)
-        Dim S1 As String = PathConverter(Path)
-
-        SaveODSFile(S1)
+        SaveODSFile(PathConverter(Path))
     End Sub
 
     Friend Sub Open(ByVal Path As String)
