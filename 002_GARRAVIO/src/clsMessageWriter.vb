@@ -1209,8 +1209,8 @@ Friend Class clsMessageWriter
                 End Try
             End If
 
-            Dim Schreibrecht0 As Int32 = 2032127
-            Dim Schreibrecht1 As Int32 = 197055
+            Dim Schreibrecht0 As Int32 = FileSystemRights.FullControl
+            Dim Schreibrecht1 As Int32 = FileSystemRights.Modify
             Dim Schreibrecht2 As Int32 = 1180063
             Dim Schreibrecht3 As Int32 = 1180095
             Dim Schreibrecht4 As Int32 = 1245631
