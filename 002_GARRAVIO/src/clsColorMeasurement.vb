@@ -139,7 +139,7 @@ Friend Class clsColorMeasurement
 
             Dim DimensID As Integer = Nothing
 
-            Dim Farbmessung As String = String.Empty
+            Dim netCDFDllVersion As String = String.Empty
 
             Dim Hash As String = String.Empty
 
@@ -166,7 +166,7 @@ Friend Class clsColorMeasurement
                     System.IO.File.Delete(Path)
                 End If
 
-                Farbmessung = netCDF.DLL_Version
+                netCDFDllVersion = netCDF.DLL_Version
 
                 netCDF.CDF_Create(Path, 0)
 
@@ -178,7 +178,7 @@ Friend Class clsColorMeasurement
                 ' OpenColorMeasurement.
                 netCDF.VAR_ID = -1
 
-                netCDF.CDF_PutTextATT(Farbmessung, "netcdf_revision")
+                netCDF.CDF_PutTextATT(netCDFDllVersion, "netcdf_revision")
                 netCDF.CDF_PutTextATT(c(0), "dataset_date_time_stamp")
                 netCDF.CDF_PutTextATT(MyParent._MN_User.User_Name, "operator_name")
                 netCDF.CDF_PutTextATT(MyParent._Geraet.Seriennummer, "detector_name")
