@@ -60,8 +60,8 @@ Friend Class clsDrawScan
     Private Einheit As String = String.Empty
 
     Dim prscan As Integer = 0
-    Dim OldA As Double = 0.0
-    Dim OldB As Double = 0.0
+    Dim OldX As Double = 0.0
+    Dim OldY As Double = 0.0
     Private MaximumY As Double = 2.0
     Friend ReadOnly Property Maximum_Y_Value() As Double
         Get
@@ -1403,11 +1403,11 @@ Friend Class clsDrawScan
                         btGR.DrawLine(ZeroMarkPen2, lastx + 2, lasty + 2, lastx + 2, lasty - 2)
                     End If
 
-                    ' OldA and OldB hold the previous call's point, so calls must come in point
+                    ' OldX and OldY hold the previous call's point, so calls must come in point
                     ' order to join consecutive points.
                     If Stützpunkt > 0 Then
-                        Px = Xstr(OldA, prscan)
-                        Py = Ystr(OldB, prscan)
+                        Px = Xstr(OldX, prscan)
+                        Py = Ystr(OldY, prscan)
                         btGR.DrawLine(ZeroMarkPen2, Px, Py, lastx, lasty)
                     End If
 
@@ -1417,8 +1417,8 @@ Friend Class clsDrawScan
                         btGR.DrawLine(ZeroMarkPen2, Px, lasty, lastx, lasty)
                     End If
 
-                    OldA = .ZeroLinePoints.X(Stützpunkt)
-                    OldB = .ZeroLinePoints.Y(Stützpunkt)
+                    OldX = .ZeroLinePoints.X(Stützpunkt)
+                    OldY = .ZeroLinePoints.Y(Stützpunkt)
                 End With
 
             End Using
