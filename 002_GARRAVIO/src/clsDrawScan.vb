@@ -1058,9 +1058,9 @@ Friend Class clsDrawScan
                 Using GaussPen As New Pen(Color.Yellow)
                     Dim w As Integer = 0
                     Dim Zähler As Integer = 0
-                    Dim NullL As Double = 0.0
+                    Dim PunktX As Double = 0.0
 
-                    Dim XNullL As Double = 0.0
+                    Dim MaximumX As Double = 0.0
                     Dim GaussF1 As Double = 0.0    'Skalierungsfaktor für Elemente links und rechts des Maximums
                     Dim GaussF2 As Double = 0.0    'wegen des Anstock's
                     Dim GaussS1 As Double = 0.0    'Sigma (Streuung)
@@ -1083,7 +1083,7 @@ Friend Class clsDrawScan
 
                         For w = 0 To .PeakCount - 1
 
-                            XNullL = .Peaks(w).MaximumXValue 'Maximum
+                            MaximumX = .Peaks(w).MaximumXValue 'Maximum
                             GaussF1 = .Peaks(w).GaussF1
                             GaussF2 = .Peaks(w).GaussF2
                             GaussS1 = .Peaks(w).GaussS1
@@ -1097,9 +1097,9 @@ Friend Class clsDrawScan
                                     NullF = 0.0
                                 End If
 
-                                NullL = .XPoint(16)
+                                PunktX = .XPoint(16)
                                 '"Winkel" des Maximums!
-                                Y_neu = (GaussF1 * Math.Exp(-((NullL - XNullL) ^ 2) / (2 * (GaussS1 ^ 2))))
+                                Y_neu = (GaussF1 * Math.Exp(-((PunktX - MaximumX) ^ 2) / (2 * (GaussS1 ^ 2))))
                                 Y_neu += NullF
 
                                 coz_x_minus = Xstr(.XPoint(16), Pos)
@@ -1112,13 +1112,13 @@ Friend Class clsDrawScan
                                         NullF = 0.0
                                     End If
 
-                                    NullL = .XPoint(Zähler)
+                                    PunktX = .XPoint(Zähler)
                                     If Zähler < .Peaks(w).MaximumValueIndex Then
-                                        Y_neu = (GaussF1 * Math.Exp(-((NullL - XNullL) ^ 2) / (2 * (GaussS1 ^ 2))))
+                                        Y_neu = (GaussF1 * Math.Exp(-((PunktX - MaximumX) ^ 2) / (2 * (GaussS1 ^ 2))))
                                     End If
 
                                     If Zähler >= .Peaks(w).MaximumValueIndex Then
-                                        Y_neu = (GaussF2 * Math.Exp(-((NullL - XNullL) ^ 2) / (2 * (GaussS2 ^ 2))))
+                                        Y_neu = (GaussF2 * Math.Exp(-((PunktX - MaximumX) ^ 2) / (2 * (GaussS2 ^ 2))))
 
                                     End If
                                     Y_neu += NullF
