@@ -869,12 +869,7 @@ Friend Class clsNetCDF
         '%FUNC: CDF_Get_Version
         '%RETURN: Version und Subversion der NetCDF32.dll
         Try
-            Dim myVersion As IntPtr
-            Dim myByteStr As IntPtr
-
-            myVersion = NativeMethods.nc_Inq_LibVers
-            myByteStr = myVersion
-            Return Marshal.PtrToStringAnsi(myByteStr)
+            Return Marshal.PtrToStringAnsi(NativeMethods.nc_Inq_LibVers)
 
         Catch ex As Exception
             WriteError("Function CDF_Get_Version", ex)
@@ -888,12 +883,7 @@ Friend Class clsNetCDF
         '%PARAM: ErrNo enthält die Fehlernummer
         '%RETURN: Standard-NetCDF Fehlertext für die gelieferte Fehlernummer
         Try
-            Dim errormsg As IntPtr
-            Dim myErrorText As IntPtr
-
-            errormsg = NativeMethods.nc_StrError(ErrNo)
-            myErrorText = errormsg
-            Return Marshal.PtrToStringAnsi(myErrorText)
+            Return Marshal.PtrToStringAnsi(NativeMethods.nc_StrError(ErrNo))
 
         Catch ex As Exception
             WriteError("Sub CDF_Get_Error_Text, " + _
