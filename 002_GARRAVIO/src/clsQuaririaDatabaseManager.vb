@@ -18,7 +18,7 @@ Friend Class clsQuaririaDatabaseManager
     ''' to 29).
     ''' </summary>
     Private Const FieldCount As Integer = 29
-    Private XMLNames(29) As String, QuaririaDataTypes(29) As Type, LocalXMLNames(29) As String
+    Private XMLNames(FieldCount) As String, QuaririaDataTypes(FieldCount) As Type, LocalXMLNames(FieldCount) As String
     Private XMLNames5 As String = String.Empty
     Private LocalXMLNames5 As String = String.Empty
     ''' <summary>
