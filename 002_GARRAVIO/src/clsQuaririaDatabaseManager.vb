@@ -834,10 +834,10 @@ Friend Class clsQuaririaDatabaseManager
     End Sub
 
     ''' <summary>
-    ''' Merges the rows of dt0, the result window's table, into the stored table. Rows whose key
+    ''' Merges the rows of ResultTable, the result window's table, into the stored table. Rows whose key
     ''' is already present are skipped.
     ''' </summary>
-    Friend Sub Add_To_Quariria_Database(ByVal dt0 As DataTable)
+    Friend Sub Add_To_Quariria_Database(ByVal ResultTable As DataTable)
         Dim PrimaryKeys(6) As DataColumn
         Dim objArray(6) As Object
         Try
@@ -895,11 +895,11 @@ Friend Class clsQuaririaDatabaseManager
                     .Tables(0).PrimaryKey = PrimaryKeys
 
                     Dim dr, tmpRow As DataRow
-                    For i As Integer = 0 To dt0.Rows.Count - 1
+                    For i As Integer = 0 To ResultTable.Rows.Count - 1
                         ' A row that fails to copy or add, including a key clash, is skipped
                         ' and logged.
                         Try
-                            tmpRow = dt0.Rows(i)
+                            tmpRow = ResultTable.Rows(i)
 
                             objArray(0) = tmpRow(0)
                             objArray(1) = tmpRow(3)
@@ -925,8 +925,8 @@ Friend Class clsQuaririaDatabaseManager
                                 dr = .Tables(0).NewRow
 
                                 ' Values are copied by position, so the stored table must have
-                                ' dt0's column order in its first dt0.Columns.Count columns.
-                                For t As Integer = 0 To dt0.Columns.Count - 1
+                                ' ResultTable's column order in its first ResultTable.Columns.Count columns.
+                                For t As Integer = 0 To ResultTable.Columns.Count - 1
                                     dr(t) = tmpRow(t)
                                 Next
 
