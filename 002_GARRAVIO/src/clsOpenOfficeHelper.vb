@@ -105,8 +105,7 @@ Friend Class clsOpenOfficeHelper
             Try
                 Dim Sheets As unoidl.com.sun.star.sheet.XSpreadsheets
                 Sheets = mxDocument.getSheets()
-                Dim Names() As String = Sheets.getElementNames()
-                Return Names
+                Return Sheets.getElementNames()
             Catch ex As Exception
                 WriteError("Property Get_Sheet_Names", ex)
                 ' On failure this returns a two-element array of Nothing entries, not an empty
