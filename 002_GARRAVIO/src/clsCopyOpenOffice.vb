@@ -131,7 +131,7 @@ Friend Class clsCopyOpenOffice
         Dim CellPos As String
         Dim TabIdx As Integer
         Dim TabName As String
-        Dim TabSelected As Boolean
+        Dim IsValueColumn As Boolean
 
         Try
             ExDataSet = eds
@@ -196,17 +196,17 @@ Friend Class clsCopyOpenOffice
                                 ' empty.
                                 If Not MyParent._Software.ValueColumns Is Nothing Then
 
-                                    TabSelected = False
+                                    IsValueColumn = False
 
                                     For K = 0 To MyParent._Software.ValueColumns.GetUpperBound(0)
 
                                         If J = MyParent._Software.ValueColumns(K) Then
 
-                                            TabSelected = True
+                                            IsValueColumn = True
                                         End If
                                     Next
 
-                                    If TabSelected Then
+                                    If IsValueColumn Then
 
                                         oo.SetCellFormat(CellPos, MyParent.GetFormatDigits) ' Float - #0.0000, Integer - #0
                                     End If
