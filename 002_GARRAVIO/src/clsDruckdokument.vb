@@ -36,7 +36,7 @@ Partial Friend Class clsDruckdokument
   Private Pinsel As SolidBrush = Nothing
   Private Textbreite As Double = 0.0
   Private Rechteck As Rectangle
-  Private PhotometerTyp As Int32 = 0
+  Private PhotometerTyp As Int32 = CONNECTION_TYPE.UV_VIS
   Private Seite As Int32 = 1
   Private AnzahlSeiten As Int32 = 1
   Private X As Double = 0.0
@@ -229,7 +229,7 @@ Partial Friend Class clsDruckdokument
   Friend Sub New()
     Try
       Textbreite = 0.0
-      PhotometerTyp = 0
+      PhotometerTyp = CONNECTION_TYPE.UV_VIS
       Seite = 1
       AnzahlSeiten = 1
 
