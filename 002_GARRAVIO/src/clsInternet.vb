@@ -225,8 +225,7 @@ Friend Class clsInternet : Implements IDisposable
                 MyParent.ToolStripProgressBar1.Value = 80
                 sLine = String.Empty
                 While iZeichen > 0
-                    Dim sBuf As String = New String(Zeichen, 0, iZeichen)
-                    sLine += sBuf
+                    sLine += New String(Zeichen, 0, iZeichen)
                     iZeichen = sr.Read(Zeichen, 0, 256)
                 End While
                 MyParent.ToolStripProgressBar1.Value = 90
