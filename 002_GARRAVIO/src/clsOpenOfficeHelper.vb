@@ -90,8 +90,7 @@ Friend Class clsOpenOfficeHelper
             Try
                 Dim Sheets As unoidl.com.sun.star.sheet.XSpreadsheets
                 Sheets = mxDocument.getSheets()
-                Dim Names() As String = Sheets.getElementNames()
-                Return Names.Length
+                Return Sheets.getElementNames().Length
             Catch ex As Exception
                 WriteError("Property Get_Sheet_Count", ex)
                 ' -99 marks a failure, so callers must not use the result as a count without
