@@ -57,8 +57,7 @@ Friend Class clsDB
             ' can be built and each save attempt ends in logged errors.
             If (System.IO.File.Exists(MyParent.Get_Database_Matching_Table_Path)) Then
                 ' The matching file is read as windows-1252 text.
-                Dim n As System.Text.Encoding = System.Text.Encoding.GetEncoding("windows-1252")
-                MyParent._Writer.DS_Read_XML(MyParent.Get_Database_Matching_Table_Path, ds, n)
+                MyParent._Writer.DS_Read_XML(MyParent.Get_Database_Matching_Table_Path, ds, System.Text.Encoding.GetEncoding("windows-1252"))
                 PrepareMatchingTable()
             End If
         End Set
