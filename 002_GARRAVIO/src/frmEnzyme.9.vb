@@ -340,9 +340,9 @@ Partial Friend Class frmEnzyme
                 MyParent.ShowWarnMessage()
             End If
 
-            ' Over connections other than Bluetooth, wavelengths below 340 are refused. A
+            ' On photometers other than UV/VIS, wavelengths below 340 are refused. A
             ' non-numeric Wellenlänge makes CInt throw, which ends in the Catch below.
-            If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.Bluetooth Then
+            If MyParent._Geraet.ConnectionType <> CONNECTION_TYPE.UV_VIS Then
                 If CInt(Wellenlänge) < 340 Then
 
                     Msg = MyParent._lang.GetLangVal("frmEnzyme", "NoUVVIS")
