@@ -13,8 +13,7 @@ Partial Friend Class frmEnzyme
             Dim LeerWertOffset As Integer
             If Me.IsDisposed Then Exit Sub
             'Zurücksetzen
-            Dim Start = StartMessung()
-            If Start = False Then
+            If StartMessung() = False Then
                 MyParent.HaltMeasurement(True)
                 Exit Sub
             End If
@@ -138,8 +137,7 @@ Partial Friend Class frmEnzyme
 
             If Me.IsDisposed Then Exit Sub
             'Zurücksetzen
-            Dim Start = StartMessung()
-            If Start = False Then
+            If StartMessung() = False Then
                 MyParent.HaltMeasurement(True)
                 Exit Sub
             End If
@@ -243,8 +241,7 @@ Partial Friend Class frmEnzyme
             Dim AnzahlWiederholungen As Integer
             If Me.IsDisposed Then Exit Sub
             'Zurücksetzen
-            Dim Start = StartMessung()
-            If Start = False Then
+            If StartMessung() = False Then
                 MyParent.HaltMeasurement(True)
                 Exit Sub
             End If
