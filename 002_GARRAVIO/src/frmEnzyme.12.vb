@@ -17,7 +17,7 @@ Partial Friend Class frmEnzyme
         Dim Spalten(4) As Integer
         Dim ProbV(2) As Double
         Dim ProbM(2) As Double
-        Dim TestLeitung As Double
+        Dim TestWert As Double
         Dim Anz As Integer
         Dim WFormel As Integer
         Dim Name1Gesetzt As Boolean
@@ -217,11 +217,11 @@ Partial Friend Class frmEnzyme
 
                 Anz = 0
 
-                TestLeitung = drTestDaten("F_Down1")
+                TestWert = drTestDaten("F_Down1")
                 ' YDown keeps the top of the F formula so the second fraction for TestIDs 18 and 5
                 ' starts at the same height.
                 YDown = yPos
-                TestLeitung = drTestDaten("F_UP1")
+                TestWert = drTestDaten("F_UP1")
 
                 xPos = 60
                 Testname = "F ="
@@ -252,20 +252,20 @@ Partial Friend Class frmEnzyme
                 yPos = yPos - 20
 
                 Testname = "   V  x  M"
-                If TestLeitung <> 0 Then
+                If TestWert <> 0 Then
                     ' F_UP1 is shown with exactly three decimals in this formula (2.5 prints as
                     ' "2.500"). The concentration formula below uses "#0.0##" for the same value
                     ' (2.5 prints as "2.5").
-                    Testname = Testname & "  x  " & Format(TestLeitung, "#0.000")
+                    Testname = Testname & "  x  " & Format(TestWert, "#0.000")
                 End If
                 e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
 
                 yPos = yPos + 25
 
                 Testname = " d  x  v  x  1000"
-                TestLeitung = drTestDaten("F_Down1")
-                If TestLeitung <> 0 Then
-                    Testname = Testname & "  x " & Format(TestLeitung, "0")
+                TestWert = drTestDaten("F_Down1")
+                If TestWert <> 0 Then
+                    Testname = Testname & "  x " & Format(TestWert, "0")
                 End If
                 e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
 
@@ -1125,12 +1125,12 @@ Partial Friend Class frmEnzyme
                 e.Graphics.DrawString(Testname, Font9, Pinsel, xPos, yPos)
                 yPos = yPos + 60
 
-                TestLeitung = drTestDaten("F_Down1")
+                TestWert = drTestDaten("F_Down1")
                 YDown = yPos
 
                 Dim f2 As Double = 0
 
-                TestLeitung = drTestDaten("F_UP1")
+                TestWert = drTestDaten("F_UP1")
 
                 xPos = 60
                 Testname = "c"
@@ -1160,8 +1160,8 @@ Partial Friend Class frmEnzyme
                 yPos = yPos - 20
 
                 Testname = "   V  x  M"
-                If TestLeitung <> 0 Then
-                    Testname = Testname & "  x  " & Format(TestLeitung, "#0.0##")
+                If TestWert <> 0 Then
+                    Testname = Testname & "  x  " & Format(TestWert, "#0.0##")
                 End If
                 e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
 
@@ -1174,9 +1174,9 @@ Partial Friend Class frmEnzyme
                 e.Graphics.DrawString(Testname, Font12BoldGreek, Pinsel, xPos, yPos - 1)
                 xPos = xPos + 5
                 Testname = "  x  d  x  v  x  1000"
-                TestLeitung = drTestDaten("F_Down1")
-                If TestLeitung <> 0 Then
-                    Testname = Testname & "  x " & Format(TestLeitung, "0")
+                TestWert = drTestDaten("F_Down1")
+                If TestWert <> 0 Then
+                    Testname = Testname & "  x " & Format(TestWert, "0")
                 End If
                 e.Graphics.DrawString(Testname, Font12Bold, Pinsel, xPos, yPos)
                 ' Back to the label baseline, so " x ΔE" lines up with "c =".
@@ -1292,7 +1292,7 @@ Partial Friend Class frmEnzyme
 
                 xPos = 60
                 ' A DBNull in SV1 throws on this implicit conversion and ends the page.
-                TestLeitung = drTestDaten("SV1")
+                TestWert = drTestDaten("SV1")
                 Testname = "v"
                 e.Graphics.DrawString(Testname, Font9, Pinsel, xPos, yPos)
                 xPos = xPos + 18
@@ -1303,7 +1303,7 @@ Partial Friend Class frmEnzyme
                 e.Graphics.DrawString(Testname, Font9, Pinsel, xPos, yPos)
 
                 xPos = 350
-                Testname = Format(TestLeitung, "#0.0##")
+                Testname = Format(TestWert, "#0.0##")
                 e.Graphics.DrawString(Testname, Font9, Pinsel, xPos, yPos)
                 yPos = yPos + Zeile10 * 1.1
 
@@ -1353,7 +1353,7 @@ Partial Friend Class frmEnzyme
                 e.Graphics.DrawString(Testname, Font9, Pinsel, xPos, yPos)
                 yPos = yPos + Zeile10 * 1.1
 
-                TestLeitung = drTestDaten("eps")
+                TestWert = drTestDaten("eps")
                 xPos = 60
                 Testname = "e"
                 e.Graphics.DrawString(Testname, Font9Greek, Pinsel, xPos, yPos)
@@ -1366,7 +1366,7 @@ Partial Friend Class frmEnzyme
                 xPos = 350
                 ' eps is shown with one to four decimals (6.3 prints as "6.3", 18 as "18.0").
                 ' Column E follows unformatted in brackets.
-                Testname = Format(TestLeitung, "#0.0###")
+                Testname = Format(TestWert, "#0.0###")
                 Testname = Testname & " (" & drTestDaten("E").ToString & ")"
                 e.Graphics.DrawString(Testname, Font9, Pinsel, xPos, yPos)
 
