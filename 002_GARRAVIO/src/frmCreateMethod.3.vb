@@ -379,9 +379,7 @@ Partial Friend Class frmCreateMethod
                     ' after Method is filled but before saving, so the form stays open and nothing
                     ' is written.
                     If lstCuvette.SelectedIndex = 3 And MyParent._Geraet.Hat40MM = False Then
-                        Dim tmpTex1 As String = MyParent._lang.GetLangVal("General", "No40mm")
-                        Dim tmpTex2 As String = MyParent._lang.GetLangVal("General", "MessageBox Fehler")
-                        MessageBox.Show(tmpTex1, tmpTex2, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        MessageBox.Show(MyParent._lang.GetLangVal("General", "No40mm"), MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Exit Sub
                     End If
                     Me.SaveToPhotometer()
