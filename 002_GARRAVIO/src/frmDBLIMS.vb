@@ -249,8 +249,7 @@ Partial Friend Class frmDBLIMS
                 ' The places table is written only when it was edited. The schema is written with
                 ' it so the file can be read back with its column types.
                 If TableHasChanged = True AndAlso dsPlaces IsNot Nothing Then
-                    Dim dbFileName As String = MyParent.Alternative_Lims_Places_Path
-                    dsPlaces.WriteXml(dbFileName, XmlWriteMode.WriteSchema)
+                    dsPlaces.WriteXml(MyParent.Alternative_Lims_Places_Path, XmlWriteMode.WriteSchema)
                 End If
 
                 MyParent._Log_Writer.WriteLog(Message.ToString, 3, 1030)
