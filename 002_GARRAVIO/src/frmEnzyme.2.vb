@@ -172,12 +172,11 @@ Partial Friend Class frmEnzyme
             ' after the control defaults above.
             Me.Set_Text()
 
-            Dim uvis As frmUVIS = MyParent
-            Me.chkDoppel.Checked = uvis._Messungen.EnzymeDoppel
-            Me.chkKontrolle.Checked = uvis._Messungen.EnzymeKontrolle
-            Me.chkEinzeln.Checked = uvis._Messungen.EnzymeEinzelnMessen
-            Me.chkKennung.Checked = uvis._Messungen.EnzymeKuevettenKennung
-            Me.chkNewOrder.Checked = uvis._Messungen.EnzymeNewOrder
+            Me.chkDoppel.Checked = MyParent._Messungen.EnzymeDoppel
+            Me.chkKontrolle.Checked = MyParent._Messungen.EnzymeKontrolle
+            Me.chkEinzeln.Checked = MyParent._Messungen.EnzymeEinzelnMessen
+            Me.chkKennung.Checked = MyParent._Messungen.EnzymeKuevettenKennung
+            Me.chkNewOrder.Checked = MyParent._Messungen.EnzymeNewOrder
 
             Me.lbldf1.Visible = False
             Me.lbldf11.Visible = False
