@@ -254,9 +254,7 @@ Partial Friend Class frmEnzyme
                 ' When enabled on the printer settings, a registered document ID is appended to
                 ' the copied text.
                 If MyParent._Printer.UseGUID Then
-                    Dim Guid As String = String.Empty
-                    Guid = MyParent.WriteGUID("MultiEncymaticTestToClipboard", Me.txtInfo.Text)
-                    LastProtokoll = LastProtokoll & vbNewLine & "Document ID : " & Guid
+                    LastProtokoll = LastProtokoll & vbNewLine & "Document ID : " & MyParent.WriteGUID("MultiEncymaticTestToClipboard", Me.txtInfo.Text)
                 End If
 
                 If LastProtokoll.Trim.Length > 0 Then Clipboard.SetText(LastProtokoll)
