@@ -288,7 +288,7 @@ Partial Friend Class frmEnzyme
             UseTempProtokoll = True
         End If
 
-        Dim tmpBeende As Boolean = False
+        Dim TrennenWarAktiv As Boolean = False
         Dim Msg As String = String.Empty
         Try
 
@@ -457,7 +457,7 @@ Partial Friend Class frmEnzyme
             ' The disconnect button and menu are disabled during the run. They are re-enabled
             ' after the Try block, so this also happens after an exception.
             If MyParent.btnTrennen.Enabled Then
-                tmpBeende = True
+                TrennenWarAktiv = True
                 MyParent.btnTrennen.Enabled = False
                 MyParent.mnTrennen.Enabled = False
             End If
@@ -522,7 +522,7 @@ Partial Friend Class frmEnzyme
             Enablen(False)
         End Try
 
-        If tmpBeende Then
+        If TrennenWarAktiv Then
             MyParent.btnTrennen.Enabled = True
             MyParent.mnTrennen.Enabled = True
         End If
