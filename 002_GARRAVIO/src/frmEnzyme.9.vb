@@ -224,11 +224,11 @@ Partial Friend Class frmEnzyme
             ' The page counter starts at zero for every new print job.
             Seite = 0
 
-            Dim IsArchive As Boolean = False
+            Dim Vorschau As Boolean = False
             ' Holding Ctrl shows the print preview first.
-            If Control.ModifierKeys = Keys.Control Then IsArchive = True
+            If Control.ModifierKeys = Keys.Control Then Vorschau = True
 
-            IsPrinted = PrintDocumentSub(PrintDocument3, IsArchive, False)
+            IsPrinted = PrintDocumentSub(PrintDocument3, Vorschau, False)
 
         Catch ex As Exception
             WriteError("Sub cmdPrint_Click", ex)
@@ -653,17 +653,17 @@ Partial Friend Class frmEnzyme
 
         If Grid1.Rows.Count > 0 Then
 
-            Dim IsArchive As Boolean = False
-            If Control.ModifierKeys = Keys.Control Then IsArchive = True
+            Dim Vorschau As Boolean = False
+            If Control.ModifierKeys = Keys.Control Then Vorschau = True
 
             If lstTest.SelectedIndex < 0 Then
                 SystemSounds.Hand.Play()
             Else
                 ' Tests with an ID above 30 use the second info document.
                 If TestID > 30 Then
-                    PrintDocumentSub(PrintDocument2, IsArchive, False)
+                    PrintDocumentSub(PrintDocument2, Vorschau, False)
                 Else
-                    PrintDocumentSub(PrintDocument1, IsArchive, False)
+                    PrintDocumentSub(PrintDocument1, Vorschau, False)
                 End If
             End If
 
