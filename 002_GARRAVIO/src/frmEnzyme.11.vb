@@ -9,7 +9,7 @@ Partial Friend Class frmEnzyme
             Dim Parameter As Integer
             Dim Probe As Integer
             Dim Pos As Integer
-            Dim AnzahlWiederholungen As Integer
+            Dim MMWartezeit As Integer
             Dim LeerWertOffset As Integer
             If Me.IsDisposed Then Exit Sub
             'Zurücksetzen
@@ -20,7 +20,7 @@ Partial Friend Class frmEnzyme
             Reaktion = 0
             Probe = 0
             Parameter = 0
-            AnzahlWiederholungen = GetWaitTime()
+            MMWartezeit = GetWaitTime()
             LeerWertOffset = 0
             For Reaktion = 0 To AnzahlReaktionen - 1
                 ' With formula 6, reaction 2 starts its parameter loop at 1, so parameter 0 gets
@@ -91,9 +91,9 @@ Partial Friend Class frmEnzyme
                 End If
                 ' After the second reaction, control measurements repeat while CountControle
                 ' reports at least one. Beenden leaves the loop.
-                If Reaktion = 1 And chkKontrolle.Checked = True And AnzahlWiederholungen > 0 Then
+                If Reaktion = 1 And chkKontrolle.Checked = True And MMWartezeit > 0 Then
                     Do
-                        KontrollMessung(1, -99, AnzahlWiederholungen)
+                        KontrollMessung(1, -99, MMWartezeit)
                         '10.3.10
                         If Beenden Then Exit Do
                     Loop While CountControle() >= 1
@@ -131,7 +131,7 @@ Partial Friend Class frmEnzyme
             Dim Parameter As Integer
             Dim Probe As Integer
             Dim Pos As Integer
-            Dim AnzahlWiederholungen As Integer
+            Dim MMWartezeit As Integer
             Dim ParameterEnde As Integer
             Dim LeerWertOffset As Integer
 
@@ -144,7 +144,7 @@ Partial Friend Class frmEnzyme
             Reaktion = 0
             Probe = 0
             Parameter = 0
-            AnzahlWiederholungen = GetWaitTime()
+            MMWartezeit = GetWaitTime()
             LeerWertOffset = 0
             ParameterEnde = AnzahlParameter - 1
             ' The first-parameter-only option applies only when its box is both checked and
@@ -199,9 +199,9 @@ Partial Friend Class frmEnzyme
 
                         End If
                     End If
-                    If Reaktion = 1 And chkKontrolle.Checked = True And AnzahlWiederholungen > 0 Then
+                    If Reaktion = 1 And chkKontrolle.Checked = True And MMWartezeit > 0 Then
                         Do
-                            KontrollMessung(1, -99, AnzahlWiederholungen)
+                            KontrollMessung(1, -99, MMWartezeit)
                             '10.3.10
                             If Beenden Then Exit Do
                         Loop While CountControle() >= 1
@@ -238,7 +238,7 @@ Partial Friend Class frmEnzyme
             Dim Probe As Integer
             Dim Pos As Integer
             Dim ProbenIndex As Integer
-            Dim AnzahlWiederholungen As Integer
+            Dim MMWartezeit As Integer
             If Me.IsDisposed Then Exit Sub
             'Zurücksetzen
             If StartMessung() = False Then
@@ -247,7 +247,7 @@ Partial Friend Class frmEnzyme
             End If
             Reaktion = 0
             Probe = 0
-            AnzahlWiederholungen = GetWaitTime()
+            MMWartezeit = GetWaitTime()
             For Reaktion = 0 To AnzahlReaktionen - 1
                 Abbrechen = False
                 ProbenIndex = 1
@@ -264,9 +264,9 @@ Partial Friend Class frmEnzyme
                     ProbenIndex += 1
                 Next
                 If Beenden = True Or Abbrechen Then Exit Sub
-                If Reaktion = 1 And chkKontrolle.Checked = True And AnzahlWiederholungen > 0 Then
+                If Reaktion = 1 And chkKontrolle.Checked = True And MMWartezeit > 0 Then
                     Do
-                        KontrollMessung(1, -99, AnzahlWiederholungen)
+                        KontrollMessung(1, -99, MMWartezeit)
                         '10.3.10
                         If Beenden Then Exit Do
                     Loop While CountControle() >= 1
