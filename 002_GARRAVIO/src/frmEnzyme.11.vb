@@ -296,7 +296,7 @@ Partial Friend Class frmEnzyme
         Try
             Dim strMessung As String = String.Empty
             Dim CuvetteFound As Boolean = False
-            Dim Pos As Integer
+            Dim Versuche As Integer
             Abbrechen = False
             cmdNeuMessen.Enabled = False
             ' The grid row text is added to the prompt only when it differs from the test's
@@ -364,7 +364,7 @@ Partial Friend Class frmEnzyme
             lblMessung.Text = strMessung
             If chkKennung.Checked = False Then
                 Application.UseWaitCursor = False
-                Pos = 0
+                Versuche = 0
                 Do
                     'Verlassen wenn Beenden gedrückt wurde
                     If Beenden = True Then
@@ -374,17 +374,17 @@ Partial Friend Class frmEnzyme
                     ' The wrong-cuvette message repeats until CheckCuvette2 accepts the cuvette or
                     ' the run is cancelled.
                     If CuvetteFound = False Then
-                        If Pos = 0 Then System.Media.SystemSounds.Asterisk.Play()
+                        If Versuche = 0 Then System.Media.SystemSounds.Asterisk.Play()
                         Dim strMsg As String = MyParent._lang.GetLangVal("frmUVIS", "MessageBox FalscheKuevette")
                         lblMessung.Text = strMsg
                         Application.DoEvents()
                         CuvetteFound = CheckCuvette2()
-                        Pos += 1
-                        ' Pos exists only so the sound plays on the first failed check. Wrapping
+                        Versuche += 1
+                        ' Versuche exists only so the sound plays on the first failed check. Wrapping
                         ' to 10 rather than 0 keeps the counter from growing without bound and
                         ' keeps the sound silent on later rounds.
-                        If Pos > 1000 Then
-                            Pos = 10
+                        If Versuche > 1000 Then
+                            Versuche = 10
                         End If
                     End If
                 Loop While CuvetteFound = False And Abbrechen = False And Beenden = False
@@ -477,7 +477,7 @@ Partial Friend Class frmEnzyme
         Try
             Dim strMessung As String = String.Empty
             Dim CuvetteFound As Boolean = False
-            Dim Pos As Integer
+            Dim Versuche As Integer
             Abbrechen = False
             cmdNeuMessen.Enabled = False
             strMessung = MyParent._lang.GetLangVal("frmEnzyme", "Einsetzen") & Grid1.Rows(LastRowIndex).Cells(1).Value.ToString & " " & drTestDaten(15 + Parameter).ToString
@@ -530,20 +530,20 @@ Partial Friend Class frmEnzyme
             lblMessung.Text = strMessung
             If chkKennung.Checked = False Then
                 Application.UseWaitCursor = False
-                Pos = 0
+                Versuche = 0
                 Do
                     If Beenden = True Then
                         Return False
                     End If
                     If CuvetteFound = False Then
-                        If Pos = 0 Then System.Media.SystemSounds.Asterisk.Play()
+                        If Versuche = 0 Then System.Media.SystemSounds.Asterisk.Play()
                         Dim strMsg As String = MyParent._lang.GetLangVal("frmUVIS", "MessageBox FalscheKuevette")
                         lblMessung.Text = strMsg
                         Application.DoEvents()
                         CuvetteFound = CheckCuvette2()
-                        Pos += 1
-                        If Pos > 1000 Then
-                            Pos = 10
+                        Versuche += 1
+                        If Versuche > 1000 Then
+                            Versuche = 10
                         End If
                     End If
                 Loop While CuvetteFound = False And Abbrechen = False And Beenden = False
