@@ -500,13 +500,13 @@ Partial Friend Class frmEnzyme
     ''' </summary>
     Private Sub Formel_1()     'Formel Interferenzen
         Dim dE, dE1, dE2 As Double
-        Dim Faktor As Double
+        Dim dE3 As Double
 
         Try
             dE = 0.0R
             dE1 = 0.0R
             dE2 = 0.0R
-            Faktor = 0.0R
+            dE3 = 0.0R
             If df1 = 0.0R Then df1 = 1.0R
             If df2 = 0.0R Then df2 = 1.0R
             For cnt As Integer = 0 To Ende 'Zeilen für die einzelnen Paramter
@@ -519,7 +519,7 @@ Partial Friend Class frmEnzyme
                 dE2 = drMessErgebnis(6)
 
                 If drMessErgebnis(7) Is System.DBNull.Value Then drMessErgebnis(7) = 0
-                Faktor = drMessErgebnis(7)
+                dE3 = drMessErgebnis(7)
 
                 ' Kap 1 corrected: column 6 minus column 5 times df1.
                 dE = dE2 - (dE1 * df1)
@@ -533,7 +533,7 @@ Partial Friend Class frmEnzyme
                     Grid1.Rows(cnt).Cells(8).Style.ForeColor = Color.Black
                 End If
 
-                dE = Faktor - (dE2 * df2)                                       '2+x - (Kap1*2+x/Kap1)
+                dE = dE3 - (dE2 * df2)                                       '2+x - (Kap1*2+x/Kap1)
 
                 drMessErgebnis(9) = Math.Round(dE, 4)
                 If dE <= 0.0R Then
