@@ -738,9 +738,9 @@ Partial Friend Class frmEnzyme
                 ' sign is at 78.
                 yTextposition = yTextposition + 50
                 xTextposition = 60
-                ' toggle records whether the second name is already in the line. When it is,
+                ' Name1Gesetzt records whether the second name is already in the line. When it is,
                 ' the third value does not repeat the first name.
-                Dim toggle As Boolean = False
+                Dim Name1Gesetzt As Boolean = False
 
                 Zeile = "V"
                 e.Graphics.DrawString(Zeile, Font9, Pinsel, xTextposition, yTextposition)
@@ -761,11 +761,11 @@ Partial Friend Class frmEnzyme
                 ' the protocol language.
                 If Vpipette(1) <> 0 Then
                     Zeile = Zeile & " (" & drTestDaten("Name_1_EN").ToString & ") , " + Format(Vpipette(1), "#0.0##") + " (" & drTestDaten("Name_2_EN").ToString & ")"
-                    toggle = True
+                    Name1Gesetzt = True
                 End If
 
                 If Vpipette(2) <> 0 Then
-                    If toggle Then
+                    If Name1Gesetzt Then
                         Zeile = Zeile + " , " + Format(Vpipette(2), "#0.0##") & " (" & drTestDaten("Name_3_EN").ToString & ")"
                     Else
                         Zeile = Zeile & " (" & drTestDaten("Name_1_EN").ToString & ") , " + Format(Vpipette(2), "#0.0##") + " (" & drTestDaten("Name_3_EN").ToString & ")"
@@ -774,7 +774,7 @@ Partial Friend Class frmEnzyme
 
 
                 ' Reset before the molar-mass line below reuses the same flag.
-                toggle = False
+                Name1Gesetzt = False
                 e.Graphics.DrawString(Zeile, Font9, Pinsel, xTextposition, yTextposition)
 
                 yTextposition = yTextposition + Zeile10 * 1.1
@@ -816,11 +816,11 @@ Partial Friend Class frmEnzyme
 
                 If MG(1) <> 0 Then
                     Zeile = Zeile & " (" & drTestDaten("Name_1_EN").ToString & ") , " + Format(MG(1), "#0.0##") + " (" & drTestDaten("Name_2_EN").ToString & ")"
-                    toggle = True
+                    Name1Gesetzt = True
                 End If
 
                 If MG(2) <> 0 Then
-                    If toggle Then
+                    If Name1Gesetzt Then
                         Zeile = Zeile + " , " + Format(MG(2), "#0.0##") & " (" & drTestDaten("Name_3_EN").ToString & ")"
                     Else
                         Zeile = Zeile & " (" & drTestDaten("Name_1_EN").ToString & ") , " + Format(MG(2), "#0.0##") + " (" & drTestDaten("Name_3_EN").ToString & ")"
