@@ -549,8 +549,6 @@ Partial Friend Class frmCreateMethod
 
         Try
 
-            Dim sMessage As String = String.Empty
-
             ' The method is handed to the parent form through Edit_Save_Left or New_Save_Left,
             ' which one depending on IsEdit. The log line records which user saved which method
             ' name.
@@ -558,12 +556,10 @@ Partial Friend Class frmCreateMethod
                 Me.ElternFormular.Edit_Save_Left = Me.Method
                 ' The message starts with three spaces and a dash to match the format of the
                 ' writer's log entries.
-                sMessage = "   - user " & Me.MyParent._MN_User.User_Name & " edited " & Me.Method.MethodName & " in database"
-                Me.MyParent._Writer.Save_Message = sMessage
+                Me.MyParent._Writer.Save_Message = "   - user " & Me.MyParent._MN_User.User_Name & " edited " & Me.Method.MethodName & " in database"
             Else
                 Me.ElternFormular.New_Save_Left = Me.Method
-                sMessage = "   - user " & Me.MyParent._MN_User.User_Name & " saved new " & Me.Method.MethodName & " in database"
-                Me.MyParent._Writer.Save_Message = sMessage
+                Me.MyParent._Writer.Save_Message = "   - user " & Me.MyParent._MN_User.User_Name & " saved new " & Me.Method.MethodName & " in database"
             End If
 
         Catch ex As Exception
