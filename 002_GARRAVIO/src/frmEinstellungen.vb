@@ -121,7 +121,7 @@ Friend Class frmEinstellungen
         Try
             Dispose(True)
             GC.SuppressFinalize(Me)
-        Catch Obsolete As Exception
+        Catch ex As Exception
         End Try
 
     End Sub
