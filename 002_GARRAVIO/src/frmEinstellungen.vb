@@ -482,14 +482,14 @@ Friend Class frmEinstellungen
 
         Try
 
-            Dim msgA As String
-            msgA = MyParent._lang.GetLangVal("General", "MessageBox Fehler")
+            Dim FehlerTitel As String
+            FehlerTitel = MyParent._lang.GetLangVal("General", "MessageBox Fehler")
 
             ' Only the original-data path is checked for being empty. The other path boxes are
             ' saved as they stand.
             If txtOriginalPfad.Text = String.Empty Then
                 MessageBox.Show(MyParent._lang.GetLangVal("frmEinstellungen", "Fehler13"), _
-                msgA, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                FehlerTitel, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
 
@@ -499,7 +499,7 @@ Friend Class frmEinstellungen
                 txtOriginalPfad.Text = Data_Path & "\originals"
                 If Not Directory.Exists(txtOriginalPfad.Text) Then
                     MessageBox.Show(MyParent._lang.GetLangVal("frmEinstellungen", "Fehler14"), _
-                    msgA, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    FehlerTitel, MessageBoxButtons.OK, MessageBoxIcon.Error)
                     Exit Sub
                 End If
             End If
