@@ -280,7 +280,7 @@ Partial Friend Class frmEnzyme
         If lstAnzahl.SelectedIndex < 0 Then Exit Sub
 
         Dim drNew As DataRow = Nothing
-        Dim RowCount As Integer = -99
+        Dim ProbenNr As Integer = -99
         Dim n As Integer = -99
         Dim txt As String = String.Empty
         Dim x, i As Integer
@@ -299,12 +299,12 @@ Partial Friend Class frmEnzyme
 
                 Grid1.Refresh()
 
-                RowCount = 1
+                ProbenNr = 1
                 ' Stepping by 2 up to Count - 2 keeps i + 1 inside the table, since the row count
                 ' is always even.
                 For i = 0 To (dtMessErgebnis.Rows.Count) - 2 Step 2
                     drNew = dtMessErgebnis.Rows(i)
-                    txt = MyParent._lang.GetLangVal("frmEnzyme", "LeerWert2") & " " & MyParent._lang.GetLangVal("frmEnzyme", "ProbeNr") & " " & RowCount.ToString(CI)
+                    txt = MyParent._lang.GetLangVal("frmEnzyme", "LeerWert2") & " " & MyParent._lang.GetLangVal("frmEnzyme", "ProbeNr") & " " & ProbenNr.ToString(CI)
                     drNew(1) = txt
                     drNew(0) = (i + 1)
                     drNew(2) = 0 ' Wait Time
@@ -312,14 +312,14 @@ Partial Friend Class frmEnzyme
                     drNew(4) = 1
                     drNew(11) = False
                     drNew = dtMessErgebnis.Rows(i + 1)
-                    txt = MyParent._lang.GetLangVal("frmEnzyme", "ProbeNr") & " " & RowCount.ToString(CI)
+                    txt = MyParent._lang.GetLangVal("frmEnzyme", "ProbeNr") & " " & ProbenNr.ToString(CI)
                     drNew(1) = txt
                     drNew(0) = (i + 2)
                     drNew(2) = 0 ' Wait Time
                     drNew(3) = ProbeVolumen(0)
                     drNew(4) = 1
                     drNew(11) = False
-                    RowCount = RowCount + 1
+                    ProbenNr = ProbenNr + 1
                 Next
 
                 For n = 0 To Grid1.Rows.Count - 1
@@ -603,7 +603,7 @@ Partial Friend Class frmEnzyme
         If lstAnzahl.SelectedIndex < 0 Then Exit Sub
 
         Dim drNew As DataRow = Nothing
-        Dim RowCount As Integer = -99
+        Dim ProbenNr As Integer = -99
         Dim n As Integer = -99
         Dim txt As String = String.Empty
         Dim x, i As Integer
@@ -622,14 +622,14 @@ Partial Friend Class frmEnzyme
 
             Grid1.Refresh()
 
-            RowCount = 1
+            ProbenNr = 1
 
             For i = 0 To (dtMessErgebnis.Rows.Count) - 4 Step 4
 
                 drNew = dtMessErgebnis.Rows(i)
 
                 txt = MyParent._lang.GetLangVal("frmEnzyme", "LeerWert2") & " " & MyParent._lang.GetLangVal("frmEnzyme", "ProbeNr")
-                drNew(1) = txt & " " & RowCount.ToString(CI) & " (A)"
+                drNew(1) = txt & " " & ProbenNr.ToString(CI) & " (A)"
                 drNew(0) = (i + 1)
                 drNew(2) = 0 ' Wait Time
                 drNew(3) = ProbeVolumen(0)
@@ -638,7 +638,7 @@ Partial Friend Class frmEnzyme
 
                 drNew = dtMessErgebnis.Rows(i + 1)
 
-                txt = MyParent._lang.GetLangVal("frmEnzyme", "ProbeNr") & " " & RowCount.ToString(CI) & " (A)"
+                txt = MyParent._lang.GetLangVal("frmEnzyme", "ProbeNr") & " " & ProbenNr.ToString(CI) & " (A)"
                 drNew(1) = txt
                 drNew(0) = (i + 2)
                 drNew(2) = 0 ' Wait Time
@@ -649,7 +649,7 @@ Partial Friend Class frmEnzyme
                 drNew = dtMessErgebnis.Rows(i + 2)
 
                 txt = MyParent._lang.GetLangVal("frmEnzyme", "LeerWert2") & " " & MyParent._lang.GetLangVal("frmEnzyme", "ProbeNr")
-                drNew(1) = txt & " " & RowCount.ToString(CI) & " (B)"
+                drNew(1) = txt & " " & ProbenNr.ToString(CI) & " (B)"
                 drNew(0) = (i + 3)
                 drNew(2) = 0 ' Wait Time
                 drNew(3) = ProbeVolumen(0)
@@ -657,14 +657,14 @@ Partial Friend Class frmEnzyme
                 drNew(11) = False
                 drNew = dtMessErgebnis.Rows(i + 3)
 
-                txt = MyParent._lang.GetLangVal("frmEnzyme", "ProbeNr") & " " & RowCount.ToString(CI) & " (B)"
+                txt = MyParent._lang.GetLangVal("frmEnzyme", "ProbeNr") & " " & ProbenNr.ToString(CI) & " (B)"
                 drNew(1) = txt
                 drNew(0) = (i + 4)
                 drNew(2) = 0 ' Wait Time
                 drNew(3) = ProbeVolumen(0)
                 drNew(4) = 1
                 drNew(11) = False
-                RowCount = RowCount + 1
+                ProbenNr = ProbenNr + 1
             Next
 
             For n = 0 To Grid1.Rows.Count - 1
