@@ -479,19 +479,19 @@ Partial Friend Class frmIQK
 
                     e.Graphics.DrawString(SOut, myFont, myBrush, X, Y)
                     ' Each legend entry starts 16 px after the measured width of the previous one.
-                    X = CType(X + (e.Graphics.MeasureString(SOut, myFont).Width + 16), Single)
+                    X = X + (e.Graphics.MeasureString(SOut, myFont).Width + 16)
                     SOut = MyParent._lang.GetLangVal("frmIQK", "Vertrauensbereich") ' Vertrauensbereich
                     e.Graphics.DrawString(SOut, myFont, myBrush, X, Y)
-                    X = CType(X + (e.Graphics.MeasureString(SOut, myFont).Width + 16), Single)
+                    X = X + (e.Graphics.MeasureString(SOut, myFont).Width + 16)
                     SOut = MyParent._lang.GetLangVal("frmIQK", "OutOfRange2")
                     e.Graphics.DrawString(SOut, myFont, myBrush, X, Y)
-                    X = CType(X + (e.Graphics.MeasureString(SOut, myFont).Width + 16), Single)
+                    X = X + (e.Graphics.MeasureString(SOut, myFont).Width + 16)
                     SOut = MyParent._lang.GetLangVal("frmIQK", "OutOfRange1")
                     e.Graphics.DrawString(SOut, myFont, myBrush, X, Y)
-                    X = CType(X + (e.Graphics.MeasureString(SOut, myFont).Width + 16), Single)
+                    X = X + (e.Graphics.MeasureString(SOut, myFont).Width + 16)
                     SOut = MyParent._lang.GetLangVal("frmIQK", "Sigma") ' Sigma
                     e.Graphics.DrawString(SOut, myFont, myBrush, X, Y)
-                    X = CType(X + (e.Graphics.MeasureString(SOut, myFont).Width + 16), Single)
+                    X = X + (e.Graphics.MeasureString(SOut, myFont).Width + 16)
                 End Using
                 ' The footer rows are placed at offsets L2(4) and L2(3) above Höhe.
                 Y = CType(Höhe - L2(4), Single)
@@ -501,7 +501,7 @@ Partial Friend Class frmIQK
                         e.Graphics.DrawString(Zeilen2(0), f1, myBrush, X, Y)
                         ' The gap equals the width of the bullet text in bold. The bullet itself
                         ' is not drawn.
-                        X = CType(X + e.Graphics.MeasureString(Zeilen2(0) & "  •  ", f1).Width, Single)
+                        X = X + e.Graphics.MeasureString(Zeilen2(0) & "  •  ", f1).Width
                         e.Graphics.DrawString(Zeilen2(1), f2, myBrush, X, Y)
                     End Using
                 End Using
@@ -511,7 +511,7 @@ Partial Friend Class frmIQK
                     ' Computername \ Username
                     Dim st As String = MyParent._MN_User.Computer_Name & "\" & MyParent._MN_User.User_Name
                     e.Graphics.DrawString(st, f, myBrush, X, Y)
-                    X = CType(X + (e.Graphics.MeasureString(st, f).Width + 20), Single)
+                    X = X + (e.Graphics.MeasureString(st, f).Width + 20)
                     ' datum \ month
                     If MyParent._Printer.UseGUID Then
                         st = "Document ID : " & MyParent.WriteGUID("IQK", Methodenname)
@@ -519,7 +519,7 @@ Partial Friend Class frmIQK
                         st = MyParent.Get_Time_String
                     End If
                     e.Graphics.DrawString(st, f, myBrush, X, Y)
-                    X = CType(X + (e.Graphics.MeasureString(st, f).Width + 20), Single)
+                    X = X + (e.Graphics.MeasureString(st, f).Width + 20)
                     ' Seite 0 von 0
                     st = MyParent._lang.GetLangVal("Print", "Seite") & " " & Seite.ToString(CI) & " / " & Seiten.ToString(CI)
                     e.Graphics.DrawString(st, f, myBrush, X, Y)
