@@ -197,7 +197,7 @@ Partial Friend Class frmIQK
     Dim rec As RectangleF
     Dim PrintHeightMM As Integer
     Dim PrintWidthMM As Integer
-    Dim rb As Boolean()
+    Dim IsOut As Boolean()
     Dim SplitArray() As Integer = {15, 51, 412, 10, 25}
     Dim picArray() As Integer = {440, 498, 550, 605, 716}
     Dim Recta As Rectangle
@@ -316,13 +316,13 @@ Partial Friend Class frmIQK
 
           ' One flag per sorted row is shared between parts five and six. With no rows, the array
           ' is empty.
-          ReDim rb(dv.Count - 1)
-          rb.Initialize()
+          ReDim IsOut(dv.Count - 1)
+          IsOut.Initialize()
 
           ' ---------------------------------------------------------------------------
           ' ----------------------- DRUCKEN DES 5.Teiles --------------------------------
           ' ---------------------------------------------------------------------------
-          PrintPartFive(e, dv, picArray, rb, PrintWidthMM)
+          PrintPartFive(e, dv, picArray, IsOut, PrintWidthMM)
 
           ' ---------------------------------------------------------------------------
           ' ----------------------- DRUCKEN DES Unterschriftenteil --------------------------------
@@ -359,7 +359,7 @@ Partial Friend Class frmIQK
           ' ---------------------------------------------------------------------------
           ' ----------------------- DRUCKEN DES 6.Teiles --------------------------------
           ' ---------------------------------------------------------------------------
-          PrintPartSix(e, dv, rb, yadd, PrintWidthMM)
+          PrintPartSix(e, dv, IsOut, yadd, PrintWidthMM)
 
           ' ---------------------------------------------------------------------------
           ' ----------------------- DRUCKEN DES 7.Teiles --------------------------------
@@ -393,9 +393,9 @@ Partial Friend Class frmIQK
       Recta = Nothing
       Erase StrArray
       Erase picArray
-      Erase rb
+      Erase IsOut
       Erase SplitArray
-      Erase StrArray, picArray, SplitArray, rb
+      Erase StrArray, picArray, SplitArray, IsOut
       Pr_Text = String.Empty
       Pr_Text = Nothing
       rec = Nothing
