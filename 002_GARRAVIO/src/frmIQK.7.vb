@@ -195,8 +195,8 @@ Partial Friend Class frmIQK
 
   Private Sub PrintDocument1_PrintPage(ByVal sender As System.Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
     Dim rec As RectangleF
-    Dim PrintHeightMM As Integer
-    Dim PrintWidthMM As Integer
+    Dim PrintHeight As Integer
+    Dim PrintWidth As Integer
     Dim IsOut As Boolean()
     Dim SplitArray() As Integer = {15, 51, 412, 10, 25}
     Dim picArray() As Integer = {440, 498, 550, 605, 716}
@@ -208,12 +208,11 @@ Partial Friend Class frmIQK
     Dim yadd As Integer = 0
     Dim PrintYStart As Single
 
-    ' PrintableArea is in hundredths of an inch, not millimetres, whatever the names say. It
-    ' reports the portrait size even when Landscape is set, so the swap below makes the width the
-    ' long side.
+    ' PrintableArea is in hundredths of an inch, not millimetres. It reports the portrait size
+    ' even when Landscape is set, so the swap below makes the width the long side.
     rec = PrintDocument1.DefaultPageSettings.PrintableArea
-    PrintHeightMM = CInt(rec.Height)
-    PrintWidthMM = CInt(rec.Width)
+    PrintHeight = CInt(rec.Height)
+    PrintWidth = CInt(rec.Width)
 
     PrintX = 0
     PrintY = 0
@@ -245,9 +244,9 @@ Partial Friend Class frmIQK
           PrintDocument1.DefaultPageSettings.Margins.Top = 0
           PrintDocument1.DefaultPageSettings.Margins.Left = 0
 
-          If PrintHeightMM > PrintWidthMM Then
-            PrintHeightMM = CInt(rec.Width)
-            PrintWidthMM = CInt(rec.Height)
+          If PrintHeight > PrintWidth Then
+            PrintHeight = CInt(rec.Width)
+            PrintWidth = CInt(rec.Height)
           End If
 
           ' ---------------------------------------------------------------------------
@@ -301,7 +300,7 @@ Partial Friend Class frmIQK
           ' ----------------------- DRUCKEN DES 4.Teiles -------------------------------
           ' ----------------------------------------------------------------------
 
-          PrintPartFour(e, PrintX, PrintY, Recta, PrintYStart, picArray, PrintWidthMM, yadd)
+          PrintPartFour(e, PrintX, PrintY, Recta, PrintYStart, picArray, PrintWidth, yadd)
           ' ---------------------------------------------------------------------------
           ' ----------------------- EINSORTIEREN DER DATEN --------------------------------
           ' ---------------------------------------------------------------------------
@@ -322,7 +321,7 @@ Partial Friend Class frmIQK
           ' ---------------------------------------------------------------------------
           ' ----------------------- DRUCKEN DES 5.Teiles --------------------------------
           ' ---------------------------------------------------------------------------
-          PrintPartFive(e, dv, picArray, IsOut, PrintWidthMM)
+          PrintPartFive(e, dv, picArray, IsOut, PrintWidth)
 
           ' ---------------------------------------------------------------------------
           ' ----------------------- DRUCKEN DES Unterschriftenteil --------------------------------
@@ -331,7 +330,7 @@ Partial Friend Class frmIQK
           ' The responsible person's line is 51 units above the bottom. The optional user
           ' signature goes to its left. PrintX is set back to 700 because the IQK note below uses
           ' it.
-          PrintY = PrintHeightMM - SplitArray(1)
+          PrintY = PrintHeight - SplitArray(1)
           PrintX = 700
           Using FontR9B As New System.Drawing.Font("Arial", 9, Drawing.FontStyle.Bold)
             e.Graphics.DrawString(Pr_Text, FontR9B, EXTBrush, PrintX, PrintY + 5)
@@ -342,7 +341,7 @@ Partial Friend Class frmIQK
               PrintX = 700
             End If
           End Using
-          PrintY = PrintHeightMM - SplitArray(0)
+          PrintY = PrintHeight - SplitArray(0)
 
           ' ---------------------------------------------------------------------------
           ' ---------------------------TEXT für IQK ----------------------------------------------
@@ -359,14 +358,14 @@ Partial Friend Class frmIQK
           ' ---------------------------------------------------------------------------
           ' ----------------------- DRUCKEN DES 6.Teiles --------------------------------
           ' ---------------------------------------------------------------------------
-          PrintPartSix(e, dv, IsOut, yadd, PrintWidthMM)
+          PrintPartSix(e, dv, IsOut, yadd, PrintWidth)
 
           ' ---------------------------------------------------------------------------
           ' ----------------------- DRUCKEN DES 7.Teiles --------------------------------
           ' ---------------------------------------------------------------------------
-          PrintY = PrintHeightMM - SplitArray(2)
+          PrintY = PrintHeight - SplitArray(2)
           PrintX = 170
-          PrintPartSeven(e, PrintX, PrintY, SplitArray, StrArray, PrintHeightMM)
+          PrintPartSeven(e, PrintX, PrintY, SplitArray, StrArray, PrintHeight)
         End Using
       End Using
 
@@ -401,8 +400,8 @@ Partial Friend Class frmIQK
       rec = Nothing
       xadd = Nothing
       yadd = Nothing
-      PrintHeightMM = Nothing
-      PrintWidthMM = Nothing
+      PrintHeight = Nothing
+      PrintWidth = Nothing
       PrintX = Nothing
       PrintY = Nothing
       PrintYStart = Nothing
