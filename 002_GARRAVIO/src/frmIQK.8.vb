@@ -521,7 +521,7 @@ Partial Friend Class frmIQK
                                     ' takes the Zahl = 0 path below. The remark text prints
                                     ' instead of a number, in red, flagged R and marked in IsOut.
                                     If dv1.Item(k).Row.Item(4) Is DBNull.Value Then
-                                        dv1.Item(k).Row.Item(4) = CInt(0)
+                                        dv1.Item(k).Row.Item(4) = 0
                                     End If
 
                                     myValue = dv1.Item(k).Row.Item(4).ToString
