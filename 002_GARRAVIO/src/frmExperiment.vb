@@ -1043,7 +1043,7 @@ Friend Class frmExperiment
     End Sub
     Private Sub SaveCDF()
 
-        Dim Counter() As Int32 = New Int32(9) {}
+        Dim DimID() As Int32 = New Int32(9) {}
         Dim dbl() As Double = Nothing
         Dim VariablenID(34) As Int32
         Dim Serial As String = String.Empty
@@ -1087,29 +1087,29 @@ Friend Class frmExperiment
                 cdf.CDF_Create(Path, 0)
 
                 cdf.CDF_DefDim("_2_byte_string", 2)
-                Counter(0) = cdf.DIM_ID
+                DimID(0) = cdf.DIM_ID
                 cdf.CDF_DefDim("_4_byte_string", 4)
-                Counter(1) = cdf.DIM_ID
+                DimID(1) = cdf.DIM_ID
                 cdf.CDF_DefDim("_8_byte_string", 8)
-                Counter(2) = cdf.DIM_ID
+                DimID(2) = cdf.DIM_ID
                 cdf.CDF_DefDim("_16_byte_string", 16)
-                Counter(3) = cdf.DIM_ID
+                DimID(3) = cdf.DIM_ID
                 cdf.CDF_DefDim("_32_byte_string", 32)
-                Counter(4) = cdf.DIM_ID
+                DimID(4) = cdf.DIM_ID
                 cdf.CDF_DefDim("_64_byte_string", 64)
-                Counter(5) = cdf.DIM_ID
+                DimID(5) = cdf.DIM_ID
                 cdf.CDF_DefDim("_128_byte_string", 128)
-                Counter(6) = cdf.DIM_ID
+                DimID(6) = cdf.DIM_ID
                 cdf.CDF_DefDim("_255_byte_string", 255)
-                Counter(7) = cdf.DIM_ID
+                DimID(7) = cdf.DIM_ID
 
                 ' point_number is sized by the scan's Count and peak_number by its PeakCount.
                 ' Every peak variable below has PeakCount entries.
                 cdf.CDF_DefDim("point_number", MyParent._Scans(PresentScan).Count)
-                Counter(9) = cdf.DIM_ID
+                DimID(9) = cdf.DIM_ID
 
                 cdf.CDF_DefDim("peak_number", MyParent._Scans(PresentScan).PeakCount)
-                Counter(8) = cdf.DIM_ID
+                DimID(8) = cdf.DIM_ID
 
                 AdminComments = "scan_scaling_factor = " & MyParent._Scans(PresentScan).ScalingFactor.ToString(CI)
                 AdminComments &= " , wavelength_start = " & MyParent._Scans(PresentScan).Minimum_X_Value.ToString(CI)
@@ -1219,7 +1219,7 @@ Friend Class frmExperiment
                 VariablenID(4) = cdf.VAR_ID
 
 
-                cdf.DIM_ID = Counter(9)
+                cdf.DIM_ID = DimID(9)
                 cdf.Dimensions = 1
 
                 cdf.CDF_DefVar("ordinate_values")
@@ -1237,16 +1237,16 @@ Friend Class frmExperiment
                 TimeString = Format(Date.Now, "yyyy") & Format(Date.Now, "MM") & Format(Date.Now, "dd") & Format(Date.Now, "HH") & Format(Date.Now, "mm") & Format(Date.Now, "ss") & ZoneOffset
 
                 cdf.CDF_PutTextATT(TimeString, "peak_processing_date_time_stamp")
-                cdf.DIM_ID = Counter(8)
+                cdf.DIM_ID = DimID(8)
                 cdf.Dimensions = 1
                 cdf.CDF_DefVar("peak_retention_time")
                 VariablenID(6) = cdf.VAR_ID
                 cdf.X_Type = 2
                 cdf.Dimensions = 2
-                cdf.CDF_DefVar2("peak_name", Counter(8), Counter(4))
+                cdf.CDF_DefVar2("peak_name", DimID(8), DimID(4))
                 VariablenID(7) = cdf.VAR_ID
                 cdf.Dimensions = 1
-                cdf.DIM_ID = Counter(8)
+                cdf.DIM_ID = DimID(8)
                 cdf.X_Type = 5
                 cdf.CDF_DefVar("peak_amount")
                 VariablenID(8) = cdf.VAR_ID
@@ -1282,13 +1282,13 @@ Friend Class frmExperiment
                 VariablenID(19) = cdf.VAR_ID
                 cdf.X_Type = 2
                 cdf.Dimensions = 2
-                cdf.CDF_DefVar2("peak_start_detection_code", Counter(8), Counter(0))
+                cdf.CDF_DefVar2("peak_start_detection_code", DimID(8), DimID(0))
                 VariablenID(20) = cdf.VAR_ID
-                cdf.CDF_DefVar2("peak_stop_detection_code", Counter(8), Counter(0))
+                cdf.CDF_DefVar2("peak_stop_detection_code", DimID(8), DimID(0))
                 VariablenID(21) = cdf.VAR_ID
                 cdf.X_Type = 5
                 cdf.Dimensions = 1
-                cdf.DIM_ID = Counter(8)
+                cdf.DIM_ID = DimID(8)
                 cdf.CDF_DefVar("peak_asymetry")
                 VariablenID(22) = cdf.VAR_ID
                 cdf.X_Type = 3
@@ -1479,7 +1479,7 @@ Friend Class frmExperiment
             WriteError("Sub SaveCDF", ex)
 
         Finally
-            Counter = Nothing
+            DimID = Nothing
             VariablenID = Nothing
             dbl = Nothing
         End Try
