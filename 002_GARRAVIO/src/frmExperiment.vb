@@ -391,17 +391,17 @@ Friend Class frmExperiment
         Try
 
             Dim Rows As Integer = 0
-            Dim Rows2 As Integer = 0
+            Dim SavedRows As Integer = 0
 
             ' Export_All_Scans selects the multi-scan tables; otherwise only the active scan is
             ' exported.
             If MyParent._Scan_Settings.Export_All_Scans Then
-                If MakeDataSetAll(Rows) Then Rows2 = MyParent.SaveOfficeTable(nds, False, MyParent.Scan_Export_Path, False)
+                If MakeDataSetAll(Rows) Then SavedRows = MyParent.SaveOfficeTable(nds, False, MyParent.Scan_Export_Path, False)
             Else
-                If MakeDataSet(Rows) Then Rows2 = MyParent.SaveOfficeTable(nds, False, MyParent.Scan_Export_Path, False)
+                If MakeDataSet(Rows) Then SavedRows = MyParent.SaveOfficeTable(nds, False, MyParent.Scan_Export_Path, False)
             End If
             ' Counts as saved only if the writer reports the same number of rows as were built.
-            If Rows2 = Rows Then
+            If SavedRows = Rows Then
                 IsSaved = True
             Else
                 IsSaved = False
@@ -417,14 +417,14 @@ Friend Class frmExperiment
 
 
             Dim Rows As Integer = 0
-            Dim Rows2 As Integer = 0
+            Dim SavedRows As Integer = 0
 
             If MyParent._Scan_Settings.Export_All_Scans Then
-                If MakeDataSetAll(Rows) Then Rows2 = MyParent.SaveOfficeTable(nds, True, MyParent.Scan_Export_Path, False)
+                If MakeDataSetAll(Rows) Then SavedRows = MyParent.SaveOfficeTable(nds, True, MyParent.Scan_Export_Path, False)
             Else
-                If MakeDataSet(Rows) Then Rows2 = MyParent.SaveOfficeTable(nds, True, MyParent.Scan_Export_Path, False)
+                If MakeDataSet(Rows) Then SavedRows = MyParent.SaveOfficeTable(nds, True, MyParent.Scan_Export_Path, False)
             End If
-            If Rows2 = Rows Then
+            If SavedRows = Rows Then
                 IsSaved = True
             Else
                 IsSaved = False
