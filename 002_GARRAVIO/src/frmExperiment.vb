@@ -1792,7 +1792,7 @@ Friend Class frmExperiment
     ''' slots 0 to 8, and TransID receives the ID of show_as_transmission. Must run before
     ''' CDF_EndDef.
     ''' </summary>
-    Private Sub SaveUVIS_2(ByRef cdf As clsNetCDF, ByRef VariablenID() As Int32, ByRef PScan As frmUVIS.Scan, ByRef TransID As Int32, ByVal Exx As String, ByVal netVersion As String, ByVal AdminComments As String, ByVal Dataowner As String, ByVal DataOrigin As String)
+    Private Sub SaveUVIS_2(ByRef cdf As clsNetCDF, ByRef VariablenID() As Int32, ByRef PScan As frmUVIS.Scan, ByRef TransID As Int32, ByVal Endung As String, ByVal netVersion As String, ByVal AdminComments As String, ByVal Dataowner As String, ByVal DataOrigin As String)
 
         Dim tD() As String = MyParent.GetCreationDate(False, False)
 
@@ -1839,10 +1839,10 @@ Friend Class frmExperiment
             cdf.CDF_PutTextATT(tD(0), "creation_date")
             PScan = MyParent._Scans(0)
             cdf.CDF_PutTextATT(PScan.ExperimentTitle, "general_experiment_title")
-            ' Exx is the tmp suffix left over from the caller's dimension loop, meaning the index
+            ' Endung is the tmp suffix left over from the caller's dimension loop, meaning the index
             ' of the last non-deleted scan. The GUID is taken from scan 0. Because PScan is ByRef,
             ' the caller's PresentScan also now points to scan 0.
-            cdf.CDF_PutTextATT(PScan.GUID, "guid" & Exx)
+            cdf.CDF_PutTextATT(PScan.GUID, "guid" & Endung)
 
         Catch ex As Exception
             WriteError("Sub SaveUVVIS_2", ex)
