@@ -1856,7 +1856,7 @@ Friend Class frmExperiment
     ''' are stored at that index in the passed tables, which SaveUVVIS_7 and SaveUVVIS_9 read after
     ''' CDF_EndDef.
     ''' </summary>
-    Private Sub SaveUVVIS_3(ByRef cdf As clsNetCDF, ByRef PScan As frmUVIS.Scan, ByRef VariablenID2()() As Int32, ByRef VariablenID3()() As Int32, ByRef SettingID()() As Int32, ByRef SettingID2()() As Int32, ByRef HashID() As Int32, ByRef ResolutionID() As Int32, ByRef DimID() As Int32, ByRef ZeroDimID() As Int32, ByVal scan As Integer)
+    Private Sub SaveUVVIS_3(ByRef cdf As clsNetCDF, ByRef PScan As frmUVIS.Scan, ByRef VariablenID_Scan()() As Int32, ByRef VariablenID_Zero()() As Int32, ByRef SettingID()() As Int32, ByRef SettingID2()() As Int32, ByRef HashID() As Int32, ByRef ResolutionID() As Int32, ByRef DimID() As Int32, ByRef ZeroDimID() As Int32, ByVal scan As Integer)
 
         Dim Endung As String = String.Empty
         Endung = "_" & scan.ToString(CI)
@@ -1888,13 +1888,13 @@ Friend Class frmExperiment
             End If
 
             cdf.CDF_DefVar("scan_scaling_factor" & Endung)
-            VariablenID2(0)(scan) = cdf.VAR_ID
+            VariablenID_Scan(0)(scan) = cdf.VAR_ID
             cdf.CDF_DefVar("wavelength_start" & Endung)
-            VariablenID2(1)(scan) = cdf.VAR_ID
+            VariablenID_Scan(1)(scan) = cdf.VAR_ID
             cdf.CDF_DefVar("actual_run_time_length" & Endung)
-            VariablenID2(2)(scan) = cdf.VAR_ID
+            VariablenID_Scan(2)(scan) = cdf.VAR_ID
             cdf.CDF_DefVar("time_stamp" & Endung)
-            VariablenID2(5)(scan) = cdf.VAR_ID
+            VariablenID_Scan(5)(scan) = cdf.VAR_ID
             cdf.CDF_DefVar("peak_min_height" & Endung)
             SettingID(0)(scan) = cdf.VAR_ID
             cdf.CDF_DefVar("peak_de" & Endung)
@@ -1939,17 +1939,17 @@ Friend Class frmExperiment
             cdf.DIM_ID = DimID(scan)
             cdf.Dimensions = 1
             cdf.CDF_DefVar("abs_values" & Endung)
-            VariablenID2(3)(scan) = cdf.VAR_ID
+            VariablenID_Scan(3)(scan) = cdf.VAR_ID
             cdf.CDF_DefVar("ordinate_values" & Endung)
-            VariablenID2(4)(scan) = cdf.VAR_ID
+            VariablenID_Scan(4)(scan) = cdf.VAR_ID
 
             If MyParent._Scans(scan).Null_Is_Calculated Then
                 cdf.DIM_ID = ZeroDimID(scan)
                 cdf.Dimensions = 1
                 cdf.CDF_DefVar("zero_point_x" & Endung)
-                VariablenID3(0)(scan) = cdf.VAR_ID
+                VariablenID_Zero(0)(scan) = cdf.VAR_ID
                 cdf.CDF_DefVar("zero_point_y" & Endung)
-                VariablenID3(1)(scan) = cdf.VAR_ID
+                VariablenID_Zero(1)(scan) = cdf.VAR_ID
             End If
 
         Catch ex As Exception
@@ -2141,7 +2141,7 @@ Friend Class frmExperiment
     ''' Writes the per-scan data after CDF_EndDef. The data_hash_code variable always receives 1;
     ''' the hash itself is in its hash_string attribute.
     ''' </summary>
-    Private Sub SaveUVVIS_7(ByRef cdf As clsNetCDF, ByRef PScan As frmUVIS.Scan, ByRef VariablenID2()() As Int32, ByRef VariablenID3()() As Int32, ByRef HashID() As Int32, ByVal scan As Integer)
+    Private Sub SaveUVVIS_7(ByRef cdf As clsNetCDF, ByRef PScan As frmUVIS.Scan, ByRef VariablenID_Scan()() As Int32, ByRef VariablenID_Zero()() As Int32, ByRef HashID() As Int32, ByVal scan As Integer)
 
         Dim dblValue As Single = -99
         Dim AnzahlD As Integer = 0
@@ -2151,20 +2151,20 @@ Friend Class frmExperiment
             cdf.VAR_ID = HashID(scan)
             cdf.CDF_PutSingle(1)
             dblValue = PScan.ScalingFactor
-            cdf.VAR_ID = VariablenID2(0)(scan)
+            cdf.VAR_ID = VariablenID_Scan(0)(scan)
             cdf.CDF_PutSingle(dblValue)
             dblValue = PScan.Minimum_X_Value
-            cdf.VAR_ID = VariablenID2(1)(scan)
+            cdf.VAR_ID = VariablenID_Scan(1)(scan)
             cdf.CDF_PutSingle(dblValue)
             dblValue = PScan.Count
-            cdf.VAR_ID = VariablenID2(2)(scan)
+            cdf.VAR_ID = VariablenID_Scan(2)(scan)
             cdf.CDF_PutSingle(dblValue)
-            cdf.VAR_ID = VariablenID2(5)(scan)
+            cdf.VAR_ID = VariablenID_Scan(5)(scan)
             dblValue = PScan.TimeStamp
             cdf.CDF_PutSingle(dblValue)
-            cdf.VAR_ID = VariablenID2(3)(scan)
+            cdf.VAR_ID = VariablenID_Scan(3)(scan)
             cdf.CDF_PutSingle2(PScan.XPoint)
-            cdf.VAR_ID = VariablenID2(4)(scan)
+            cdf.VAR_ID = VariablenID_Scan(4)(scan)
             cdf.CDF_PutSingle2(PScan.EPoint)
 
             ' Zero-line points are rounded to 3 decimals and converted to Single before writing.
@@ -2176,14 +2176,14 @@ Friend Class frmExperiment
                 For IJ As Integer = 0 To AnzahlD
                     dbl(IJ) = CSng(Math.Round(MyParent._Scans(scan).ZeroLinePoints.X(IJ), 3))
                 Next
-                cdf.VAR_ID = VariablenID3(0)(scan)
+                cdf.VAR_ID = VariablenID_Zero(0)(scan)
                 cdf.CDF_PutSingle2(dbl)
 
                 For IJ As Integer = 0 To AnzahlD
                     dbl(IJ) = CSng(Math.Round(MyParent._Scans(scan).ZeroLinePoints.Y(IJ), 3))
                 Next
 
-                cdf.VAR_ID = VariablenID3(1)(scan)
+                cdf.VAR_ID = VariablenID_Zero(1)(scan)
                 cdf.CDF_PutSingle2(dbl)
             End If
 
