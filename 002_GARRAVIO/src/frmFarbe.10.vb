@@ -120,7 +120,7 @@ Partial Friend Class frmFarbe
                         If Nullwerte.MM50(i) = 0 Then Nullwerte.MM50(i) = 1
                 End Select
             Next
-            Dim Error2(max) As Double
+            Dim TransmissionError(max) As Double
             For i = 0 To max
                 Z2(i) = Z2(i).Replace(vbLf, String.Empty)
                 X2 = Z2(i).Split(";"c)
@@ -142,7 +142,7 @@ Partial Friend Class frmFarbe
                 End Select
                 ' The caller takes the absolute value and scales it by 0.8 before averaging into
                 ' fTrans2.
-                Error2(i) = Math.Abs(GetTransmissionError(Transmission(i))) * 0.8
+                TransmissionError(i) = Math.Abs(GetTransmissionError(Transmission(i))) * 0.8
             Next
 
 
@@ -180,7 +180,7 @@ Partial Friend Class frmFarbe
                     ' to the same wavelength fold into the first one. The loop stops at max - 1
                     ' because of the i + 1 read.
                     Trans2(M)(KuevettenIndex) = (Transmission2(i) + Transmission2(i + 1)) / 2
-                    fTrans2(M)(KuevettenIndex) = (Error2(i) + Error2(i + 1)) / 2
+                    fTrans2(M)(KuevettenIndex) = (TransmissionError(i) + TransmissionError(i + 1)) / 2
                     WaveL(M) = Wellenlaenge(i)
                     M += 1
                 End If
