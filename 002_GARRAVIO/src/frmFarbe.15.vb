@@ -278,11 +278,11 @@ Partial Friend Class frmFarbe
                 'ist das neue Formular geschlossen worden, so gibt es ein OnlineFenster
                 'und eine Meldung ausgeben, wenn Array noch nicht gelöscht
 
-                Dim io As Integer
+                Dim Antwort As Integer
 
 
                 Dim frmText As String = String.Empty 'Meldung "Daten ... enthalten. Diese durch versehentliches Aufzeichnen ..."
-                io = 0 'Rückgabe - Messagebox
+                Antwort = 0 'Rückgabe - Messagebox
                 ' Only an unsaved window with rows in the online table asks the user. Answering No
                 ' cancels the close and leaves the online window locked.
                 If IsSaved = False Then 'noch nicht abgespeichert?
@@ -290,9 +290,9 @@ Partial Friend Class frmFarbe
                         If Not OnlineFenster.IsDisposed Then
                             If OnlineFenster.Grid1.Rows.Count > 0 Then
                                 frmText = MyParent._lang.GetLangVal("frmOnline", "TableNotSaved")
-                                io = MessageBox.Show(frmText, MyParent._lang.GetLangVal("General", "MessageBox Warnung"), MessageBoxButtons.YesNo)
+                                Antwort = MessageBox.Show(frmText, MyParent._lang.GetLangVal("General", "MessageBox Warnung"), MessageBoxButtons.YesNo)
 
-                                If io = DialogResult.No Then e.Cancel = True : Exit Sub
+                                If Antwort = DialogResult.No Then e.Cancel = True : Exit Sub
                             Else
                                 ' An empty online table is closed together with this window,
                                 ' without asking.
