@@ -483,7 +483,7 @@ Partial Friend Class frmFarbe
             Dim dicke As Double     'thickness cuvette (cm)
             Dim E As Double         'extinction
             Dim C As Double         'concentration in g/ml * 100
-            Dim v1_eerr As Double   'random error
+            Dim CFehler As Double   'random error
 
             Dim T_str As String = String.Empty
             Dim Brix As Double = 0  'Brix
@@ -499,14 +499,14 @@ Partial Friend Class frmFarbe
             ' Example: E 0.2 with a 10 mm cuvette gives dicke 1 and C 200. With Brix 50, ICUMSA is
             ' 4.00.
             C = 1000 * E / dicke
-            v1_eerr = 0
+            CFehler = 0
             'random error and bias error of absorption
             If E < 0.501 Then
-                v1_eerr = 1000 * frmUVIS.G_Error / dicke
-                v1_eerr += ((1000 * frmUVIS.G_Error * bias) / (dicke ^ 2))
+                CFehler = 1000 * frmUVIS.G_Error / dicke
+                CFehler += ((1000 * frmUVIS.G_Error * bias) / (dicke ^ 2))
             Else
-                v1_eerr = (10 * E / dicke)
-                v1_eerr += ((10 * E * bias) / (dicke ^ 2))
+                CFehler = (10 * E / dicke)
+                CFehler += ((10 * E * bias) / (dicke ^ 2))
             End If
             If MyParent._Color_Settings.BrixColor = 0 Then
                 Brix = Val(T_str)
@@ -514,13 +514,13 @@ Partial Friend Class frmFarbe
                 ' previous value.
                 If Brix > 0 Then
                     ICUMSA(Dif) = C / Brix
-                    fICUMSA(Dif) = v1_eerr / Brix
+                    fICUMSA(Dif) = CFehler / Brix
                 End If
             Else
                 Dim Temp As Double = Val(T_str)
                 If Temp <> 0 Then
                     ICUMSA(Dif) = (C * 100) / (Temp * 1.22961)
-                    fICUMSA(Dif) = (v1_eerr * 100) / (Temp * 1.22961)
+                    fICUMSA(Dif) = (CFehler * 100) / (Temp * 1.22961)
                     ' Only the error is scaled by the factor; the ICUMSA value itself is not.
                     Dim ICUMSAFac As Double = Get_ICUMSA_Factor(Temp)
                     fICUMSA(Dif) *= ICUMSAFac
