@@ -597,13 +597,13 @@ Friend Class frmFarbstandard
             XYZValue(1) = XYZ(1) / (XYZ(0) + XYZ(1) + XYZ(2))
             XYZValue(2) = XYZ(2) / (XYZ(0) + XYZ(1) + XYZ(2))
 
-            Dim Musterwert(2) As Double
+            Dim Weisspunkt(2) As Double
             ' The white point is normalised the same way; e.g. 100, 100, 100 gives 1/3 each.
-            Musterwert(0) = NXYZ(0) / (NXYZ(0) + NXYZ(1) + NXYZ(2))
-            Musterwert(1) = NXYZ(1) / (NXYZ(0) + NXYZ(1) + NXYZ(2))
-            Musterwert(2) = NXYZ(2) / (NXYZ(0) + NXYZ(1) + NXYZ(2))
+            Weisspunkt(0) = NXYZ(0) / (NXYZ(0) + NXYZ(1) + NXYZ(2))
+            Weisspunkt(1) = NXYZ(1) / (NXYZ(0) + NXYZ(1) + NXYZ(2))
+            Weisspunkt(2) = NXYZ(2) / (NXYZ(0) + NXYZ(1) + NXYZ(2))
 
-            uvstern = MyParent2.Farbrechner.Get_uv_Stern(XYZValue(0), Musterwert(0), XYZValue(1), Musterwert(1), LabStern(0), 0, 0, 0)
+            uvstern = MyParent2.Farbrechner.Get_uv_Stern(XYZValue(0), Weisspunkt(0), XYZValue(1), Weisspunkt(1), LabStern(0), 0, 0, 0)
             Cuv = clsColor.Get_C_Stern(uvstern(0), uvstern(1))
             If Cuv = 0 Then
                 Huv = 0.0
