@@ -841,20 +841,20 @@ Friend Class frmFarbstandard
     End Sub
 
     Private Sub SetXYZa()
-        Dim XYZa(), XYZnull(), XYZ() As Double
+        Dim Lab(), XYZnull(), XYZ() As Double
         Dim i As Integer
         Try
             ' For indexes above 6 the A fields are left unchanged.
             If lstQuelle.SelectedIndex > 6 Then Exit Sub 'Only D65, A, C, D50, D55, D75 and E
             'Value for a*
-            ReDim XYZa(2)
-            XYZa(0) = Val(txtL.Text.Trim)
-            XYZa(1) = Val(txtA.Text.Trim)
-            XYZa(2) = Val(txtB.Text.Trim)
+            ReDim Lab(2)
+            Lab(0) = Val(txtL.Text.Trim)
+            Lab(1) = Val(txtA.Text.Trim)
+            Lab(2) = Val(txtB.Text.Trim)
             ' XYZnull first holds the source white point. It is then re-dimensioned and reused for
             ' the converted result.
             XYZnull = MyParent2.Get_XYZnull(lstQuelle.SelectedIndex)
-            XYZ = MyParent2.Farbrechner.Lab_To_XYZ(XYZa, XYZnull(0), XYZnull(2))
+            XYZ = MyParent2.Farbrechner.Lab_To_XYZ(Lab, XYZnull(0), XYZnull(2))
             ReDim XYZnull(2)    'Beleuchtung Xn, Yn, Zn
             XYZnull.Initialize()
             Select Case lstQuelle.SelectedIndex
