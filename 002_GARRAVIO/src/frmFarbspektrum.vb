@@ -482,7 +482,7 @@ Friend Class frmFarbspektrum
 
         Dim xold As Integer = 0
         Dim yold As Integer = 0
-        Dim sichtbar As Boolean = False
+        Dim LabelAmEnde As Boolean = False
         Try
             xold = Me.MarginX
             ' Implicit conversion of the double result to Integer. Requires btGR from ClearImage.
@@ -492,7 +492,7 @@ Friend Class frmFarbspektrum
             If Not PosY < 0 Then
                 PosY = PosY * Me.FaktorY + Me.bY
             Else
-                sichtbar = True
+                LabelAmEnde = True
             End If
 
             Using Stift As New Pen(GraphFarbe(Farbe), 1)
@@ -505,7 +505,7 @@ Friend Class frmFarbspektrum
                     xold = Me.X1
                     yold = Me.Y1
                 Next
-                If sichtbar Then PosY = yold
+                If LabelAmEnde Then PosY = yold
                 ' Labels are always black, whatever the curve colour.
                 Using osb As New System.Drawing.SolidBrush(Me.GraphFarbe(0))
                     Using f As Font = New System.Drawing.Font("Arial", 9, System.Drawing.FontStyle.Regular)
