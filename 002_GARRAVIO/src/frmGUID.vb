@@ -130,20 +130,20 @@ Friend Class frmGUID
             End If
 
             Dim r As DataRow = Nothing
-            Dim Flag As Boolean = False
+            Dim Found As Boolean = False
             '------------------------------------------------------------------
             'GUID database exists, len(MyParent.dt_GUID) > 0
             For i As Integer = 0 To DataGrid2.Rows.Count - 1
                 r = CType(DataGrid2.Rows(i).DataBoundItem, DataRowView).Row
                 If (txtGUID.Text = r.Item(6).ToString) = True Then
                     DataGrid2.Rows(i).Selected = True
-                    Flag = True
+                    Found = True
                     Exit For
                 End If
             Next
             '-------------------------------------------------------------------
             'GUID was not found
-            If Flag = False Then
+            If Found = False Then
                 Call System.Media.SystemSounds.Hand.Play()
             End If
 
