@@ -98,7 +98,7 @@ Partial Friend Class frmFP100
             End If
             Pumpe = New clsFP100(PortName, PortNumber)
             Pumpe.SetMyParent = MyParent
-            ShowNoMessage()
+            ShowSearchResult()
         Catch ex As Exception
             WriteError("frmFP100_Load", ex)
         End Try
@@ -126,7 +126,7 @@ Partial Friend Class frmFP100
         Me.ToolTip1.SetToolTip(Me.cmdSuchen, MyParent._lang.GetLangVal("frmFP100", "cmdSuchen"))
     End Sub
 
-    Private Sub ShowNoMessage()
+    Private Sub ShowSearchResult()
         If Not Pumpe Is Nothing Then
             Dim sMsg As String = String.Empty
             ' Not connected means only a new search is allowed. Saving and loading the defaults
@@ -192,7 +192,7 @@ Partial Friend Class frmFP100
     Private Sub cmdSuchen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSuchen.Click
         If Not Pumpe Is Nothing Then
             Pumpe.FindPump()
-            ShowNoMessage()
+            ShowSearchResult()
         End If
     End Sub
 
