@@ -248,7 +248,6 @@ Partial Friend Class frmFP100
     ''' </summary>
     Private Function CheckOK() As Boolean
         'Prüft die aktuell in die TextBoxen eingetragenen Werte ob sie gültig sind
-        Dim ret As Boolean = True
         Try
             'TextBoxen einzeln prüfen
             Dim check As Integer = 0
@@ -316,7 +315,7 @@ Partial Friend Class frmFP100
             WriteError("Function CheckOK", ex)
             Return False
         End Try
-        Return ret
+        Return True
     End Function
 
 #End Region
