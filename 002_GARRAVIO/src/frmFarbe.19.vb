@@ -419,7 +419,7 @@ Partial Friend Class frmFarbe
     Private Sub PictureBox1_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles PictureBox1.DoubleClick, cmdNormfarbtafel.Click
         Dim i As Integer
         Dim Spektrum(dtGrad.Rows.Count - 1)() As Double
-        Dim Decimals() As Double
+        Dim Farbpunkt() As Double
         Dim Message As String
         Dim NormTafel()() As Double = Nothing
 
@@ -563,8 +563,8 @@ Partial Friend Class frmFarbe
 
             ' If delta is on but neither branch below applies, the reference point stays equal to
             ' the white point, because the same array is reused.
-            Decimals = New Double() {Xn, Yn, Zn}
-            Farbtafel.WhitePoint = Decimals
+            Farbpunkt = New Double() {Xn, Yn, Zn}
+            Farbtafel.WhitePoint = Farbpunkt
 
             Do
                 Application.DoEvents()
@@ -575,18 +575,18 @@ Partial Friend Class frmFarbe
             Else
                 If chkDelta.Checked Then
                     If VarPos = 1 And Not RefIsSelected Then
-                        Decimals(0) = Fn(0)(0)(KuevettenIndex)
-                        Decimals(1) = Fn(1)(0)(KuevettenIndex)
-                        Decimals(2) = Fn(2)(0)(KuevettenIndex)
+                        Farbpunkt(0) = Fn(0)(0)(KuevettenIndex)
+                        Farbpunkt(1) = Fn(1)(0)(KuevettenIndex)
+                        Farbpunkt(2) = Fn(2)(0)(KuevettenIndex)
                     End If
                     ' This runs after the cuvette branch, so a selected reference always wins over
                     ' the first cuvette's values.
                     If RefIsSelected Then
-                        Decimals(0) = ColorRefValues(5)
-                        Decimals(1) = ColorRefValues(6)
-                        Decimals(2) = ColorRefValues(7)
+                        Farbpunkt(0) = ColorRefValues(5)
+                        Farbpunkt(1) = ColorRefValues(6)
+                        Farbpunkt(2) = ColorRefValues(7)
                     End If
-                    Farbtafel.ReferencePoint = Decimals
+                    Farbtafel.ReferencePoint = Farbpunkt
                 End If
                 Farbtafel.Yxy_To_Lab(True)
 
