@@ -517,12 +517,12 @@ Partial Friend Class frmFarbe
                     fICUMSA(Dif) = CFehler / Brix
                 End If
             Else
-                Dim Temp As Double = Val(T_str)
-                If Temp <> 0 Then
-                    ICUMSA(Dif) = (C * 100) / (Temp * 1.22961)
-                    fICUMSA(Dif) = (CFehler * 100) / (Temp * 1.22961)
+                Dim Masse As Double = Val(T_str)
+                If Masse <> 0 Then
+                    ICUMSA(Dif) = (C * 100) / (Masse * 1.22961)
+                    fICUMSA(Dif) = (CFehler * 100) / (Masse * 1.22961)
                     ' Only the error is scaled by the factor; the ICUMSA value itself is not.
-                    Dim ICUMSAFac As Double = Get_ICUMSA_Factor(Temp)
+                    Dim ICUMSAFac As Double = Get_ICUMSA_Factor(Masse)
                     fICUMSA(Dif) *= ICUMSAFac
                 End If
             End If
