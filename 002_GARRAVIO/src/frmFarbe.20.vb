@@ -363,8 +363,8 @@ Partial Friend Class frmFarbe
                 UndeleteRefs()
                 Exit Sub
             End If
-            Dim delRow As String = lstRef.Items(lstRef.SelectedIndex).ToString
-            If Not delRow = "NULL" Then
+            Dim DeleteName As String = lstRef.Items(lstRef.SelectedIndex).ToString
+            If Not DeleteName = "NULL" Then
                 Dim Warning_02 As String = MyParent._lang.GetLangVal("frmStatistik", "Daten Loeschen")
                 Dim result = MessageBox.Show(Warning_02, MyParent._lang.GetLangVal("General", "MessageBox Hinweis"), MessageBoxButtons.YesNo, MessageBoxIcon.Hand)
                 If result = System.Windows.Forms.DialogResult.No Then
@@ -374,7 +374,7 @@ Partial Friend Class frmFarbe
                 ' The selected name is read before FillRefList and the clearing below, because the
                 ' log message needs it.
                 Dim RefText As String = lstRef.Text
-                rowRef = dvRef(GetRowIndex(delRow)).Row
+                rowRef = dvRef(GetRowIndex(DeleteName)).Row
                 ' The reference stays in the table and is only flagged with who deleted it and
                 ' when. FillRefList then rebuilds the list.
                 rowRef("DELETED") = True
