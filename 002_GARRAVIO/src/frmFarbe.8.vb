@@ -355,11 +355,11 @@ Partial Friend Class frmFarbe
             ' 21.26, Z = 1.93 the sum is 64.43, giving x = 0.6401, y = 0.3300, z = 0.0300. An
             ' all-zero XYZ yields NaN in the label and raises no exception.
             If Me.lstFarbmessung.SelectedIndex = 3 Then
-                Dim punkt As Double
-                punkt = xyz(0) + xyz(1) + xyz(2)
-                xSchwerpunkt = Math.Round(xyz(0) / punkt, 4)
-                ySchwerpunkt = Math.Round(xyz(1) / punkt, 4)
-                zSchwerpunkt = Math.Round(xyz(2) / punkt, 4)
+                Dim Summe As Double
+                Summe = xyz(0) + xyz(1) + xyz(2)
+                xSchwerpunkt = Math.Round(xyz(0) / Summe, 4)
+                ySchwerpunkt = Math.Round(xyz(1) / Summe, 4)
+                zSchwerpunkt = Math.Round(xyz(2) / Summe, 4)
                 Me.lblErgebnis1.Text = "x = " + Math.Round(xSchwerpunkt, 4).ToString(Me.CI) + ", y = " + Math.Round(ySchwerpunkt, 4).ToString(Me.CI) + ", z = " + Math.Round(zSchwerpunkt, 4).ToString(Me.CI)
             End If
         Catch ex As Exception
