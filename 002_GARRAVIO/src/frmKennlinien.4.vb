@@ -470,7 +470,7 @@ Partial Class frmKennlinien
 
 #Region "Form functions, Streulicht"
     Private Function Streulicht() As Boolean
-        Dim KüvettenWert_340%    'Wert der ADU-Werte der Küvettenmessung
+        Dim UVGrenze%    'UV-Grenze des Geräts in nm
         Dim IsCuvetteOK As Boolean
         Dim Cap, Msg As String
         Dim StreuProzent340_As_REAL As Double
@@ -494,9 +494,9 @@ Partial Class frmKennlinien
 
 
             ' immer nur bis 340 testen
-            KüvettenWert_340 = 340
+            UVGrenze = 340
             If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Then
-                KüvettenWert_340 = CInt(MyParent._Com1.GetUVBorder().Trim())
+                UVGrenze = CInt(MyParent._Com1.GetUVBorder().Trim())
             End If
 
             ' Zyklusprogress
@@ -729,7 +729,7 @@ Partial Class frmKennlinien
             ' the measuring wavelength: below 340 gives Halogen for the 340 nm line, and below 370
             ' gives Halogen for the 370 nm line.
             If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Then
-                If KüvettenWert_340 < 340 Then
+                If UVGrenze < 340 Then
                     Kueve = " (Halogen)"
                 Else
                     Kueve = " (H2)"
@@ -752,7 +752,7 @@ Partial Class frmKennlinien
 
             Kueve = String.Empty
             If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Then
-                If KüvettenWert_340 < 370 Then
+                If UVGrenze < 370 Then
                     Kueve = " (Halogen)"
                 Else
                     Kueve = " (H2)"
