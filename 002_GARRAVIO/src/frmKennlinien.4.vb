@@ -475,13 +475,13 @@ Partial Class frmKennlinien
         Dim Cap, Msg As String
         Dim StreuProzent340_As_REAL As Double
         Dim StreuProzent370_As_REAL As Double
-        Dim Kueve As String
+        Dim Lampe As String
 
         Try
             Msg = String.Empty
             Cap = String.Empty
             IsCuvetteOK = False
-            Kueve = String.Empty
+            Lampe = String.Empty
 
             Application.UseWaitCursor = True
 
@@ -724,15 +724,15 @@ Partial Class frmKennlinien
 
             ProgressBar1.Value = 10
 
-            Kueve = String.Empty
+            Lampe = String.Empty
             ' The lamp label appears only with ConnectionType 0. It compares the device limit with
             ' the measuring wavelength: below 340 gives Halogen for the 340 nm line, and below 370
             ' gives Halogen for the 370 nm line.
             If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Then
                 If UVGrenze < 340 Then
-                    Kueve = " (Halogen)"
+                    Lampe = " (Halogen)"
                 Else
-                    Kueve = " (H2)"
+                    Lampe = " (H2)"
                 End If
             End If
 
@@ -742,20 +742,20 @@ Partial Class frmKennlinien
             If StreuProzent340_As_REAL > 0 Then
                 Me.Zeile1 = MyParent._lang.GetLangVal("frmEinstellungen", "Streulicht Zeile1") & " " & _
                             Format(StreuProzent340_As_REAL, "0.00").Trim & " [% T]" & _
-                            Kueve
+                            Lampe
             Else
                 Me.Zeile1 = MyParent._lang.GetLangVal("frmEinstellungen", "Streulicht Zeile1") & " < 0.00 [% T]" & _
-                            Kueve
+                            Lampe
             End If
 
 
 
-            Kueve = String.Empty
+            Lampe = String.Empty
             If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Then
                 If UVGrenze < 370 Then
-                    Kueve = " (Halogen)"
+                    Lampe = " (Halogen)"
                 Else
-                    Kueve = " (H2)"
+                    Lampe = " (H2)"
                 End If
             End If
 
@@ -763,10 +763,10 @@ Partial Class frmKennlinien
             If StreuProzent370_As_REAL > 0 Then
                 Me.Zeile2 = MyParent._lang.GetLangVal("frmEinstellungen", "Streulicht Zeile2") & " " & _
                             Format(StreuProzent370_As_REAL, "0.00").Trim & " [% T]" & _
-                            Kueve
+                            Lampe
             Else
                 Me.Zeile2 = MyParent._lang.GetLangVal("frmEinstellungen", "Streulicht Zeile2") & " < 0.00 [% T]" & _
-                            Kueve
+                            Lampe
             End If
 
 
