@@ -685,7 +685,7 @@ Partial Friend Class frmKennlinien
     Private Function IsCuvetteClear() As Boolean
         Dim Success As Boolean = True
         Try
-            Dim Mes As String
+            Dim Cuv As String
             Dim Antwort As String
             Antwort = String.Empty
 
@@ -701,10 +701,10 @@ Partial Friend Class frmKennlinien
                 End If
             End If
 
-            Mes = MyParent._Com1.GetCuvette
+            Cuv = MyParent._Com1.GetCuvette
             ' For these holder codes, the operator is asked to remove the cuvette before the test
             ' starts. Any other code continues without waiting.
-            If Mes = "10" Or Mes = "14" Or Mes = "20" Or Mes = "40" Or Mes = "50" Then
+            If Cuv = "10" Or Cuv = "14" Or Cuv = "20" Or Cuv = "40" Or Cuv = "50" Then
                 'Warten bis Kuvette gewechselt wurde
                 Antwort = MyParent._lang.GetLangVal("General", "ProbeEntfernen")
                 MyParent._MNMessage.txtLabel.Text = Antwort
