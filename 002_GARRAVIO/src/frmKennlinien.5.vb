@@ -391,7 +391,7 @@ Partial Friend Class frmKennlinien
                     For i = 0 To MyParent._Ref_Test_Values.NanoWL.GetUpperBound(0)
                         If MyParent._Ref_Test_Values.NanoWL(i) = String.Empty Then Exit For
                         'Hook to mn350
-                        MyParent._MNMessage.txtLabel.Text = Lang & "  (NANOCHECK " & MyParent._Ref_Test_Values.NanoWL(i).ToString.Trim & " nm)"
+                        MyParent._MNMessage.txtLabel.Text = Lang & "  (NANOCHECK " & MyParent._Ref_Test_Values.NanoWL(i).Trim & " nm)"
                         MyParent._MNMessage.txtLabel.SelectionStart = MyParent._MNMessage.txtLabel.Text.Length
                         MyParent._MNMessage.txtLabel.Refresh()
 
@@ -488,7 +488,7 @@ Partial Friend Class frmKennlinien
             For i = 0 To MyParent._Ref_Test_Values.NanoWL.GetUpperBound(0)
                 If MyParent._Ref_Test_Values.NanoWL(i) = String.Empty Then Exit For
                 'Hook to mn350
-                MyParent._MNMessage.txtLabel.Text = Lang & "  (NANOCHECK " & MyParent._Ref_Test_Values.NanoWL(i).ToString.Trim & " nm)"
+                MyParent._MNMessage.txtLabel.Text = Lang & "  (NANOCHECK " & MyParent._Ref_Test_Values.NanoWL(i).Trim & " nm)"
                 MyParent._MNMessage.txtLabel.SelectionStart = MyParent._MNMessage.txtLabel.Text.Length
                 MyParent._MNMessage.txtLabel.Refresh()
                 GetZeroValue2(MyParent._Ref_Test_Values.NanoWL(i), i, False, 1)
@@ -584,7 +584,7 @@ Partial Friend Class frmKennlinien
                 For i = 0 To MyParent._Ref_Test_Values.NanoWL.GetUpperBound(0)
                     If MyParent._Ref_Test_Values.NanoWL(i) = String.Empty Then Exit For
                     'Hook to mn350
-                    MyParent._MNMessage.txtLabel.Text = Lang & "  (NANOCHECK " & MyParent._Ref_Test_Values.NanoWL(i).ToString.Trim & " nm)"
+                    MyParent._MNMessage.txtLabel.Text = Lang & "  (NANOCHECK " & MyParent._Ref_Test_Values.NanoWL(i).Trim & " nm)"
                     MyParent._MNMessage.txtLabel.SelectionStart = MyParent._MNMessage.txtLabel.Text.Length
                     MyParent._MNMessage.txtLabel.Refresh()
                     GetZeroValue2(MyParent._Ref_Test_Values.NanoWL(i), i, False, 2)
