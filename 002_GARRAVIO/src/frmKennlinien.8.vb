@@ -54,12 +54,12 @@ Partial Friend Class frmKennlinien
         Dim Ergebnis(2) As Double
         Dim EW(49) As Double
         Dim TheSum As Double = 0
-        Dim Overschrift As String = String.Empty
+        Dim Überschrift As String = String.Empty
         Dim i As Integer = 0
         Try
             MyParent._Com1.GoToW(Wellenlänge, True, True)
-            Overschrift = MyParent._lang.GetLangVal("frmEinstellungen", "Noisemessung") & "  (" & Wellenlänge & " nm)"
-            MyParent._MNMessage.txtLabel.Text = Overschrift
+            Überschrift = MyParent._lang.GetLangVal("frmEinstellungen", "Noisemessung") & "  (" & Wellenlänge & " nm)"
+            MyParent._MNMessage.txtLabel.Text = Überschrift
             MyParent._MNMessage.txtLabel.SelectionStart = MyParent._MNMessage.txtLabel.Text.Length
             MyParent._MNMessage.Text = MyParent._lang.GetLangVal("General", "MessageBox Hinweis")
             MyParent._MNMessage.Show()
