@@ -392,7 +392,7 @@ Partial Friend Class frmKennlinien
             If RunRepro Then
                 Dim i As Integer = 0
                 Dim WL(1) As Double
-                Dim PRT(3) As Double
+                Dim RefWL(3) As Double
                 Dim WL291(9) As Double
                 Dim WL360(9) As Double
                 Dim WL487(9) As Double
@@ -423,10 +423,10 @@ Partial Friend Class frmKennlinien
                 If i > 9 Then
                     ' The positions come from the last run only. The per-run values in element (1)
                     ' are what get averaged.
-                    PRT(0) = (Reproduzierbarkeit(0)(0))
-                    PRT(1) = (Reproduzierbarkeit(1)(0))
-                    PRT(2) = (Reproduzierbarkeit(2)(0))
-                    PRT(3) = (Reproduzierbarkeit(3)(0))
+                    RefWL(0) = (Reproduzierbarkeit(0)(0))
+                    RefWL(1) = (Reproduzierbarkeit(1)(0))
+                    RefWL(2) = (Reproduzierbarkeit(2)(0))
+                    RefWL(3) = (Reproduzierbarkeit(3)(0))
                     Dim AllAverage(3) As Double
                     AllAverage(0) = 0 : AllAverage(1) = 0 : AllAverage(2) = 0 : AllAverage(3) = 0
                     Dim i2 As Integer = 0
@@ -505,7 +505,7 @@ Partial Friend Class frmKennlinien
                     WL(0) = Math.Round(WL(0), 3)
                     WL(1) = Math.Round(WL(1), 3)
 
-                    MakeRepructivity_Data(PRT, AllAverage, standardS, WL, standardS2, Maxima, Minima)
+                    MakeRepructivity_Data(RefWL, AllAverage, standardS, WL, standardS2, Maxima, Minima)
 
                     Me.cmdDrucken.Enabled = True
                     LastProtocol = 4
