@@ -391,7 +391,7 @@ Partial Friend Class frmKennlinien
             MyParent.SetProtocolLanguage()
             If RunRepro Then
                 Dim i As Integer = 0
-                Dim WL(1) As Double
+                Dim Extinktion(1) As Double
                 Dim RefWL(3) As Double
                 Dim WL291(9) As Double
                 Dim WL360(9) As Double
@@ -438,16 +438,16 @@ Partial Friend Class frmKennlinien
                         ZWL = 749
                         ' Scan points 749 and 1799 are fixed indices into each scan's EPoint
                         ' array. Every one of the ten scans must hold at least 1800 points.
-                        WL(0) = WL(0) + MyParent._Scans(i2).EPoint(ZWL)
+                        Extinktion(0) = Extinktion(0) + MyParent._Scans(i2).EPoint(ZWL)
                         ZWL = 1799
-                        WL(1) = WL(1) + MyParent._Scans(i2).EPoint(ZWL)
+                        Extinktion(1) = Extinktion(1) + MyParent._Scans(i2).EPoint(ZWL)
                     Next
                     AllAverage(0) = AllAverage(0) / 10
                     AllAverage(1) = AllAverage(1) / 10
                     AllAverage(2) = AllAverage(2) / 10
                     AllAverage(3) = AllAverage(3) / 10
-                    WL(0) = WL(0) / 10
-                    WL(1) = WL(1) / 10
+                    Extinktion(0) = Extinktion(0) / 10
+                    Extinktion(1) = Extinktion(1) / 10
                     Maxima(0) = 0 : Maxima(1) = 0 : Maxima(2) = 0 : Maxima(3) = 0
                     ' The minimum starts at 9999 and the maximum at 0, so only readings between
                     ' those bounds are tracked correctly.
@@ -474,9 +474,9 @@ Partial Friend Class frmKennlinien
                         standardS(2) += (AllAverage(2) - WL487(i2)) ^ 2
                         standardS(3) += (AllAverage(3) - WL536(i2)) ^ 2
                         ZWL = 749
-                        standardS2(0) += (WL(0) - MyParent._Scans(i2).EPoint(ZWL)) ^ 2
+                        standardS2(0) += (Extinktion(0) - MyParent._Scans(i2).EPoint(ZWL)) ^ 2
                         ZWL = 1799
-                        standardS2(1) += (WL(1) - MyParent._Scans(i2).EPoint(ZWL)) ^ 2
+                        standardS2(1) += (Extinktion(1) - MyParent._Scans(i2).EPoint(ZWL)) ^ 2
                     Next
                     ' This is three times the sample standard deviation (n - 1 = 9) of the ten
                     ' runs. Example: a spread with squared deviations summing to 0.36 gives 3 *
@@ -502,10 +502,10 @@ Partial Friend Class frmKennlinien
                     AllAverage(2) = Math.Round(AllAverage(2), 1)
                     AllAverage(3) = Math.Round(AllAverage(3), 1)
 
-                    WL(0) = Math.Round(WL(0), 3)
-                    WL(1) = Math.Round(WL(1), 3)
+                    Extinktion(0) = Math.Round(Extinktion(0), 3)
+                    Extinktion(1) = Math.Round(Extinktion(1), 3)
 
-                    MakeRepructivity_Data(RefWL, AllAverage, standardS, WL, standardS2, Maxima, Minima)
+                    MakeRepructivity_Data(RefWL, AllAverage, standardS, Extinktion, standardS2, Maxima, Minima)
 
                     Me.cmdDrucken.Enabled = True
                     LastProtocol = 4
