@@ -291,7 +291,7 @@ Partial Class frmKennlinien
             Dim _Ysteps9 As Single
 
             Dim _Margins() As Double
-            Dim _Device As String
+            Dim _Firma As String
 
             PrintDocument2.DocumentName = Überschrift2
             PrintDocument2.DefaultPageSettings.Margins.Top = 0
@@ -339,8 +339,8 @@ Partial Class frmKennlinien
 
                 _Top = _Top + 2 * _Ysteps10
                 _Text = _lang.GetLangVal("Print", "S1Z5")
-                _Device = MyParent._MN_User.Company_Name
-                _Text = _Text & " " & _Device
+                _Firma = MyParent._MN_User.Company_Name
+                _Text = _Text & " " & _Firma
                 e.Graphics.DrawString(_Text, Font10, _TB, _Left, _Top)
 
                 _Top = _Top + 2 * _Ysteps10
