@@ -1042,7 +1042,7 @@ Friend Class frmKinetik
 
                 For Zaehler = 0 To 10             'Striche X-Achse
                     X1 = Margin_X + (Zaehler * StrichabstandX)
-                    btgr.DrawLine(SStift, X1, CSng(Höhe + Margin_Y), X1, CSng(Höhe + 15 + 4))
+                    btgr.DrawLine(SStift, X1, CSng(Höhe + Margin_Y), X1, CSng(Höhe + Margin_Y + 4))
                 Next
 
                 For Zaehler = 1 To 9              'Beschreibung X-Achse
