@@ -2235,8 +2235,8 @@ naechstesElement:
                 MyParent._Writer.DS_Save_XML(Pfad, ds, System.Text.Encoding.GetEncoding("windows-1252"))
                 myResult = GetSelectedRows()
             Else
-                Using myResultTeile = New clsCopyXML
-                    With myResultTeile
+                Using CopyingObject = New clsCopyXML
+                    With CopyingObject
                         .SetMyParent = MyParent
                         Feldliste = GetSortColumns()
                         .Get_Ref_Table_Definition = dt.Clone
