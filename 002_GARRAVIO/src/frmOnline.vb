@@ -1994,7 +1994,7 @@ naechstesElement:
             Errpos = 1
 
             If IsOpen = -1 Then
-                Dim IDefaultExt As String = String.Empty
+                Dim ITitle As String = String.Empty
                 Dim IFilter As String = String.Empty
                 Dim IDefaultExtension As String = String.Empty
                 Dim IFilterIndex As Integer = 1
@@ -2002,28 +2002,28 @@ naechstesElement:
                 Errpos = 2
                 Select Case Source
                     Case 0 ' excel
-                        IDefaultExt = MyParent._lang.GetLangVal("frmOnline", "FileDialog EXCEL")
+                        ITitle = MyParent._lang.GetLangVal("frmOnline", "FileDialog EXCEL")
                         IFilter = MyParent._lang.GetLangVal("frmOnline", "FileDialog EXCELFilter")
                         IDefaultExtension = MyParent.GetEXCELExtension
 
 
                         If LCase(IDefaultExtension).IndexOf("xlsx", StringComparison.Ordinal) > -1 Then IFilterIndex = 2
                     Case 1 ' xml
-                        IDefaultExt = MyParent._lang.GetLangVal("frmOnline", "FileDialog XML")
+                        ITitle = MyParent._lang.GetLangVal("frmOnline", "FileDialog XML")
                         IFilter = MyParent._lang.GetLangVal("frmOnline", "FileDialog XMLFilter")
                         IDefaultExtension = "xml"
                     Case 2 ' txt
-                        IDefaultExt = MyParent._lang.GetLangVal("frmUVIS", "SaveFileDialog ASCII")
+                        ITitle = MyParent._lang.GetLangVal("frmUVIS", "SaveFileDialog ASCII")
                         IFilter = MyParent._lang.GetLangVal("frmUVIS", "SaveFileDialog Filter TXT")
                         IDefaultExtension = "txt"
                     Case 3 ' ods
-                        IDefaultExt = MyParent._lang.GetLangVal("frmOnline", "FileDialog OpenOffice")
+                        ITitle = MyParent._lang.GetLangVal("frmOnline", "FileDialog OpenOffice")
                         IFilter = MyParent._lang.GetLangVal("frmOnline", "FileDialog OpenOfficeFilter")
                         IDefaultExtension = "ods"
                 End Select
 
                 Errpos = 3
-                SaveFile = MyParent._Writer.GetSavePath(IDefaultExt, IFilter, IDefaultExtension, MyParent.Export_Data_Path, "", IFilterIndex, True)
+                SaveFile = MyParent._Writer.GetSavePath(ITitle, IFilter, IDefaultExtension, MyParent.Export_Data_Path, "", IFilterIndex, True)
                 Errpos = 4
                 ' An empty path or a dialog result other than OK writes nothing and returns 0
                 ' rows, so the caller's row-count check never triggers a delete.
