@@ -1038,7 +1038,7 @@ Friend Class frmOnline
     Private Sub GetLimsRow()
         Dim MyHeader() As String
         Dim LIMSWert As String
-        Dim TestNr As String
+        Dim Bemerkung As String
         Dim StelleNeg As Integer
         Dim StellePos As Integer
         Dim j As Integer
@@ -1055,34 +1055,34 @@ Friend Class frmOnline
 
         Try
             LIMSWert = myReihe.Item(6).ToString
-            TestNr = String.Empty
+            Bemerkung = String.Empty
 
             ' A value with "<" or ">" is not numeric. It moves into the remark text and the value
             ' becomes "0", so the estimated value below can replace it.
-            If LIMSWert.IndexOf("<", StringComparison.Ordinal) > -1 Or LIMSWert.IndexOf(">", StringComparison.Ordinal) > -1 Then TestNr = LIMSWert : LIMSWert = "0"
+            If LIMSWert.IndexOf("<", StringComparison.Ordinal) > -1 Or LIMSWert.IndexOf(">", StringComparison.Ordinal) > -1 Then Bemerkung = LIMSWert : LIMSWert = "0"
             If LIMSWert.Trim = String.Empty Then LIMSWert = "0"
 
             MyResult = myReihe.Item(8).ToString
             If MyResult.Length > 0 Then
-                If TestNr.Length > 0 Then
-                    TestNr = TestNr & "  " & MyResult
+                If Bemerkung.Length > 0 Then
+                    Bemerkung = Bemerkung & "  " & MyResult
                 Else
-                    TestNr = MyResult
+                    Bemerkung = MyResult
                 End If
-                StelleNeg = TestNr.IndexOf(">", System.StringComparison.CurrentCulture)
-                StellePos = TestNr.IndexOf("<", System.StringComparison.CurrentCulture)
+                StelleNeg = Bemerkung.IndexOf(">", System.StringComparison.CurrentCulture)
+                StellePos = Bemerkung.IndexOf("<", System.StringComparison.CurrentCulture)
 
-                ' Example: value "<0.5" and remark "(~0.32)" give TestNr "<0.5  (~0.32)". With the
+                ' Example: value "<0.5" and remark "(~0.32)" give Bemerkung "<0.5  (~0.32)". With the
                 ' minimum-estimate option on, LIMSWert becomes "0.32". "<" triggers the minimum
                 ' option and ">" the maximum option. The second check runs only while the value is
                 ' still "0".
                 If LIMSWert = "0" And MyParent._LIMS.UseEstimetedMinValue And StellePos > -1 Then
-                    myResult = GetLimsEstimatedValue(TestNr)
+                    myResult = GetLimsEstimatedValue(Bemerkung)
                     If myResult <> String.Empty Then LIMSWert = myResult
                 End If
 
                 If LIMSWert = "0" And MyParent._LIMS.UseEstimetedMaxValue And StelleNeg > -1 Then
-                    MyResult2 = GetLimsEstimatedValue(TestNr)
+                    MyResult2 = GetLimsEstimatedValue(Bemerkung)
                     If MyResult2 <> String.Empty Then LIMSWert = MyResult2
                 End If
 
@@ -1092,7 +1092,7 @@ Friend Class frmOnline
                 LimsZeile(j) = myReihe.Item(j).ToString
             Next
             LimsZeile(6) = SetDezimalSeparator(LIMSWert)
-            LimsZeile(8) = TestNr
+            LimsZeile(8) = Bemerkung
             LimsZeile(14) = SetDezimalSeparator(LimsZeile(14))
             LimsZeile(15) = SetDezimalSeparator(LimsZeile(15))
             LimsZeile(20) = SetDezimalSeparator(LimsZeile(20))
@@ -1143,7 +1143,7 @@ Friend Class frmOnline
         Dim i As Integer
         Dim MyHeader() As String
         Dim LIMSWert As String
-        Dim TestNr As String
+        Dim Bemerkung As String
         Dim StelleNeg As Integer
         Dim StellePos As Integer
         Dim j As Integer
@@ -1185,28 +1185,28 @@ Friend Class frmOnline
 
             aktDataRow = dt.Rows(aktRow)
             LIMSWert = aktDataRow.Item(6).ToString
-            TestNr = String.Empty
+            Bemerkung = String.Empty
 
-            If LIMSWert.IndexOf("<", StringComparison.Ordinal) > -1 Or LIMSWert.IndexOf(">", StringComparison.Ordinal) > -1 Then TestNr = LIMSWert : LIMSWert = "0"
+            If LIMSWert.IndexOf("<", StringComparison.Ordinal) > -1 Or LIMSWert.IndexOf(">", StringComparison.Ordinal) > -1 Then Bemerkung = LIMSWert : LIMSWert = "0"
             If LIMSWert.Trim = String.Empty Then LIMSWert = "0"
 
             myResult = aktDataRow.Item(8).ToString
             If myResult.Length > 0 Then
-                If TestNr.Length > 0 Then
-                    TestNr = TestNr & "  " & myResult
+                If Bemerkung.Length > 0 Then
+                    Bemerkung = Bemerkung & "  " & myResult
                 Else
-                    TestNr = myResult
+                    Bemerkung = myResult
                 End If
-                StelleNeg = TestNr.IndexOf(">", System.StringComparison.CurrentCulture)
-                StellePos = TestNr.IndexOf("<", System.StringComparison.CurrentCulture)
+                StelleNeg = Bemerkung.IndexOf(">", System.StringComparison.CurrentCulture)
+                StellePos = Bemerkung.IndexOf("<", System.StringComparison.CurrentCulture)
 
                 If LIMSWert = "0" And MyParent._LIMS.UseEstimetedMinValue And StellePos > -1 Then
-                    aMyResult = GetLimsEstimatedValue(TestNr)
+                    aMyResult = GetLimsEstimatedValue(Bemerkung)
                     If aMyResult <> String.Empty Then LIMSWert = aMyResult
                 End If
 
                 If LIMSWert = "0" And MyParent._LIMS.UseEstimetedMaxValue And StelleNeg > -1 Then
-                    MyResult2 = GetLimsEstimatedValue(TestNr)
+                    MyResult2 = GetLimsEstimatedValue(Bemerkung)
                     If MyResult2 <> String.Empty Then LIMSWert = MyResult2
                 End If
 
@@ -1216,7 +1216,7 @@ Friend Class frmOnline
                 LimsZeile(j) = aktDataRow.Item(j).ToString
             Next
             LimsZeile(6) = SetDezimalSeparator(LIMSWert)
-            LimsZeile(8) = TestNr
+            LimsZeile(8) = Bemerkung
             LimsZeile(14) = SetDezimalSeparator(LimsZeile(14))
             LimsZeile(15) = SetDezimalSeparator(LimsZeile(15))
             LimsZeile(20) = SetDezimalSeparator(LimsZeile(20))
