@@ -490,15 +490,15 @@ Partial Friend Class frmMethodCenter
 
             ' A MethodType that is not an integer throws here and leaves the button as it was.
             ' Only types 2, 3 and 4 enable it.
-            Dim tt As Integer = CInt(LeftMethod.MethodType.Trim)
+            Dim Methodentyp As Integer = CInt(LeftMethod.MethodType.Trim)
             cmdAusführen.Enabled = False
-            If tt = 0 Then cmdAusführen.Enabled = False
-            If tt = 1 Then cmdAusführen.Enabled = False
-            If tt > 4 Then cmdAusführen.Enabled = False
+            If Methodentyp = 0 Then cmdAusführen.Enabled = False
+            If Methodentyp = 1 Then cmdAusführen.Enabled = False
+            If Methodentyp > 4 Then cmdAusführen.Enabled = False
 
-            If tt = 2 Then cmdAusführen.Enabled = True
-            If tt = 3 Then cmdAusführen.Enabled = True
-            If tt = 4 Then cmdAusführen.Enabled = True
+            If Methodentyp = 2 Then cmdAusführen.Enabled = True
+            If Methodentyp = 3 Then cmdAusführen.Enabled = True
+            If Methodentyp = 4 Then cmdAusführen.Enabled = True
 
         Catch W As Exception
             WriteError("Sub Get_Left_Method, r = " & r.ToString, W)
