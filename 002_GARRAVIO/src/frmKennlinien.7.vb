@@ -64,7 +64,7 @@ Partial Friend Class frmKennlinien
 
             ' Each block of rows repeats the same six-field layout for indices 0 to 6, in
             ' wavelength order.
-            OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(0).ToString & ";")
+            OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(0) & ";")
             OriginalData.Append(MyParent._Ref_Test_Values.NanoExt1(0).ToString(CI) & ";")
             ' Tol1 and the range strings already come from Format with the current culture. The
             ' target and wavelength values are formatted with CI, so the columns can differ in
@@ -80,7 +80,7 @@ Partial Friend Class frmKennlinien
                 OriginalData.Append(NICHT_BESTANDEN & vbNewLine)
             End If
 
-            OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(1).ToString(CI) & ";")
+            OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(1) & ";")
             OriginalData.Append(MyParent._Ref_Test_Values.NanoExt1(1).ToString(CI) & ";")
             OriginalData.Append(Tol1(1) & ";")
             OriginalData.Append(ExtMin1(1) & " - " & ExtMax1(1) & ";")
@@ -91,7 +91,7 @@ Partial Friend Class frmKennlinien
                 OriginalData.Append(NICHT_BESTANDEN & vbNewLine)
             End If
 
-            OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(2).ToString(CI) & ";")
+            OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(2) & ";")
             OriginalData.Append(MyParent._Ref_Test_Values.NanoExt1(2).ToString(CI) & ";")
             OriginalData.Append(Tol1(2) & ";")
             OriginalData.Append(ExtMin1(2) & " - " & ExtMax1(2) & ";")
@@ -102,7 +102,7 @@ Partial Friend Class frmKennlinien
                 OriginalData.Append(NICHT_BESTANDEN & vbNewLine)
             End If
 
-            OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(3).ToString(CI) & ";")
+            OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(3) & ";")
             OriginalData.Append(MyParent._Ref_Test_Values.NanoExt1(3).ToString(CI) & ";")
             OriginalData.Append(Tol1(3) & ";")
             OriginalData.Append(ExtMin1(3) & " - " & ExtMax1(3) & ";")
@@ -113,7 +113,7 @@ Partial Friend Class frmKennlinien
                 OriginalData.Append(NICHT_BESTANDEN & vbNewLine)
             End If
 
-            OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(4).ToString(CI) & ";")
+            OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(4) & ";")
             OriginalData.Append(MyParent._Ref_Test_Values.NanoExt1(4).ToString(CI) & ";")
             OriginalData.Append(Tol1(4) & ";")
             OriginalData.Append(ExtMin1(4) & " - " & ExtMax1(4) & ";")
@@ -124,7 +124,7 @@ Partial Friend Class frmKennlinien
                 OriginalData.Append(NICHT_BESTANDEN & vbNewLine)
             End If
 
-            OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(5).ToString(CI) & ";")
+            OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(5) & ";")
             OriginalData.Append(MyParent._Ref_Test_Values.NanoExt1(5).ToString(CI) & ";")
             OriginalData.Append(Tol1(5) & ";")
             OriginalData.Append(ExtMin1(5) & " - " & ExtMax1(5) & ";")
@@ -135,7 +135,7 @@ Partial Friend Class frmKennlinien
                 OriginalData.Append(NICHT_BESTANDEN & vbNewLine)
             End If
 
-            OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(6).ToString(CI) & ";")
+            OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(6) & ";")
             OriginalData.Append(MyParent._Ref_Test_Values.NanoExt1(6).ToString(CI) & ";")
             OriginalData.Append(Tol1(6) & ";")
             OriginalData.Append(ExtMin1(6) & " - " & ExtMax1(6) & ";")
@@ -156,7 +156,7 @@ Partial Friend Class frmKennlinien
 
             OriginalData.Append(" ;[E];[±E];[E];" & MyParent._lang.GetLangVal("General", "Wert") & "; " & vbNewLine)
 
-            OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(0).ToString(CI) & ";")
+            OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(0) & ";")
             OriginalData.Append(MyParent._Ref_Test_Values.NanoExt2(0).ToString(CI) & ";")
             OriginalData.Append(Tol2(0) & ";")
             OriginalData.Append(ExtMin2(0) & " - " & ExtMax2(0) & ";")
@@ -167,7 +167,7 @@ Partial Friend Class frmKennlinien
                 OriginalData.Append(MyParent._lang.GetLangVal("PR", "Nicht Bestanden") & vbNewLine)
             End If
 
-            OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(1).ToString(CI) & ";")
+            OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(1) & ";")
             OriginalData.Append(MyParent._Ref_Test_Values.NanoExt2(1).ToString(CI) & ";")
             OriginalData.Append(Tol2(1) & ";")
             OriginalData.Append(ExtMin2(1) & " - " & ExtMax2(1) & ";")
@@ -178,7 +178,7 @@ Partial Friend Class frmKennlinien
                 OriginalData.Append(NICHT_BESTANDEN & vbNewLine)
             End If
 
-            OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(2).ToString(CI) & ";")
+            OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(2) & ";")
             OriginalData.Append(MyParent._Ref_Test_Values.NanoExt2(2).ToString(CI) & ";")
             OriginalData.Append(Tol2(2) & ";")
             OriginalData.Append(ExtMin2(2) & " - " & ExtMax2(2) & ";")
@@ -189,7 +189,7 @@ Partial Friend Class frmKennlinien
                 OriginalData.Append(NICHT_BESTANDEN & vbNewLine)
             End If
 
-            OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(3).ToString(CI) & ";")
+            OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(3) & ";")
             OriginalData.Append(MyParent._Ref_Test_Values.NanoExt2(3).ToString(CI) & ";")
             OriginalData.Append(Tol2(3) & ";")
             OriginalData.Append(ExtMin2(3) & " - " & ExtMax2(3) & ";")
@@ -200,7 +200,7 @@ Partial Friend Class frmKennlinien
                 OriginalData.Append(NICHT_BESTANDEN & vbNewLine)
             End If
 
-            OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(4).ToString(CI) & ";")
+            OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(4) & ";")
             OriginalData.Append(MyParent._Ref_Test_Values.NanoExt2(4).ToString(CI) & ";")
             OriginalData.Append(Tol2(4) & ";")
             OriginalData.Append(ExtMin2(4) & " - " & ExtMax2(4) & ";")
@@ -211,7 +211,7 @@ Partial Friend Class frmKennlinien
                 OriginalData.Append(NICHT_BESTANDEN & vbNewLine)
             End If
 
-            OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(5).ToString(CI) & ";")
+            OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(5) & ";")
             OriginalData.Append(MyParent._Ref_Test_Values.NanoExt2(5).ToString(CI) & ";")
             OriginalData.Append(Tol2(5) & ";")
             OriginalData.Append(ExtMin2(5) & " - " & ExtMax2(5) & ";")
@@ -222,7 +222,7 @@ Partial Friend Class frmKennlinien
                 OriginalData.Append(NICHT_BESTANDEN & vbNewLine)
             End If
 
-            OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(6).ToString(CI) & ";")
+            OriginalData.Append(MyParent._Ref_Test_Values.NanoWL(6) & ";")
             OriginalData.Append(MyParent._Ref_Test_Values.NanoExt2(6).ToString(CI) & ";")
             OriginalData.Append(Tol2(6) & ";")
             OriginalData.Append(ExtMin2(6) & " - " & ExtMax2(6) & ";")
