@@ -1195,15 +1195,15 @@ Friend Class frmKinetik
         Try
             Dim Titel As String
             Dim Filter As String
-            Dim StandardFileName As String
+            Dim DefaultExt As String
             Dim Result As frmUVIS.OpenPathResult
             Dim Pos As Integer
 
             Titel = MyParent._lang.GetLangVal("frmUVIS", "SaveFileDialog ASCII")
             Filter = MyParent._lang.GetLangVal("frmUVIS", "SaveFileDialog Filter TXT")
-            StandardFileName = "*.txt"
+            DefaultExt = "*.txt"
 
-            Result = MyParent._Writer.GetSavePath(Titel, Filter, StandardFileName, MyParent.Kinetik_Save_Path, String.Empty, 0, False)
+            Result = MyParent._Writer.GetSavePath(Titel, Filter, DefaultExt, MyParent.Kinetik_Save_Path, String.Empty, 0, False)
 
             If (Result.Result = Windows.Forms.DialogResult.OK) Then
                 If (Result.Path = String.Empty) Then
