@@ -2384,7 +2384,7 @@ naechstesElement:
         Dim c As Integer
         Dim IndexArray() As Integer
         Dim j As Integer
-        Dim LastZeile As DataGridViewRow
+        Dim AktZeile As DataGridViewRow
         Dim k As Integer
 
         Dim ex As Exception
@@ -2408,12 +2408,12 @@ naechstesElement:
             Next
 
             For j = 0 To Me.Grid1.Rows.Count - 1
-                LastZeile = Grid1.Rows(j)
-                If CBool(LastZeile.Cells(13).Value) Then
+                AktZeile = Grid1.Rows(j)
+                If CBool(AktZeile.Cells(13).Value) Then
                     For k = 0 To IndexArray.GetUpperBound(0)
-                        If LastZeile.Cells(IndexArray(k)).Value Is System.DBNull.Value Then
+                        If AktZeile.Cells(IndexArray(k)).Value Is System.DBNull.Value Then
                             SetCell(j, IndexArray(k), False, StopError, Color.Red, Color.FromArgb(180, 180, 180))
-                        ElseIf LastZeile.Cells(IndexArray(k)).Value.ToString = String.Empty Then
+                        ElseIf AktZeile.Cells(IndexArray(k)).Value.ToString = String.Empty Then
                             SetCell(j, IndexArray(k), False, StopError, Color.Red, Color.FromArgb(180, 180, 180))
                         Else
                             SetCell(j, IndexArray(k), False, -99, Color.Black, Color.FromArgb(255, 255, 255))
@@ -2441,7 +2441,7 @@ naechstesElement:
     End Function
     Private Function CheckAcronDataset() As Boolean
         Dim StopError As Integer
-        Dim LastZeile As DataGridViewRow
+        Dim AktZeile As DataGridViewRow
         Dim j As Integer
 
         Dim ex As Exception
@@ -2450,13 +2450,13 @@ naechstesElement:
             StopError = 0
             With MyParent
                 For j = 0 To Grid1.Rows.Count - 1
-                    LastZeile = Grid1.Rows(j)
-                    If CBool(LastZeile.Cells(13).Value) Then
+                    AktZeile = Grid1.Rows(j)
+                    If CBool(AktZeile.Cells(13).Value) Then
                         'Probenahme Datum
                         If ._LIMS.ProbenahmeDatum Then
-                            If LastZeile.Cells(24).Value Is System.DBNull.Value Then
+                            If AktZeile.Cells(24).Value Is System.DBNull.Value Then
                                 SetCell(j, 24, False, StopError, Color.Red, Color.FromArgb(180, 180, 180))
-                            ElseIf LastZeile.Cells(24).Value.ToString = String.Empty Then
+                            ElseIf AktZeile.Cells(24).Value.ToString = String.Empty Then
                                 SetCell(j, 24, False, StopError, Color.Red, Color.FromArgb(180, 180, 180))
                             Else
                                 SetCell(j, 24, True, -99, Color.Black, Color.FromArgb(255, 255, 255))
@@ -2464,9 +2464,9 @@ naechstesElement:
                         End If
                         'ProbenahmeZeit 
                         If ._LIMS.ProbenahmeZeit Then
-                            If LastZeile.Cells(25).Value Is System.DBNull.Value Then
+                            If AktZeile.Cells(25).Value Is System.DBNull.Value Then
                                 SetCell(j, 25, False, StopError, Color.Red, Color.FromArgb(180, 180, 180))
-                            ElseIf LastZeile.Cells(25).Value.ToString = String.Empty Then
+                            ElseIf AktZeile.Cells(25).Value.ToString = String.Empty Then
                                 SetCell(j, 25, False, StopError, Color.Red, Color.FromArgb(180, 180, 180))
                             Else
                                 SetCell(j, 25, True, -99, Color.Black, Color.FromArgb(255, 255, 255))
@@ -2474,9 +2474,9 @@ naechstesElement:
                         End If
                         'Sampler
                         If ._LIMS.Probenehmer Then
-                            If LastZeile.Cells(26).Value Is System.DBNull.Value Then
+                            If AktZeile.Cells(26).Value Is System.DBNull.Value Then
                                 SetCell(j, 26, False, StopError, Color.Red, Color.FromArgb(180, 180, 180))
-                            ElseIf LastZeile.Cells(26).Value.ToString = String.Empty Then
+                            ElseIf AktZeile.Cells(26).Value.ToString = String.Empty Then
                                 SetCell(j, 26, False, StopError, Color.Red, Color.FromArgb(180, 180, 180))
                             Else
                                 SetCell(j, 26, True, -99, Color.Black, Color.FromArgb(255, 255, 255))
@@ -2484,9 +2484,9 @@ naechstesElement:
                         End If
                         'kind of sample
                         If ._LIMS.Probetyp Then
-                            If LastZeile.Cells(27).Value Is System.DBNull.Value Then
+                            If AktZeile.Cells(27).Value Is System.DBNull.Value Then
                                 SetCell(j, 27, False, StopError, Color.Red, Color.FromArgb(180, 180, 180))
-                            ElseIf LastZeile.Cells(27).Value.ToString = String.Empty Then
+                            ElseIf AktZeile.Cells(27).Value.ToString = String.Empty Then
                                 SetCell(j, 27, False, StopError, Color.Red, Color.FromArgb(180, 180, 180))
                             Else
                                 SetCell(j, 27, True, -99, Color.Black, Color.FromArgb(255, 255, 255))
