@@ -2626,7 +2626,7 @@ naechstesElement:
 
         Dim TruebungGemessen As Integer
         Dim TruebungSoll As Integer
-        Dim Zeilennummer As Integer
+        Dim Testnummer As Integer
         Dim i As Integer
         Dim CheckTestno As Boolean
         Dim ex As Exception
@@ -2697,11 +2697,11 @@ naechstesElement:
                 End If
 
 
-                Zeilennummer = CInt(Val(AktItems(i)(0)))
+                Testnummer = CInt(Val(AktItems(i)(0)))
                 CheckTestno = False
-                If Zeilennummer > 0 And Zeilennummer < 199 Then
+                If Testnummer > 0 And Testnummer < 199 Then
                     CheckTestno = True
-                ElseIf Zeilennummer > 799 And Zeilennummer < 900 Then
+                ElseIf Testnummer > 799 And Testnummer < 900 Then
                     CheckTestno = True
                 End If
 
