@@ -2776,7 +2776,7 @@ naechstesElement:
 #End Region
 
     Private Sub FillUserName()
-        Dim DefindUserList As Hashtable = Nothing
+        Dim DefinedUserList As Hashtable = Nothing
         Dim Anwenderspalte As String
         Dim I As Integer
         Dim User As String
@@ -2787,7 +2787,7 @@ naechstesElement:
             If Grid1.Rows.Count <= 0 Then Exit Sub
             ' The hashtable is keyed by row index and only checked by value, which gives each
             ' non-blank user name one list entry.
-            DefindUserList = New Hashtable
+            DefinedUserList = New Hashtable
             lstFillUserName.Items.Clear()
 
             Anwenderspalte = XMLnames(10)
@@ -2801,8 +2801,8 @@ naechstesElement:
             For I = 0 To Grid1.Rows.Count - 1
                 Try
                     User = Grid1.Rows(I).Cells(Anwenderspalte).Value.ToString.Trim
-                    If User <> String.Empty AndAlso Not DefindUserList.ContainsValue(User) Then
-                        DefindUserList.Add(I, User)
+                    If User <> String.Empty AndAlso Not DefinedUserList.ContainsValue(User) Then
+                        DefinedUserList.Add(I, User)
                         lstFillUserName.Items.Add(User)
                     End If
                 Catch ex
@@ -2813,9 +2813,9 @@ naechstesElement:
         Catch ex
             WriteError("Sub FillUserName(II)", ex)
         Finally
-            If DefindUserList IsNot Nothing Then
-                DefindUserList.Clear()
-                DefindUserList = Nothing
+            If DefinedUserList IsNot Nothing Then
+                DefinedUserList.Clear()
+                DefinedUserList = Nothing
             End If
         End Try
     End Sub
