@@ -234,9 +234,7 @@ Partial Class frmProbenwechsler
             End If
 
             IsBusy = False
-            Dim cmd As Boolean = Send_Initialize()
-
-            If cmd Then
+            If Send_Initialize() Then
                 ' Status is polled every 2 seconds. The loop ends when a poll leaves IsBusy False
                 ' or IsError True, or when Send_Status returns False. IsBusy is cleared first, so
                 ' only a status reply can keep the loop running.
