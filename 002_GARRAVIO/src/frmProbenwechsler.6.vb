@@ -463,8 +463,7 @@ Partial Class frmProbenwechsler
                 ' CheckSampleList runs only when there are samples. An empty list that got past
                 ' the question above is measured without it.
                 If SampleList.Rows.Count > 0 Then
-                    Dim ReturnVal As Boolean = CheckSampleList()
-                    If Not ReturnVal Then
+                    If Not CheckSampleList() Then
                         System.Media.SystemSounds.Hand.Play()
                         Exit Sub
                     End If
