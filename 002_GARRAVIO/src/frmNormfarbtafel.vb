@@ -96,7 +96,7 @@ Friend Class frmNormfarbtafel
     ''' <summary>
     ''' -99 until Norm_Color_Table is set. It selects the marking in DrawWavelength.
     ''' </summary>
-    Private ScaleIsSet As Integer = -99
+    Private ScaleIndex As Integer = -99
     Private ImgWidth As Integer = 600
     Private ImgHeight As Integer = 580
     Private NormXZ(1) As Double
@@ -383,13 +383,13 @@ Friend Class frmNormfarbtafel
 
     ''' <summary>
     ''' Rows hold a label in column 0 and x, y in columns 1 and 2. The Scale index is stored in
-    ''' ScaleIsSet and selects how DrawWavelength marks the rows. The UCS copy keeps the label and
+    ''' ScaleIndex and selects how DrawWavelength marks the rows. The UCS copy keeps the label and
     ''' converts x, y as in Spectrum.
     ''' </summary>
     Default Friend WriteOnly Property Norm_Color_Table(ByVal Scale As Integer) As Double()()
         Set(ByVal value As Double()())
             ScaleValues = value
-            ScaleIsSet = Scale
+            ScaleIndex = Scale
             Try
                 ScaleValuesUCS = New Double(ScaleValues.GetUpperBound(0))() {}
                 For I As Integer = 0 To ScaleValues.GetUpperBound(0)
@@ -558,7 +558,7 @@ Friend Class frmNormfarbtafel
             AltesLicht = Nothing
             IsBusy = Nothing
             Licht = Nothing
-            ScaleIsSet = Nothing
+            ScaleIndex = Nothing
             Is1964 = Nothing
             StrichabstandX = Nothing
             StrichabstandY = Nothing
@@ -1149,7 +1149,7 @@ Friend Class frmNormfarbtafel
             Next
 
             '   --> Interner Farbwert (Optional)
-            If ScaleIsSet = 6 Or ScaleIsSet = 8 Or ScaleIsSet = 10 Or ScaleIsSet = 7 Then
+            If ScaleIndex = 6 Or ScaleIndex = 8 Or ScaleIndex = 10 Or ScaleIndex = 7 Then
 
                 ' Scales 6, 7, 8 and 10 mark every row, labelled with column 0.
                 For I As Integer = 0 To myS.GetUpperBound(0)
@@ -1163,7 +1163,7 @@ Friend Class frmNormfarbtafel
             End If
 
             '   --> Strahldosen 
-            If ScaleIsSet = 5 Then
+            If ScaleIndex = 5 Then
                 ' Scale 5 marks only rows 0 to 5. Scale 11 marks rows 0 to 5 and 12 to 17, so the
                 ' array needs at least 18 rows.
                 For I As Integer = 0 To 5
@@ -1176,7 +1176,7 @@ Friend Class frmNormfarbtafel
             End If
 
             '   --> Chlorokobalt 
-            If ScaleIsSet = 11 Then
+            If ScaleIndex = 11 Then
                 For I As Integer = 0 To 5
                     x = Xstr(myS(I)(1))
                     y = Ystr(myS(I)(2))
@@ -1196,7 +1196,7 @@ Friend Class frmNormfarbtafel
             End If
 
             '   --> Farben aus APC
-            If ScaleIsSet = 16 Then
+            If ScaleIndex = 16 Then
                 ' Scale 16 uses five fixed row groups: 0-6, 7-15, 16-22, 23-29 and 30-35. Fewer
                 ' than 36 rows throws, and the rest of this method, including the scale name, is
                 ' skipped.
