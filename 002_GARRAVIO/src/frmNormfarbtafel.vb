@@ -1115,15 +1115,15 @@ Friend Class frmNormfarbtafel
         Dim y As Integer
         Dim WaveLength As Integer = 460
         Dim myNorm()() As Double = Nothing
-        Dim myS()() As Double = Nothing
+        Dim myScale()() As Double = Nothing
 
         Try
             If rdbCIE1976.Checked Then
                 myNorm = NormUCS
-                myS = ScaleValuesUCS
+                myScale = ScaleValuesUCS
             Else
                 myNorm = Norm
-                myS = ScaleValues
+                myScale = ScaleValues
             End If
             For J As Integer = 100 To Norm.GetUpperBound(0) - 200 Step 10
                 x = Xstr(myNorm(J)(0))
@@ -1152,12 +1152,12 @@ Friend Class frmNormfarbtafel
             If ScaleIndex = 6 Or ScaleIndex = 8 Or ScaleIndex = 10 Or ScaleIndex = 7 Then
 
                 ' Scales 6, 7, 8 and 10 mark every row, labelled with column 0.
-                For I As Integer = 0 To myS.GetUpperBound(0)
-                    x = Xstr(myS(I)(1))
-                    y = Ystr(myS(I)(2))
+                For I As Integer = 0 To myScale.GetUpperBound(0)
+                    x = Xstr(myScale(I)(1))
+                    y = Ystr(myScale(I)(2))
                     btgr.DrawLine(SStift, x - 2, y - 2, x + 2, y + 2)
                     btgr.DrawLine(SStift, x - 2, y + 2, x + 2, y - 2)
-                    btgr.DrawString(myS(I)(0).ToString(CI), Font6, Brushes.Black, x - 13, y - 12)
+                    btgr.DrawString(myScale(I)(0).ToString(CI), Font6, Brushes.Black, x - 13, y - 12)
                 Next I
 
             End If
@@ -1167,30 +1167,30 @@ Friend Class frmNormfarbtafel
                 ' Scale 5 marks only rows 0 to 5. Scale 11 marks rows 0 to 5 and 12 to 17, so the
                 ' array needs at least 18 rows.
                 For I As Integer = 0 To 5
-                    x = Xstr(myS(I)(1))
-                    y = Ystr(myS(I)(2))
+                    x = Xstr(myScale(I)(1))
+                    y = Ystr(myScale(I)(2))
                     btgr.DrawLine(SStift, x - 2, y - 2, x + 2, y + 2)
                     btgr.DrawLine(SStift, x - 2, y + 2, x + 2, y - 2)
-                    btgr.DrawString(myS(I)(0).ToString(CI), Font6, Brushes.Black, x - 13, y - 12)
+                    btgr.DrawString(myScale(I)(0).ToString(CI), Font6, Brushes.Black, x - 13, y - 12)
                 Next
             End If
 
             '   --> Chlorokobalt 
             If ScaleIndex = 11 Then
                 For I As Integer = 0 To 5
-                    x = Xstr(myS(I)(1))
-                    y = Ystr(myS(I)(2))
+                    x = Xstr(myScale(I)(1))
+                    y = Ystr(myScale(I)(2))
                     btgr.DrawLine(SStift, x - 2, y - 2, x + 2, y + 2)
                     btgr.DrawLine(SStift, x - 2, y + 2, x + 2, y - 2)
-                    btgr.DrawString(myS(I)(0).ToString(CI), Font6, Brushes.Black, x - 13, y - 12)
+                    btgr.DrawString(myScale(I)(0).ToString(CI), Font6, Brushes.Black, x - 13, y - 12)
                 Next
 
                 For I As Integer = 12 To 17
-                    x = Xstr(myS(I)(1))
-                    y = Ystr(myS(I)(2))
+                    x = Xstr(myScale(I)(1))
+                    y = Ystr(myScale(I)(2))
                     btgr.DrawLine(SStift, x - 2, y - 2, x + 2, y + 2)
                     btgr.DrawLine(SStift, x - 2, y + 2, x + 2, y - 2)
-                    btgr.DrawString(myS(I)(0).ToString(CI), Font6, Brushes.Black, x - 13, y - 12)
+                    btgr.DrawString(myScale(I)(0).ToString(CI), Font6, Brushes.Black, x - 13, y - 12)
                 Next
 
             End If
@@ -1209,8 +1209,8 @@ Friend Class frmNormfarbtafel
                         J = 1
                         TextName = MyParent._lang.GetLangVal("frmSelectColor", "rot")
                         For I As Integer = 0 To 6
-                            x = Xstr(myS(I)(1))
-                            y = Ystr(myS(I)(2))
+                            x = Xstr(myScale(I)(1))
+                            y = Ystr(myScale(I)(2))
                             btgr.DrawLine(SStift, x - 2, y - 2, x + 2, y + 2)
                             btgr.DrawLine(SStift, x - 2, y + 2, x + 2, y - 2)
                             If J = 1 Then
@@ -1228,8 +1228,8 @@ Friend Class frmNormfarbtafel
                         J = 1
                         TextName = MyParent._lang.GetLangVal("frmSelectColor", "braun")
                         For I As Integer = 7 To 15
-                            x = Xstr(myS(I)(1))
-                            y = Ystr(myS(I)(2))
+                            x = Xstr(myScale(I)(1))
+                            y = Ystr(myScale(I)(2))
                             btgr.DrawLine(SStift, x - 2, y - 2, x + 2, y + 2)
                             btgr.DrawLine(SStift, x - 2, y + 2, x + 2, y - 2)
                             If J = 1 Then
@@ -1244,8 +1244,8 @@ Friend Class frmNormfarbtafel
                         J = 1
                         TextName = MyParent._lang.GetLangVal("frmSelectColor", "braungelb")
                         For I As Integer = 16 To 22
-                            x = Xstr(myS(I)(1))
-                            y = Ystr(myS(I)(2))
+                            x = Xstr(myScale(I)(1))
+                            y = Ystr(myScale(I)(2))
                             btgr.DrawLine(FStift, x - 2, y - 2, x + 2, y + 2)
                             btgr.DrawLine(FStift, x - 2, y + 2, x + 2, y - 2)
                             If J = 1 Then
@@ -1260,8 +1260,8 @@ Friend Class frmNormfarbtafel
                         J = 1
                         TextName = MyParent._lang.GetLangVal("frmSelectColor", "gelb")
                         For I As Integer = 23 To 29
-                            x = Xstr(myS(I)(1))
-                            y = Ystr(myS(I)(2))
+                            x = Xstr(myScale(I)(1))
+                            y = Ystr(myScale(I)(2))
                             btgr.DrawLine(SStift, x - 2, y - 2, x + 2, y + 2)
                             btgr.DrawLine(SStift, x - 2, y + 2, x + 2, y - 2)
                             If J = 1 Then
@@ -1276,8 +1276,8 @@ Friend Class frmNormfarbtafel
                         J = 1
                         TextName = MyParent._lang.GetLangVal("frmSelectColor", "gelbgruen")
                         For I As Integer = 30 To 35
-                            x = Xstr(myS(I)(1))
-                            y = Ystr(myS(I)(2))
+                            x = Xstr(myScale(I)(1))
+                            y = Ystr(myScale(I)(2))
                             btgr.DrawLine(SStift, x - 2, y - 2, x + 2, y + 2)
                             btgr.DrawLine(SStift, x - 2, y + 2, x + 2, y - 2)
                             If J = 1 Then
