@@ -311,7 +311,7 @@ Partial Friend Class frmScan
             prscan = Nothing
             MouseA1 = Nothing
             MouseA2 = Nothing
-            MouseB2 = Nothing
+            MouseClickY = Nothing
             MouseDifX = Nothing
             MouseDify = Nothing
             IntervalX = Nothing

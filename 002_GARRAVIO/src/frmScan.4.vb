@@ -251,7 +251,7 @@ Partial Friend Class frmScan
         End Try
     End Sub
     Private Sub PictureBox1_MouseClick(ByVal sender As Object, ByVal e As MouseEventArgs) Handles PictureBox1.MouseClick
-        MouseB2 = e.Y
+        MouseClickY = e.Y
         If chkMouseTracking.Checked Then txtWL.Enabled = True
         txtWL.Text = Calc_X(e.X).ToString(CI)
     End Sub

@@ -638,7 +638,7 @@ Partial Friend Class frmScan
                     ' Screen position: the parent and form locations are added to the picture
                     ' coordinate.
                     p.X = Calc_Inv_X(w) + MyParent.Location.X + Location.X + 20
-                    p.Y = MouseB2 + MyParent.Location.Y + Me.Location.Y
+                    p.Y = MouseClickY + MyParent.Location.Y + Me.Location.Y
                     Cursor.Position = p
                 End If
             End If

@@ -36,7 +36,7 @@ Partial Friend Class frmScan
     Private MousePoint As Point
     Private P1, P2 As Point
     Private MouseA1, MouseA2 As Double
-    Private MouseB2, MouseDifX, MouseDify As Integer
+    Private MouseClickY, MouseDifX, MouseDify As Integer
     Private IntervalX As Double
     Private IntervalY As Double
     ''' <summary>
