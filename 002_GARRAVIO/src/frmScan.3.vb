@@ -152,7 +152,7 @@ Partial Friend Class frmScan
             TrackXShift.LargeChange = 10
             TrackXShift.TickFrequency = 100
 
-            MyParent._Scans(prscan).X_Shift = Math.Round(CDbl(TrackXShift.Value - 1200) / 10, 2)
+            MyParent._Scans(prscan).X_Shift = Math.Round((TrackXShift.Value - 1200) / 10, 2)
             lblXShift.Text = "X-Shift: " & MyParent._Scans(prscan).X_Shift.ToString(CI) & " nm"
 
             'Y Shift
