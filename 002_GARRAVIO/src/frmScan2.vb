@@ -114,7 +114,7 @@ Partial Friend Class frmScan
             If IsActivated = False Then Exit Sub
             If lstScan.SelectedIndex < 0 Then Exit Sub
             Dim S As String = lstScan.SelectedItem.ToString
-            Dim W As Integer
+            Dim ScanIndex As Integer
             Dim t As Integer
             If MyParent._Software.IsSystem = False Then
                 MyParent._tData.ParentScanName = String.Empty
@@ -126,12 +126,12 @@ Partial Friend Class frmScan
             MyParent._Software.IsSystem = True
             ' List items carry the 1-based scan number after the first space, e.g. "Scan 3" gives
             ' index 2. If there is no space, IndexOf returns -1 and the whole text is parsed. A
-            ' non-numeric value gives 0, so W becomes -1 and is clamped to 0.
+            ' non-numeric value gives 0, so ScanIndex becomes -1 and is clamped to 0.
             t = S.IndexOf(" ", StringComparison.Ordinal)
-            W = CInt(Val(Trim(S.Substring(t + 1))) - 1)
-            If W < 0 Then W = 0
-            MyParent._Scan_Values.PresentScan = W
-            prscan = W
+            ScanIndex = CInt(Val(Trim(S.Substring(t + 1))) - 1)
+            If ScanIndex < 0 Then ScanIndex = 0
+            MyParent._Scan_Values.PresentScan = ScanIndex
+            prscan = ScanIndex
             cmdFarbe.BackColor = MyParent._Scans(prscan).DrawColor
             ' Stored as thousandths. A peak_min_height of 0.05 gives 50, and the label shows 50 /
             ' 10 as "5 %".
@@ -192,7 +192,7 @@ Partial Friend Class frmScan
             Else
                 chkGlaetten.Checked = False
             End If
-            MyParent.ToolStripStatusLabel9.Text = MyParent._lang.GetLangVal("General", "AScan") & " : " & (W + 1).ToString(CI)
+            MyParent.ToolStripStatusLabel9.Text = MyParent._lang.GetLangVal("General", "AScan") & " : " & (ScanIndex + 1).ToString(CI)
 
             If MyParent._Scan_Settings.Is_New_Scan = False Then DrawNew()
 
