@@ -583,7 +583,7 @@ Partial Friend Class frmScan
         End Try
     End Sub
 
-    Private Sub AnalyseKinetic(ByVal e As Integer)
+    Private Sub AnalyseKinetic(ByVal X As Integer)
         Dim M1(MyParent._Scans.GetUpperBound(0))() As Double
         Dim N1 As Integer
         Dim t1 As Double
@@ -593,7 +593,7 @@ Partial Friend Class frmScan
             ' The track factors must be computed before MouseF and MouseB map the wavelength to a
             ' point index, e.g. N1 = round(ST * MouseF + MouseB).
             CalcTrackFactors()
-            ST = Calc_X(e)
+            ST = Calc_X(X)
             N1 = CInt(System.Math.Round((((ST * MouseF) + MouseB)), 0))
 
             t1 = MyParent._Scans(0).TimeStamp
@@ -623,7 +623,7 @@ Partial Friend Class frmScan
             Next
             Call MyParent.OpenKinetics(M1, ST)
         Catch exc As Exception
-            WriteError("Sub AnalyseKinetic, e = " & e.ToString(CI), exc)
+            WriteError("Sub AnalyseKinetic, e = " & X.ToString(CI), exc)
         Finally
             M1 = Nothing
             M1 = Nothing
