@@ -395,12 +395,12 @@ Partial Friend Class frmScan
                     .Set_Color = MyParent._Scans(prscan).DrawColor
                     If InitialText.Length > 0 Then
                         .Is_Fixed_Label = True
-                        .Get_Fixed_String = InitialText
+                        .Set_Fixed_String = InitialText
                         .rbtSenkrecht.Checked = True
                         .lstSize.SelectedIndex = 1
                     Else
                         .Is_Fixed_Label = False
-                        .Get_Fixed_String = String.Empty
+                        .Set_Fixed_String = String.Empty
                     End If
 
 

@@ -84,7 +84,7 @@ Friend Class frmScanLabel
     ''' <summary>
     ''' The text offered for a fixed label, e.g. "450.0 nm / 0.123 Abs".
     ''' </summary>
-    Friend WriteOnly Property Get_Fixed_String() As String
+    Friend WriteOnly Property Set_Fixed_String() As String
         Set(ByVal Value As String)
             txtBeschriftung.Text = Value
         End Set
