@@ -494,8 +494,8 @@ Partial Friend Class frmStandard
             End If
 
             If MyParent._Geraet.OutOfRange Then
-                Dim MyVal As String = MyParent._lang.GetLangVal("frmStatistik", "ShortExt")
-                myMeldung = myMeldung & ", > 3.5" & MyVal
+                Dim ShortExt As String = MyParent._lang.GetLangVal("frmStatistik", "ShortExt")
+                myMeldung = myMeldung & ", > 3.5" & ShortExt
                 MyResult = 0
             ElseIf Me.StandardMeasurement.NominalValue > 0 Then
                 If MyResult < Me.StandardMeasurement.NominalValue - Me.StandardMeasurement.Tolerance Or MyResult > Me.StandardMeasurement.NominalValue + Me.StandardMeasurement.Tolerance Then
