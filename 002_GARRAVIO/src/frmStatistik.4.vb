@@ -124,7 +124,7 @@ Partial Friend Class frmStatistik
         If IsCalculated = False Then Return
 
         Dim tmp As String = String.Empty
-        Dim seps() As String = Nothing
+        Dim Werte() As String = Nothing
         Dim l As Int32
         Dim z As String
 
@@ -197,15 +197,15 @@ Partial Friend Class frmStatistik
             ' The instrument reply is split on SEP and its second field holds the absorbance.
             ' Val reads only a dot, so commas become dots before the split.
             z = z.Replace(",", ".")
-            seps = z.Split(SEP)
+            Werte = z.Split(SEP)
             l = 5
             ' A leading minus takes one character, so six characters are kept instead of five. For
             ' example "0,12345" becomes "0,123" and "-0,12345" becomes "-0,123".
-            If seps(1).Substring(0, 1) = "-" Then l = 6
-            seps(1) = seps(1).Substring(0, l)
-            seps(1) = seps(1).Replace("E", String.Empty)
+            If Werte(1).Substring(0, 1) = "-" Then l = 6
+            Werte(1) = Werte(1).Substring(0, l)
+            Werte(1) = Werte(1).Replace("E", String.Empty)
 
-            If Val(seps(1)) > 3.5 Then
+            If Val(Werte(1)) > 3.5 Then
                 z = MyParent._lang.GetLangVal("General", "OutOfRange")
                 MessageBox.Show(z, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Error)
                 ' The reading is not written to the table, and the instrument is flagged as out of
@@ -219,7 +219,7 @@ Partial Friend Class frmStatistik
 
             ' Column 1 receives the absorbance text, and column 3 is set so the row counts in the
             ' evaluation.
-            dt.Rows(e.RowIndex).Item(1) = seps(1)
+            dt.Rows(e.RowIndex).Item(1) = Werte(1)
             dt.Rows(e.RowIndex).Item(3) = True
 
             ' AcceptChanges first makes the new reading the row's original value, so the following
@@ -243,7 +243,7 @@ Partial Friend Class frmStatistik
         Catch ex As Exception
             WriteError("Sub Grid1_CellDoubleClick", ex)
         Finally
-            seps = Nothing
+            Werte = Nothing
         End Try
 
     End Sub
