@@ -146,7 +146,7 @@ Partial Friend Class frmStatistik
             TableIsFilled = Nothing
             TableIsFixed = Nothing
             IsCalculated = Nothing
-            NullRechnen = Nothing
+            OhneNullRechnen = Nothing
             IsActivated = Nothing
             SavedAsFile = Nothing
             IsFromFile = Nothing
@@ -279,7 +279,7 @@ Partial Friend Class frmStatistik
         TableIsFilled = False
         TableIsFixed = False
         IsCalculated = False
-        NullRechnen = True
+        OhneNullRechnen = True
         IsActivated = False
         SavedAsFile = False
         IsFromFile = False

@@ -15,18 +15,18 @@ Partial Friend Class frmStatistik
 
     Private Sub Rechnen()   'Eingabedaten müssen bekannt sein
         Try
-            ' NullRechnen False means a second fit forced through zero follows each free fit; it
+            ' OhneNullRechnen False means a second fit forced through zero follows each free fit; it
             ' is False for blank mode and for water mode with chkNull ticked, True only for water
             ' mode without it.
             If optWater.Checked = True Then
                 If chkNull.Checked = True Then
-                    NullRechnen = False
+                    OhneNullRechnen = False
                 Else
-                    NullRechnen = True
+                    OhneNullRechnen = True
                 End If
             End If
             If optBlind.Checked = True Then
-                NullRechnen = False
+                OhneNullRechnen = False
             End If
 
             'Punkte aus dem Grid zählen
@@ -100,7 +100,7 @@ Partial Friend Class frmStatistik
                 ' runs the free-intercept values are not kept.
                 Outlier = Det.Get_Outliers
                 'doppelt rechnen ohne absolutes Glied
-                If NullRechnen = False Then
+                If OhneNullRechnen = False Then
                     Det.Used_Values = UseY
                     Det.Force_Zero = True
                     Det.Regression = 1
@@ -193,7 +193,7 @@ Partial Friend Class frmStatistik
                     ' Restores the raw points after GetInvFactors swapped them out.
                     Det.Values = Y
 
-                    If NullRechnen = False Then
+                    If OhneNullRechnen = False Then
                         Det.Used_Values = UseY
                         Det.Force_Zero = True
                         Det.Regression = 2
@@ -260,7 +260,7 @@ Partial Friend Class frmStatistik
 
                     Det.Values = Y
 
-                    If NullRechnen = False Then
+                    If OhneNullRechnen = False Then
                         Det.Used_Values = UseY
                         Det.Force_Zero = True
                         Det.Regression = 3
@@ -325,7 +325,7 @@ Partial Friend Class frmStatistik
 
                     Det.Values = Y
 
-                    If NullRechnen = False Then
+                    If OhneNullRechnen = False Then
                         Det.Used_Values = UseY
                         Det.Force_Zero = True
                         Det.Regression = 4

@@ -33,7 +33,7 @@ Partial Class frmStatistik
     Private TableIsFilled As Boolean
     Private TableIsFixed As Boolean
     Private IsCalculated As Boolean
-    Private NullRechnen As Boolean
+    Private OhneNullRechnen As Boolean
     Private IsActivated As Boolean
     Private SavedAsFile As Boolean
     Private IsFromFile As Boolean
