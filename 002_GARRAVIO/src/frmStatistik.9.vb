@@ -35,9 +35,9 @@ Partial Friend Class frmStatistik
         temp_konzentration = String.Empty
         WertP = String.Empty
 
-        Dim [sTop], sTime, sBottom, sStart, sHeader, sToleranceMode As Single
+        Dim [sTop], sTime, sBottom, sStart, sHeader, sRightColumn As Single
         sHeader = 0 : [sTop] = 0 : sTime = 0
-        sStart = 0 : sBottom = 0 : sToleranceMode = 0
+        sStart = 0 : sBottom = 0 : sRightColumn = 0
         Dim DruckZeile As String = String.Empty
 
         Try
@@ -395,7 +395,7 @@ Partial Friend Class frmStatistik
                                 ' Remembers the y of the values heading, so the right column
                                 ' (equation, factors, remarks) at x 400 starts level with the
                                 ' standards table.
-                                sToleranceMode = sBottom
+                                sRightColumn = sBottom
                                 e.Graphics.DrawString(DruckZeile, TextFonts12B, TextFontBrush, sStart, sBottom)
                                 sBottom = sBottom + 2.3 * sTime
 
@@ -463,13 +463,13 @@ Partial Friend Class frmStatistik
                                 e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sBottom + 0.4 * sTime)
 
                                 ' The equation, factors and remarks are drawn only on page 2, in
-                                ' the right column at x 400, advancing sToleranceMode rather than
+                                ' the right column at x 400, advancing sRightColumn rather than
                                 ' sBottom.
                                 If Seite = 2 Then
                                     sStart = 400
                                     DruckZeile = MyParent._lang.GetLangVal("frmStatistik", "Gleichung")
-                                    e.Graphics.DrawString(DruckZeile, TextFonts12B, TextFontBrush, sStart, sToleranceMode)
-                                    sToleranceMode = sToleranceMode + 2 * sTime
+                                    e.Graphics.DrawString(DruckZeile, TextFonts12B, TextFontBrush, sStart, sRightColumn)
+                                    sRightColumn = sRightColumn + 2 * sTime
 
                                     ' Each case prints the coefficients of the fitted polynomial
                                     ' for the selected type, rounded to 4 decimals with the
@@ -477,117 +477,117 @@ Partial Friend Class frmStatistik
                                     Select Case lstReg.SelectedIndex
                                         Case 0
                                             DruckZeile = "Y = B * x + A"
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + 1.2 * sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + 1.2 * sTime
 
                                             DruckZeile = "A = " & Math.Round(Me.A(0), 4).ToString(CI) & "        " & ShortExt
                                             If IsDINMode Then DruckZeile = DruckZeile & "   (DIN = 2.481 " & ShortExt & ")"
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + 1.2 * sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + 1.2 * sTime
 
                                             DruckZeile = "B = " & Math.Round(Me.B(0), 4).ToString(CI) & "        " & ShortExt & "/" & lstEinheit.Text
                                             If IsDINMode Then DruckZeile = DruckZeile & "   (DIN = 9.662 " & ShortExt & "/" & lstEinheit.Text & ")"
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + 2 * sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + 2 * sTime
 
                                             ' The share of the intercept in the largest signal is
                                             ' printed only when A is non-zero. For example, A =
                                             ' 0.05 with Ymax = 2.5 gives 100 * 0.05 / 2.5 = 2 %.
                                             If A(0) <> 0 Then
                                                 DruckZeile = "A * 100 / Y(max) = " & Math.Round(100 * Math.Abs(A(0)) / Ymax, 3).ToString(CI) & " %"
-                                                e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                                sBottom = sToleranceMode + 1.2 * sTime
+                                                e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                                sBottom = sRightColumn + 1.2 * sTime
                                             End If
 
                                         Case 1
                                             DruckZeile = "Y = C *x^2 + B1 * x + A"
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + 1.2 * sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + 1.2 * sTime
 
                                             DruckZeile = "A = " & Math.Round(Me.A(1), 4).ToString(CI)
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + 1.2 * sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + 1.2 * sTime
 
                                             DruckZeile = "B = " & Math.Round(Me.B(1), 4).ToString(CI)
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + 1.2 * sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + 1.2 * sTime
 
                                             DruckZeile = "C = " & Math.Round(Me.C(1), 4).ToString(CI)
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + 2 * sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + 2 * sTime
 
                                             If A(1) <> 0 Then
                                                 DruckZeile = "A * 100 / Y(max) = " & Math.Round(100 * Math.Abs(A(1)) / Ymax, 3).ToString(CI) & " %"
-                                                e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                                sBottom = sToleranceMode + 1.2 * sTime
+                                                e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                                sBottom = sRightColumn + 1.2 * sTime
                                             End If
 
                                         Case 2
                                             DruckZeile = "Y = D * x^3 + C *x^2 + B * x + A"
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + 1.2 * sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + 1.2 * sTime
 
                                             DruckZeile = "A = " & Math.Round(Me.A(2), 4).ToString(CI)
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + 1.2 * sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + 1.2 * sTime
 
                                             DruckZeile = "B = " & Math.Round(Me.B(2), 4).ToString(CI)
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + 1.2 * sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + 1.2 * sTime
 
                                             DruckZeile = "C = " & Math.Round(Me.C(2), 4).ToString(CI)
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + 1.2 * sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + 1.2 * sTime
 
                                             DruckZeile = "D = " & Math.Round(Me.D(2), 4).ToString(CI)
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + 2 * sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + 2 * sTime
 
                                             If A(2) <> 0 Then
                                                 DruckZeile = "A * 100 / Y(max) = " & Math.Round(100 * Math.Abs(A(2) / Ymax), 3).ToString(CI) & " %"
-                                                e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                                sBottom = sToleranceMode + 1.2 * sTime
+                                                e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                                sBottom = sRightColumn + 1.2 * sTime
                                             End If
 
                                         Case 3
                                             DruckZeile = "Y = E * x^4 + D * x^3 + C *x^2 + B * x + A"
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + 1.2 * sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + 1.2 * sTime
 
                                             DruckZeile = "A = " & Math.Round(Me.A(3), 4).ToString(CI)
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + 1.2 * sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + 1.2 * sTime
 
                                             DruckZeile = "B = " & Math.Round(Me.B(3), 4).ToString(CI)
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + 1.2 * sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + 1.2 * sTime
 
                                             DruckZeile = "C = " & Math.Round(Me.C(3), 4).ToString(CI)
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + 1.2 * sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + 1.2 * sTime
 
                                             DruckZeile = "D = " & Math.Round(Me.D(3), 4).ToString(CI)
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + 1.2 * sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + 1.2 * sTime
 
                                             DruckZeile = "E = " & Math.Round(Me.E(3), 4).ToString(CI)
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + 2 * sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + 2 * sTime
 
                                             If A(3) <> 0 Then
                                                 DruckZeile = "A * 100 / Y(max) = " & Math.Round(100 * Math.Abs(A(3) / Ymax), 3).ToString(CI) & " %"
-                                                e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                                sBottom = sToleranceMode + 1.2 * sTime
+                                                e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                                sBottom = sRightColumn + 1.2 * sTime
                                             End If
 
                                     End Select
                                     ' The factors block begins 4 lines below the last equation
                                     ' line, whether or not the intercept share line was drawn.
-                                    sToleranceMode = sToleranceMode + 4 * sTime
+                                    sRightColumn = sRightColumn + 4 * sTime
                                     sStart = 400
                                     DruckZeile = MyParent._lang.GetLangVal("PrintSM", "Faktoren")
-                                    e.Graphics.DrawString(DruckZeile, TextFonts12B, TextFontBrush, sStart, sToleranceMode)
-                                    sToleranceMode = sToleranceMode + 2 * sTime
+                                    e.Graphics.DrawString(DruckZeile, TextFonts12B, TextFontBrush, sStart, sRightColumn)
+                                    sRightColumn = sRightColumn + 2 * sTime
 
                                     ' FFaktor is indexed first by regression type, then by factor
                                     ' number. Each type prints one factor more than its polynomial
@@ -598,59 +598,59 @@ Partial Friend Class frmStatistik
                                             ' inverse of those of the coefficients: F0 in the
                                             ' concentration unit and F1 in unit per ShortExt.
                                             DruckZeile = "F0 = " & Math.Round(Me.FFaktor(0)(0), 4).ToString(CI) & "        " & lstEinheit.Text
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + 1.2 * sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + 1.2 * sTime
                                             DruckZeile = "F1 = " & Math.Round(Me.FFaktor(0)(1), 4).ToString(CI) & "        " & lstEinheit.Text & "/" & ShortExt
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
 
                                         Case 1
                                             DruckZeile = "F0 = " & Math.Round(Me.FFaktor(1)(0), 4).ToString(CI)
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + 1.2 * sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + 1.2 * sTime
                                             DruckZeile = "F1 = " & Math.Round(Me.FFaktor(1)(1), 4).ToString(CI)
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + 1.2 * sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + 1.2 * sTime
                                             DruckZeile = "F2 = " & Math.Round(Me.FFaktor(1)(2), 4).ToString(CI)
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
 
                                         Case 2
                                             DruckZeile = "F0 = " & Math.Round(Me.FFaktor(2)(0), 4).ToString(CI)
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + 1.2 * sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + 1.2 * sTime
                                             DruckZeile = "F1 = " & Math.Round(Me.FFaktor(2)(1), 4).ToString(CI)
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + 1.2 * sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + 1.2 * sTime
                                             DruckZeile = "F2 = " & Math.Round(Me.FFaktor(2)(2), 4).ToString(CI)
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + 1.2 * sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + 1.2 * sTime
                                             DruckZeile = "F3 = " & Math.Round(Me.FFaktor(2)(3), 4).ToString(CI)
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
 
                                         Case 3
                                             DruckZeile = "F0 = " & Math.Round(Me.FFaktor(3)(0), 4).ToString(CI)
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + 1.2 * sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + 1.2 * sTime
                                             DruckZeile = "F1 = " & Math.Round(Me.FFaktor(3)(1), 4).ToString(CI)
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + 1.2 * sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + 1.2 * sTime
                                             DruckZeile = "F2 = " & Math.Round(Me.FFaktor(3)(2), 4).ToString(CI)
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + 1.2 * sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + 1.2 * sTime
                                             DruckZeile = "F3 = " & Math.Round(Me.FFaktor(3)(3), 4).ToString(CI)
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + 1.2 * sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + 1.2 * sTime
                                             DruckZeile = "F4 = " & Math.Round(Me.FFaktor(3)(4), 4).ToString(CI)
-                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sToleranceMode)
+                                            e.Graphics.DrawString(DruckZeile, TextFonts10, TextFontBrush, sStart, sRightColumn)
 
                                     End Select
 
-                                    sToleranceMode = sToleranceMode + 3 * sTime
+                                    sRightColumn = sRightColumn + 3 * sTime
                                     sStart = 400
                                     ' Remarks are printed only when something other than
                                     ' whitespace was entered.
                                     If txtBemerkung.Text.Trim <> String.Empty Then
-                                        e.Graphics.DrawString(MyParent._lang.GetLangVal("Photometer", "Bemerkung"), TextFonts10, TextFontBrush, sStart, sToleranceMode)
-                                        sToleranceMode = sToleranceMode + 1.5 * sTime
+                                        e.Graphics.DrawString(MyParent._lang.GetLangVal("Photometer", "Bemerkung"), TextFonts10, TextFontBrush, sStart, sRightColumn)
+                                        sRightColumn = sRightColumn + 1.5 * sTime
                                         Dim s() As String
                                         ' Lines are split on CR and any LF is then removed, so
                                         ' CRLF and lone CR breaks give separate lines. A text with
@@ -659,8 +659,8 @@ Partial Friend Class frmStatistik
                                         Dim i As Integer
                                         For i = 0 To s.GetUpperBound(0)
                                             DruckZeile = s(i).Replace(ControlChars.Lf, String.Empty)
-                                            e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sToleranceMode)
-                                            sToleranceMode = sToleranceMode + sTime
+                                            e.Graphics.DrawString(DruckZeile, TextFonts, TextFontBrush, sStart, sRightColumn)
+                                            sRightColumn = sRightColumn + sTime
                                         Next
                                     End If
 
@@ -705,7 +705,7 @@ Partial Friend Class frmStatistik
             Punkte = 0
             sHeader = 0 : [sTop] = 0
             sTime = 0 : sStart = 0
-            sBottom = 0 : sToleranceMode = 0
+            sBottom = 0 : sRightColumn = 0
         End Try
 
         ' Restores the form language after the protocol language switch at the start of the page.
