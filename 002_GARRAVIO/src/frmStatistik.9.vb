@@ -16,7 +16,7 @@ Partial Friend Class frmStatistik
         Dim temp_extinktion As String
         Dim temp_konzentration As String
         Dim Punkte As Integer
-        Dim WertP As String
+        Dim Markierung As String
         Dim MehrSeiten As Boolean
 
         Dim img_graf As System.Drawing.Image
@@ -33,7 +33,7 @@ Partial Friend Class frmStatistik
         Punkte = 0
         temp_extinktion = String.Empty
         temp_konzentration = String.Empty
-        WertP = String.Empty
+        Markierung = String.Empty
 
         Dim [sTop], sTime, sBottom, sStart, sHeader, sRightColumn As Single
         sHeader = 0 : [sTop] = 0 : sTime = 0
@@ -427,12 +427,12 @@ Partial Friend Class frmStatistik
                                     ' DBNull value there, and the Catch then ends the job.
                                     If CBool(dt.Rows(Punkte).Item(3)) = True Then
                                         If Outlier(Punkte) = True Then
-                                            WertP = "x"
+                                            Markierung = "x"
                                         Else
-                                            WertP = "*"
+                                            Markierung = "*"
                                         End If
                                     Else
-                                        WertP = "-"
+                                        Markierung = "-"
                                     End If
                                     sStart = 90
                                     e.Graphics.DrawString((Punkte + 1).ToString(CI), TextFonts, TextFontBrush, sStart, sBottom)
@@ -441,7 +441,7 @@ Partial Friend Class frmStatistik
                                     sStart = 280
                                     e.Graphics.DrawString(temp_konzentration, TextFonts, TextFontBrush, sStart, sBottom)
                                     sStart = 350
-                                    e.Graphics.DrawString(WertP, TextFonts, TextFontBrush, sStart, sBottom)
+                                    e.Graphics.DrawString(Markierung, TextFonts, TextFontBrush, sStart, sBottom)
                                     sBottom = sBottom + 1.1 * sTime
                                     ' The break happens only at index 24, which is the 25th
                                     ' standard. For example, with 30 standards, page 2 lists 1 to
@@ -691,13 +691,13 @@ Partial Friend Class frmStatistik
             ShortExt = String.Empty
             temp_extinktion = String.Empty
             temp_konzentration = String.Empty
-            WertP = String.Empty
+            Markierung = String.Empty
             DruckZeile = String.Empty
 
             ShortExt = Nothing
             temp_extinktion = Nothing
             temp_konzentration = Nothing
-            WertP = Nothing
+            Markierung = Nothing
             DruckZeile = Nothing
             temp_wert = Nothing
             temp_wert = Nothing
