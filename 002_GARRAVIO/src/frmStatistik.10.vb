@@ -273,7 +273,7 @@ Partial Friend Class frmStatistik
     End Sub
 
     Private Sub cmdSpeichern_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSpeichern.Click
-        Dim FromVal As Double, ToVal As Double, VonGr As Double, BisKl As Double, Wert As String
+        Dim FromVal As Double, ToVal As Double, KonzVon As Double, KonzBis As Double, Wert As String
         Dim F(4) As String
 
         Try
@@ -356,14 +356,14 @@ Partial Friend Class frmStatistik
                 ' Commas are changed to dots because Val stops at a comma: "1,5" would read as 1,
                 ' but "1.5" reads as 1.5.
                 Wert = Wert.Replace(",", ".")
-                VonGr = Val(Wert)
+                KonzVon = Val(Wert)
 
                 Wert = Grid1.Rows(Grid1.Rows.Count - 1).Cells(2).Value.ToString
                 Wert = Wert.Replace(",", ".")
-                BisKl = Val(Wert)
+                KonzBis = Val(Wert)
 
-                _frmSaveMethod.txtVon.Text = VonGr.ToString(CI).Trim
-                _frmSaveMethod.txtBis.Text = BisKl.ToString(CI).Trim
+                _frmSaveMethod.txtVon.Text = KonzVon.ToString(CI).Trim
+                _frmSaveMethod.txtBis.Text = KonzBis.ToString(CI).Trim
                 _frmSaveMethod.lstRichtung.SelectedIndex = 2
 
                 Wert = Grid1.Rows(0).Cells(1).Value.ToString
@@ -377,7 +377,7 @@ Partial Friend Class frmStatistik
                 ' The direction is 0 only when both the concentration and the absorbance rise from
                 ' the first row to the last. In every other case it is 1, so the preset value 2 is
                 ' always overwritten.
-                If BisKl > VonGr And ToVal > FromVal Then
+                If KonzBis > KonzVon And ToVal > FromVal Then
                     _frmSaveMethod.lstRichtung.SelectedIndex = 0
                 Else
                     _frmSaveMethod.lstRichtung.SelectedIndex = 1
