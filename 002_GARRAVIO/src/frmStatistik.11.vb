@@ -27,7 +27,7 @@ Partial Friend Class frmStatistik
         Dim Firma() As String
         Dim i As Integer
 
-        Dim Alpha As String
+        Dim Konfidenz As String
 
         Try
             MyParent.SetProtocolLanguage()
@@ -205,24 +205,24 @@ Partial Friend Class frmStatistik
             ' Alpha index 5 reports 0.950, the same as index 1, matching the percentage printed
             ' above.
             If lstReg.SelectedIndex = 0 Then
-                Alpha = String.Empty
+                Konfidenz = String.Empty
                 Select Case lstAlpha.SelectedIndex
                     Case 0
-                        Alpha = "0.900"
+                        Konfidenz = "0.900"
                     Case 1
-                        Alpha = "0.950"
+                        Konfidenz = "0.950"
                     Case 2
-                        Alpha = "0.990"
+                        Konfidenz = "0.990"
                     Case 3
-                        Alpha = "0.995"
+                        Konfidenz = "0.995"
                     Case 4
-                        Alpha = "0.999"
+                        Konfidenz = "0.999"
                     Case 5
-                        Alpha = "0.950"
+                        Konfidenz = "0.950"
                 End Select
-                MyStb.Append(MyParent._lang.GetLangVal("frmStatistik", "Nachweisgrenze") & " (DIN 32645) " & MyParent._lang.GetLangVal("frmStatistik", "NG") & " (P: " & Alpha & ") " & "= " & Format(Nachweisgrenze, "0.0000") & ControlChars.NewLine)
-                MyStb.Append(MyParent._lang.GetLangVal("frmStatistik", "Erfassungsgrenze") & " (DIN 32645) " & MyParent._lang.GetLangVal("frmStatistik", "BG") & " (P: " & Alpha & ") " & "= " & Format(Erfassungsgrenze, "0.0000") & ControlChars.NewLine)
-                MyStb.Append(MyParent._lang.GetLangVal("frmStatistik", "Bestimmungsgrenze") & " (DIN 32645) " & MyParent._lang.GetLangVal("frmStatistik", "BG") & " (P: " & Alpha & ", k=3) " & "= " & Format(Bestimmungsgrenze, "0.0000") & ControlChars.NewLine)
+                MyStb.Append(MyParent._lang.GetLangVal("frmStatistik", "Nachweisgrenze") & " (DIN 32645) " & MyParent._lang.GetLangVal("frmStatistik", "NG") & " (P: " & Konfidenz & ") " & "= " & Format(Nachweisgrenze, "0.0000") & ControlChars.NewLine)
+                MyStb.Append(MyParent._lang.GetLangVal("frmStatistik", "Erfassungsgrenze") & " (DIN 32645) " & MyParent._lang.GetLangVal("frmStatistik", "BG") & " (P: " & Konfidenz & ") " & "= " & Format(Erfassungsgrenze, "0.0000") & ControlChars.NewLine)
+                MyStb.Append(MyParent._lang.GetLangVal("frmStatistik", "Bestimmungsgrenze") & " (DIN 32645) " & MyParent._lang.GetLangVal("frmStatistik", "BG") & " (P: " & Konfidenz & ", k=3) " & "= " & Format(Bestimmungsgrenze, "0.0000") & ControlChars.NewLine)
 
                 MyStb.Append("VB(1/2) = ±" & Format(VB1, "0.000") & " " & lstEinheit.Text & ControlChars.NewLine)
             End If
