@@ -176,7 +176,7 @@ Partial Friend Class frmStandard
             SetCuvetteLabel()
 
             ' Passing 860 nm keeps the quartz-cuvette warning for wavelengths below 300 nm from
-            ' firing, so only F1 is set here.
+            ' firing, so only Schichtdicke is set here.
             GetCuvetteText(FirstCuvette, 860)
 
             NTU = MyParent._Turbidimeter.Get_NTU
@@ -469,8 +469,8 @@ Partial Friend Class frmStandard
     End Sub
 
     ''' <summary>
-    ''' This sets F1 to the path length in metres, so for example 14 mm gives 0.014. Any unlisted
-    ''' cuvette code leaves F1 unchanged.
+    ''' This sets Schichtdicke to the path length in metres, so for example 14 mm gives 0.014. Any
+    ''' unlisted cuvette code leaves Schichtdicke unchanged.
     ''' </summary>
     Private Sub GetCuvetteText(ByVal Cuvette As String, ByVal wl As Integer)
 
@@ -478,9 +478,9 @@ Partial Friend Class frmStandard
 
         Select Case Cuvette
             Case "10"
-                F1 = 0.01
+                Schichtdicke = 0.01
             Case "14"
-                F1 = 0.014
+                Schichtdicke = 0.014
                 If wl < 300 Then
                     PError = MyParent._lang.GetLangVal("General", "QuartzCuvette")
                     MessageBox.Show(PError, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -488,11 +488,11 @@ Partial Friend Class frmStandard
                     Exit Sub
                 End If
             Case "20"
-                F1 = 0.02
+                Schichtdicke = 0.02
             Case "40"
-                F1 = 0.04
+                Schichtdicke = 0.04
             Case "50"
-                F1 = 0.05
+                Schichtdicke = 0.05
         End Select
 
     End Sub

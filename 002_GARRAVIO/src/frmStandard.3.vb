@@ -27,9 +27,9 @@ Partial Friend Class frmStandard
         End If
         Try
             If Not MyParent._Geraet.OutOfRange Then
-                ' F1 is a Double, so a value of 0 gives Infinity or NaN here rather than an
+                ' Schichtdicke is a Double, so a value of 0 gives Infinity or NaN here rather than an
                 ' exception.
-                SAK = Me.Extinktion / F1
+                SAK = Me.Extinktion / Schichtdicke
                 ' Transmission in percent is 100 / 10^E. Example: E = 1 gives 10 %, and E = 0.301
                 ' gives about 50 %.
                 Transmission = 10 ^ Me.Extinktion
@@ -37,11 +37,11 @@ Partial Friend Class frmStandard
                 Transmission = System.Math.Round(Transmission, 2)
                 ' Below 0.501 a fixed absorbance error G_Error is used. Above that the error is 1
                 ' % of the absorbance times (1 + dilution). Example: E = 1.0 and dilution 4 give
-                ' 0.05 before division by F1.
+                ' 0.05 before division by Schichtdicke.
                 If Me.Extinktion < 0.501 Then
-                    Messfehler = System.Math.Round(frmUVIS.G_Error / F1, 1)
+                    Messfehler = System.Math.Round(frmUVIS.G_Error / Schichtdicke, 1)
                 Else
-                    Messfehler = System.Math.Round((0.01 * Me.Extinktion * (1 + Verdünnungsfaktor)) / F1, 1)
+                    Messfehler = System.Math.Round((0.01 * Me.Extinktion * (1 + Verdünnungsfaktor)) / Schichtdicke, 1)
                 End If
                 SAK = System.Math.Round(SAK, 2)
                 lblERes.Text = System.Math.Round(Me.Extinktion, 3).ToString(CI) & "   E"

@@ -337,9 +337,9 @@ Partial Friend Class frmStandard
     ''' <summary>
     ''' Takes the zero when none is valid for this wavelength (against air with an empty holder, or
     ''' with the zero cuvette), then the sample's absorbance into Extinktion, and the path length
-    ''' into F1. With cuvette recognition switched off the cuvette is the one double-clicked among
-    ''' the calibration labels, and cmdWeiter confirms each step. False when the measurement
-    ''' stopped.
+    ''' into Schichtdicke. With cuvette recognition switched off the cuvette is the one
+    ''' double-clicked among the calibration labels, and cmdWeiter confirms each step. False when
+    ''' the measurement stopped.
     ''' </summary>
     Private Function ProbeMessen(ByVal WL As String) As Boolean
         Dim Antwort As String

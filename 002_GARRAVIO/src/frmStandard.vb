@@ -72,7 +72,7 @@ Partial Friend Class frmStandard
     ''' These five share one declaration but are separate Double fields. Each starts at 0 until it
     ''' is assigned.
     ''' </summary>
-    Private F1, Result, SAK, Extinktion, Transmission As Double
+    Private Schichtdicke, Result, SAK, Extinktion, Transmission As Double
     Private Eingang As System.Text.StringBuilder
     Private Messfehler As Double
     Private OldWL As String
