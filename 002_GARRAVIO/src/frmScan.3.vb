@@ -567,34 +567,34 @@ Partial Friend Class frmScan
                         MyParent._Scans(prscan).Labels(Result.Index).Color = ScanLabelColor
                         MyParent._Scans(prscan).Labels(Result.Index).Font = New Font(ScanLabelFontName, ScanLabelSize, ScanLabelStyle, GraphicsUnit.Point)
 
-                        Dim YB As Double = 0
+                        Dim w As Double = 0
 
                         If ScanLabelIsVertical Then
 
-                            YB = grO.MeasureString(ScanLabelText, MyParent._Scans(prscan).Labels(Result.Index).Font).Width
+                            w = grO.MeasureString(ScanLabelText, MyParent._Scans(prscan).Labels(Result.Index).Font).Width
                             ' The b_Y offsets cancel, so Calc_Y(w) - Calc_Y(2w) equals -w /
                             ' Faktor_Y, turning a pixel length into a Y-data length. A vertical
                             ' label's text width runs along Y, so it becomes the label Height.
                             ' Each call rounds to 0.001, so very short lengths lose precision.
-                            YB = (Calc_Y(CInt(YB)) - Calc_Y(CInt(2 * YB)))
-                            MyParent._Scans(prscan).Labels(Result.Index).Height = YB
+                            w = (Calc_Y(CInt(w)) - Calc_Y(CInt(2 * w)))
+                            MyParent._Scans(prscan).Labels(Result.Index).Height = w
 
-                            YB = grO.MeasureString(ScanLabelText, MyParent._Scans(prscan).Labels(Result.Index).Font).Height
+                            w = grO.MeasureString(ScanLabelText, MyParent._Scans(prscan).Labels(Result.Index).Font).Height
                             ' For a vertical label the text height runs along X. Calc_X(2h) -
                             ' Calc_X(h) equals h / Faktor_X. Example: h = 14 px and Faktor_X = 2
                             ' give 7.0. Each call rounds to 0.1.
-                            YB = (Calc_X(CInt(2 * YB)) - Calc_X(CInt(YB)))
-                            MyParent._Scans(prscan).Labels(Result.Index).Width = YB
+                            w = (Calc_X(CInt(2 * w)) - Calc_X(CInt(w)))
+                            MyParent._Scans(prscan).Labels(Result.Index).Width = w
 
                         Else
 
-                            YB = grO.MeasureString(ScanLabelText, MyParent._Scans(prscan).Labels(Result.Index).Font).Width
-                            YB = Calc_X(CInt(2 * YB)) - Calc_X(CInt(YB))
-                            MyParent._Scans(prscan).Labels(Result.Index).Width = YB
+                            w = grO.MeasureString(ScanLabelText, MyParent._Scans(prscan).Labels(Result.Index).Font).Width
+                            w = Calc_X(CInt(2 * w)) - Calc_X(CInt(w))
+                            MyParent._Scans(prscan).Labels(Result.Index).Width = w
 
-                            YB = grO.MeasureString(ScanLabelText, MyParent._Scans(prscan).Labels(Result.Index).Font).Height
-                            YB = (Calc_Y(CInt(YB)) - Calc_Y(CInt(2 * YB)))
-                            MyParent._Scans(prscan).Labels(Result.Index).Height = YB
+                            w = grO.MeasureString(ScanLabelText, MyParent._Scans(prscan).Labels(Result.Index).Font).Height
+                            w = (Calc_Y(CInt(w)) - Calc_Y(CInt(2 * w)))
+                            MyParent._Scans(prscan).Labels(Result.Index).Height = w
 
                         End If
 
