@@ -321,7 +321,7 @@ Partial Friend Class frmSimpleKinetik
 
     Private Sub cmdOK_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         Dim Message As String = String.Empty
-        Dim restore_kin As Boolean = False
+        Dim IsTrennen As Boolean = False
 
         'Check if there is a connection to the photometer
         If Not Me.MyParent.CheckConnection(sender, e) Then
@@ -434,10 +434,10 @@ Partial Friend Class frmSimpleKinetik
 
             Me.MyParent._tData.CuvetteString = lstKuevette.Text
 
-            ' restore_kin records whether this method disabled btnTrennen and mnTrennen. They are
+            ' IsTrennen records whether this method disabled btnTrennen and mnTrennen. They are
             ' re-enabled after the Try only in that case, including when an exception was caught.
             If Me.MyParent.btnTrennen.Enabled Then
-                restore_kin = True
+                IsTrennen = True
                 Me.MyParent.btnTrennen.Enabled = False
                 Me.MyParent.mnTrennen.Enabled = False
             End If
@@ -483,7 +483,7 @@ Partial Friend Class frmSimpleKinetik
             WriteError("Sub cmdOK_Click", Ex)
 
         End Try
-        If restore_kin Then
+        If IsTrennen Then
             Me.MyParent.btnTrennen.Enabled = True
             Me.MyParent.mnTrennen.Enabled = True
         End If
