@@ -578,13 +578,13 @@ Partial Friend Class frmStandard
     Private Sub RunSampleList(ByVal IsNTU As Boolean)
         Dim r As Integer
         Dim x As Integer
-        Dim MyBoolArray() As Boolean
+        Dim Gemessen() As Boolean
         Dim drDel As DataRow = Nothing
 
         Try
-            ReDim MyBoolArray(ListTable.Rows.Count - 1)
+            ReDim Gemessen(ListTable.Rows.Count - 1)
             For r = 0 To ListTable.Rows.Count - 1
-                MyBoolArray(r) = False
+                Gemessen(r) = False
             Next
 
             ' Rows are only marked here and removed after the loop. Removing inside the loop would
@@ -612,7 +612,7 @@ Partial Friend Class frmStandard
                 Else
                     cmdOK_Click(New Object, New System.EventArgs)
                 End If
-                MyBoolArray(r) = True
+                Gemessen(r) = True
                 ' With the list option off, only the first row is measured and removed.
                 If Not chkUseList.Checked Then Exit For
             Next
@@ -622,7 +622,7 @@ Partial Friend Class frmStandard
             ' list.
             For x = ListTable.Rows.Count - 1 To 0 Step -1
                 drDel = ListTable.Rows(x)
-                If MyBoolArray(x) Then
+                If Gemessen(x) Then
                     ListTable.Rows.Remove(drDel)
                 End If
             Next
