@@ -12,7 +12,7 @@ Partial Friend Class frmStatistik
     ''' </summary>
     Private Sub PrintDocument1_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
 
-        Dim temp_wert() As Double
+        Dim PosA() As Double
         Dim temp_extinktion As String
         Dim temp_konzentration As String
         Dim Punkte As Integer
@@ -85,16 +85,16 @@ Partial Friend Class frmStatistik
                             If Seite = 1 Then
 
                                 If MyParent._Printer.UseGUID Then
-                                    temp_wert = MyParent.PreparePrintA(PrintDocument1, e, "Standard Test", String.Empty, Seite, Spalten, MyParent._lang.GetLangVal("PrintSM", "Title"), True)
+                                    PosA = MyParent.PreparePrintA(PrintDocument1, e, "Standard Test", String.Empty, Seite, Spalten, MyParent._lang.GetLangVal("PrintSM", "Title"), True)
                                 Else
-                                    temp_wert = MyParent.PreparePrintA(PrintDocument1, e, String.Empty, Seite, Spalten, MyParent._lang.GetLangVal("PrintSM", "Title"), True)
+                                    PosA = MyParent.PreparePrintA(PrintDocument1, e, String.Empty, Seite, Spalten, MyParent._lang.GetLangVal("PrintSM", "Title"), True)
                                 End If
 
-                                ' temp_wert(0) and temp_wert(1) are the x and y where the header
+                                ' PosA(0) and PosA(1) are the x and y where the header
                                 ' preparation leaves room for content. Here only the y is kept;
                                 ' the creation date line is placed at x 560.
-                                sStart = CSng(temp_wert(0))
-                                sBottom = CSng(temp_wert(1))
+                                sStart = CSng(PosA(0))
+                                sBottom = CSng(PosA(1))
                                 sStart = 560
 
                                 Using TheFont As New Font("Arial", 9, FontStyle.Regular)
@@ -320,12 +320,12 @@ Partial Friend Class frmStatistik
                                 MehrSeiten = False
 
                                 If MyParent._Printer.UseGUID Then
-                                    temp_wert = MyParent.PreparePrintA(PrintDocument1, e, "Standard Test", String.Empty, Seite, Spalten, "@@@@@", True)
+                                    PosA = MyParent.PreparePrintA(PrintDocument1, e, "Standard Test", String.Empty, Seite, Spalten, "@@@@@", True)
                                 Else
-                                    temp_wert = MyParent.PreparePrintA(PrintDocument1, e, String.Empty, Seite, Spalten, "@@@@@", True)
+                                    PosA = MyParent.PreparePrintA(PrintDocument1, e, String.Empty, Seite, Spalten, "@@@@@", True)
                                 End If
 
-                                sStart = CSng(temp_wert(0))
+                                sStart = CSng(PosA(0))
 
                                 '''''''''''''''''''''''''''''''''''''''''''''''''''''''
                                 sBottom = 150
@@ -699,8 +699,8 @@ Partial Friend Class frmStatistik
             temp_konzentration = Nothing
             Markierung = Nothing
             DruckZeile = Nothing
-            temp_wert = Nothing
-            temp_wert = Nothing
+            PosA = Nothing
+            PosA = Nothing
             MehrSeiten = False
             Punkte = 0
             sHeader = 0 : [sTop] = 0
