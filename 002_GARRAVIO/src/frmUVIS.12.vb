@@ -16,7 +16,7 @@ Partial Friend Class frmUVIS
         'OPEN NetCDF
         ''''''''''''''''''''''''''''''''
 
-        Dim press_mode_open As Boolean = False
+        Dim HasSavedPeaks As Boolean = False
         Dim F_File_Info As IO.FileInfo = Nothing
         Dim scalingidx() As Integer = Nothing
 
@@ -54,7 +54,7 @@ Partial Friend Class frmUVIS
         Try
 
             ' Loads every valid scan of the netCDF file into _Scans, then reads zero lines, labels
-            ' and integrals, draws the scans and runs the analysis if press_mode_open is set. A
+            ' and integrals, draws the scans and runs the analysis if HasSavedPeaks is set. A
             ' missing file does nothing.
             If File.Exists(LoadPath) Then
 
@@ -737,7 +737,7 @@ Partial Friend Class frmUVIS
                                 ScanReadZeroLine(mycdf, dimID, scanexists)
 
                                 'Beschriftungen einlesen
-                                ReadScanLabels(mycdf, lscans_idx, press_mode_open, scanexists)
+                                ReadScanLabels(mycdf, lscans_idx, HasSavedPeaks, scanexists)
 
                                 'Integralinformation einlesen
                                 ReadScanIntegrals(mycdf, escans, scanexists)
@@ -811,9 +811,9 @@ Partial Friend Class frmUVIS
 
                 _Scan_Fenster.WriteLabelExtern()
 
-                ' press_mode_open starts False and is only handed to ReadScanLabels. The analysis
+                ' HasSavedPeaks starts False and is only handed to ReadScanLabels. The analysis
                 ' below runs only when it is True at this point.
-                If press_mode_open Then
+                If HasSavedPeaks Then
 
                     Dim myscan As Object = New Object
                     Dim arg As EventArgs = New EventArgs
