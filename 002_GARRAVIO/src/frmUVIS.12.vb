@@ -40,8 +40,8 @@ Partial Friend Class frmUVIS
 
         Dim absidx()() As Integer = Nothing
         Dim gridsc() As Integer = Nothing
-        Dim lscans_idx() As Integer = Nothing
-        Dim escans() As Integer = Nothing
+        Dim lbldimID() As Integer = Nothing
+        Dim intdimID() As Integer = Nothing
 
         Dim xres() As Integer = Nothing
 
@@ -250,10 +250,10 @@ Partial Friend Class frmUVIS
                         absvalues.Initialize()
                         dimID.Initialize()
 
-                        ReDim lscans_idx(howmanyscans), escans(howmanyscans), xres(howmanyscans), gridsc(howmanyscans)
+                        ReDim lbldimID(howmanyscans), intdimID(howmanyscans), xres(howmanyscans), gridsc(howmanyscans)
 
-                        lscans_idx.Initialize()
-                        escans.Initialize()
+                        lbldimID.Initialize()
+                        intdimID.Initialize()
                         xres.Initialize()
                         gridsc.Initialize()
 
@@ -698,10 +698,10 @@ Partial Friend Class frmUVIS
                                 'dimensions scan labels
                                 If .CDF_HasDim("label_number_" & scanexists.ToString(CI)) Then
                                     'Variable / dimension prüfen (vorhanden??)
-                                    lscans_idx(scanexists) = .CDF_GetDimID("label_number_" & scanexists.ToString(CI))
+                                    lbldimID(scanexists) = .CDF_GetDimID("label_number_" & scanexists.ToString(CI))
                                 Else
 
-                                    lscans_idx(scanexists) = -1
+                                    lbldimID(scanexists) = -1
 
                                 End If
 
@@ -713,11 +713,11 @@ Partial Friend Class frmUVIS
                                 If .CDF_HasDim("integral_number_" & scanexists.ToString(CI)) Then
                                     'Variable / dimension prüfen (vorhanden??)
 
-                                    escans(scanexists) = .CDF_GetDimID("integral_number_" & scanexists.ToString(CI))
+                                    intdimID(scanexists) = .CDF_GetDimID("integral_number_" & scanexists.ToString(CI))
 
                                 Else
 
-                                    escans(scanexists) = -1
+                                    intdimID(scanexists) = -1
 
                                 End If
 
@@ -737,10 +737,10 @@ Partial Friend Class frmUVIS
                                 ScanReadZeroLine(mycdf, dimID, scanexists)
 
                                 'Beschriftungen einlesen
-                                ReadScanLabels(mycdf, lscans_idx, HasSavedPeaks, scanexists)
+                                ReadScanLabels(mycdf, lbldimID, HasSavedPeaks, scanexists)
 
                                 'Integralinformation einlesen
-                                ReadScanIntegrals(mycdf, escans, scanexists)
+                                ReadScanIntegrals(mycdf, intdimID, scanexists)
 
                             ' Every loaded scan gets the same file-level GUID, and guid_0_0 wins here too
                             ' because it is read last.
@@ -848,9 +848,9 @@ Partial Friend Class frmUVIS
 
             dimID = Nothing
 
-            lscans_idx = Nothing
+            lbldimID = Nothing
 
-            escans = Nothing
+            intdimID = Nothing
 
             absidx = Nothing
 
@@ -867,9 +867,9 @@ Partial Friend Class frmUVIS
 
             dimID = Nothing
 
-            lscans_idx = Nothing
+            lbldimID = Nothing
 
-            escans = Nothing
+            intdimID = Nothing
 
             absidx = Nothing
 
