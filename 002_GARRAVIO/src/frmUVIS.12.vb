@@ -228,10 +228,10 @@ Partial Friend Class frmUVIS
 
                         ReDim scalingidx(howmanyscans), fScale_Factor(howmanyscans)
 
-                        Dim msize As Integer = -1
-                        Dim osize As Integer = -1
-                        Dim runsize As Integer = -1
-                        Dim hashsize As Integer = -1
+                        Dim abscissaidx As Integer = -1
+                        Dim ordinateidx As Integer = -1
+                        Dim runtimeidx As Integer = -1
+                        Dim hashcodeidx As Integer = -1
                         Dim acqtime As Double = -1
                         Dim scantimestamp As Double = -1
                         Dim timestampidx As Integer = -1
@@ -291,22 +291,22 @@ Partial Friend Class frmUVIS
                                 scantimestamp = .CDF_GetFloat(timestampidx)
 
                                 'actual runtime
-                                runsize = .CDF_GetVarID("actual_run_time_length_" & scanexists.ToString(CI))
+                                runtimeidx = .CDF_GetVarID("actual_run_time_length_" & scanexists.ToString(CI))
 
                                 'Variable 
-                                acqtime = .CDF_GetFloat(runsize)
+                                acqtime = .CDF_GetFloat(runtimeidx)
 
                                 'Variable absvalues-Array
-                                msize = .CDF_GetVarID("abs_values_" & scanexists.ToString(CI))
+                                abscissaidx = .CDF_GetVarID("abs_values_" & scanexists.ToString(CI))
 
                                 'Variable hash_code_index
-                                hashsize = .CDF_GetVarID("data_hash_code_" & scanexists.ToString(CI))
+                                hashcodeidx = .CDF_GetVarID("data_hash_code_" & scanexists.ToString(CI))
 
                                 ' A data_hash_code variable with ID 0 or below counts as absent
                                 ' and leaves the hash empty. The hash text is the hash_string
                                 ' attribute of that variable.
-                                If hashsize > 0 Then
-                                    hash_id = .CDF_GetAttText(hashsize, "hash_string").Trim
+                                If hashcodeidx > 0 Then
+                                    hash_id = .CDF_GetAttText(hashcodeidx, "hash_string").Trim
                                 Else
                                     hash_id = String.Empty
                                 End If
@@ -316,11 +316,11 @@ Partial Friend Class frmUVIS
                                 ' acqtime, the actual_run_time_length value, is used as the number
                                 ' of points read from abs_values_N for X and from
                                 ' ordinate_values_N for Y.
-                                Scan_Temp_X = .CDF_GetFloat2(msize, CInt(acqtime))
+                                Scan_Temp_X = .CDF_GetFloat2(abscissaidx, CInt(acqtime))
 
-                                osize = .CDF_GetVarID("ordinate_values_" & scanexists.ToString(CI))
+                                ordinateidx = .CDF_GetVarID("ordinate_values_" & scanexists.ToString(CI))
 
-                                Scan_Temp_Y = .CDF_GetFloat2(osize, CInt(acqtime))
+                                Scan_Temp_Y = .CDF_GetFloat2(ordinateidx, CInt(acqtime))
 
                                 'Variable
                                 absidx(scanexists)(0) = .CDF_GetVarID("peak_min_height_" & scanexists.ToString(CI))
