@@ -39,11 +39,11 @@ Partial Friend Class frmUVIS
         Dim dimID()() As Integer = Nothing
 
         Dim absidx()() As Integer = Nothing
-        Dim gridsc() As Integer = Nothing
+        Dim xresolution() As Integer = Nothing
         Dim lbldimID() As Integer = Nothing
         Dim intdimID() As Integer = Nothing
 
-        Dim xres() As Integer = Nothing
+        Dim xresidx() As Integer = Nothing
 
         Dim Scan_Temp_X() As Double = Nothing
         Dim Scan_Temp_Y() As Double = Nothing
@@ -250,12 +250,12 @@ Partial Friend Class frmUVIS
                         absvalues.Initialize()
                         dimID.Initialize()
 
-                        ReDim lbldimID(howmanyscans), intdimID(howmanyscans), xres(howmanyscans), gridsc(howmanyscans)
+                        ReDim lbldimID(howmanyscans), intdimID(howmanyscans), xresidx(howmanyscans), xresolution(howmanyscans)
 
                         lbldimID.Initialize()
                         intdimID.Initialize()
-                        xres.Initialize()
-                        gridsc.Initialize()
+                        xresidx.Initialize()
+                        xresolution.Initialize()
 
                         Dim scantitle As String = String.Empty
                         scantitle = .CDF_GetAttText(-1, "general_experiment_title").Trim
@@ -347,7 +347,7 @@ Partial Friend Class frmUVIS
                                 'Variable
                                 absidx(scanexists)(11) = .CDF_GetVarID("grid_y_" & scanexists.ToString(CI))
                                 'Variable
-                                xres(scanexists) = .CDF_GetVarID("x_resolution_" & scanexists.ToString(CI))
+                                xresidx(scanexists) = .CDF_GetVarID("x_resolution_" & scanexists.ToString(CI))
                                 'Variable
                                 absidx(scanexists)(12) = .CDF_GetVarID("peak_descriptions_" & scanexists.ToString(CI))
                                 'Variable
@@ -476,10 +476,10 @@ Partial Friend Class frmUVIS
                                 ' Only the presence of x_resolution_N decides the resolution, not
                                 ' its value. Present gives 10 and absent gives 25, and 25 sends
                                 ' the points through the normalizer before CreateScan.
-                                If xres(scanexists) > 0 Then
-                                    gridsc(scanexists) = 10
+                                If xresidx(scanexists) > 0 Then
+                                    xresolution(scanexists) = 10
                                 Else
-                                    gridsc(scanexists) = 25
+                                    xresolution(scanexists) = 25
                                 End If
 
 
@@ -541,7 +541,7 @@ Partial Friend Class frmUVIS
 
                                 End If
 
-                                If gridsc(scanexists) = 25 Then
+                                If xresolution(scanexists) = 25 Then
 
                                     Dim mynew As NewScanValues = Nothing
 
@@ -610,7 +610,7 @@ Partial Friend Class frmUVIS
 
                                 _Scans(_Scan_Values.PresentScan).Modified = data_modified.Trim
 
-                                _Scans(_Scan_Values.PresentScan).X_Resolution = gridsc(scanexists)
+                                _Scans(_Scan_Values.PresentScan).X_Resolution = xresolution(scanexists)
 
                                 ' An empty parent_scan attribute is stored as "-1".
                                 If parentscan = String.Empty Then
