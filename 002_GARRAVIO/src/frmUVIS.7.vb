@@ -20,7 +20,7 @@ Partial Friend Class frmUVIS
     ''' </summary>
     Private Sub frmUVIS_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim COCAColaPath As String = String.Empty
-        Dim IsAuthenticated As Boolean = False
+        Dim CanWrite As Boolean = False
         Dim message As String = String.Empty
 
         ' Tool and maintenance menus start hidden. Only staff users get them back below, and
@@ -92,7 +92,7 @@ Partial Friend Class frmUVIS
 
             ' Write rights are checked here, but the warning waits until _lang exists, because
             ' its text comes from the language files.
-            IsAuthenticated = HasWriteRight()
+            CanWrite = HasWriteRight()
             Initialize_Pathes()
             CheckPathes()
 
@@ -170,7 +170,7 @@ Partial Friend Class frmUVIS
 
             _Log_Writer.WriteLog(message, 2, 1000)
 
-            If Not IsAuthenticated Then
+            If Not CanWrite Then
                 message = _lang.GetLangVal("frmUVIS", "NoVistaRights")
 
                 Using mb As New clsTopMostMessageBox
