@@ -490,12 +490,12 @@ Partial Friend Class frmUVIS
     ''' </summary>
     Private Sub CheckExcel()
         Try
-            Using Entries As New clsCopyExcel(True)
-                Entries.SetMyParent = Me
-                Entries.FindExcel()
-                _Office_Applications.HasExcelOffice = Entries.Has_EXCEL
-                _Office_Applications.ExcelOfficeVersion = Entries.Excel_Version
-                _Office_Applications.ExcelOfficeVersionName = Entries.Excel_Version_Name
+            Using Kopie As New clsCopyExcel(True)
+                Kopie.SetMyParent = Me
+                Kopie.FindExcel()
+                _Office_Applications.HasExcelOffice = Kopie.Has_EXCEL
+                _Office_Applications.ExcelOfficeVersion = Kopie.Excel_Version
+                _Office_Applications.ExcelOfficeVersionName = Kopie.Excel_Version_Name
 
                 If _Office_Applications.HasExcelOffice = False Then
                     _Office_Applications.SaveOriginalExcelFormat = False
