@@ -44,7 +44,7 @@ Partial Friend Class frmUVIS
                 _Log_Writer.SetMyParent = Me
                 _Writer = New clsMessageWriter
                 _Writer.SetMyParent = Me
-                _Writer.Save_Message = "QUARIRIA® UV/VIS Software V " & Application.ProductVersion.ToString & " startup" & vbCrLf
+                _Writer.Save_Message = "QUARIRIA® UV/VIS Software V " & Application.ProductVersion & " startup" & vbCrLf
 
                 _Encryptor = New clsEncryptor
                 _Encryptor.SetMyParent = Me
@@ -166,7 +166,7 @@ Partial Friend Class frmUVIS
 
             Start_CheckRegistry()
 
-            message = "QUARIRIA® UV/VIS Software V " & Application.ProductVersion.ToString & " startup" & vbCrLf
+            message = "QUARIRIA® UV/VIS Software V " & Application.ProductVersion & " startup" & vbCrLf
 
             _Log_Writer.WriteLog(message, 2, 1000)
 

@@ -153,7 +153,7 @@ Partial Friend Class frmUVIS
             If _COM_Checker IsNot Nothing Then _COM_Checker.Dispose()
 
             If _Writer IsNot Nothing AndAlso Not _Writer.IsDisposed Then
-                _Writer.Save_Message = "QUARIRIA® UV/VIS Software V " & Application.ProductVersion.ToString & " shutdown" & vbCrLf
+                _Writer.Save_Message = "QUARIRIA® UV/VIS Software V " & Application.ProductVersion & " shutdown" & vbCrLf
                 _Writer.Encrypt_Log()
             End If
         Catch ex As Exception
