@@ -484,7 +484,6 @@ Partial Friend Class frmUVIS
     ''' otherwise it keeps its earlier value, "---" after Initialize_Office_Applications.
     ''' </summary>
     Private Sub Start_CheckRegistry()
-        Dim Version As String
         Try
             ' Using disposes the clsReg instance even when a check throws.
             Using _clsReg As New clsReg
@@ -493,8 +492,7 @@ Partial Friend Class frmUVIS
                 If _clsReg.Has_Open_Office Then
                     _Office_Applications.HasOpenOffice = True ' OpenOffice vorhanden
                     _Office_Applications.UseOpenOffice = True
-                    Version = _clsReg.Open_Office_Version
-                    _Office_Applications.OpenOfficeVersion = Version
+                    _Office_Applications.OpenOfficeVersion = _clsReg.Open_Office_Version
                 Else
                     _Office_Applications.HasOpenOffice = False ' kein OpenOffice vorhanden
                     _Office_Applications.UseOpenOffice = False
@@ -505,8 +503,7 @@ Partial Friend Class frmUVIS
                     ' LibreOffice is checked after OpenOffice and clears UseOpenOffice, so with
                     ' both installed UseOpenOffice ends up False.
                     _Office_Applications.UseOpenOffice = False
-                    Version = _clsReg.Libre_Office_Version
-                    _Office_Applications.LibreOfficeVersion = Version
+                    _Office_Applications.LibreOfficeVersion = _clsReg.Libre_Office_Version
                 Else
                     _Office_Applications.HasLibreOffice = False ' kein LibreOffice vorhanden
                 End If
