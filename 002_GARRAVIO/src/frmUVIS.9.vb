@@ -33,7 +33,7 @@ Partial Friend Class frmUVIS
                 ' value it had reached and drawing still goes ahead.
                 Dim dpiXScale As Single = 96 / FontChecker.Screen_X_Res
                 FT = FT * dpiXScale
-                FT = CSng(Math.Round(Convert.ToDouble(FT) - 0.3, 1))
+                FT = CSng(Math.Round(FT - 0.3, 1))
             End If
         Catch ex As Exception
             WriteError("Sub Protocol_Preview(I)", ex)
