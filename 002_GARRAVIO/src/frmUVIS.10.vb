@@ -158,14 +158,14 @@ Partial Friend Class frmUVIS
 
 	Private Function GetIntSN() As Integer
 		Try
-			Dim AppElement As String = String.Empty
-			If _Geraet.Seriennummer.IndexOf("UV", StringComparison.Ordinal) > -1 Then AppElement = "UV"
+			Dim Kennung As String = String.Empty
+			If _Geraet.Seriennummer.IndexOf("UV", StringComparison.Ordinal) > -1 Then Kennung = "UV"
 			' Searching for "IS" instead of "VIS" lets both cases skip exactly two characters. In
 			' "NVIS0400", "IS" is at index 2 and the digits start at 4. This assignment comes
 			' after the "UV" one, so "VIS" wins when both occur.
-			If _Geraet.Seriennummer.IndexOf("VIS", StringComparison.Ordinal) > -1 Then AppElement = "IS"
-			If AppElement <> String.Empty Then
-				Dim Index As Integer = _Geraet.Seriennummer.IndexOf(AppElement, StringComparison.Ordinal)
+			If _Geraet.Seriennummer.IndexOf("VIS", StringComparison.Ordinal) > -1 Then Kennung = "IS"
+			If Kennung <> String.Empty Then
+				Dim Index As Integer = _Geraet.Seriennummer.IndexOf(Kennung, StringComparison.Ordinal)
 				If Index > -1 Then
 					' A non-numeric tail makes CInt throw, and the handler below logs it and
 					' returns -99.
