@@ -30,7 +30,7 @@ Partial Friend Class frmUVIS
         PrintDocument1.DocumentName = _Scans(0).ExperimentTitle
 
 
-        Dim Temp() As Double
+        Dim Start() As Double
         Dim Logo As Image = My.Resources.MNSYMBOL
         Dim TextBrush As SolidBrush = New SolidBrush(Color.Black)
         Dim r As RectangleF = New RectangleF(0, 0, 0, 0)
@@ -104,13 +104,13 @@ Partial Friend Class frmUVIS
                 'PrintGrundInfos
                 If _Printer.UseGUID Then
                     ' With GUID printing the header gets the report name and experiment title.
-                    ' Temp(0) and Temp(1) are the x and y where the text starts.
-                    Temp = PreparePrintA(PrintDocument1, e, "PrintScan", _Scans(0).ExperimentTitle, _Printer.Seite, _Printer.AnzahlSeiten, String.Empty, True)
+                    ' Start(0) and Start(1) are the x and y where the text starts.
+                    Start = PreparePrintA(PrintDocument1, e, "PrintScan", _Scans(0).ExperimentTitle, _Printer.Seite, _Printer.AnzahlSeiten, String.Empty, True)
                 Else
-                    Temp = PreparePrintA(PrintDocument1, e, String.Empty, _Printer.Seite, _Printer.AnzahlSeiten, String.Empty, True)
+                    Start = PreparePrintA(PrintDocument1, e, String.Empty, _Printer.Seite, _Printer.AnzahlSeiten, String.Empty, True)
                 End If
-                x = Temp(0)
-                y = Temp(1)
+                x = Start(0)
+                y = Start(1)
                 z = _lang.GetLangVal("frmMethodCenter", "GroupBox2") & " : "
                 z = z & " " & _Scans(0).DetectorName
                 e.Graphics.DrawString(z, _Printer.Font10Normal, TextBrush, CSng(x), CSng(y))
@@ -223,9 +223,9 @@ Partial Friend Class frmUVIS
                 x = 60
                 y = e.MarginBounds.Top
                 ' Scan pages print their header with the GUID kept in LetzteGUID.
-                Temp = PreparePrintA(PrintDocument1, e, LetzteGUID, _Printer.Seite, _Printer.AnzahlSeiten, String.Empty, True)
-                x = Temp(0)
-                y = Temp(1)
+                Start = PreparePrintA(PrintDocument1, e, LetzteGUID, _Printer.Seite, _Printer.AnzahlSeiten, String.Empty, True)
+                x = Start(0)
+                y = Start(1)
                 z = _lang.GetLangVal("Print", "S2Z1")
                 z = z & " " & (ScanToPrint + 1).ToString(CI)
                 e.Graphics.DrawString(z, _Printer.Font10Normal, TextBrush, CSng(x), CSng(y))
@@ -342,14 +342,14 @@ Partial Friend Class frmUVIS
                 Logo = Nothing
             End If
             myImage = Nothing
-            Temp = Nothing
+            Start = Nothing
             If Not TextBrush Is Nothing Then
                 TextBrush.Dispose()
                 TextBrush = Nothing
             End If
             r = New RectangleF(0, 0, 0, 0)
             myImage = Nothing
-            Temp = Nothing
+            Start = Nothing
         End Try
         SetFormLanguage()
     End Sub
@@ -418,7 +418,7 @@ Partial Friend Class frmUVIS
     End Sub
 
     Private Sub PrintDocument2_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument2.PrintPage
-        Dim Temp() As Double = Nothing
+        Dim Start() As Double = Nothing
         Dim TextBrush As SolidBrush = New SolidBrush(Color.Black)
         Dim TxtLines() As String = Nothing
         Try
@@ -502,13 +502,13 @@ Partial Friend Class frmUVIS
             End If
             'Print the common headlines
             If _Printer.UseGUID Then
-                Temp = PreparePrintA(PrintDocument2, e, _Printer.FileGuid, _Printer.Seite, _Printer.AnzahlSeiten, FileTitle, True)
+                Start = PreparePrintA(PrintDocument2, e, _Printer.FileGuid, _Printer.Seite, _Printer.AnzahlSeiten, FileTitle, True)
             Else
-                Temp = PreparePrintA(PrintDocument2, e, String.Empty, _Printer.Seite, _Printer.AnzahlSeiten, FileTitle, True)
+                Start = PreparePrintA(PrintDocument2, e, String.Empty, _Printer.Seite, _Printer.AnzahlSeiten, FileTitle, True)
             End If
 
-            x = Temp(0)
-            y = Temp(1)
+            x = Start(0)
+            y = Start(1)
 
             ' Printing resumes at AktuelleZeile, the first line not printed on an earlier page.
             For k = _Printer.AktuelleZeile To TxtLines.GetUpperBound(0)
@@ -544,9 +544,9 @@ Partial Friend Class frmUVIS
             e.HasMorePages = False
         Finally
             TxtLines = Nothing
-            Temp = Nothing
+            Start = Nothing
             TxtLines = Nothing
-            Temp = Nothing
+            Start = Nothing
             If Not TextBrush Is Nothing Then
                 TextBrush.Dispose()
                 TextBrush = Nothing
