@@ -26,8 +26,8 @@ Partial Friend Class frmKennlinien
         Dim Y_Pos As Single = 0
         Dim Text As String = String.Empty
         Dim Text_H As Single = 0
-        Dim Packungskennungsbreite As Single = 0
-        Dim nBreite As Single = 0
+        Dim LinkerRand As Single = 0
+        Dim RechterRand As Single = 0
         Dim Bereich As String = String.Empty
 
 
@@ -52,10 +52,10 @@ Partial Friend Class frmKennlinien
 
             ' Only the left margin is used to place the lot, expiry, serial, company and operator
             ' values. A margin of 10 or less is treated as 100.
-            Packungskennungsbreite = e.MarginBounds.Left
-            nBreite = e.MarginBounds.Right
-            If Packungskennungsbreite <= 10 Then Packungskennungsbreite = 100
-            If nBreite < 250 Then nBreite = 727
+            LinkerRand = e.MarginBounds.Left
+            RechterRand = e.MarginBounds.Right
+            If LinkerRand <= 10 Then LinkerRand = 100
+            If RechterRand < 250 Then RechterRand = 727
 
             ' Nine entries (0 to 8) are formatted, but the tables below print only indices 0 to 6.
             ' NanoExt1, NanoExt2, NanoTolerance1 and NanoTolerance2 must still hold at least nine
@@ -119,14 +119,14 @@ Partial Friend Class frmKennlinien
                         ' margin of 100, the lot goes at 245.4, the expiry label at 390.8 and the
                         ' expiry date at 536.2. The table columns further down use fixed positions
                         ' and do not follow the margin.
-                        X_Pos = Packungskennungsbreite + 145.4
+                        X_Pos = LinkerRand + 145.4
                         .DrawString(MyParent._Ref_Test_Values.NanoLOT, Font12Bold, Draw_String, X_Pos, Y_Pos)
 
-                        X_Pos = Packungskennungsbreite + 290.8
+                        X_Pos = LinkerRand + 290.8
                         Text = _lang.GetLangVal("General", "Haltbar") & " :"
                         .DrawString(Text, Font12Bold, Draw_String, X_Pos, Y_Pos)
 
-                        X_Pos = Packungskennungsbreite + 436.2
+                        X_Pos = LinkerRand + 436.2
                         .DrawString(MyParent._Ref_Test_Values.NanoExp, Font12Bold, Draw_String, X_Pos, Y_Pos)
 
                         'Photometer S/N
@@ -135,7 +135,7 @@ Partial Friend Class frmKennlinien
                         Text = _lang.GetLangVal("General", "PhotometerSN")
                         .DrawString(Text, Font12Normal, Draw_String, X_Pos, Y_Pos)
 
-                        X_Pos = Packungskennungsbreite + 145.4
+                        X_Pos = LinkerRand + 145.4
                         .DrawString(MyParent._Geraet.Seriennummer, Font12Normal, Draw_String, X_Pos, Y_Pos)
 
                         'S1Z5
@@ -144,7 +144,7 @@ Partial Friend Class frmKennlinien
                         Text = _lang.GetLangVal("Print", "S1Z5")
                         .DrawString(Text, Font12Normal, Draw_String, X_Pos, Y_Pos)
 
-                        X_Pos = Packungskennungsbreite + 145.4
+                        X_Pos = LinkerRand + 145.4
                         Dim Text_O As String = String.Empty
                         ' The ordinal match is case-sensitive. A company name containing that
                         ' exact text prints as an empty field, while the label to its left is
@@ -160,7 +160,7 @@ Partial Friend Class frmKennlinien
                         Text = _lang.GetLangVal("PR", "Operator")
                         .DrawString(Text, Font12Normal, Draw_String, X_Pos, Y_Pos)
 
-                        X_Pos = Packungskennungsbreite + 145.4
+                        X_Pos = LinkerRand + 145.4
                         .DrawString(MyParent._MN_User.User_Name, Font12Normal, Draw_String, X_Pos, Y_Pos)
 
                         'Kommentar des Users
@@ -636,8 +636,8 @@ Partial Friend Class frmKennlinien
             Arr = Nothing
             X_Pos = 0
             Y_Pos = 0
-            Packungskennungsbreite = 0
-            nBreite = 0
+            LinkerRand = 0
+            RechterRand = 0
             Text_H = 0
             Text = String.Empty
             Bereich = String.Empty
