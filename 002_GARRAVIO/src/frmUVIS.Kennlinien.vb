@@ -25,7 +25,7 @@ Partial Friend Class frmKennlinien
         Dim X_Pos As Single = 0
         Dim Y_Pos As Single = 0
         Dim Text As String = String.Empty
-        Dim Text_H As Single = 0
+        Dim Text_W As Single = 0
         Dim LinkerRand As Single = 0
         Dim RechterRand As Single = 0
         Dim Bereich As String = String.Empty
@@ -589,9 +589,9 @@ Partial Friend Class frmKennlinien
                         ' The answer is placed after the label's own width plus two spaces,
                         ' measured in the same font, so it follows the label at any translation
                         ' length.
-                        Text_H = .MeasureString(_lang.GetLangVal("PR", "AllOK") & "  ", Font9Bold).Width
+                        Text_W = .MeasureString(_lang.GetLangVal("PR", "AllOK") & "  ", Font9Bold).Width
 
-                        X_Pos = 60 + Text_H
+                        X_Pos = 60 + Text_W
                         If CheckAllOK() Then
                             .DrawString(_lang.GetLangVal("PR", "JaBestanden"), Font9Bold, Draw_String, X_Pos, Y_Pos)
                         Else
@@ -638,7 +638,7 @@ Partial Friend Class frmKennlinien
             Y_Pos = 0
             LinkerRand = 0
             RechterRand = 0
-            Text_H = 0
+            Text_W = 0
             Text = String.Empty
             Bereich = String.Empty
             Text = Nothing
