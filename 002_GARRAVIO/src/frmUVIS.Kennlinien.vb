@@ -20,7 +20,7 @@ Partial Friend Class frmKennlinien
 
         Dim Sw1_Toler(8) As String
         Dim Sw2_Toler(8) As String
-        Dim Arr() As Double = Nothing
+        Dim Start() As Double = Nothing
 
         Dim X_Pos As Single = 0
         Dim Y_Pos As Single = 0
@@ -91,20 +91,20 @@ Partial Friend Class frmKennlinien
                     If Seite = 1 Then
 
                         ' The two PreparePrintA overloads differ in whether a title and identifier
-                        ' are passed. Both return the start position, with X in Arr(0) and Y in
-                        ' Arr(1), and the report continues from there.
+                        ' are passed. Both return the start position, with X in Start(0) and Y in
+                        ' Start(1), and the report continues from there.
                         If MyParent._Printer.UseGUID Then
-                            Arr = MyParent.PreparePrintA(PrintDocument3, e, "Print Devive Test", "NANOCHECK", 1, 1, MyParent.mnWartung.Text, True)
+                            Start = MyParent.PreparePrintA(PrintDocument3, e, "Print Devive Test", "NANOCHECK", 1, 1, MyParent.mnWartung.Text, True)
                         Else
-                            Arr = MyParent.PreparePrintA(PrintDocument3, e, String.Empty, 1, 1, MyParent.mnWartung.Text, True)
+                            Start = MyParent.PreparePrintA(PrintDocument3, e, String.Empty, 1, 1, MyParent.mnWartung.Text, True)
                         End If
 
                         ' Last_Guid is read only after PreparePrintA has run. Moving this line
                         ' before the call would pick up whatever Last_Guid held before the header
                         ' was drawn.
                         Me.Guid = MyParent.Last_Guid
-                        X_Pos = CSng(Arr(0))
-                        Y_Pos = CSng(Arr(1))
+                        X_Pos = CSng(Start(0))
+                        Y_Pos = CSng(Start(1))
                         Text = _lang.GetLangVal("PR", "Bogen")
                         'Bogen
                         .DrawString(Text, Font12Bold, Draw_String, X_Pos, Y_Pos)
@@ -626,14 +626,14 @@ Partial Friend Class frmKennlinien
             ExtText2P = Nothing
             Sw1_Toler = Nothing
             Sw2_Toler = Nothing
-            Arr = Nothing
+            Start = Nothing
             ExtText1 = Nothing
             ExtText1P = Nothing
             ExtText2 = Nothing
             ExtText2P = Nothing
             Sw1_Toler = Nothing
             Sw2_Toler = Nothing
-            Arr = Nothing
+            Start = Nothing
             X_Pos = 0
             Y_Pos = 0
             LinkerRand = 0
