@@ -247,8 +247,7 @@ Partial Friend Class frmUVIS
 				_dsScan_Favorites.Locale = CI
 
 				' This must be the same encoding SaveScanFavorites writes with.
-				Dim myEncoder As Encoding = Encoding.GetEncoding("windows-1252")
-				_Writer.DS_Read_XML(ScanFavoritenPfad, _dsScan_Favorites, myEncoder)
+				_Writer.DS_Read_XML(ScanFavoritenPfad, _dsScan_Favorites, Encoding.GetEncoding("windows-1252"))
 			End If
 
 		Catch ex As Exception
