@@ -1104,7 +1104,7 @@ Friend Class frmWeinscan
         Dim DisplayY As Single = 0.0F
         Dim sText As String = String.Empty
         Dim Text() As String = Nothing
-        Dim RectF() As Double
+        Dim Start() As Double
 
         Try
             PrintDocument1.DocumentName = MyParent._lang.GetLangVal("frmStandard", "Protokoll")
@@ -1184,13 +1184,13 @@ Friend Class frmWeinscan
             End If
 
             If MyParent._Printer.UseGUID Then
-                RectF = MyParent.PreparePrintA(PrintDocument1, e, "Wine Analysis", "Scan Protocol", Seite, AnzahlSeiten, MyParent._lang.GetLangVal("frmWeinscan", "Ueberschrift"), True)
+                Start = MyParent.PreparePrintA(PrintDocument1, e, "Wine Analysis", "Scan Protocol", Seite, AnzahlSeiten, MyParent._lang.GetLangVal("frmWeinscan", "Ueberschrift"), True)
             Else
-                RectF = MyParent.PreparePrintA(PrintDocument1, e, String.Empty, Seite, AnzahlSeiten, MyParent._lang.GetLangVal("frmWeinscan", "Ueberschrift"), True)
+                Start = MyParent.PreparePrintA(PrintDocument1, e, String.Empty, Seite, AnzahlSeiten, MyParent._lang.GetLangVal("frmWeinscan", "Ueberschrift"), True)
             End If
 
-            ' Body text starts 20 units below the y value returned in RectF(1).
-            DisplayY = CSng(RectF(1)) + 20
+            ' Body text starts 20 units below the y value returned in Start(1).
+            DisplayY = CSng(Start(1)) + 20
 
             Dim br As New SolidBrush(Color.Black)
             Try
@@ -1341,9 +1341,9 @@ Friend Class frmWeinscan
             ' Stops the print job so that a failing page does not repeat.
             e.HasMorePages = False
         Finally
-            RectF = Nothing
+            Start = Nothing
             Text = Nothing
-            RectF = Nothing
+            Start = Nothing
             Text = Nothing
             MaxPaintArea = Nothing
             nHeight = 0
