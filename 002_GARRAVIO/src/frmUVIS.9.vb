@@ -14,8 +14,8 @@ Partial Friend Class frmUVIS
         Dim M As Rectangle
         Dim FT As Single = 8.0F
         Dim BIW As Integer = 0
-        Dim BIH As Integer = 0
-        Dim DI As Integer = 0
+        Dim LogoHoehe As Integer = 0
+        Dim LogoBreite As Integer = 0
         Dim Text As String = String.Empty
 
         Try
@@ -47,12 +47,13 @@ Partial Friend Class frmUVIS
                     drawKursivBold As New Font("Arial", FT, FontStyle.Bold Or FontStyle.Italic),
                     drawFontReg As New Font("Arial", FT, FontStyle.Regular)
                     DrawImg.Clear(Color.White)
-                    ' DI is the logo width as a percentage of the 522 px canvas. BIH keeps the
-                    ' image's aspect ratio. For example, a 400x200 image at ImageSize 50 gives DI
-                    ' = 261 and BIH = 130.5, which CInt rounds to the even value 130. An image
-                    ' width of zero makes CInt overflow, and the whole preview is then skipped.
-                    DI = CInt(522 * _Customer.ImageSize / 100)
-                    BIH = CInt((_Customer.Image.Height / _Customer.Image.Width) * 522 * _Customer.ImageSize / 100)
+                    ' LogoBreite is the logo width as a percentage of the 522 px canvas. LogoHoehe
+                    ' keeps the image's aspect ratio. For example, a 400x200 image at ImageSize 50
+                    ' gives LogoBreite = 261 and LogoHoehe = 130.5, which CInt rounds to the even value
+                    ' 130. An image width of zero makes CInt overflow, and the whole preview is then
+                    ' skipped.
+                    LogoBreite = CInt(522 * _Customer.ImageSize / 100)
+                    LogoHoehe = CInt((_Customer.Image.Height / _Customer.Image.Width) * 522 * _Customer.ImageSize / 100)
                     Dim StX As Integer = 0
                     Dim StY As Integer = 0
                     ' ImagePosition 0 and 3 both place the logo at the top left. 1 centers it and
@@ -62,11 +63,11 @@ Partial Friend Class frmUVIS
                         StY = 0
                     End If
                     If _Customer.ImagePosition = 1 Then
-                        StX = CInt((522 - DI) / 2)
+                        StX = CInt((522 - LogoBreite) / 2)
                         StY = 0
                     End If
                     If _Customer.ImagePosition = 2 Then
-                        StX = 522 - DI
+                        StX = 522 - LogoBreite
                         StY = 0
                     End If
                     If _Customer.ImagePosition = 3 Then
@@ -88,7 +89,7 @@ Partial Friend Class frmUVIS
                         End Using
                     End If
 JP:
-                    M = New Rectangle(StX, StY, DI, BIH)
+                    M = New Rectangle(StX, StY, LogoBreite, LogoHoehe)
                     ScaleImage(DrawImg, _Customer.Image, M)
                     BIW = 0
                     Text = _Customer.Z1L
@@ -177,8 +178,8 @@ JP:
             M = Nothing
             FT = Nothing
             BIW = Nothing
-            BIH = Nothing
-            DI = Nothing
+            LogoHoehe = Nothing
+            LogoBreite = Nothing
             Text = String.Empty
             Text = Nothing
         End Try
