@@ -94,7 +94,7 @@ Partial Friend Class frmUVIS
             ' The heights of "TEST" in each font set the line spacing for the whole page.
             Dim PrintFontHeightNormal10 As Double = e.Graphics.MeasureString("TEST", _Printer.Font10Normal).Height
             Dim PrintFontHeightNormal9 As Double = e.Graphics.MeasureString("TEST", _Printer.Font9Normal).Height
-            Dim TextHeight As Integer = e.MarginBounds.Height
+            Dim MarginHeight As Integer = e.MarginBounds.Height
             Dim x As Double = 0
             Dim y As Double = 0
             Dim j As Integer = 0
@@ -173,7 +173,7 @@ Partial Friend Class frmUVIS
                     e.Graphics.DrawImage(myImage, r)
                 End If
 
-                If y >= TextHeight Then
+                If y >= MarginHeight Then
                     'Äußeren Grafikrand überhaupt berücksichtigen e.MarginBounds.Height - e.MarginBounds.Top
                     e.HasMorePages = True
                 End If
@@ -291,7 +291,7 @@ Partial Friend Class frmUVIS
                         y = y + 1.6 * PrintFontHeightNormal9
                         ' Stop once y reaches the margin height. The remaining peaks go on the
                         ' next page through Startwert.
-                        If y >= TextHeight Then
+                        If y >= MarginHeight Then
                             Exit For
                         End If
                     Next j
@@ -310,7 +310,7 @@ Partial Friend Class frmUVIS
                     ' the last peak drawn and one more page is counted. Exit For leaves j on the
                     ' last printed peak, so if the page fills after peak index 4, Startwert
                     ' becomes 5 and the next page starts with "Peak 6".
-                    If y >= TextHeight Then
+                    If y >= MarginHeight Then
                         ScansToPrint(ScanToPrint) = True
                         Startwert = j + 1
                         _Scan_Values.ScanPageCount += 1
