@@ -153,7 +153,7 @@ Partial Friend Class frmUVIS
         End Set
     End Property
 #End Region
-#Region "Tmp_Path"
+#Region "Personal_Path"
     '********************************************************************************
     ''' <summary> Give back the path to tmp folder </summary>
     ''' <remarks></remarks>
@@ -165,7 +165,7 @@ Partial Friend Class frmUVIS
             Return Application.StartupPath
         End Get
     End Property
-    Friend Shared ReadOnly Property Tmp_Path() As String
+    Friend Shared ReadOnly Property Personal_Path() As String
         Get
             ' This is the user's Personal (My Documents) folder, not the system temp folder. It is
             ' Shared, like Data_Path.
