@@ -369,18 +369,18 @@ Partial Friend Class frmBier
 	End Sub
 
 	Private Sub CheckCuvette()
-		Dim AppType As String
+		Dim Message As String
 		Try
 			If MyParent._Com1 IsNot Nothing Then
-				AppType = MyParent._Com1.GetCuvette
+				Message = MyParent._Com1.GetCuvette
 				' These are the cuvette lengths this form sets up. When GetCuvette reports one of
 				' them, the user is asked to remove it. The dialog result is not read, so OK and
 				' Cancel both lead to WaitForCuvette.
-				If AppType = "10" Or AppType = "14" Or AppType = "20" Or AppType = "40" Or AppType = "50" Then
+				If Message = "10" Or Message = "14" Or Message = "20" Or Message = "40" Or Message = "50" Then
 					SystemSounds.Hand.Play()
-					AppType = MyParent._lang.GetLangVal("General", "ProbeEntfernen")
-					MessageBox.Show(AppType, MyParent._lang.GetLangVal("General", "MessageBox Hinweis"), MessageBoxButtons.OKCancel, MessageBoxIcon.Information)
-					AppType = MyParent._Com1.WaitForCuvette(True, False)
+					Message = MyParent._lang.GetLangVal("General", "ProbeEntfernen")
+					MessageBox.Show(Message, MyParent._lang.GetLangVal("General", "MessageBox Hinweis"), MessageBoxButtons.OKCancel, MessageBoxIcon.Information)
+					Message = MyParent._Com1.WaitForCuvette(True, False)
 				End If
 			End If
 		Catch ex As Exception
