@@ -732,7 +732,7 @@ Partial Friend Class frmBier
     Private Function Calculate_Eisen() As Boolean
 
         Dim Gradient As Double
-        Dim F0 As Double
+        Dim Volumen As Double
 
         Dim Ext As Double
 
@@ -802,7 +802,7 @@ Partial Friend Class frmBier
 
             'calculate factor
             Gradient = 0
-            F0 = 0
+            Volumen = 0
 
             Using Reg As New clsRegression
                 Reg.SetMyParent = MyParent
@@ -812,10 +812,9 @@ Partial Friend Class frmBier
                 Reg.Regression = 1
 
                 Gradient = Reg.F1
-                ' F0 holds the volume typed in txtVolumen here, not a regression intercept. An
-                ' empty or zero entry makes Val return 0 and the division below yield Infinity or
-                ' NaN.
-                F0 = Val(txtVolumen.Text)
+                ' An empty or zero entry in txtVolumen makes Val return 0 and the division below
+                ' yield Infinity or NaN.
+                Volumen = Val(txtVolumen.Text)
 
                 CalErr0 = Reg.Standard_Abweichung_X0
                 CalErr1 = Reg.Standard_Abweichung_X1
@@ -827,10 +826,10 @@ Partial Friend Class frmBier
             Gradient = 1.0 / Gradient
 
             CalErr1 = CalErr0 / (Gradient ^ 2)
-            ' Ext * (1 / F1) / F0 equals Ext / (F1 * F0). For example, F1 = 0.5, Ext = 0.400 and
-            ' volume 10 give 0.08 mg/L.
-            Ergebnis = ((Ext * Gradient) / F0) * (1 + Verdünnungsfaktor)
-            dErgebnis = ((0.003 * Gradient / F0) + ((CalErr0 * Ext * (Gradient ^ 2)) / F0)) * (1 + Verdünnungsfaktor)
+            ' Ext * (1 / F1) / Volumen equals Ext / (F1 * Volumen). For example, F1 = 0.5,
+            ' Ext = 0.400 and volume 10 give 0.08 mg/L.
+            Ergebnis = ((Ext * Gradient) / Volumen) * (1 + Verdünnungsfaktor)
+            dErgebnis = ((0.003 * Gradient / Volumen) + ((CalErr0 * Ext * (Gradient ^ 2)) / Volumen)) * (1 + Verdünnungsfaktor)
 
             Ergebnis = System.Math.Round(Ergebnis, 3)
             dErgebnis = System.Math.Round(dErgebnis, 4)
