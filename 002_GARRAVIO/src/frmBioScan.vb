@@ -595,8 +595,8 @@ Friend Class frmBioScan
             ' Val reads only the leading number of the text, and CInt rounds it, so "315.6"
             ' becomes 316.
             Dim value As Integer = CInt(Val(eingabe))
-            Dim nr, low, L As Integer
-            nr = -99 : L = -99 : zwert = -99! : low = -99
+            Dim nr, low, INDL As Integer
+            nr = -99 : INDL = -99 : zwert = -99! : low = -99
             If value < 280 Or value > 340 Then
                 System.Media.SystemSounds.Hand.Play()
                 Exit Sub
@@ -614,11 +614,11 @@ Friend Class frmBioScan
                 dr = dt.Rows(i)
                 nr = CInt(dr(16)) 'Index ScanWerte
                 low = CInt(MyParent._Scans(nr).Minimum_X_Value)
-                L = GetIndex(low, value)
+                INDL = GetIndex(low, value)
                 If chkRaw.Checked Then
-                    zwert = MyParent._Scans(nr).EPoint(L)
+                    zwert = MyParent._Scans(nr).EPoint(INDL)
                 Else
-                    zwert = MyParent._Scans(nr).GPoint(L)
+                    zwert = MyParent._Scans(nr).GPoint(INDL)
                 End If
                 dr(13) = Math.Round(zwert, 3)
             Next
