@@ -1070,7 +1070,7 @@ Friend Class clsRemoteControl
                 Return "NOCONNECTION"
             End If
             Dim Kuevettenstatus As String
-            Dim Stop1 As Int32
+            Dim StartZeit As Int32
             Dim StopZeit As Int32 = 0
             ' The overall wait is 1200000 ms (20 min) with WaitLong and 600000 ms (10 min)
             ' otherwise. It is checked against the start time of the last poll.
@@ -1080,7 +1080,7 @@ Friend Class clsRemoteControl
                 StopZeit = Environment.TickCount + 600000
             End If
             Do
-                Stop1 = Environment.TickCount
+                StartZeit = Environment.TickCount
                 Kuevettenstatus = Me.GetCuvette
                 ' A reply whose first character is Chr(8) is treated as cuvette code "40".
                 If Asc(Kuevettenstatus) = 8 Then Kuevettenstatus = "40"
@@ -1104,9 +1104,9 @@ Friend Class clsRemoteControl
                 ' up to its MaxZeit.
                 Do
                     Application.DoEvents()
-                Loop Until Environment.TickCount > Stop1 + 1000 Or Me.MyParent._Software.Abbrechen _
+                Loop Until Environment.TickCount > StartZeit + 1000 Or Me.MyParent._Software.Abbrechen _
                      Or Me.disposed Or Me.MyParent.IsDisposed
-            Loop Until Stop1 > StopZeit Or Me.MyParent._Software.Abbrechen Or Me.disposed _
+            Loop Until StartZeit > StopZeit Or Me.MyParent._Software.Abbrechen Or Me.disposed _
                  Or Me.MyParent.IsDisposed
             Me.MyParent._Software.IsBusy = False
             Return "False"
