@@ -146,7 +146,7 @@ Friend Class clsUpdate
     Friend Sub GetHTTPZip(ByVal sURL As String, ByVal IsSecondUpdate As Boolean)
 
         Dim Buff(1024) As Byte
-        Dim lngLen As Integer = 0
+        Dim intLen As Integer = 0
         Dim TmpPath As String = System.IO.Path.GetTempPath
         Dim Cpolicy As System.Net.Cache.RequestCachePolicy = Nothing
 
@@ -216,13 +216,13 @@ Friend Class clsUpdate
                 Dim fsOutBinaryWriter As New System.IO.BinaryWriter(fsOutFile)
 
                 Do
-                    lngLen = fsInFile.Read(Buff, 0, 1024)
+                    intLen = fsInFile.Read(Buff, 0, 1024)
 
 
-                    fsOutBinaryWriter.Write(Buff, 0, lngLen)
+                    fsOutBinaryWriter.Write(Buff, 0, intLen)
 
-                    If MyParent.ToolStripProgressBar1.Value + lngLen <= MyParent.ToolStripProgressBar1.Maximum Then MyParent.ToolStripProgressBar1.Value += lngLen
-                Loop While Not lngLen = 0
+                    If MyParent.ToolStripProgressBar1.Value + intLen <= MyParent.ToolStripProgressBar1.Maximum Then MyParent.ToolStripProgressBar1.Value += intLen
+                Loop While Not intLen = 0
             End Using
             wResponse.Close()
             ULog.Append(" - http stream closed" & ControlChars.NewLine)
