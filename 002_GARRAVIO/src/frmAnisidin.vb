@@ -697,12 +697,12 @@ Friend Class frmAnisidin
     Private Sub RunSampleList()
         ' A row is flagged only after its cmdOK_Click has returned. Only flagged rows are removed
         ' afterwards, so rows skipped by a stop stay in the batch list.
-        Dim BooleanArray(ListTable.Rows.Count - 1) As Boolean
+        Dim ReadyMemory(ListTable.Rows.Count - 1) As Boolean
         Try
-            BooleanArray.Initialize()
+            ReadyMemory.Initialize()
             Dim ZeileA As DataRow
             For i As Integer = 0 To ListTable.Rows.Count - 1
-                BooleanArray(i) = False
+                ReadyMemory(i) = False
             Next
 
             For i As Integer = 0 To ListTable.Rows.Count - 1
@@ -724,15 +724,15 @@ Friend Class frmAnisidin
                 End If
                 If Not ListTable.Rows(i).Item(3).ToString = String.Empty Then txtBezeichnung.Text &= " / " & ListTable.Rows(i).Item(3).ToString
                 cmdOK_Click(New Object, New System.EventArgs)
-                BooleanArray(i) = True
+                ReadyMemory(i) = True
                 If Not chkProbenliste.Checked Then Exit For
             Next
 
             ' Rows are removed from the end so that the remaining indexes still match
-            ' BooleanArray.
+            ' ReadyMemory.
             For i As Integer = ListTable.Rows.Count - 1 To 0 Step -1
                 ZeileA = ListTable.Rows(i)
-                If BooleanArray(i) Then
+                If ReadyMemory(i) Then
                     ListTable.Rows.Remove(ZeileA)
                 End If
             Next
@@ -742,8 +742,8 @@ Friend Class frmAnisidin
         Catch ex As Exception
             WriteError("Sub RunSampleList", ex)
         Finally
-            BooleanArray = Nothing
-            BooleanArray = Nothing
+            ReadyMemory = Nothing
+            ReadyMemory = Nothing
         End Try
     End Sub
 
