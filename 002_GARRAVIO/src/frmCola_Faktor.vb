@@ -305,7 +305,7 @@ Friend Class frmCola_Faktor
         Try
             Dim ReportMessage As String = GetMethodText()
             If ReportMessage <> String.Empty Then
-                Clipboard.SetText(ReportMessage.ToString())
+                Clipboard.SetText(ReportMessage)
             End If
         Catch ex As Exception
             WriteError("Sub cmdCopy_Click", ex)
