@@ -250,7 +250,7 @@ Friend Class frmCola_Messen
 
     Private Sub SaveExportDataset(ByVal Ext() As Double, ByVal Value As Double, ByVal E2 As Double)
         Dim ExtinktionsString As String = String.Empty
-        Dim StellenNach_KommaFürExtWert As Integer = 0
+        Dim Nachkommastellen As Integer = 0
         Try
             ExportRow = ExportTable.NewRow
             ' OutOfRange is set in Messen when any reading exceeds 3.5. The exported result is
@@ -273,7 +273,7 @@ Friend Class frmCola_Messen
                 ExportRow.Item(7) = "mg/100ml"
             End If
 
-            StellenNach_KommaFürExtWert = 2
+            Nachkommastellen = 2
 
             ExportRow.Item(2) = txtBezeichnung.Text
             ExportRow.Item(3) = MyParent.Get_Date_String
@@ -284,13 +284,13 @@ Friend Class frmCola_Messen
 
             ' The export is always rounded to 2 decimals, whatever FehlerStellen gives the
             ' display.
-            ExportRow.Item(6) = Math.Round(Value, StellenNach_KommaFürExtWert)
+            ExportRow.Item(6) = Math.Round(Value, Nachkommastellen)
             ExportRow.Item(8) = ExtinktionsString
 
             ExportRow.Item(9) = "0"
             ExportRow.Item(10) = MyParent._MN_User.User_Name
             ExportRow.Item(11) = MyParent._Geraet.LetzteSeriennummer
-            ExportRow.Item(12) = StellenNach_KommaFürExtWert
+            ExportRow.Item(12) = Nachkommastellen
             ExportRow.Item(13) = True
 
             ExportRow.Item(16) = String.Empty ' TOC Ratio
