@@ -273,7 +273,7 @@ Friend Class frmCola_Messen
                 ExportRow.Item(7) = "mg/100ml"
             End If
 
-            Nachkommastellen = 2
+            Nachkommastellen = TestDezimalen
 
             ExportRow.Item(2) = txtBezeichnung.Text
             ExportRow.Item(3) = MyParent.Get_Date_String
