@@ -533,9 +533,9 @@ Friend Class frmCola_Messen
         Application.UseWaitCursor = False
     End Sub
     Private Function Messen() As Boolean
-        ' The local Abweichung holds the absolute difference between the two readings.
+        ' The local Differenz holds the absolute difference between the two readings.
         ' Me.Abweichung holds the percentage shown in the protocol.
-        Dim Abweichung As Double = Nothing
+        Dim Differenz As Double = Nothing
         Dim Extinktion As Double = Nothing
 
         Dim ErrMsg As String = String.Empty
@@ -663,7 +663,7 @@ Friend Class frmCola_Messen
             End If
 
             LetzteProbe = 0
-            Abweichung = 0
+            Differenz = 0
 
             ' With duplicate determination the loop reads two cuvettes into ProbeExtinktion(0) and
             ' (1). Otherwise it reads only slot 0.
@@ -749,19 +749,19 @@ Friend Class frmCola_Messen
                 ' Example: readings 0.500 and 0.510 give a difference of 0.010. Relative to 0.500
                 ' that is 2.0 %, relative to 0.510 it is 1.96 %. Above 1 % the sample is flagged,
                 ' and the larger percentage, rounded to 1 decimal, is kept, here 2.0.
-                Abweichung = Math.Abs(ProbeExtinktion(1) - ProbeExtinktion(0))
+                Differenz = Math.Abs(ProbeExtinktion(1) - ProbeExtinktion(0))
 
 
-                If (Abweichung / ProbeExtinktion(0)) > 0.01 Then
-                    Me.Abweichung = ((Abweichung / ProbeExtinktion(0)) * 100)
+                If (Differenz / ProbeExtinktion(0)) > 0.01 Then
+                    Me.Abweichung = ((Differenz / ProbeExtinktion(0)) * 100)
                     Me.Abweichung = Math.Round(Me.Abweichung, 1)
                     IstAbweichung = True
                 End If
 
-                If (Abweichung / ProbeExtinktion(1)) > 0.01 Then
+                If (Differenz / ProbeExtinktion(1)) > 0.01 Then
                     IstAbweichung = True
-                    If (Abweichung / ProbeExtinktion(1)) * 100 > Me.Abweichung Then
-                        Me.Abweichung = ((Abweichung / ProbeExtinktion(1)) * 100)
+                    If (Differenz / ProbeExtinktion(1)) * 100 > Me.Abweichung Then
+                        Me.Abweichung = ((Differenz / ProbeExtinktion(1)) * 100)
                         Me.Abweichung = Math.Round(Me.Abweichung, 1)
                     End If
                 End If
