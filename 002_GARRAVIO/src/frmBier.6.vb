@@ -720,7 +720,7 @@ Partial Friend Class frmBier
     ''' </summary>
     Private Shared Function GetError(ByVal ext As Double) As Double
         If ext < 0.501 Then
-            Return 0.005
+            Return frmUVIS.G_Error
         Else
             Return 0.01 * ext
         End If
