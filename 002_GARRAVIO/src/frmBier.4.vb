@@ -15,7 +15,7 @@ Partial Friend Class frmBier
     ByVal e As System.EventArgs) Handles cmdOK.Click
 
         Dim TempSave As Boolean = False
-        Dim Punkt As Integer
+        Dim StrichPosition As Integer
 
         Try
 
@@ -58,9 +58,9 @@ Partial Friend Class frmBier
                     ' "2-Pils" becomes "5-Pils", since the hyphen at index 1, 2 or 3 marks an old
                     ' prefix. "Pils" has no such hyphen and becomes "5-Pils" as well.
                     If AlteProbe = txtProbe.Text Then
-                        Punkt = txtProbe.Text.IndexOf("-", StringComparison.Ordinal)
-                        If Punkt = 1 Or Punkt = 2 Or Punkt = 3 Then
-                            txtProbe.Text = (MessZähler + 1).ToString(CI) & txtProbe.Text.Substring(Punkt)
+                        StrichPosition = txtProbe.Text.IndexOf("-", StringComparison.Ordinal)
+                        If StrichPosition = 1 Or StrichPosition = 2 Or StrichPosition = 3 Then
+                            txtProbe.Text = (MessZähler + 1).ToString(CI) & txtProbe.Text.Substring(StrichPosition)
                         Else
                             txtProbe.Text = (MessZähler + 1).ToString(CI) & "-" & txtProbe.Text
                         End If
