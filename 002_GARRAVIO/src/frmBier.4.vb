@@ -14,7 +14,7 @@ Partial Friend Class frmBier
     Private Sub cmdOK_Click(ByVal sender As System.Object, _
     ByVal e As System.EventArgs) Handles cmdOK.Click
 
-        Dim TempSave As Boolean = False
+        Dim IsTrennen As Boolean = False
         Dim StrichPosition As Integer
 
         Try
@@ -83,11 +83,11 @@ Partial Friend Class frmBier
             'Extern Send StarMeasurement message
             MyParent._MNMessage.Caller = Me
 
-            ' TempSave records whether this click disabled the disconnect controls, so
+            ' IsTrennen records whether this click disabled the disconnect controls, so
             ' SwitchButtonOff re-enables only what was turned off here. Every Exit Sub below this
             ' point must call it, because an exit skips the call after the Try.
             If MyParent.btnTrennen.Enabled Then
-                TempSave = True
+                IsTrennen = True
                 MyParent.btnTrennen.Enabled = False
                 MyParent.mnTrennen.Enabled = False
             End If
@@ -119,7 +119,7 @@ Partial Friend Class frmBier
                         Media.SystemSounds.Hand.Play()
                         txtFaktor.Focus()
                         MessungLäuft = False
-                        SwitchButtonOff(TempSave)
+                        SwitchButtonOff(IsTrennen)
                         Exit Sub
                     End If
                     TestIsMeasured = Calculate_Farbe()
@@ -137,7 +137,7 @@ Partial Friend Class frmBier
                         Media.SystemSounds.Hand.Play()
                         txtFaktor.Focus()
                         MessungLäuft = False
-                        SwitchButtonOff(TempSave)
+                        SwitchButtonOff(IsTrennen)
                         Exit Sub
                     End If
                     TestIsMeasured = Calculate_Karotine1()
@@ -147,7 +147,7 @@ Partial Friend Class frmBier
                         Media.SystemSounds.Hand.Play()
                         txtFaktor.Focus()
                         MessungLäuft = False
-                        SwitchButtonOff(TempSave)
+                        SwitchButtonOff(IsTrennen)
                         Exit Sub
                     End If
                     TestIsMeasured = Calculate_Karotine2()
@@ -166,7 +166,7 @@ Partial Friend Class frmBier
                         Media.SystemSounds.Hand.Play()
                         txtFaktor.Focus()
                         MessungLäuft = False
-                        SwitchButtonOff(TempSave)
+                        SwitchButtonOff(IsTrennen)
                         Exit Sub
                     End If
                     TestIsMeasured = Calculate_Thiobarbitur()
@@ -179,7 +179,7 @@ Partial Friend Class frmBier
                         Media.SystemSounds.Hand.Play()
                         txtFaktor.Focus()
                         MessungLäuft = False
-                        SwitchButtonOff(TempSave)
+                        SwitchButtonOff(IsTrennen)
                         Exit Sub
                     End If
                     TestIsMeasured = Calculate_Cyclamat()
@@ -189,14 +189,14 @@ Partial Friend Class frmBier
                         Media.SystemSounds.Hand.Play()
                         txtFaktor.Focus()
                         MessungLäuft = False
-                        SwitchButtonOff(TempSave)
+                        SwitchButtonOff(IsTrennen)
                         Exit Sub
                     End If
                     If Val(txtVolumen.Text) < 1 Then
                         Media.SystemSounds.Hand.Play()
                         txtVolumen.Focus()
                         MessungLäuft = False
-                        SwitchButtonOff(TempSave)
+                        SwitchButtonOff(IsTrennen)
                         Exit Sub
                     End If
                     TestIsMeasured = Calculate_Eisen()
@@ -206,7 +206,7 @@ Partial Friend Class frmBier
                         Media.SystemSounds.Hand.Play()
                         txtFaktor.Focus()
                         MessungLäuft = False
-                        SwitchButtonOff(TempSave)
+                        SwitchButtonOff(IsTrennen)
                         Exit Sub
                     End If
                     TestIsMeasured = Calculate_FAN()
@@ -216,7 +216,7 @@ Partial Friend Class frmBier
                         Media.SystemSounds.Hand.Play()
                         txtFaktor.Focus()
                         MessungLäuft = False
-                        SwitchButtonOff(TempSave)
+                        SwitchButtonOff(IsTrennen)
                         Exit Sub
                     End If
                     TestIsMeasured = Calculate_Karotine3()
@@ -235,7 +235,7 @@ Partial Friend Class frmBier
                         Media.SystemSounds.Hand.Play()
                         txtFaktor.Focus()
                         MessungLäuft = False
-                        SwitchButtonOff(TempSave)
+                        SwitchButtonOff(IsTrennen)
                         Exit Sub
                     End If
                     TestIsMeasured = Calculate_Kohlenhydrate()
@@ -279,7 +279,7 @@ Partial Friend Class frmBier
 
         ' These lines run after normal completion and after a caught exception.
         MessungLäuft = False
-        SwitchButtonOff(TempSave)
+        SwitchButtonOff(IsTrennen)
 
     End Sub
 
