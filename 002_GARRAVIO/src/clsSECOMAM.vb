@@ -125,8 +125,8 @@ Friend Class clsSECOMAM
     Private Function OpenFile(ByVal Pfad As String) As Boolean
         Dim Daten() As Byte = Nothing
         Dim Temp() As Byte = Nothing
-        Dim Values() As Double = Nothing
-        Dim Value() As Double = Nothing
+        Dim X() As Double = Nothing
+        Dim Y() As Double = Nothing
         Try
             ErrorMessage = String.Empty
             IsOK = True
@@ -163,16 +163,16 @@ Friend Class clsSECOMAM
             AB = AB - 1
 
             'arrays dimensionieren
-            ReDim Values(AB)
-            Values.Initialize()
-            ReDim Value(AB)
-            Value.Initialize()
+            ReDim X(AB)
+            X.Initialize()
+            ReDim Y(AB)
+            Y.Initialize()
             Dim Count As Integer = 0
             For i As Integer = 2 To Daten.Length - 18 Step 16
                 If Count = AB + 1 Then Exit For
                 Temp = CopyArray(Daten, i, 16)
-                Values(Count) = BitConverter.ToDouble(Temp, 0)
-                Value(Count) = BitConverter.ToDouble(Temp, 8)
+                X(Count) = BitConverter.ToDouble(Temp, 0)
+                Y(Count) = BitConverter.ToDouble(Temp, 8)
                 Count += 1
             Next
             ' The title is the 20 bytes at fixed offsets 13603 to 13622, padding included. A
@@ -190,7 +190,7 @@ Friend Class clsSECOMAM
             Using Normalisierung As New clsScanNormalizer(False, False)
                 With Normalisierung
                     .SetMyParent = MyParent
-                    tmp = .Normalize(Values, Value, 10)
+                    tmp = .Normalize(X, Y, 10)
                 End With
             End Using
 
@@ -213,8 +213,8 @@ Friend Class clsSECOMAM
         Finally
             Daten = Nothing
             Temp = Nothing
-            Values = Nothing
-            Value = Nothing
+            X = Nothing
+            Y = Nothing
         End Try
         ErrorMessage = String.Empty
         IsOK = True
