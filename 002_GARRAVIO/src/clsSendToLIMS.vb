@@ -989,7 +989,7 @@ Friend Class clsSendToLIMS
                     Dim UserValueName As String = dr(5).ToString.Trim()
                     Dim Seriennummer As String = dr(11).ToString.Trim
                     Dim Anwender As String = dr(10).ToString.Trim
-                    Dim Anwender1 As String = dr(20).ToString.Trim
+                    Dim Absorption As String = dr(20).ToString.Trim
                     ' This writes 0 into the caller's DataRow, not only into the export.
                     If dr(22) Is DBNull.Value Then dr(22) = 0
                     Dim NTU As String = dr(22).ToString.Trim
@@ -997,7 +997,7 @@ Friend Class clsSendToLIMS
                     Dim SampleType As String = dr(27).ToString.Trim
 
 
-                    Anwender1 = Anwender1.Replace(",", ".")
+                    Absorption = Absorption.Replace(",", ".")
                     TempString = TestValue.ToString(CI)
                     TempString = TempString.Replace(",", ".")
                     Datum = String.Empty
@@ -1033,7 +1033,7 @@ Friend Class clsSendToLIMS
                     ' ten with SampleType, followed by a blank line.
                     sb.Append(Datum & ";" & GetVarName(dr, AcronVariableTestName, "Value") & ";" & TempString & ControlChars.CrLf)
                     sb.Append(Datum & ";" & GetVarName(dr, AcronVariableTestName, "MethodNumber") & ";" & TestNo & ControlChars.CrLf)
-                    sb.Append(Datum & ";" & GetVarName(dr, AcronVariableTestName, "Absorbtion") & ";" & Anwender1 & ControlChars.CrLf)
+                    sb.Append(Datum & ";" & GetVarName(dr, AcronVariableTestName, "Absorbtion") & ";" & Absorption & ControlChars.CrLf)
                     sb.Append(Datum & ";" & GetVarName(dr, AcronVariableTestName, "Operator") & ";" & Anwender & ControlChars.CrLf)
                     sb.Append(Datum & ";" & GetVarName(dr, AcronVariableTestName, "Author") & ";" & Auftraggeber & ControlChars.CrLf)
                     sb.Append(Datum & ";" & GetVarName(dr, AcronVariableTestName, "SampleID") & ";" & UserValueName & ControlChars.CrLf)
