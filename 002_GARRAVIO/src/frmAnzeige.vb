@@ -264,12 +264,12 @@ Friend Class frmAnzeige
                 Exit Sub
             End If
 
-            Dim sX1 As String = MyParent._lang.GetLangVal("frmBericht", "SaveReport")
+            Dim Title As String = MyParent._lang.GetLangVal("frmBericht", "SaveReport")
 
-            Dim sX2 As String = MyParent._lang.GetLangVal("frmUVIS", "SaveFileDialog Filter TXT")
-            Dim sX3 As String = "*.txt"
+            Dim Filter As String = MyParent._lang.GetLangVal("frmUVIS", "SaveFileDialog Filter TXT")
+            Dim DefaultExt As String = "*.txt"
 
-            Dim pRes As frmUVIS.OpenPathResult = MyParent._Writer.GetSavePath(sX1, sX2, sX3, MyParent.Anzeige_Save_Path, "", 0, False)
+            Dim pRes As frmUVIS.OpenPathResult = MyParent._Writer.GetSavePath(Title, Filter, DefaultExt, MyParent.Anzeige_Save_Path, "", 0, False)
 
             If pRes.Result = DialogResult.OK Then
                 ' An empty path after OK is treated like empty content.
