@@ -185,8 +185,8 @@ Friend Class frmBericht
             End If
             Dim Titlebar As String = MyParent._lang.GetLangVal("frmBericht", "SaveReport")
             Dim Filter As String = MyParent._lang.GetLangVal("frmUVIS", "SaveFileDialog Filter TXT")
-            Dim Filter2 As String = "*.txt"
-            Dim OP As frmUVIS.OpenPathResult = MyParent._Writer.GetSavePath(Titlebar, Filter, Filter2, MyParent.Bericht_Save_Path, "", 0, False)
+            Dim DefaultExt As String = "*.txt"
+            Dim OP As frmUVIS.OpenPathResult = MyParent._Writer.GetSavePath(Titlebar, Filter, DefaultExt, MyParent.Bericht_Save_Path, "", 0, False)
             If OP.Result = Windows.Forms.DialogResult.OK Then
                 ' OK with an empty path is treated like an empty report: it beeps and saves
                 ' nothing.
