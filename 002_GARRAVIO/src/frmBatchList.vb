@@ -395,14 +395,14 @@ Friend Class frmBatchList
         Dim msg As String = String.Empty
 
         Try
-            Dim path, title, filter, name As String
+            Dim path, title, filter, defaultExt As String
 
             title = MyParent._lang.GetLangVal("frmBatchList", "SaveFileDialog Save List")
             filter = MyParent._lang.GetLangVal("frmBatchList", "SaveFileDialog Filter List")
 
-            name = "*.xml"
+            defaultExt = "*.xml"
 
-            Dim result As GARRAVIO.frmUVIS.OpenPathResult = MyParent._Writer.GetSavePath(title, filter, name, MyParent.Sample_List_Path, "", 0, False)
+            Dim result As GARRAVIO.frmUVIS.OpenPathResult = MyParent._Writer.GetSavePath(title, filter, defaultExt, MyParent.Sample_List_Path, "", 0, False)
 
             If result.Result = Windows.Forms.DialogResult.OK Then
                 If result.Path = String.Empty Then
