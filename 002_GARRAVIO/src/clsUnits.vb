@@ -81,20 +81,20 @@ Friend Class clsUnits
   End Property
   
   Private Sub FillList()
-    Dim tstr As String = frmUVIS.Data_Path & "\ini\units.ini"
+    Dim IniPfad As String = frmUVIS.Data_Path & "\ini\units.ini"
     Dim ts() As String = Nothing
     Try
       ' The list is cleared first so that assigning it again does not duplicate entries.
       Liste.Items.Clear()
 
-      If File.Exists(tstr) Then
+      If File.Exists(IniPfad) Then
         ' The file is read as windows-1252 so that characters such as µ and ° come through.
-        Dim tstr1 As String = MyParent._Writer.ReadText(tstr, FileMode.Open, System.Text.Encoding.GetEncoding("windows-1252"))
+        Dim Inhalt As String = MyParent._Writer.ReadText(IniPfad, FileMode.Open, System.Text.Encoding.GetEncoding("windows-1252"))
 
-        If tstr1 <> String.Empty Then
+        If Inhalt <> String.Empty Then
           ' The text is split on CR, then LF is stripped from every piece after the first, so both
           ' CRLF and CR line ends work. Blank lines become empty entries.
-          ts = tstr1.Split(CChar(ChrW(13)))
+          ts = Inhalt.Split(CChar(ChrW(13)))
 
           For a As Integer = 1 To ts.GetUpperBound(0)
             ts(a) = ts(a).Replace(ChrW(10), String.Empty)
