@@ -531,13 +531,13 @@ Friend Class frmBioScan
     ''' handler fired.
     ''' </summary>
     Private Sub NeuLaden()
-        Dim s1 As Integer = lstProbe.SelectedIndex
-        Dim s2 As Integer = lstFactor.SelectedIndex
+        Dim ProbeIndex As Integer = lstProbe.SelectedIndex
+        Dim FactorIndex As Integer = lstFactor.SelectedIndex
         lstProbe.SelectedIndex = -1
         InitializeDataTable()
         ReadScans()
-        lstProbe.SelectedIndex = s1
-        lstFactor.SelectedIndex = s2
+        lstProbe.SelectedIndex = ProbeIndex
+        lstFactor.SelectedIndex = FactorIndex
         CalculateTable()
     End Sub
     ''' <summary>
