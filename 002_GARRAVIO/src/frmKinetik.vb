@@ -59,7 +59,7 @@ Friend Class frmKinetik
     Private Correlation() As Double
 
     ''' <summary>
-    ''' PrintScale also uses the literal 15 for the axes and ticks. Changing these constants moves
+    ''' PrintScale also places the axis title at the literal x 15. Changing these constants moves
     ''' only part of the drawing.
     ''' </summary>
     Private Const Margin_X As Integer = 15
