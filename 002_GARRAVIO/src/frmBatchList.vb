@@ -582,13 +582,13 @@ Friend Class frmBatchList
                         dr(7) = ds.Tables(0).Rows(i)(4)
                         dt2.Rows.Add(dr)
                     Next i
-                    DGV.DataSource = dt2
+                    SetColumns(dt2)
                     MyParent.Batch_List = ds2
                     ' The converted list is the one shown, saved and cleared from here on.
                     ds = ds2
                     dt = dt2
                 Else
-                    DGV.DataSource = dt
+                    SetColumns(dt)
                     MyParent.Batch_List = ds
                 End If
 

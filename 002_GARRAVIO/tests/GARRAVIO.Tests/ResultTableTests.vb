@@ -271,6 +271,10 @@ Public Class ResultTableTests
             Auf(Sub()
                     Datei(Name)
                     b.cmdÖffnen.PerformClick()
+                End Sub)
+            ' The loaded list keeps the editor's columns: index and sampler position hidden.
+            Assert.Equal({False, False}, Auf(Function() {b.DGV.Columns(0).Visible, b.DGV.Columns(7).Visible}))
+            Auf(Sub()
                     b.txtAll.Text = "4"
                     b.cmdAll.PerformClick()
                     b.cmdOK.PerformClick()
