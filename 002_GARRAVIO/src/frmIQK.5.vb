@@ -641,7 +641,7 @@ Partial Friend Class frmIQK
                         End If
                     Else
                         If IsIQK Then
-                            nRowFilter = "[deleted]=False AND [" & XMLNames(2) & "]='" & lstAuswahl.Text.Trim.Replace("'", "''") & "' AND [LOT_TEST] = '' AND [" & XMLNames(13) & "]=True"
+                            nRowFilter = "[deleted]=False AND [" & XMLNames(2) & "]='" & lstAuswahl.Text.Trim.Replace("'", "''") & "' AND [" & XMLNames(13) & "]=True"
                         Else
                             nRowFilter = "[deleted]=False AND [" & XMLNames(2) & "]='" & lstAuswahl.Text.Trim.Replace("'", "''") & "' AND [LOT_TEST] = '' AND [" & XMLNames(13) & "]=True"
                         End If

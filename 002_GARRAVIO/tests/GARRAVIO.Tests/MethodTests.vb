@@ -673,6 +673,12 @@ Public Class MethodTests
                     GetType(DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(q.Grid1, {New DataGridViewCellEventArgs(0, Zeile.Index)})
                 End Sub)
             Assert.Equal({"4.8", "5", "4.5", "5.5", "T1"}, Auf(Function() {q.lbltxtMesswert.Text, q.lbltxtSollwert.Text, q.lbltxtGrenzeVon.Text, q.lbltxtGrenzeBis.Text, q.lbltxtTestLOT.Text}))
+            ' Chosen by its place, the measurement is listed as well.
+            Auf(Sub()
+                    q.rbtProbeort.Checked = True
+                    q.lstAuswahl.SelectedItem = Ort
+                End Sub)
+            Assert.Contains(Ort, Auf(Function() q.Grid1.Rows.Cast(Of DataGridViewRow).Select(Function(x) x.Cells(2).Value.ToString).ToArray))
         Finally
             Auf(Sub() Timer.Stop())
             Aufraeumen()
