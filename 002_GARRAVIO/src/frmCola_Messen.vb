@@ -880,7 +880,7 @@ Friend Class frmCola_Messen
         End Try
     End Function
     ''' <summary>
-    ''' Measures each batch row in order, then removes the rows that were attempted. Column 1 holds
+    ''' Measures each batch row in order, then removes the rows that were measured. Column 1 holds
     ''' the name, column 2 the type and column 3 an optional suffix.
     ''' </summary>
     Private Sub RunSampleList()
@@ -923,10 +923,11 @@ Friend Class frmCola_Messen
                     Me.txtBezeichnung.Text &= " / " & ListTable.Rows.Item(Cnt).Item(3).ToString
                 End If
 
+                Dim ZählerVorher As Integer = Zähler
                 cmdProbeMessen_Click(New Object, New EventArgs)
-                ' A row counts as used once its measurement was attempted, whether or not it
-                ' succeeded.
-                Used(Cnt) = True
+                ' A row counts as used only when its measurement succeeded (the counter advanced),
+                ' so a rejected or failed row stays in the list.
+                Used(Cnt) = Zähler > ZählerVorher
                 If Not chkUseList.Checked Then Exit For
 
             Next

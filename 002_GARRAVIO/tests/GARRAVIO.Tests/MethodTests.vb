@@ -743,7 +743,15 @@ Public Class MethodTests
             Dim o As frmOnline = Offen(Of frmOnline)()
             Dim Zeile() As Object = Auf(Function() CType(o.Grid1.Rows(o.Grid1.Rows.Count - 1).DataBoundItem, DataRowView).Row.ItemArray)
             Assert.Equal({"977", "28.8", "mg/100ml"}, {Zeile(0).ToString, Zeile(6).ToString, Zeile(7).ToString})
+            ' A list sample of type 1 (syrup) needs a weight typed in: it stays in the list unmeasured.
+            Auf(Sub()
+                    f.Batch_List.Tables(0).Rows.Add(Nothing, "Sirup", 1, "", False, 0, 0, "")
+                    m.chkUseList.Checked = True
+                    m.cmdProbeMessen.PerformClick()
+                End Sub)
+            Assert.Equal({"Sirup"}, Auf(Function() f.Batch_List.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r(1).ToString).ToArray))
         Finally
+            Auf(Sub() f.Batch_List.Tables(0).Rows.Clear())
             Aufraeumen()
         End Try
     End Sub
