@@ -754,9 +754,9 @@ Friend Class clsDrawScan
                                     ' MarginY below the plot top offset, about 10 px under the
                                     ' axis at margin 35.
                                     St_Y = CInt((MarginY * 1.3) + Höhe)
-                                    ' 0.5 is added before rounding. Example: a tick pixel mapping
-                                    ' to 399.6 becomes 400.1 and is shown as 400.
-                                    StrichWert = invXstr(ZählerX, prscan) + 0.5
+                                    ' The label is the data value under the tick pixel, rounded by
+                                    ' the lines below. Example: a tick pixel at 399.6 shows 400.
+                                    StrichWert = invXstr(ZählerX, prscan)
                                     'try to show zoomimage on abzisse in 0.01 steps
                                     If MyParent._Scan_Settings.Is_Zoom_Image = True Then
                                         If MyParent._Scan_Settings.Zoom_Level > 1 Then

@@ -388,6 +388,39 @@ Public Class ScanTests
         Ereignis("OnMouseUp").Invoke(c, {New MouseEventArgs(Knopf, 1, X2, Y2, 0)})
     End Sub
 
+    ''' <summary>
+    ''' Whether Text stands in the band of the axis labels under the plot (its lowest 45 px), drawn as
+    ''' the scan window draws its labels (Arial 9 bold in the grid colour on white).
+    ''' </summary>
+    Private Shared Function Beschriftet(ByVal Bild As Drawing.Bitmap, ByVal Text As String, ByVal Farbe As Drawing.Color) As Boolean
+        Using Muster As New Drawing.Bitmap(100, 30), g As Drawing.Graphics = Drawing.Graphics.FromImage(Muster),
+              Schrift As New Drawing.Font("Arial", 9, Drawing.FontStyle.Bold), Pinsel As New Drawing.SolidBrush(Farbe)
+            g.Clear(Drawing.Color.White)
+            g.DrawString(Text, Schrift, Pinsel, 0, 0)
+            Dim Tinte As New List(Of Drawing.Point)
+            For x As Integer = 0 To Muster.Width - 1
+                For y As Integer = 0 To Muster.Height - 1
+                    If Muster.GetPixel(x, y).ToArgb <> Drawing.Color.White.ToArgb Then Tinte.Add(New Drawing.Point(x, y))
+                Next
+            Next
+            Dim x0 As Integer = Tinte.Min(Function(p) p.X), y0 As Integer = Tinte.Min(Function(p) p.Y)
+            Dim w As Integer = Tinte.Max(Function(p) p.X) - x0 + 1, h As Integer = Tinte.Max(Function(p) p.Y) - y0 + 1
+            For Y As Integer = Bild.Height - 45 To Bild.Height - h
+                For X As Integer = 0 To Bild.Width - w
+                    Dim Gleich As Boolean = True
+                    For dx As Integer = 0 To w - 1
+                        For dy As Integer = 0 To h - 1
+                            If Bild.GetPixel(X + dx, Y + dy).ToArgb <> Muster.GetPixel(x0 + dx, y0 + dy).ToArgb Then Gleich = False : Exit For
+                        Next
+                        If Not Gleich Then Exit For
+                    Next
+                    If Gleich Then Return True
+                Next
+            Next
+        End Using
+        Return False
+    End Function
+
     ''' <summary>A photometer scan from Von (400) to 600 nm of a sample with peaks at 450 and 540 nm.</summary>
     Private Function ScanMitPeaks(Optional ByVal Von As Double = 400) As frmUVIS.Scan
         Dim f As frmUVIS = Main()
@@ -471,6 +504,9 @@ Public Class ScanTests
                     Maus(f._Scan_Fenster.PictureBox1, MouseButtons.Left, 100, 100, 300, 250)
                     Assert.Equal(1, f._Scan_Settings.Zoom_Level)
                     Assert.True(f._Scan_Settings.End_Zoom_Value_X < 400)
+                    ' The first X label (zoom level 1: one decimal) is the zoom start.
+                    Dim Start As String = Math.Round(f._Scan_Settings.Start_Zoom_Value_X, 1).ToString(Globalization.CultureInfo.InvariantCulture)
+                    Assert.True(Beschriftet(New Drawing.Bitmap(f._Scan_Fenster.PictureBox1.Image), Start, f._Draw_Settings.Grid_Color), "no X label " & Start)
                     f._Scan_Fenster.cmdAusZoomen.PerformClick()
                     Assert.Equal(0, f._Scan_Settings.Zoom_Level)
                 End Sub)
