@@ -553,6 +553,8 @@ Friend Class frmBioanalytik
                 Korrekturfaktor(1) = RawNullNull(1) / RawExtNull(1)
             End If
 
+            Warnung(0) = String.Empty
+            Warnung(1) = String.Empty
             If (RadioButton4.Checked = True) Then
                 CalcZeroResult()
             Else

@@ -358,6 +358,47 @@ Public Class EnzymeBreweryTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub BioanalyticsWarnsOfTooHighAnAbsorbanceOnlyInItsOwnProtocol()
+        Dim f As frmUVIS = Verbunden()
+        Auf(Sub() f.mnBio.PerformClick())
+        Dim b As frmBioanalytik = Auf(Function() Application.OpenForms.OfType(Of frmBioanalytik).First)
+        ' Answers Yes when the photometer still holds the bio method (299) of an earlier run.
+        Dim Ja As System.Windows.Forms.Timer = Auf(Function()
+                                                       Dim t As New System.Windows.Forms.Timer With {.Interval = 200}
+                                                       AddHandler t.Tick, Sub()
+                                                                              For Each k As Button In Application.OpenForms.Cast(Of Form).Where(Function(d) d.GetType.Name = "MessageBoxForm" AndAlso d.Visible).SelectMany(Function(d) d.Controls.OfType(Of Button)).ToList
+                                                                                  If k.Text.Replace("&", "") = "Yes" Then k.PerformClick()
+                                                                              Next
+                                                                          End Sub
+                                                       t.Start()
+                                                       Return t
+                                                   End Function)
+        Dim Protokolle As New List(Of String)
+        Try
+            Auf(Sub()
+                    b.txtID.Text = "DNA"
+                    b.txtBezeichnung.Text = "S"
+                End Sub)
+            ' 3.4 lies above the warning limit 3.3 and below the out-of-range limit 3.5.
+            For Each Wert As String In {"3.4", "0.5"}
+                b.BeginInvoke(Sub() b.cmdOK.PerformClick())
+                Kuevette(f, "zero", "0")
+                Kuevette(f, "sample", Wert)
+                Warte(Function() b.lblFormel.Text.EndsWith("ml"))
+                Auf(Sub() b.cmdCopy.PerformClick())
+                Protokolle.Add(Auf(Function() Clipboard.GetText()))
+            Next
+            Assert.Contains("Absorbance too high", Protokolle(0))
+            Assert.DoesNotContain("Absorbance too high", Protokolle(1))
+        Finally
+            Auf(Sub()
+                    Ja.Stop()
+                    b.Close()
+                End Sub)
+        End Try
+    End Sub
+
     ''' <summary>Connected main window, with an empty cell holder.</summary>
     Private Shared Function Verbunden() As frmUVIS
         Dim f As frmUVIS = Main()
