@@ -866,7 +866,8 @@ Friend Class frmFarbrechner
     'Ausgabe der L*u*v*-Werte in den Scrollbars
     Private Sub SetLuv()
         Luv_From_xyz()
-        ' Same ±130 limit as for L*a*b*, so the values fit sbus and sbvs.
+        ' Same limits as for L*a*b*, so the values fit sbL2, sbus and sbvs.
+        If Luv(0) > 100D Then Luv(0) = 100
         If Luv(1) > 130D Then Luv(1) = 130
         If Luv(2) > 130D Then Luv(2) = 130
         If Luv(1) < -130D Then Luv(1) = -130
@@ -879,8 +880,9 @@ Friend Class frmFarbrechner
     'Ausgabe der L*a*b*-Werte in den Scrollbars
     Private Sub setLab()
         Lab_From_XYZ()
-        ' a* and b* are clamped to ±130 to fit sbas and sbbs (±1300 tenths). L* is not clamped
-        ' here.
+        ' L* is clamped to 100 to fit sbL1 (1000 tenths), a* and b* to ±130 to fit sbas and sbbs
+        ' (±1300 tenths). Y above the white's Y gives L* above 100.
+        If Lab(0) > 100D Then Lab(0) = 100
         If Lab(1) > 130D Then Lab(1) = 130
         If Lab(2) > 130D Then Lab(2) = 130
         If Lab(1) < -130D Then Lab(1) = -130

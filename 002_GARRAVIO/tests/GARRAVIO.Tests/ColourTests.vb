@@ -363,4 +363,34 @@ Public Class ColourTests
         f._Color_Settings.Farbmodus = Alt
     End Sub
 
+    ''' <summary>Opens the colour calculator as the user does: F4 held in the sample name box, then a double click on it.</summary>
+    Private Shared Function Farbrechner(ByVal Farbe As frmFarbe) As frmFarbrechner
+        Dim Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Auf(Sub()
+                GetType(Control).GetMethod("OnKeyDown", Flags).Invoke(Farbe.txtProbe, {New KeyEventArgs(Keys.F4)})
+                GetType(Control).GetMethod("OnMouseDoubleClick", Flags).Invoke(Farbe.txtProbe, {New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0)})
+                GetType(Control).GetMethod("OnKeyUp", Flags).Invoke(Farbe.txtProbe, {New KeyEventArgs(Keys.F4)})
+            End Sub)
+        Return Auf(Function() Application.OpenForms.OfType(Of frmFarbrechner).Single)
+    End Function
+
+    <Fact>
+    Public Sub TheColourCalculatorKeepsWorkingAfterYIsMovedAboveTheWhite()
+        Dim f As frmUVIS = Main()
+        Dim Texte As New List(Of String), Boxen As System.Windows.Forms.Timer = Nothing
+        Dim Farbe As frmFarbe = Oeffnen(f, Texte, Boxen)
+        Dim Rechner As frmFarbrechner = Farbrechner(Farbe)
+        ' Y = 130 is above the white's 100 (L* 110, shown as 100); Y = 50 then gives L* = 116 * 0.5^(1/3) - 16.
+        Dim L() As Double = Auf(Function()
+                                    Rechner.sbGY.Value = 13000
+                                    Dim Oben As Double = Val(Rechner.txtL1.Text)
+                                    Rechner.sbGY.Value = 5000
+                                    Return New Double() {Oben, Val(Rechner.txtL1.Text)}
+                                End Function)
+        Assert.Equal(100, L(0), 1)
+        Assert.Equal(116 * 0.5 ^ (1 / 3) - 16, L(1), 1)
+        Auf(Sub() Rechner.Close())
+        Schliessen(Farbe, Boxen)
+    End Sub
+
 End Class
