@@ -268,7 +268,7 @@ Partial Friend Class clsColor : Implements IDisposable
             RV(j) = New Double(n) {}
         Next
         Try
-            Mat = CType(Mat.Clone, Double()())
+            Mat = Array.ConvertAll(Mat, Function(r) CType(r.Clone, Double()))
             For i = 0 To n
                 For k = 0 To n
                     RV(k)(i) = (0)

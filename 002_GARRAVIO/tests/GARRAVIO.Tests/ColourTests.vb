@@ -393,4 +393,26 @@ Public Class ColourTests
         Schliessen(Farbe, Boxen)
     End Sub
 
+    <Fact>
+    Public Sub TheColourCalculatorGivesTheWhiteOfTheRgbSpaceForWhiteEveryTime()
+        Dim f As frmUVIS = Main()
+        Dim Texte As New List(Of String), Boxen As System.Windows.Forms.Timer = Nothing
+        Dim Farbe As frmFarbe = Oeffnen(f, Texte, Boxen)
+        Dim Rechner As frmFarbrechner = Farbrechner(Farbe)
+        ' Each RGB move converts back to XYZ; after the last one RGB is 255/255/255, and the RGB
+        ' space the program starts with (0, Adobe RGB) has the D65 white 95.05/100/108.88.
+        Dim XYZ() As Double = Auf(Function()
+                                      Rechner.sbR.Value = 254
+                                      Rechner.sbR.Value = 255
+                                      Rechner.sbG.Value = 255
+                                      Rechner.sbB.Value = 255
+                                      Return New Double() {Val(Rechner.txtGX.Text), Val(Rechner.txtGY.Text), Val(Rechner.txtGZ.Text)}
+                                  End Function)
+        Assert.Equal(95.047, XYZ(0), 1)
+        Assert.Equal(100, XYZ(1), 1)
+        Assert.Equal(108.883, XYZ(2), 1)
+        Auf(Sub() Rechner.Close())
+        Schliessen(Farbe, Boxen)
+    End Sub
+
 End Class
