@@ -100,7 +100,7 @@ Partial Friend Class clsColor
         CalibrationPoint(11) = New Double() {7, 89.9, -8.1, 81}
         CalibrationPoint(12) = New Double() {5, 92.6, -11.2, 70.5}
         CalibrationPoint(13) = New Double() {4, 93.8, -12.3, 63.4}
-        CalibrationPoint(14) = New Double() {3, 95.1, -18.8, 54.5}
+        CalibrationPoint(14) = New Double() {3, 95.1, -12.8, 54.5}
         CalibrationPoint(15) = New Double() {2, 96.5, -12, 41.7}
         CalibrationPoint(16) = New Double() {1, 97.7, -5.6, 30.1}
         Return (CalibrationPoint)

@@ -415,4 +415,28 @@ Public Class ColourTests
         Schliessen(Farbe, Boxen)
     End Sub
 
+    <Fact>
+    Public Sub TheIodineScaleOfTheFortyMillimetreCellRunsThroughItsThreePoint()
+        Dim f As frmUVIS = Main()
+        Dim Texte As New List(Of String), Boxen As System.Windows.Forms.Timer = Nothing
+        Dim Farbe As frmFarbe = Oeffnen(f, Texte, Boxen)
+        Leerzelle = "cell=40"
+        Try
+            Messen(f, Farbe, "Iod 40 mm", "cell=40", "absorbance=0.05")
+        Finally
+            Leerzelle = "cell=10"
+        End Try
+        Dim Skala()() As Double = Auf(Function()
+                                          Farbe.lstFarbmessung.SelectedIndex = 8
+                                          Farbe.cmdNormfarbtafel.PerformClick()
+                                          Dim Tafel As frmNormfarbtafel = Application.OpenForms.OfType(Of frmNormfarbtafel).First
+                                          Return CType(GetType(frmNormfarbtafel).GetField("ScaleValues", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Tafel), Double()())
+                                      End Function)
+        ' Rows 4, 3 and 2 mg/100 ml (iodine value, x, y): 3 lies on the way from 4 to 2, within 0.004 of the chord.
+        Dim P4() As Double = Skala.Single(Function(r) r(0) = 4), P3() As Double = Skala.Single(Function(r) r(0) = 3), P2() As Double = Skala.Single(Function(r) r(0) = 2)
+        Dim Abstand As Double = Math.Abs((P2(1) - P4(1)) * (P3(2) - P4(2)) - (P2(2) - P4(2)) * (P3(1) - P4(1))) / Math.Sqrt((P2(1) - P4(1)) ^ 2 + (P2(2) - P4(2)) ^ 2)
+        Assert.True(Abstand < 0.004, Abstand.ToString)
+        Schliessen(Farbe, Boxen)
+    End Sub
+
 End Class
