@@ -29,6 +29,11 @@ Friend Class clsCOM_Checker
     Private MyProcessName As String = String.Empty
     Private dicCOM As Dictionary(Of String, Integer) = Nothing
     Private WithEvents Uhr As System.Timers.Timer = Nothing
+    ''' <summary>
+    ''' Guards dsCOM, dtCOM and dicCOM: the timer reloads them on a thread pool thread while the UI
+    ''' thread checks and registers ports.
+    ''' </summary>
+    Private ReadOnly COMSperre As New Object
 
     Friend ReadOnly Property IsDisposed() As Boolean
         Get
@@ -86,21 +91,23 @@ Friend Class clsCOM_Checker
             ProzessIDs = Nothing
             ReservationPath = String.Empty
 
-            If dtCOM IsNot Nothing Then
-                dtCOM.Dispose()
+            SyncLock COMSperre
+                If dtCOM IsNot Nothing Then
+                    dtCOM.Dispose()
 
-            End If
-            dtCOM = Nothing
+                End If
+                dtCOM = Nothing
 
-            If dsCOM IsNot Nothing Then
-                dsCOM.Dispose()
+                If dsCOM IsNot Nothing Then
+                    dsCOM.Dispose()
 
 
-            End If
+                End If
 
-            dsCOM = Nothing
-            dicCOM.Clear()
-            dicCOM = Nothing
+                dsCOM = Nothing
+                dicCOM.Clear()
+                dicCOM = Nothing
+            End SyncLock
 
         Catch ex As Exception
             WriteError("Sub CleanUp", ex)
@@ -337,17 +344,19 @@ Friend Class clsCOM_Checker
     Friend Function Is_COM_Free(ByVal PortName As String) As Boolean
 
         ' A port is free if it is not listed, or if its entry equals this process's ID.
-        If dicCOM.ContainsKey(PortName) = True Then
+        SyncLock COMSperre
+            If dicCOM.ContainsKey(PortName) = True Then
 
-            Dim PID As Integer = dicCOM(PortName)
+                Dim PID As Integer = dicCOM(PortName)
 
-            If PID = MyProcessID Then
-                Return True
-            Else
-                Return False
+                If PID = MyProcessID Then
+                    Return True
+                Else
+                    Return False
+                End If
+
             End If
-
-        End If
+        End SyncLock
 
         Return True
 
@@ -360,21 +369,23 @@ Friend Class clsCOM_Checker
 
             ' A port that is already listed is neither re-registered nor written to the file
             ' again.
-            If dicCOM.ContainsKey(PortName) = False Then
+            SyncLock COMSperre
+                If dicCOM.ContainsKey(PortName) = False Then
 
-                dicCOM.Add(PortName, MyProcessID)
-                r = dtCOM.NewRow
-                r("PORT_NAME") = PortName
-                r("USER") = User
-                r("USED_FOR") = UsedFor
-                r("PROCESS_ID") = Me.MyProcessID
-                r("APP_NO") = StartAppNo
+                    dicCOM.Add(PortName, MyProcessID)
+                    r = dtCOM.NewRow
+                    r("PORT_NAME") = PortName
+                    r("USER") = User
+                    r("USED_FOR") = UsedFor
+                    r("PROCESS_ID") = Me.MyProcessID
+                    r("APP_NO") = StartAppNo
 
-                dtCOM.Rows.Add(r)
+                    dtCOM.Rows.Add(r)
 
-                SaveDataset()
+                    SaveDataset()
 
-            End If
+                End If
+            End SyncLock
 
         Catch ex As Exception
             WriteError("Sub Register_COM, PortName = " & PortName, ex)
@@ -400,7 +411,9 @@ Friend Class clsCOM_Checker
 
             ' Reloading is only needed while another copy can be changing the file.
             If CountMe() > 1 Then
-                ClearTable()
+                SyncLock COMSperre
+                    ClearTable()
+                End SyncLock
             End If
 
         Catch ex As Exception
