@@ -748,6 +748,8 @@ Friend Class clsMessageWriter
                 Dim EncodingString As String = FindEncoding(Gesamtbuffer)
                 If EncodingString.Length > 0 Then
                     Data_Write.Append(Gesamtbuffer.Replace(EncodingString, E.WebName))
+                Else
+                    Data_Write.Append(Gesamtbuffer)
                 End If
             Else
                 Data_Write.Append(Filekopf & """1.0"" encoding=""" & E.WebName & """ standalone=""yes""?>" & ControlChars.CrLf)
