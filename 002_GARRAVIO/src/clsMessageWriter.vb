@@ -290,7 +290,7 @@ Friend Class clsMessageWriter
             Meldungstext &= ControlChars.CrLf
             Meldungstext &= Fehlermeldung
 
-            Call Me.SaveText(Meldungstext, FehlerPfad, FileMode.Append, Encoding.GetEncoding("windows-1252"))
+            If Not Me.SaveText(Meldungstext, FehlerPfad, FileMode.Append, Encoding.GetEncoding("windows-1252")) Then Return False
             FehlerZähler += 1
 
             Return True
@@ -474,7 +474,8 @@ Friend Class clsMessageWriter
             Temp &= ControlChars.CrLf
             Temp &= ex.ToString
 
-            If Me.SaveError(Temp) = False Then
+            ' A failure to write the error log itself goes to the log writer, not back into SaveError.
+            If Path = FehlerPfad OrElse Me.SaveError(Temp) = False Then
                 Call CheckLogWriter(Temp)
             End If
         End Try

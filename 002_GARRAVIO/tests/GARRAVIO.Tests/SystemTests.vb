@@ -66,6 +66,24 @@ Public Class SystemTests
     End Sub
 
     <Fact>
+    Public Sub SettingsAreSavedWhileAnotherProgramHoldsTheLogFiles()
+        Dim f As frmUVIS = Main()
+        ' Neither the system log nor the error log can be written: the settings are saved all the same.
+        Using Sys As New FileStream(f._Writer.Sys_Log_Path, FileMode.Append, FileAccess.Write, FileShare.None),
+              Fehler As New FileStream(f._Writer.Error_Log_Path, FileMode.Append, FileAccess.Write, FileShare.None)
+            Auf(Sub() f.mnAllgemeinEinstellungen.PerformClick())
+            Dim d As frmEinstellungen = Fenster(Of frmEinstellungen)()
+            Dim Texte As New List(Of String)
+            Dim t As System.Windows.Forms.Timer = Auf(Function() Meldungen(Texte))
+            Auf(Sub() d.cmdOK.PerformClick())
+            Auf(Sub() t.Stop())
+            ' The note "settings saved".
+            Assert.Contains(Texte, Function(m) m.EndsWith(" " & f._lang.GetLangVal("General", "MessageBox Hinweis")))
+            Schliessen(d)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LogWindowShowsTheSystemLog()
         Dim f As frmUVIS = Main()
         Auf(Sub() f.mnLOGFiles.PerformClick())
