@@ -346,7 +346,9 @@ Partial Friend Class frmFarbe
                 ' Marks the next measurement as new when no colour value has been used for a
                 ' calculation yet.
                 If Not IsCalculated Then chkNeu1.Checked = True
-                cmdDeleteRef.Enabled = True
+                If MyParent._MN_User.Is_Administrator Then
+                    cmdDeleteRef.Enabled = True
+                End If
                 lstFarbmessung.Enabled = False
                 lstLicht.Enabled = False
                 rbt10Grad.Enabled = False

@@ -363,6 +363,51 @@ Public Class ColourTests
         f._Color_Settings.Farbmodus = Alt
     End Sub
 
+    ''' <summary>Saves the last measurement as a reference (a new name) and picks it in the reference list.</summary>
+    Private Shared Sub Referenz(ByVal Farbe As frmFarbe, ByVal Name As String)
+        Name &= " " & DateTime.Now.Ticks.ToString
+        Auf(Sub()
+                Farbe.txtRefName.Text = Name
+                Farbe.cmdSaveRef.PerformClick()
+            End Sub)
+        ' Saving selects it already; the user picks it as any other entry of the list.
+        Auf(Sub()
+                Farbe.lstRef.SelectedIndex = -1
+                Farbe.lstRef.SelectedItem = Farbe.lstRef.Items.Cast(Of Object).First(Function(o) o.ToString.StartsWith(Name & " "))
+            End Sub)
+    End Sub
+
+    ''' <summary>Sets the scale, no reference and no comparison (the window stays open between tests); gives the scale it had.</summary>
+    Private Shared Function Skala(ByVal Farbe As frmFarbe, ByVal Index As Integer, Optional ByVal Delta As Boolean = False) As Integer
+        Return Auf(Function()
+                       Dim Vorher As Integer = Farbe.lstFarbmessung.SelectedIndex
+                       Farbe.lstRef.SelectedIndex = -1
+                       Farbe.chkDelta.Checked = False
+                       Farbe.lstFarbmessung.SelectedIndex = Index
+                       Farbe.chkDelta.Checked = Delta
+                       Return Vorher
+                   End Function)
+    End Function
+
+    <Fact>
+    Public Sub AUserWhoIsNoAdministratorCannotDeleteAPickedReference()
+        Dim f As frmUVIS = Main()
+        Dim Admin As Boolean = f._MN_User.Is_Administrator
+        Dim Texte As New List(Of String), Boxen As System.Windows.Forms.Timer = Nothing
+        Dim Farbe As frmFarbe = Oeffnen(f, Texte, Boxen)
+        Dim Vorher As Integer = Skala(Farbe, 0)
+        Try
+            Messen(f, Farbe, "Referenz Benutzer", "cell=10", "absorbance=0.2")
+            Auf(Sub() f._MN_User.Is_Administrator = False)
+            Referenz(Farbe, "Ref Benutzer")
+            Assert.False(Auf(Function() Farbe.cmdDeleteRef.Enabled))
+        Finally
+            Auf(Sub() f._MN_User.Is_Administrator = Admin)
+            Skala(Farbe, Vorher)
+        End Try
+        Schliessen(Farbe, Boxen)
+    End Sub
+
     ''' <summary>Opens the colour calculator as the user does: F4 held in the sample name box, then a double click on it.</summary>
     Private Shared Function Farbrechner(ByVal Farbe As frmFarbe) As frmFarbrechner
         Dim Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
