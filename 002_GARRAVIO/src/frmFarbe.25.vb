@@ -552,7 +552,7 @@ Partial Friend Class frmFarbe
 
                 End If
 
-                If ret.IndexOf("2", StringComparison.Ordinal) > -1 Then
+                If ret.IndexOf("2", StringComparison.Ordinal) > -1 And ret.IndexOf("20", StringComparison.Ordinal) < 0 Then
 
                     ret = "2"
 

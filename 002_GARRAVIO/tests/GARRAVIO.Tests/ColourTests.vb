@@ -408,6 +408,46 @@ Public Class ColourTests
         Schliessen(Farbe, Boxen)
     End Sub
 
+    <Fact>
+    Public Sub AFavouriteSavedForTheTwentyMillimetreCellKeepsThatCell()
+        Dim f As frmUVIS = Main()
+        Dim Texte As New List(Of String), Boxen As System.Windows.Forms.Timer = Nothing
+        Dim Farbe As frmFarbe = Oeffnen(f, Texte, Boxen)
+        ' The name, then the path length: with the cell identification on and no cell marked, the window asks for it.
+        Dim Antworten As New Queue(Of String)({"Fav 20 mm " & DateTime.Now.Ticks.ToString, "20"})
+        Dim t As New System.Windows.Forms.Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               For Each d As frmTopInputBox In Application.OpenForms.OfType(Of frmTopInputBox).Where(Function(o) o.Visible).ToList
+                                   d.TextBox1.Text = If(Antworten.Count > 0, Antworten.Dequeue, "20")
+                                   d.cmdAusführen.PerformClick()
+                               Next
+                           End Sub
+        Dim Kennung As Boolean = Auf(Function() Farbe.chkKuevettenkennung.Checked)
+        Dim Zelle20 As System.Drawing.Color
+        Try
+            Auf(Sub()
+                    Farbe.chkKuevettenkennung.Checked = False
+                    Farbe.chkKuevettenkennung.Checked = True
+                    Dim Vorher As Integer = Farbe.lstFavoriten.Items.Count
+                    t.Start()
+                    Farbe.cmdAddToList.PerformClick()
+                    t.Stop()
+                    Farbe.lstFavoriten.SelectedIndex = Vorher
+                End Sub)
+            Zelle20 = Auf(Function() Farbe.lblCal20.ForeColor)
+        Finally
+            ' Back to the 10 mm cell the other tests measure with (a double click on its label).
+            Auf(Sub()
+                    Farbe.lstFavoriten.SelectedIndex = -1
+                    Farbe.chkKuevettenkennung.Checked = True
+                    GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(Farbe.lblCal10, {EventArgs.Empty})
+                    Farbe.chkKuevettenkennung.Checked = Kennung
+                End Sub)
+        End Try
+        Assert.Equal(System.Drawing.Color.FromArgb(0, 210, 0), Zelle20)
+        Schliessen(Farbe, Boxen)
+    End Sub
+
     ''' <summary>Opens the colour calculator as the user does: F4 held in the sample name box, then a double click on it.</summary>
     Private Shared Function Farbrechner(ByVal Farbe As frmFarbe) As frmFarbrechner
         Dim Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
