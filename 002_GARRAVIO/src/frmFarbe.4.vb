@@ -163,7 +163,7 @@ Partial Friend Class frmFarbe
                 dL = Round(LStern(0)(KuevettenIndex) - ColorRefValues(0), 2)
                 du = Round(ustern(0) - ColorRefValues(19), 2)
                 dv = Round(vstern(0) - ColorRefValues(20), 2)
-                dSuv = Round(cuv(0) - ColorRefValues(21), 2)
+                dSuv = Round(Suv(0) - ColorRefValues(21), 2)
                 dCuv = Round(cuv(0) - ColorRefValues(22), 2)
                 dHuv = Round(huv(0) - ColorRefValues(23), 2)
 

@@ -363,6 +363,13 @@ Public Class ColourTests
         f._Color_Settings.Farbmodus = Alt
     End Sub
 
+    ''' <summary>The value of the last match of Muster (its first group) in a report text.</summary>
+    Private Shared Function Letzter(ByVal Text As String, ByVal Muster As String) As Double
+        Dim Treffer = System.Text.RegularExpressions.Regex.Matches(Text, Muster)
+        Assert.True(Treffer.Count > 0, Muster & " not in: " & Text)
+        Return Double.Parse(Treffer(Treffer.Count - 1).Groups(1).Value, Globalization.CultureInfo.InvariantCulture)
+    End Function
+
     ''' <summary>Saves the last measurement as a reference (a new name) and picks it in the reference list.</summary>
     Private Shared Sub Referenz(ByVal Farbe As frmFarbe, ByVal Name As String)
         Name &= " " & DateTime.Now.Ticks.ToString
@@ -388,6 +395,11 @@ Public Class ColourTests
                        Return Vorher
                    End Function)
     End Function
+
+    Private Shared Sub Blass(ByVal f As frmUVIS, ByVal Farbe As frmFarbe, ByVal Name As String)
+        File.WriteAllText(Path.Combine(Geraeteordner, "blass.txt"), "450;0.3" & vbLf & "550;0" & vbLf)
+        Messen(f, Farbe, Name, "cell=10", "spectrum=blass.txt")
+    End Sub
 
     <Fact>
     Public Sub AUserWhoIsNoAdministratorCannotDeleteAPickedReference()
@@ -445,6 +457,29 @@ Public Class ColourTests
                 End Sub)
         End Try
         Assert.Equal(System.Drawing.Color.FromArgb(0, 210, 0), Zelle20)
+        Schliessen(Farbe, Boxen)
+    End Sub
+
+    <Fact>
+    Public Sub TheLuvReferenceComparisonGivesTheSaturationDifference()
+        Dim f As frmUVIS = Main()
+        Dim Alt As Integer = f._Color_Settings.Farbmodus
+        f._Color_Settings.Farbmodus = 2
+        Dim Texte As New List(Of String), Boxen As System.Windows.Forms.Timer = Nothing
+        Dim Farbe As frmFarbe = Oeffnen(f, Texte, Boxen)
+        Dim Vorher As Integer = Skala(Farbe, 1)
+        Try
+            Gelb(f, Farbe, "Gelb Luv")
+            Dim SuvRef As Double = Letzter(Auf(Function() Farbe.txtReport.Text), "(?<!d)Su,v(?:10)? : (-?[\d.]+)")
+            Referenz(Farbe, "Ref Luv")
+            Blass(f, Farbe, "Blass Luv")
+            Dim Bericht As String = Auf(Function() Farbe.txtReport.Text)
+            Dim Erwartet As Double = Letzter(Bericht, "(?<!d)Su,v(?:10)? : (-?[\d.]+)") - SuvRef
+            Assert.InRange(Letzter(Bericht, "dSu,v : (-?[\d.]+)"), Erwartet - 0.2, Erwartet + 0.2)
+        Finally
+            f._Color_Settings.Farbmodus = Alt
+            Skala(Farbe, Vorher)
+        End Try
         Schliessen(Farbe, Boxen)
     End Sub
 
