@@ -207,9 +207,9 @@ Partial Friend Class frmFarbe
 				End If
 				'------
 
-				If (Not HunterC(0) = 0 And Not ColorRefValues(22) = 0) Then
+				If (Not HunterC(0) = 0 And Not ColorRefValues(32) = 0) Then
 					If (ColorMode > 1) Then
-						Protocol.Append("dC : " & MyParent.SFN(dCuv) & " ; dh : " & MyParent.SFN(dHuv) & "° ;  ")
+						Protocol.Append("dC : " & MyParent.SFN(deltaC) & " ; dh : " & MyParent.SFN(deltaH) & "° ;  ")
 						Protocol.Append("dH  : " & dHH.ToString(CI) & " ;")
 					End If
 					ErrorString = MyParent.GetError(fE)

@@ -483,6 +483,31 @@ Public Class ColourTests
         Schliessen(Farbe, Boxen)
     End Sub
 
+    <Fact>
+    Public Sub TheHunterReferenceComparisonGivesTheHunterChromaDifference()
+        Dim f As frmUVIS = Main()
+        Dim Alt As Integer = f._Color_Settings.Farbmodus
+        f._Color_Settings.Farbmodus = 2
+        Dim Texte As New List(Of String), Boxen As System.Windows.Forms.Timer = Nothing
+        Dim Farbe As frmFarbe = Oeffnen(f, Texte, Boxen)
+        Dim Vorher As Integer = Skala(Farbe, 4)
+        Try
+            Gelb(f, Farbe, "Gelb Hunter")
+            Dim CRef As Double = Letzter(Auf(Function() Farbe.txtReport.Text), "(?m)^C : (-?[\d.]+)")
+            ' A reference saved on Hunter Lab is picked with Hunter Lab again.
+            Referenz(Farbe, "Ref Hunter")
+            Assert.Equal(4, Auf(Function() Farbe.lstFarbmessung.SelectedIndex))
+            Blass(f, Farbe, "Blass Hunter")
+            Dim Bericht As String = Auf(Function() Farbe.txtReport.Text)
+            Dim Erwartet As Double = Letzter(Bericht, "(?m)^C : (-?[\d.]+)") - CRef
+            Assert.InRange(Letzter(Bericht, "dC : (-?[\d.]+)"), Erwartet - 1.1, Erwartet + 1.1)
+        Finally
+            f._Color_Settings.Farbmodus = Alt
+            Skala(Farbe, Vorher)
+        End Try
+        Schliessen(Farbe, Boxen)
+    End Sub
+
     ''' <summary>Opens the colour calculator as the user does: F4 held in the sample name box, then a double click on it.</summary>
     Private Shared Function Farbrechner(ByVal Farbe As frmFarbe) As frmFarbrechner
         Dim Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
