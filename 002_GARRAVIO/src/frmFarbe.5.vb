@@ -79,7 +79,7 @@ Partial Friend Class frmFarbe
 			If (Dif < 1) Then
 				Dim szExport1 As String = "[" & MyParent.SFN(HunterL(0))
 				szExport1 &= ";" & MyParent.SFN(Huntera(0))
-				szExport1 &= ";" & MyParent.SFN(Hunterb(0))
+				szExport1 &= ";" & MyParent.SFN(Hunterb(0)) & "]"
 				If Not ExportRowIsSet Then
 					SaveExportDataset(szExport1, "Hunter Lab")
 				End If
@@ -106,7 +106,7 @@ Partial Friend Class frmFarbe
 					Protocol.Append("h" & DifText & " : " & (MyParent.SFN(HunterH(1))) & " " & ErrorString & vbCrLf)
 				End If
 
-				Dim szExport99 As String = "[" & MyParent.SFN(L99(1))
+				Dim szExport99 As String = "[" & MyParent.SFN(HunterL(1))
 				szExport99 &= ";" & MyParent.SFN(Huntera(1))
 				szExport99 &= ";" & MyParent.SFN(Hunterb(1)) & "]"
 				If Not ExportRowIsSet Then

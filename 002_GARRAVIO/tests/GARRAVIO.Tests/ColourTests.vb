@@ -508,6 +508,26 @@ Public Class ColourTests
         Schliessen(Farbe, Boxen)
     End Sub
 
+    <Fact>
+    Public Sub TheHunterExportRowsHoldTheHunterValuesInClosedBrackets()
+        Dim f As frmUVIS = Main()
+        Dim Texte As New List(Of String), Boxen As System.Windows.Forms.Timer = Nothing
+        Dim Farbe As frmFarbe = Oeffnen(f, Texte, Boxen)
+        Dim Vorher As Integer = Skala(Farbe, 4, True)
+        Try
+            Messen(f, Farbe, "Hunter eins", "cell=10", "absorbance=0")
+            Messen(f, Farbe, "Hunter zwei", "cell=10", "absorbance=0.3")
+            Dim L1 As Double = Letzter(Auf(Function() Farbe.txtReport.Text), "(?m)^L\(1\) : (-?[\d.]+)")
+            ' Each sample's row holds "[L/a/b]", the second one with the Hunter L of the second sample.
+            Dim Reihen() As String = Zeilen().Split(ChrW(10))
+            Assert.Matches("Hunter Lab;\[[\d.]+/-?[\d.]+/-?[\d.]+\]", Reihen.Last(Function(r) r.Contains("Hunter eins")))
+            Assert.InRange(Letzter(Reihen.Last(Function(r) r.Contains("Hunter zwei")), "Hunter Lab;\[(-?[\d.]+)/"), L1 - 0.2, L1 + 0.2)
+        Finally
+            Skala(Farbe, Vorher)
+        End Try
+        Schliessen(Farbe, Boxen)
+    End Sub
+
     ''' <summary>Opens the colour calculator as the user does: F4 held in the sample name box, then a double click on it.</summary>
     Private Shared Function Farbrechner(ByVal Farbe As frmFarbe) As frmFarbrechner
         Dim Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
