@@ -313,11 +313,11 @@ Partial Friend Class frmFarbe
                     dED = (dL * df99L + da * df99a + db * df99b) / (Math.Sqrt(dL ^ 2 + da ^ 2 + db ^ 2))
                     MyParent._Messungen.FehlerStellen = 1
                     stb.Append(vbNewLine)
-                    stb.Append("dL99 : " & MyParent.SFN(df99L) & " ;  da99 : " & MyParent.SFN(df99a) & " ;  db99 : " & MyParent.SFN(df99b) & " ;  ")
+                    stb.Append("dL99 : " & MyParent.SFN(dL) & " ;  da99 : " & MyParent.SFN(da) & " ;  db99 : " & MyParent.SFN(db) & " ;  ")
                     ' dE99 is printed only when both chroma values are non-zero. Otherwise a dash
                     ' is printed.
                     If C99(0) <> 0.0 And C99(1) <> 0.0 Then
-                        If ColorMode > 1 Then stb.Append("dC99* : " & MyParent.SFN(df99C) & " ;  dh99 : " & MyParent.SFN(df99H) & "°" & vbNewLine)
+                        If ColorMode > 1 Then stb.Append("dC99* : " & MyParent.SFN(Round(C99(1) - C99(0), 2)) & " ;  dh99 : " & MyParent.SFN(dH) & "°" & vbNewLine)
                         Buffer = MyParent.GetError(dED)
                         stb.Append("CIE 1976 dE99 : " & dE.ToString(CI) & Buffer & vbNewLine)
                     Else

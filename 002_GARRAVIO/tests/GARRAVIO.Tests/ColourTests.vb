@@ -528,6 +528,24 @@ Public Class ColourTests
         Schliessen(Farbe, Boxen)
     End Sub
 
+    <Fact>
+    Public Sub TheDin99ComparisonGivesTheDifferenceOfTheTwoSamples()
+        Dim f As frmUVIS = Main()
+        Dim Texte As New List(Of String), Boxen As System.Windows.Forms.Timer = Nothing
+        Dim Farbe As frmFarbe = Oeffnen(f, Texte, Boxen)
+        Dim Vorher As Integer = Skala(Farbe, 18, True)
+        Try
+            Messen(f, Farbe, "DIN99 eins", "cell=10", "absorbance=0")
+            Messen(f, Farbe, "DIN99 zwei", "cell=10", "absorbance=0.3")
+            Dim Bericht As String = Auf(Function() Farbe.txtReport.Text)
+            Dim Erwartet As Double = Letzter(Bericht, "L99(?:10)?\(1\) : (-?[\d.]+)") - Letzter(Bericht, "L99(?:10)?\(0\) : (-?[\d.]+)")
+            Assert.InRange(Letzter(Bericht, "dL99 : (-?[\d.]+)"), Erwartet - 0.3, Erwartet + 0.3)
+        Finally
+            Skala(Farbe, Vorher)
+        End Try
+        Schliessen(Farbe, Boxen)
+    End Sub
+
     ''' <summary>Opens the colour calculator as the user does: F4 held in the sample name box, then a double click on it.</summary>
     Private Shared Function Farbrechner(ByVal Farbe As frmFarbe) As frmFarbrechner
         Dim Flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
