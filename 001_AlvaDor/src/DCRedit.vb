@@ -45,7 +45,8 @@ Public Class DCRedit
     End Sub
     Private Sub miNewLang_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miNewLang.Click
         Dim LName As String = InputBox("Language Name ?", "Create New Language")
-        ' A name that already exists throws a DuplicateNameException.
+        ' Cancel (an empty name) or a name that already exists adds nothing.
+        If LName = "" Or langTBL.Columns.Contains(LName) Then Exit Sub
         langTBL.Columns.Add(New DataColumn(LName))
         dgvSprache.DataSource = Nothing : dgvSprache.DataSource = langTBL 'reattach, so the grid shows the new column
         dgvSprache.Refresh()

@@ -104,6 +104,14 @@ Public Class DCReditTests
     End Sub
 
     <Fact>
+    Public Sub NewLanguageWithAnExistingNameAddsNothing()
+        Laden()
+        Antworten("English")
+        Teil("miNewLang").PerformClick()
+        Assert.Equal({"Form", "Control", "Deutsch", "English"}, Spalten)
+    End Sub
+
+    <Fact>
     Public Sub DeleteLanguageRemovesTheColumnOfTheSelectedCell()
         Laden()
         Grid.CurrentCell = Grid.Rows(0).Cells(2)
