@@ -52,7 +52,8 @@ Public Class DCRedit
         dgvSprache.Refresh()
     End Sub
     Private Sub miDelLang_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miDelLang.Click
-        ' Uses the column of the first selected cell, so at least one cell must be selected.
+        ' Uses the column of the first selected cell; with no cell selected nothing is deleted.
+        If dgvSprache.SelectedCells.Count = 0 Then Exit Sub
         Dim LName As String = langTBL.Columns(dgvSprache.SelectedCells(0).ColumnIndex).ColumnName
         langTBL.Columns.Remove(LName)
         dgvSprache.DataSource = Nothing : dgvSprache.DataSource = langTBL 'reattach, so the grid drops the column

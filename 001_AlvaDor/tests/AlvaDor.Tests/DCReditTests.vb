@@ -120,6 +120,14 @@ Public Class DCReditTests
     End Sub
 
     <Fact>
+    Public Sub DeleteLanguageWithNoCellSelectedDeletesNothing()
+        Laden()
+        Grid.ClearSelection()
+        Teil("miDelLang").PerformClick()
+        Assert.Equal({"Form", "Control", "Deutsch", "English"}, Spalten)
+    End Sub
+
+    <Fact>
     Public Sub NewLineLetsTheUserAddRows()
         Laden()
         Teil("miNewField").PerformClick()
