@@ -12,7 +12,7 @@ Namespace Shell32
         ''' PreserveSig returns the raw result as Integer instead of throwing on failure.
         ''' </summary>
         <PreserveSig()> _
-        Function GetTypeInfoCount() As Integer
+        Function GetTypeInfoCount(<MarshalAs(UnmanagedType.U4), Out()> ByRef pctinfo As Integer) As Integer
         ''' <summary>
         ''' Without PreserveSig, a failing result becomes an exception and the type info becomes the
         ''' return value.
