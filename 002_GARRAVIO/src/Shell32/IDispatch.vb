@@ -19,8 +19,8 @@ Namespace Shell32
         ''' </summary>
         Function GetTypeInfo(<MarshalAs(UnmanagedType.U4)> ByVal iTInfo As Integer, <MarshalAs(UnmanagedType.U4)> ByVal lcid As Integer) As ITypeInfo
         <PreserveSig()> _
-        Function GetIDsOfNames(ByRef riid As Guid, ByVal rgsNames() As String, <MarshalAs(UnmanagedType.U4)> ByVal cNames As Integer, <MarshalAs(UnmanagedType.U4)> ByVal lcid As Integer, ByVal rgDispId() As Integer) As Integer
+        Function GetIDsOfNames(ByRef riid As Guid, <MarshalAs(UnmanagedType.LPArray, ArraySubType:=UnmanagedType.LPWStr)> ByVal rgsNames() As String, <MarshalAs(UnmanagedType.U4)> ByVal cNames As Integer, <MarshalAs(UnmanagedType.U4)> ByVal lcid As Integer, <MarshalAs(UnmanagedType.LPArray), Out()> ByVal rgDispId() As Integer) As Integer
         <PreserveSig()> _
-        Function Invoke(ByVal dispIdMember As Integer, ByRef riid As Guid, <MarshalAs(UnmanagedType.U4)> ByVal lcid As Integer, <MarshalAs(UnmanagedType.U4)> ByVal dwFlags As Integer, ByRef pDispParams As ComTypes.DISPPARAMS, <Out()> ByVal pVarResult() As Object, ByRef pExcepInfo As ComTypes.EXCEPINFO, <Out()> ByVal pArgErr() As IntPtr) As Integer
+        Function Invoke(ByVal dispIdMember As Integer, ByRef riid As Guid, <MarshalAs(UnmanagedType.U4)> ByVal lcid As Integer, <MarshalAs(UnmanagedType.U4)> ByVal dwFlags As Integer, ByRef pDispParams As ComTypes.DISPPARAMS, <Out(), MarshalAs(UnmanagedType.LPArray)> ByVal pVarResult() As Object, ByRef pExcepInfo As ComTypes.EXCEPINFO, <Out(), MarshalAs(UnmanagedType.LPArray)> ByVal pArgErr() As IntPtr) As Integer
     End Interface
 End Namespace
