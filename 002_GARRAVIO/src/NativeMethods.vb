@@ -59,6 +59,11 @@ Friend NotInheritable Class NativeMethods
     Friend Shared Function nc_Inq_AttId(ByVal ncid As Integer, ByVal varid As Integer, ByVal name As String, ByRef idp As Integer) As Integer
     End Function
 
+    ''' <summary>lenp takes the number of characters of the attribute.</summary>
+    <System.Runtime.InteropServices.DllImport(NetCDF, EntryPoint:="nc_inq_attlen", CallingConvention:=System.Runtime.InteropServices.CallingConvention.Cdecl, CharSet:=System.Runtime.InteropServices.CharSet.Ansi, ExactSpelling:=True)>
+    Friend Shared Function nc_Inq_AttLen(ByVal ncid As Integer, ByVal varid As Integer, ByVal name As String, ByRef lenp As IntPtr) As Integer
+    End Function
+
     ''' <summary>Pointer to the library's own version text (not to be freed).</summary>
     <System.Runtime.InteropServices.DllImport(NetCDF, EntryPoint:="nc_inq_libvers", CallingConvention:=System.Runtime.InteropServices.CallingConvention.Cdecl, ExactSpelling:=True)>
     Friend Shared Function nc_Inq_LibVers() As IntPtr

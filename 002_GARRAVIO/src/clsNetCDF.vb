@@ -478,10 +478,13 @@ Friend Class clsNetCDF
         '%RETURN: Gelesener Wert als String
         Dim tmpstring As New StringBuilder(1024)
         Dim byteresult() As Byte
+        Dim AttLen As IntPtr
         Dim z As Integer
 
         Try
-            ReDim byteresult(1023)
+            error_status = NativeMethods.nc_Inq_AttLen(cdfid, VID, AttName, AttLen)
+            ' One byte more than the attribute holds, so the text always ends with a 0.
+            ReDim byteresult(AttLen.ToInt32)
             byteresult.Initialize()
 
             error_status = NativeMethods.nc_Get_Att_Text(cdfid, VID, AttName, byteresult(0))
@@ -500,7 +503,7 @@ Friend Class clsNetCDF
                 End If
                 tmpstring.Append(ChrW(byteresult(z))) ' String an den Zeichenkettenoptimierer übergeben
                 z = z + 1
-            Loop While z <= 1023
+            Loop While z < byteresult.Length
 
         Catch ex As Exception
             'UNTYPISCH: nichts machen, jede Exception ist OK

@@ -270,10 +270,14 @@ Public Class ScanTests
         Dim f As frmUVIS = Main()
         Dim Pfad As String = NeueDatei("scan.cdf")
         Dim S As frmUVIS.Scan = Simuliert()
+        Dim Kommentar As String = String.Concat(Enumerable.Repeat("Sample from lot 12, diluted 1:10; ", 40)).Trim
         Try
             Auf(Sub()
                     Datei(Pfad)
-                    Experiment()
+                    Beantworte(Of frmExperiment)(Sub(d)
+                                                     d.txtSampleComments.Text = Kommentar
+                                                     d.cmdOK.PerformClick()
+                                                 End Sub)
                     f.mnSaveANDI.PerformClick()
                 End Sub)
             Dim Kopf As String = NcDump(Pfad)
@@ -287,6 +291,7 @@ Public Class ScanTests
             Assert.Equal(S.Count, G.Count)
             Assert.Equal(S.XPoint(10), G.XPoint(10), 2)
             Assert.Equal(S.EPoint(10), G.EPoint(10), 3)
+            Assert.Equal(Kommentar, G.SampleComments)
         Finally
             Aufraeumen()
         End Try
