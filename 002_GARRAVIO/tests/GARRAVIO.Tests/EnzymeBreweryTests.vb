@@ -325,17 +325,7 @@ Public Class EnzymeBreweryTests
         File.WriteAllLines(Path.Combine(Geraeteordner, "protein.txt"), {"260;1", "280;0.55"})
         Auf(Sub() f.mnBio.PerformClick())
         Dim b As frmBioanalytik = Auf(Function() Application.OpenForms.OfType(Of frmBioanalytik).First)
-        ' Answers Yes when the photometer still holds the bio method (299) of an earlier run.
-        Dim Ja As System.Windows.Forms.Timer = Auf(Function()
-                                                       Dim t As New System.Windows.Forms.Timer With {.Interval = 200}
-                                                       AddHandler t.Tick, Sub()
-                                                                              For Each k As Button In Application.OpenForms.Cast(Of Form).Where(Function(d) d.GetType.Name = "MessageBoxForm" AndAlso d.Visible).SelectMany(Function(d) d.Controls.OfType(Of Button)).ToList
-                                                                                  If k.Text.Replace("&", "") = "Yes" Then k.PerformClick()
-                                                                              Next
-                                                                          End Sub
-                                                       t.Start()
-                                                       Return t
-                                                   End Function)
+        Dim Ja As System.Windows.Forms.Timer = JaAntworten()
         Try
             Auf(Sub()
                     b.lstProbe.SelectedIndex = 3
@@ -363,17 +353,7 @@ Public Class EnzymeBreweryTests
         Dim f As frmUVIS = Verbunden()
         Auf(Sub() f.mnBio.PerformClick())
         Dim b As frmBioanalytik = Auf(Function() Application.OpenForms.OfType(Of frmBioanalytik).First)
-        ' Answers Yes when the photometer still holds the bio method (299) of an earlier run.
-        Dim Ja As System.Windows.Forms.Timer = Auf(Function()
-                                                       Dim t As New System.Windows.Forms.Timer With {.Interval = 200}
-                                                       AddHandler t.Tick, Sub()
-                                                                              For Each k As Button In Application.OpenForms.Cast(Of Form).Where(Function(d) d.GetType.Name = "MessageBoxForm" AndAlso d.Visible).SelectMany(Function(d) d.Controls.OfType(Of Button)).ToList
-                                                                                  If k.Text.Replace("&", "") = "Yes" Then k.PerformClick()
-                                                                              Next
-                                                                          End Sub
-                                                       t.Start()
-                                                       Return t
-                                                   End Function)
+        Dim Ja As System.Windows.Forms.Timer = JaAntworten()
         Dim Protokolle As New List(Of String)
         Try
             Auf(Sub()
@@ -398,6 +378,20 @@ Public Class EnzymeBreweryTests
                 End Sub)
         End Try
     End Sub
+
+    ''' <summary>Answers Yes when the photometer still holds the bio method (299) of an earlier run (until Stop).</summary>
+    Private Shared Function JaAntworten() As System.Windows.Forms.Timer
+        Return Auf(Function()
+                       Dim t As New System.Windows.Forms.Timer With {.Interval = 200}
+                       AddHandler t.Tick, Sub()
+                                              For Each k As Button In Application.OpenForms.Cast(Of Form).Where(Function(d) d.GetType.Name = "MessageBoxForm" AndAlso d.Visible).SelectMany(Function(d) d.Controls.OfType(Of Button)).ToList
+                                                  If k.Text.Replace("&", "") = "Yes" Then k.PerformClick()
+                                              Next
+                                          End Sub
+                       t.Start()
+                       Return t
+                   End Function)
+    End Function
 
     ''' <summary>Connected main window, with an empty cell holder.</summary>
     Private Shared Function Verbunden() As frmUVIS
