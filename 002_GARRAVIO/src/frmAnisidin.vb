@@ -865,6 +865,7 @@ Friend Class frmAnisidin
             PresentMeasurement = 1
             PresentSample = "A1"
             PresentAbsorption = GetAbsorption(Message)
+            If PresentAbsorption = -99 Then Exit Try
             PresentStatus = "OK"
             ' A1 is accepted only in the range 0.2–0.8 and A2 only up to 0.2. CheckError collects
             ' failures, but only the A0 row reports them, as "ERROR!". The A1 and A2 rows carry
@@ -894,6 +895,7 @@ Friend Class frmAnisidin
             PresentSample = "A2"
             PresentStatus = "OK"
             PresentAbsorption = GetAbsorption(Message)
+            If PresentAbsorption = -99 Then Exit Try
             lblA2.Text = Format(PresentAbsorption, "0.000")
             If PresentAbsorption > 0.2 Then
                 PresentStatus = "ERR A2 > 0.2"
@@ -933,6 +935,7 @@ Friend Class frmAnisidin
                     PresentStatus = "OK"
                 End If
                 PresentAbsorption = GetAbsorption(Message)
+                If PresentAbsorption = -99 Then Exit Try
                 lblA0.Text = Format(PresentAbsorption, "0.000")
                 Abs(2) = PresentAbsorption
 

@@ -320,6 +320,41 @@ Public Class EnzymeBreweryTests
     End Sub
 
     <Fact>
+    Public Sub AnisidineListSampleInAWrongCuvetteGivesNoResult()
+        Dim f As frmUVIS = Verbunden()
+        Auf(Sub()
+                f.Batch_List.Tables(0).Rows.Clear()
+                f.Batch_List.Tables(0).Rows.Add(Nothing, "Oil 3", 0, "", False, 0, 0, "")
+                f.mnAnisidinzahl.PerformClick()
+            End Sub)
+        Dim a As frmAnisidin = Auf(Function() Application.OpenForms.OfType(Of frmAnisidin).First)
+        Dim o As frmOnline = Auf(Function() Application.OpenForms.OfType(Of frmOnline).First)
+        Dim t As System.Windows.Forms.Timer = Auf(Function() Meldungen(New List(Of String)))
+        Try
+            Auf(Sub()
+                    a.lstMethode.SelectedIndex = 0
+                    a.txtMasse.Text = "1"
+                End Sub)
+            a.BeginInvoke(Sub() a.cmdOK.PerformClick())
+            Kuevette(f, "zero", "0")
+            ' A1 in a 20 mm cuvette is refused: the sample ends there, nothing is calculated
+            Warte(Function() f._MNMessage.Visible AndAlso f._MNMessage.txtLabel.Text.Contains("A1"))
+            Probe("absorbance=0.5", "cell=20")
+            Warte(Function() a.cmdOK.Enabled AndAlso Not a.chkProbenliste.Checked)
+            Assert.Equal("", Auf(Function() a.lblErgebnis.Text))
+            Assert.Equal(0, Auf(Function() o.Grid1.Rows.Count))
+        Finally
+            Probe("cell=0")
+            Auf(Sub()
+                    t.Stop()
+                    f.Batch_List.Tables(0).Rows.Clear()
+                    a.Close()
+                    o.Close()
+                End Sub)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub BioanalyticsProteinA280A260UsesTheShownFormula()
         Dim f As frmUVIS = Verbunden()
         File.WriteAllLines(Path.Combine(Geraeteordner, "protein.txt"), {"260;1", "280;0.55"})
