@@ -695,8 +695,9 @@ Friend Class frmAnisidin
     End Sub
 
     Private Sub RunSampleList()
-        ' A row is flagged only after its cmdOK_Click has returned. Only flagged rows are removed
-        ' afterwards, so rows skipped by a stop stay in the batch list.
+        ' A row is flagged only when its cmdOK_Click measured it (Zähler advanced). Only flagged
+        ' rows are removed afterwards, so rows skipped by a stop or not measured stay in the batch
+        ' list.
         Dim ReadyMemory(ListTable.Rows.Count - 1) As Boolean
         Try
             ReadyMemory.Initialize()
@@ -723,8 +724,9 @@ Friend Class frmAnisidin
                     StandardMeasurement.Tolerance = CDbl(ListTable.Rows(i).Item(6))
                 End If
                 If Not ListTable.Rows(i).Item(3).ToString = String.Empty Then txtBezeichnung.Text &= " / " & ListTable.Rows(i).Item(3).ToString
+                Dim ZählerVorher As Integer = Zähler
                 cmdOK_Click(New Object, New System.EventArgs)
-                ReadyMemory(i) = True
+                ReadyMemory(i) = Zähler > ZählerVorher
                 If Not chkProbenliste.Checked Then Exit For
             Next
 

@@ -343,6 +343,8 @@ Public Class EnzymeBreweryTests
             Warte(Function() a.cmdOK.Enabled AndAlso Not a.chkProbenliste.Checked)
             Assert.Equal("", Auf(Function() a.lblErgebnis.Text))
             Assert.Equal(0, Auf(Function() o.Grid1.Rows.Count))
+            ' and the sample stays in the list to be measured again
+            Assert.Equal({"Oil 3"}, Auf(Function() f.Batch_List.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r(1).ToString).ToArray))
         Finally
             Probe("cell=0")
             Auf(Sub()
