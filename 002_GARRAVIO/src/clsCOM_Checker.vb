@@ -367,9 +367,11 @@ Friend Class clsCOM_Checker
 
             Dim r As DataRow
 
-            ' A port that is already listed is neither re-registered nor written to the file
-            ' again.
+            ' The shared file is read first, so ports other copies registered since the last
+            ' reload stay in it. A port that is already listed is neither re-registered nor
+            ' written to the file again.
             SyncLock COMSperre
+                OpenDataset()
                 If dicCOM.ContainsKey(PortName) = False Then
 
                     dicCOM.Add(PortName, MyProcessID)

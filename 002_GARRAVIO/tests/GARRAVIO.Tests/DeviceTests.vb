@@ -239,6 +239,45 @@ Public Class DeviceTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Another copy of the program reserves a port in the shared reservation file; a port this copy
+    ''' registers a moment later (before its timer reloads the file) is written next to it.
+    ''' </summary>
+    <Fact>
+    Public Sub RegisteringAPortKeepsThePortAnotherCopyReservedJustBefore()
+        Dim f As frmUVIS = Main()
+        Dim c As clsCOM_Checker = f._COM_Checker
+        Dim Datei As String = c.GetType.GetField("ReservationPath", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(c).ToString
+        Try
+            Auf(Sub() c.Register_COM("COM21", "DeviceTests", "Test"))
+            ' The other copy reads the file, adds its port and writes the file back.
+            Dim Andere As New DataSet
+            Using s As New FileStream(Datei, FileMode.Open)
+                Andere.ReadXml(s)
+            End Using
+            Andere.Tables("COMS").Rows.Add("COM22", "DeviceTests", "Test", c.Get_My_Process_ID + 1, 2)
+            Using s As New FileStream(Datei, FileMode.Create)
+                Andere.WriteXml(s, XmlWriteMode.WriteSchema)
+            End Using
+            Auf(Sub() c.Register_COM("COM23", "DeviceTests", "Test"))
+            Dim Text As String = File.ReadAllText(Datei)
+            Assert.Contains("COM22", Text)
+            Assert.Contains("COM23", Text)
+        Finally
+            ' The test ports leave the file (the copy drops them at its next reload).
+            Dim Rest As New DataSet
+            Using s As New FileStream(Datei, FileMode.Open)
+                Rest.ReadXml(s)
+            End Using
+            For Each r As DataRow In Rest.Tables("COMS").Select("[USER] = 'DeviceTests'")
+                r.Delete()
+            Next
+            Using s As New FileStream(Datei, FileMode.Create)
+                Rest.WriteXml(s, XmlWriteMode.WriteSchema)
+            End Using
+        End Try
+    End Sub
+
     Private Shared Function Verbunden() As frmUVIS
         Dim f As frmUVIS = Main()
         Probe("cell=0", "absorbance=0")
