@@ -64,6 +64,8 @@ Friend Class clsRemoteControl
     Private ComLength As Integer = 0
 
     Private WithEvents Uhr As Timer = Nothing
+    ''' <summary>What the caller last set through Timer_On; the tick turns the timer back on only then.</summary>
+    Private UhrAn As Boolean = False
     Friend WithEvents Com1 As System.IO.Ports.SerialPort = Nothing
     Friend Com1Stream As Stream = Nothing
     Friend LeerString(6) As String
@@ -125,6 +127,7 @@ Friend Class clsRemoteControl
             Return Me.Uhr.Enabled
         End Get
         Set(ByVal Value As Boolean)
+            Me.UhrAn = Value
             Me.Uhr.Enabled = Value
             ' Turning the timer on reopens the port if it was closed, because each tick reads from
             ' it.
@@ -943,7 +946,8 @@ Friend Class clsRemoteControl
 
         Try
             ' The timer is stopped for the whole tick because DoEvents below can deliver another
-            ' Tick. The Finally block turns it back on.
+            ' Tick. The Finally block turns it back on, unless Timer_On switched it off or the
+            ' object was disposed meanwhile.
             Me.Uhr.Enabled = False
             If Me.disposed Then
                 Me.Uhr.Enabled = False
@@ -961,6 +965,7 @@ Friend Class clsRemoteControl
             ' Lets pending messages run and gives the port time to deliver more bytes before the
             ' second read, so a frame split across two reads is more likely to be complete.
             Application.DoEvents()
+            If Me.disposed Then Exit Sub
 
             If Me.Com1.IsOpen AndAlso Me.Com1.BytesToRead > 0 Then
                 Me.strbldUhrEingang.Append(Me.Com1.ReadExisting)
@@ -1057,7 +1062,7 @@ Friend Class clsRemoteControl
             Me.STAT = False
             Me.InternalErrorMessage = Me.MyParent._lang.GetLangVal("General", "PhotometerError")
         Finally
-            Me.Uhr.Enabled = True
+            If Me.UhrAn And Not Me.disposed Then Me.Uhr.Enabled = True
         End Try
     End Sub
 

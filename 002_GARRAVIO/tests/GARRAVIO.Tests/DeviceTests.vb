@@ -278,6 +278,25 @@ Public Class DeviceTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The photometer's poll timer switched off (Cancel in the online window) while a tick lets the
+    ''' pending messages run stays off after the tick.
+    ''' </summary>
+    <Fact>
+    Public Sub PollTimerSwitchedOffDuringATickStaysOff()
+        Dim f As frmUVIS = Verbunden()
+        Try
+            Auf(Sub()
+                    f._Com1.Timer_On = True
+                    f.BeginInvoke(Sub() f._Com1.Timer_On = False)
+                    f._Com1.GetType.GetMethod("Uhr_Tick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f._Com1, {Nothing, EventArgs.Empty})
+                End Sub)
+            Assert.False(Auf(Function() f._Com1.Timer_On))
+        Finally
+            Auf(Sub() f._Com1.Timer_On = False)
+        End Try
+    End Sub
+
     Private Shared Function Verbunden() As frmUVIS
         Dim f As frmUVIS = Main()
         Probe("cell=0", "absorbance=0")
