@@ -40,7 +40,7 @@ Public Class DCRedit
         End If
     End Sub
     Private Sub SprachfileSpeichernToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miSFsave.Click
-        ' Filename is set only by a load, so this writes to the opened file even after a Save As.
+        ' Filename is set by a load and by a Save As, so this writes to the file last opened or saved as.
         langTBL.WriteXml(Filename, XmlWriteMode.WriteSchema)
     End Sub
     Private Sub miNewLang_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miNewLang.Click
@@ -63,6 +63,7 @@ Public Class DCRedit
         Dim res As DialogResult = SaveFile.ShowDialog
         If Not res = DialogResult.Cancel Then
             langTBL.WriteXml(SaveFile.FileName, XmlWriteMode.WriteSchema)
+            Filename = SaveFile.FileName
         End If
     End Sub
     Private Sub miSFclose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miSFclose.Click

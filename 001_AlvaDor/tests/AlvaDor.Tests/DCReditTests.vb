@@ -155,6 +155,21 @@ Public Class DCReditTests
     End Sub
 
     <Fact>
+    Public Sub SaveAfterSaveAsWritesToTheChosenFile()
+        Laden()
+        Dim neu As String = Path.Combine(Ordner, "neu.xml")
+        Teil("SaveFile").FileName = neu
+        Antworten()
+        Teil("miSFsaveM").PerformClick()
+        Teil("miEditLang").PerformClick()
+        Grid.Rows(0).Cells(3).Value = "Files"
+        Grid.EndEdit()
+        Teil("miSFsave").PerformClick()
+        Assert.Equal("Files", Gespeichert(neu).Rows(0)("English"))
+        Assert.Equal("File", Gespeichert(Datei).Rows(0)("English"))
+    End Sub
+
+    <Fact>
     Public Sub CloseEmptiesTheWindowAndLocksTheMenus()
         Laden()
         Teil("miSFclose").PerformClick()
