@@ -577,10 +577,10 @@ Partial Friend Class frmScan
             For i = 0 To MyParent._Scans.GetUpperBound(0)
                 If Not (MyParent._Scans(i).IsDeleted) Then
                     lstScan.Items.Add("Scan " & (i + 1).ToString(CI))
-                    ' inew is a position in _Scans, not in the list, which leaves out deleted
-                    ' scans; it is clamped to the last list item, or -1 when the list is empty.
+                    ' inew is the position of the present scan in the list, which leaves out
+                    ' deleted scans; 0 when the present scan is not listed, -1 when the list is empty.
                     If i = MyParent._Scan_Values.PresentScan Then
-                        inew = i
+                        inew = lstScan.Items.Count - 1
                     End If
                 End If
             Next i

@@ -786,4 +786,27 @@ Public Class ScanTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub ReopenedScanWindowSelectsThePresentScanAfterAnEarlierOneIsDeleted()
+        Dim f As frmUVIS = Main()
+        Simuliert()
+        Simuliert()
+        Simuliert()
+        Try
+            ' Scan 1 is deleted, scan 2 picked; the window is closed (keeping the scans) and opened again.
+            Dim Gewaehlt As String = Auf(Function()
+                                             f._Scan_Fenster.lstScan.SelectedIndex = 0
+                                             f.mnPrScanLoeschen.PerformClick()
+                                             f._Scan_Fenster.lstScan.SelectedIndex = 0
+                                             Beantworte(Of Form)(Sub(d) d.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "No").PerformClick(), "MessageBoxForm")
+                                             f._Scan_Fenster.Close()
+                                             f.mnFensterÖffnen.PerformClick()
+                                             Return f._Scan_Fenster.lstScan.SelectedItem.ToString
+                                         End Function)
+            Assert.Equal("Scan 2", Gewaehlt)
+        Finally
+            Aufraeumen()
+        End Try
+    End Sub
+
 End Class
