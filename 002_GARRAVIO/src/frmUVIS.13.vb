@@ -352,10 +352,9 @@ Partial Friend Class frmUVIS
                 End If
             Next
             ' Only a finished loop or Exit For reaches here. The early Exit Sub paths leave the
-            ' table unchanged and ScanSampleListIsRunning set to True.
+            ' table unchanged.
             Application.UseWaitCursor = False
             HaltMeasurement(False)
-            _Software.ScanSampleListIsRunning = False
 
             'Alle vorhandene Zeilen entfernen und neu bestücken
             For i = SampleData.Rows.Count - 1 To 0 Step -1
@@ -369,6 +368,7 @@ Partial Friend Class frmUVIS
         Catch ex As Exception
             WriteError("Sub RunSampleList", ex)
         Finally
+            _Software.ScanSampleListIsRunning = False
             SampleData = Nothing
             MaxIndex = 0
             drDel = Nothing

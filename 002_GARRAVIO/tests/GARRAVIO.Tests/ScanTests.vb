@@ -809,4 +809,37 @@ Public Class ScanTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub CancelledScanSampleListIsNoLongerRunning()
+        Probe("cell=0", "absorbance=0")
+        Dim f As frmUVIS = Main()
+        Dim Ende As ManualResetEvent = Nutzer(Spektrum())
+        Try
+            Auf(Sub()
+                    f.Batch_List.Tables(0).Rows.Add(Nothing, "Erste", 1, "", False, 0, 0, "")
+                    f.Batch_List.Tables(0).Rows.Add(Nothing, "Zweite", 1, "", False, 0, 0, "")
+                    f._Scan_Settings.Start_Value_X = 400
+                    f._Scan_Settings.End_Value_X = 600
+                    ' The list is used; at the request for the second sample the user cancels.
+                    Beantworte(Of Form)(Sub(d) d.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Yes").PerformClick(), "MessageBoxForm")
+                    Dim t As New System.Windows.Forms.Timer With {.Interval = 200}
+                    AddHandler t.Tick, Sub()
+                                           If Not f._MNMessage.Visible OrElse Not f._MNMessage.txtLabel.Text.Contains("Zweite") Then Return
+                                           t.Stop()
+                                           f._MNMessage.Button1.PerformClick()
+                                       End Sub
+                    t.Start()
+                    f.mnScannen.PerformClick()
+                End Sub)
+            Assert.False(Auf(Function() f._Software.ScanSampleListIsRunning))
+        Finally
+            Ende.Set()
+            Auf(Sub()
+                    f.Batch_List.Tables(0).Rows.Clear()
+                    f._tData.UseList = False
+                End Sub)
+            Aufraeumen()
+        End Try
+    End Sub
+
 End Class
