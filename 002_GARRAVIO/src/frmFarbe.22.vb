@@ -330,12 +330,13 @@ Partial Friend Class frmFarbe
                     ' Maps the tolerance to a list position by index = 2 × limit − 1. For example,
                     ' 0.5 gives 0, 2 gives 3 and 15 gives 29. CInt rounds halves to even, so a
                     ' limit of 1.25 gives 1.5, which becomes 2.
-                    lstDDE.SelectedIndex = CInt(2.0R * DeltaGrenze - 1.0R)
                     ' A limit of zero or below, or above 15, falls back to 2 with list position 3.
-                    ' This check runs after the list index has already been set.
+                    ' This check runs before the list index is set.
                     If DeltaGrenze <= 0.0R Or DeltaGrenze > 15.0R Then
                         DeltaGrenze = 2
                         lstDDE.SelectedIndex = 3
+                    Else
+                        lstDDE.SelectedIndex = CInt(2.0R * DeltaGrenze - 1.0R)
                     End If
 
                 Else

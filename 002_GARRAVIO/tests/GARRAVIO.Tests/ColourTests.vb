@@ -622,4 +622,28 @@ Public Class ColourTests
         Schliessen(Farbe, Boxen)
     End Sub
 
+    <Fact>
+    Public Sub AReferenceWithAToleranceAboveFifteenFallsBackToTwo()
+        Dim f As frmUVIS = Main()
+        Dim Texte As New List(Of String), Boxen As System.Windows.Forms.Timer = Nothing
+        Dim Farbe As frmFarbe = Oeffnen(f, Texte, Boxen)
+        Dim Vorher As Integer = Skala(Farbe, 0)
+        Try
+            Messen(f, Farbe, "Referenz Toleranz", "cell=10", "absorbance=0.2")
+            Dim Name As String = "Ref Toleranz " & DateTime.Now.Ticks.ToString & " ack=20"
+            Auf(Sub()
+                    Farbe.txtRefName.Text = Name
+                    Farbe.cmdSaveRef.PerformClick()
+                    Farbe.lstRef.SelectedIndex = -1
+                    Farbe.lstRef.SelectedItem = Farbe.lstRef.Items.Cast(Of Object).First(Function(o) o.ToString = Name)
+                End Sub)
+            ' The tolerance falls back to 2.0 and the reference's settings are locked as for any other reference.
+            Assert.Equal("2.0 DE", Auf(Function() Farbe.lstDDE.Text))
+            Assert.False(Auf(Function() Farbe.lstLicht.Enabled))
+        Finally
+            Skala(Farbe, Vorher)
+        End Try
+        Schliessen(Farbe, Boxen)
+    End Sub
+
 End Class
