@@ -131,7 +131,7 @@ Partial Friend Class frmFarbe
                 ' |du|·fu + |dv|·fv) / dEuv, with the errors of both samples added together. The
                 ' factors of 2.0 cancel. When dEuv is 0 the Double division gives NaN or infinity
                 ' rather than throwing, and that value goes to GetError.
-                GesErg = 2.0 * (dL * DfL + du * Dfu + dv * Dfv)
+                GesErg = 2.0 * (Abs(dL) * DfL + Abs(du) * Dfu + Abs(dv) * Dfv)
                 GesErg /= 2.0 * dEuv
                 Buffer = MyParent.GetError(GesErg)
 
@@ -175,7 +175,7 @@ Partial Friend Class frmFarbe
                                                     LStern(0)(KuevettenIndex), ustern(0), vstern(0))
                 ' Same propagation as in the two-sample case, but here the stored reference errors
                 ' take the place of the second sample's errors.
-                GesErg = 2.0 * (dL * Dfl + du * Dfu + dv * Dfv)
+                GesErg = 2.0 * (Abs(dL) * Dfl + Abs(du) * Dfu + Abs(dv) * Dfv)
                 GesErg /= 2.0 * dEuv
                 Dfl = Round(Dfl, 2)
                 Dfu = Round(Dfu, 2)
@@ -310,7 +310,7 @@ Partial Friend Class frmFarbe
                     ' Propagated error of the DIN99 distance. The denominator is rebuilt from the
                     ' rounded differences instead of using dE, so it can differ from dE in the
                     ' last digits. If all three differences are 0, the result is NaN.
-                    dED = (dL * df99L + da * df99a + db * df99b) / (Math.Sqrt(dL ^ 2 + da ^ 2 + db ^ 2))
+                    dED = (Abs(dL) * df99L + Abs(da) * df99a + Abs(db) * df99b) / (Math.Sqrt(dL ^ 2 + da ^ 2 + db ^ 2))
                     MyParent._Messungen.FehlerStellen = 1
                     stb.Append(vbNewLine)
                     stb.Append("dL99 : " & MyParent.SFN(dL) & " ;  da99 : " & MyParent.SFN(da) & " ;  db99 : " & MyParent.SFN(db) & " ;  ")

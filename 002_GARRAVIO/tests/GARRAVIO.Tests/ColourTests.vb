@@ -646,4 +646,32 @@ Public Class ColourTests
         Schliessen(Farbe, Boxen)
     End Sub
 
+    <Fact>
+    Public Sub TheLuvComparisonAddsTheErrorsOfDifferencesOfEitherSign()
+        Dim f As frmUVIS = Main()
+        Dim Alt As Integer = f._Color_Settings.Farbmodus
+        f._Color_Settings.Farbmodus = 2
+        Dim Texte As New List(Of String), Boxen As System.Windows.Forms.Timer = Nothing
+        Dim Farbe As frmFarbe = Oeffnen(f, Texte, Boxen)
+        Dim Vorher As Integer = Skala(Farbe, 1, True)
+        Try
+            ' Yellow, then red: darker (dL < 0), redder (du > 0) and less yellow (dv < 0).
+            Gelb(f, Farbe, "Luv eins")
+            File.WriteAllText(Path.Combine(Geraeteordner, "rot.txt"), "550;1.5" & vbLf & "600;0" & vbLf)
+            Messen(f, Farbe, "Luv zwei", "cell=10", "spectrum=rot.txt")
+            Dim Bericht As String = Auf(Function() Farbe.txtReport.Text)
+            ' Linear propagation through dEuv: (|dL| fL + |du| fu + |dv| fv) / dEuv, the errors of both samples added.
+            Dim Feld = Function(n As String) GetType(frmFarbe).GetField(n, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Farbe)
+            Dim fL()() As Double = Feld("fL"), fu() As Double = Feld("fustern"), fv() As Double = Feld("fvstern"), u() As Double = Feld("ustern"), v() As Double = Feld("vstern")
+            Dim dL As Double = Math.Round(Farbe.LStern(1)(0) - Farbe.LStern(0)(0), 2), du As Double = Math.Round(u(1) - u(0), 2), dv As Double = Math.Round(v(1) - v(0), 2)
+            Dim dE As Double = Math.Sqrt((Farbe.LStern(1)(0) - Farbe.LStern(0)(0)) ^ 2 + (u(1) - u(0)) ^ 2 + (v(1) - v(0)) ^ 2)
+            Dim Fehler As String = Auf(Function() f.GetError((Math.Abs(dL) * (fL(0)(0) + fL(1)(0)) + Math.Abs(du) * (fu(0) + fu(1)) + Math.Abs(dv) * (fv(0) + fv(1))) / dE))
+            Assert.Matches("^CIE 1976 dEuv\* : [\d.]+ " & System.Text.RegularExpressions.Regex.Escape(Fehler), Bericht.Substring(Bericht.LastIndexOf("CIE 1976 dEuv")))
+        Finally
+            f._Color_Settings.Farbmodus = Alt
+            Skala(Farbe, Vorher)
+        End Try
+        Schliessen(Farbe, Boxen)
+    End Sub
+
 End Class
