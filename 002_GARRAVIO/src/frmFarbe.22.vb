@@ -328,11 +328,11 @@ Partial Friend Class frmFarbe
 
                     DeltaGrenze = Val(RowAck)
                     ' Maps the tolerance to a list position by index = 2 × limit − 1. For example,
-                    ' 0.5 gives 0, 2 gives 3 and 15 gives 29. CInt rounds halves to even, so a
-                    ' limit of 1.25 gives 1.5, which becomes 2.
-                    ' A limit of zero or below, or above 15, falls back to 2 with list position 3.
+                    ' 0.5 gives 0, 2 gives 3 and 7 gives 13, the last of the list. CInt rounds halves
+                    ' to even, so a limit of 1.25 gives 1.5, which becomes 2.
+                    ' A limit of zero or below, or above 7, falls back to 2 with list position 3.
                     ' This check runs before the list index is set.
-                    If DeltaGrenze <= 0.0R Or DeltaGrenze > 15.0R Then
+                    If DeltaGrenze <= 0.0R Or DeltaGrenze > 7.0R Then
                         DeltaGrenze = 2
                         lstDDE.SelectedIndex = 3
                     Else

@@ -623,14 +623,14 @@ Public Class ColourTests
     End Sub
 
     <Fact>
-    Public Sub AReferenceWithAToleranceAboveFifteenFallsBackToTwo()
+    Public Sub AReferenceWithAToleranceBeyondTheListFallsBackToTwo()
         Dim f As frmUVIS = Main()
         Dim Texte As New List(Of String), Boxen As System.Windows.Forms.Timer = Nothing
         Dim Farbe As frmFarbe = Oeffnen(f, Texte, Boxen)
         Dim Vorher As Integer = Skala(Farbe, 0)
         Try
             Messen(f, Farbe, "Referenz Toleranz", "cell=10", "absorbance=0.2")
-            Dim Name As String = "Ref Toleranz " & DateTime.Now.Ticks.ToString & " ack=20"
+            Dim Name As String = "Ref Toleranz " & DateTime.Now.Ticks.ToString & " ack=10"
             Auf(Sub()
                     Farbe.txtRefName.Text = Name
                     Farbe.cmdSaveRef.PerformClick()
