@@ -674,4 +674,33 @@ Public Class ColourTests
         Schliessen(Farbe, Boxen)
     End Sub
 
+    <Fact>
+    Public Sub TheColourCalculatorConvertsTypedValuesAndTheLuvSlider()
+        Dim f As frmUVIS = Main()
+        Dim Texte As New List(Of String), Boxen As System.Windows.Forms.Timer = Nothing
+        Dim Farbe As frmFarbe = Oeffnen(f, Texte, Boxen)
+        Dim Rechner As frmFarbrechner = Farbrechner(Farbe)
+        ' Y after each entry: y 0.25 of the start sum X+Y+Z, L* 50 and 70 (Y = 100 * ((L + 16) / 116)^3),
+        ' the L*u*v* slider at L* 30, K 100 (black, shown as 0.01) and RGB 255/255/255 (white).
+        Dim Y() As Double = Auf(Function()
+                                    Dim Werte As New List(Of Double) From {0.25 * (Val(Rechner.txtGX.Text) + Val(Rechner.txtGY.Text) + Val(Rechner.txtGZ.Text))}
+                                    For Each Eingabe As Action In New Action() {
+                                        Sub() Rechner.txtky.Text = "0.25", Sub() Rechner.txtL1.Text = "50", Sub() Rechner.txtL2.Text = "70",
+                                        Sub() Rechner.sbL2.Value = 300, Sub() Rechner.txtK.Text = "100",
+                                        Sub()
+                                            Rechner.txtR.Text = "255" : Rechner.txtG.Text = "255" : Rechner.txtB.Text = "255"
+                                        End Sub}
+                                        Eingabe()
+                                        Werte.Add(Val(Rechner.txtGY.Text))
+                                    Next
+                                    Return Werte.ToArray
+                                End Function)
+        Dim Erwartet() As Double = {Y(0), 18.42, 40.75, 6.24, 0.01, 100}
+        For i As Integer = 0 To 5
+            Assert.InRange(Y(i + 1), Erwartet(i) - 0.1, Erwartet(i) + 0.1)
+        Next
+        Auf(Sub() Rechner.Close())
+        Schliessen(Farbe, Boxen)
+    End Sub
+
 End Class
