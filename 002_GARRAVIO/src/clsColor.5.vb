@@ -41,7 +41,7 @@ Partial Friend Class clsColor
             'Get luminance
             HSL(2) = 100 * (dblMax + dblMin) / 2
             'Get the saturation
-            If HSL(2) = 0 And dblMax = dblMin Then
+            If dblMax = dblMin Then
                 'No saturation exists
                 HSL(1) = 0
             ElseIf 0 < HSL(2) And HSL(2) <= 50 Then

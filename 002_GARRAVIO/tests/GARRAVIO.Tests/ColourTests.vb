@@ -79,6 +79,8 @@ Public Class ColourTests
         Assert.Equal(100, Farbe.LStern(0)(0), 2)
         Assert.Equal(0, Farbe.aStern(0)(0), 2)
         Assert.Equal(0, Farbe.bStern(0)(0), 2)
+        ' White (RGB 255/255/255) has no HSL saturation.
+        Assert.Equal(0.0, Farbe.HSL(1)(0))
         ' X and Z from the shipped CIE tables (D65, 2 degrees) are the white point the program names for them.
         Dim Weiss() As Double = Auf(Function() Farbe.Get_XYZnull(1))
         Assert.InRange(Farbe.FF(0)(0)(0), Weiss(0) - 0.05, Weiss(0) + 0.05)
