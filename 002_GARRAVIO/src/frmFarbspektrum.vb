@@ -93,9 +93,10 @@ Friend Class frmFarbspektrum
     Friend WriteOnly Property Kuevette() As Integer
         Set(ByVal Value As Integer)
             Me.Kuevettenindex = Value
-            ' Must be 0 to 5 for the six cuvette items. The value is also used unchanged as the
-            ' Trans column.
+            ' Must be 0 to 5 for the six cuvette items. As in lstKuevette_SelectedIndexChanged,
+            ' "Custom" (5) reads Trans column 6; the others use the value as the Trans column.
             Me.lstKuevette.SelectedIndex = Me.Kuevettenindex
+            If Me.Kuevettenindex = 5 Then Me.Kuevettenindex = 6
         End Set
     End Property
 

@@ -705,4 +705,37 @@ Public Class ColourTests
         Schliessen(Farbe, Boxen)
     End Sub
 
+    <Fact>
+    Public Sub TheSpectrumOfATwoMillimetreSampleShowsTheCustomThicknessItNames()
+        Dim f As frmUVIS = Main()
+        Dim Alt As Integer = f._Color_Settings.RGBThickness
+        Dim Texte As New List(Of String)
+        Dim Boxen As System.Windows.Forms.Timer = Auf(Function() Meldungen(Texte))
+        Auf(Sub()
+                Beantworte(Of frmRGB)(Sub(d)
+                                          d.lstDicke.SelectedIndex = 10 ' 20 mm
+                                          d.cmdOK.PerformClick()
+                                      End Sub)
+                f.mnRGB2.PerformClick()
+            End Sub)
+        Auf(Sub() Boxen.Stop())
+        Dim Farbe As frmFarbe = Oeffnen(f, Texte, Boxen)
+        Leerzelle = "cell=2"
+        Try
+            Messen(f, Farbe, "Grau 2 mm", "cell=2", "absorbance=0.02")
+        Finally
+            Leerzelle = "cell=10"
+            f._Color_Settings.RGBThickness = Alt
+        End Try
+        ' The window opens on "Custom", here 20 mm: about 65 % T (the 2 mm reading is about 95.5 %).
+        Dim T As Double = Auf(Function()
+                                  Farbe.cmdSpektrum.PerformClick()
+                                  Dim Spektrum As frmFarbspektrum = Application.OpenForms.OfType(Of frmFarbspektrum).Single
+                                  Assert.Equal("Custom", Spektrum.lstKuevette.Text)
+                                  Return CType(GetType(frmFarbspektrum).GetField("Punkte", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Spektrum), Double()())(100)(0)
+                              End Function)
+        Assert.InRange(T, 60, 70)
+        Schliessen(Farbe, Boxen)
+    End Sub
+
 End Class
