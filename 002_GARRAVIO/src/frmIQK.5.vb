@@ -637,7 +637,7 @@ Partial Friend Class frmIQK
                             ' RowFilter string literal.
                             nRowFilter = "[deleted]=False AND [" & XMLNames(10) & "]='" & lstAuswahl.Text.Trim.Replace("'", "''") & "' AND [" & XMLNames(13) & "]=True"
                         Else
-                            nRowFilter = "[deleted]=False AND [" & Me.XMLNames(10) & "]='" & lstAuswahl.Text.Trim.Replace("'", "''") & "' AND [" & Me.XMLNames(13) & "]=True"
+                            nRowFilter = "[deleted]=False AND [" & Me.XMLNames(10) & "]='" & lstAuswahl.Text.Trim.Replace("'", "''") & "' AND [LOT_TEST] = '' AND [" & Me.XMLNames(13) & "]=True"
                         End If
                     Else
                         If IsIQK Then

@@ -40,4 +40,40 @@ Public Class QualityControlTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Without the IQK applications the window evaluates the standard measurements: an operator
+    ''' chosen in the list shows his measurements without a test LOT, not his IQK records.
+    ''' </summary>
+    <Fact>
+    Public Sub StandardEvaluationListsAnOperatorsMeasurementsWithoutIqkRecords()
+        Dim f As frmUVIS = Main()
+        Dim Anwender As String = "A" & DateTime.Now.Ticks.ToString(Globalization.CultureInfo.InvariantCulture)
+        Dim Vorher As Boolean = f._Software.ShowIQKAnwendungen
+        Auf(Sub()
+                Dim t As DataTable = f._Quariria_DB_Manager.Get_Data_Table
+                For Each Lot As String In {"", "T1"}
+                    Dim r As DataRow = t.NewRow
+                    r(0) = "201" : r(1) = "Test" : r(2) = "Ort" : r(3) = f.Get_Date_String : r(4) = f.Get_Time_String : r(5) = 0 : r(6) = 4.8
+                    r(7) = "mg/l" : r(8) = "" : r(9) = "0" : r(10) = Anwender : r(11) = "NUV0400" : r(12) = 2 : r(13) = True : r(14) = 5.0
+                    r(15) = 0.5 : r(16) = Lot : r(17) = Lot : r(20) = 0.48 : r(21) = False
+                    t.Rows.Add(r)
+                Next
+                f._Quariria_DB_Manager.Add_To_Quariria_Database(t)
+                f._Software.ShowIQKAnwendungen = False
+                f.mnIQK.PerformClick()
+            End Sub)
+        Dim q As frmIQK = Auf(Function() Application.OpenForms.OfType(Of frmIQK).First)
+        Dim Timer As System.Windows.Forms.Timer = Auf(Function() Meldungen(New List(Of String)))
+        Try
+            Auf(Sub() q.lstAuswahl.SelectedItem = Anwender)
+            Assert.Equal({""}, Auf(Function() q.Grid1.Rows.Cast(Of DataGridViewRow).Select(Function(x) x.Cells(9).Value.ToString).ToArray))
+        Finally
+            Auf(Sub()
+                    Timer.Stop()
+                    q.Close()
+                    f._Software.ShowIQKAnwendungen = Vorher
+                End Sub)
+        End Try
+    End Sub
+
 End Class
