@@ -367,7 +367,7 @@ Partial Friend Class frmIQK
                     If Messwert = 0 Then Messwert = GetKorrektValue(r)
                     Mittelwert = Mittelwert + Messwert
                 Next
-                Mittelwert = Mittelwert / dv_Temp.Count
+                If dv_Temp.Count > 0 Then Mittelwert = Mittelwert / dv_Temp.Count
                 For i = 0 To dv_Temp.Count - 1
                     r = dv_Temp.Item(i).Row
                     Messwert = CSng(r.Item(4))
@@ -376,8 +376,8 @@ Partial Friend Class frmIQK
                 Next
                 ' This is the sample standard deviation, dividing by n - 1. For readings 1, 2 and
                 ' 3 the mean is 2, the squared deviations sum to 2, 2 / 2 = 1, and the square root
-                ' is 1.
-                Stdabw /= dv_Temp.Count - 1
+                ' is 1. With one record the deviation stays 0, with none the mean as well.
+                If dv_Temp.Count > 1 Then Stdabw /= dv_Temp.Count - 1
                 Stdabw = CSng(Math.Sqrt(Stdabw))
                 Mittelwert = CSng(Math.Round(CDbl(Mittelwert), 2))
                 Stdabw = CSng(Math.Round(CDbl(Stdabw), 2))

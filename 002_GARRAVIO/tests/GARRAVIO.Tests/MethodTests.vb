@@ -93,6 +93,34 @@ Public Class MethodTests
         Beantworte(Of Form)(Sub(d) d.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Yes").PerformClick(), "MessageBoxForm")
     End Sub
 
+    ''' <summary>
+    ''' Answers the next print dialog with printing into the file Pfad; Mono asks for the file in a
+    ''' file dialog, answered a second after it shows (see ScanTests.Datei).
+    ''' </summary>
+    Private Shared Sub InDatei(ByVal Pfad As String)
+        Dim Gesehen As Integer = 0
+        Dim t As New System.Windows.Forms.Timer With {.Interval = 200}
+        AddHandler t.Tick, Sub()
+                               Dim d As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(o) o.Visible AndAlso o.GetType.Name = "DialogForm" AndAlso o.Controls.OfType(Of Button).Any(Function(b) b.Text = "Save"))
+                               Gesehen += If(d Is Nothing, 0, 1)
+                               If Gesehen < 5 Then Return
+                               t.Stop()
+                               d.Controls.OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = Pfad
+                               d.Controls.OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick()
+                           End Sub
+        Beantworte(Of Form)(Sub(d)
+                                Dim Alle As List(Of Control) = d.Controls.Cast(Of Control).SelectMany(Function(c) {c}.Concat(c.Controls.Cast(Of Control))).ToList
+                                Alle.OfType(Of CheckBox).First(Function(c) c.Text.Contains("fil")).Checked = True
+                                t.Start()
+                                Alle.OfType(Of Button).First(Function(b) b.Text = "OK").PerformClick()
+                            End Sub, "DialogForm")
+    End Sub
+
+    ''' <summary>The text of a printed PostScript file: the strings it shows, joined.</summary>
+    Private Shared Function Drucktext(ByVal Pfad As String) As String
+        Return String.Concat(Text.RegularExpressions.Regex.Matches(File.ReadAllText(Pfad), "\(((?:\\.|[^\\)])*)\)").Cast(Of Text.RegularExpressions.Match).Select(Function(m) m.Groups(1).Value.Replace("\(", "(").Replace("\)", ")")))
+    End Function
+
     Private Shared Function Offen(Of F As Form)() As F
         Return Auf(Function() Application.OpenForms.OfType(Of F).First)
     End Function
@@ -681,6 +709,47 @@ Public Class MethodTests
             Assert.Contains(Ort, Auf(Function() q.Grid1.Rows.Cast(Of DataGridViewRow).Select(Function(x) x.Cells(2).Value.ToString).ToArray))
         Finally
             Auf(Sub() Timer.Stop())
+            Aufraeumen()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Without the IQK applications, the chart of an operator's single measurement, evaluated
+    ''' against its mean, prints a standard deviation of 0.
+    ''' </summary>
+    <Fact>
+    Public Sub StandardEvaluationOfASingleMeasurementPrintsADeviationOf0()
+        Dim f As frmUVIS = Main()
+        Dim Anwender As String = "E" & DateTime.Now.Ticks.ToString(CI)
+        Dim Pfad As String = Path.Combine(Application.StartupPath, "iqk" & Anwender & ".ps")
+        Dim Vorher As Boolean = f._Software.ShowIQKAnwendungen
+        Auf(Sub()
+                Dim t As DataTable = f._Quariria_DB_Manager.Get_Data_Table
+                Dim r As DataRow = t.NewRow
+                r(0) = "201" : r(1) = "Test" : r(2) = "Ort" : r(3) = f.Get_Date_String : r(4) = f.Get_Time_String : r(5) = 0 : r(6) = 4.8
+                r(7) = "mg/l" : r(8) = "" : r(9) = "0" : r(10) = Anwender : r(11) = "NUV0400" : r(12) = 2 : r(13) = True : r(14) = 5.0
+                r(15) = 0.5 : r(16) = "" : r(17) = "" : r(20) = 0.48 : r(21) = False
+                t.Rows.Add(r)
+                f._Quariria_DB_Manager.Add_To_Quariria_Database(t)
+                f._Software.ShowIQKAnwendungen = False
+            End Sub)
+        Dim Texte As New List(Of String)
+        Dim Timer As System.Windows.Forms.Timer = Auf(Function() Meldungen(Texte))
+        Try
+            Auf(Sub() f.mnIQK.PerformClick())
+            Dim q As frmIQK = Offen(Of frmIQK)()
+            Auf(Sub()
+                    q.lstAuswahl.SelectedItem = Anwender
+                    q.lstAuswertung.SelectedIndex = 2
+                    InDatei(Pfad)
+                    q.cmdPrint.PerformClick()
+                End Sub)
+            Assert.Contains(Auf(Function() f._lang.GetLangVal("frmIQK", "Stdabw")) & " = 0", Drucktext(Pfad))
+        Finally
+            Auf(Sub()
+                    Timer.Stop()
+                    f._Software.ShowIQKAnwendungen = Vorher
+                End Sub)
             Aufraeumen()
         End Try
     End Sub
