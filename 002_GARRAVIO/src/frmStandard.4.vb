@@ -275,11 +275,12 @@ Partial Friend Class frmStandard
 
                         End If
                         If Val(Messung(Seite).F0) <> 0 Then
-                            If Val(Messung(Seite).F0) < 0 Then
-                                ' Only F0 has its first character dropped when negative, because
-                                ' the minus was already printed as the operator after the F1 term.
-                                ' Example: F1 "2.5", F0 "-0.3" prints " 2.5 x X - 0.3". Negative
-                                ' F4 to F1 strings are printed unchanged.
+                            If Val(Messung(Seite).F0) < 0 AndAlso Text.EndsWith("-") Then
+                                ' Only F0 has its first character dropped when negative and the
+                                ' minus was already printed as the operator after the F1 term.
+                                ' Example: F1 "2.5", F0 "-0.3" prints " 2.5 x X - 0.3"; with F1
+                                ' 0 it prints " + -0.3", as negative F4 to F1 strings are printed
+                                ' unchanged.
                                 Text = Text & " " & Messung(Seite).F0.Substring(1)
                             Else
                                 Text = Text & " " & Messung(Seite).F0

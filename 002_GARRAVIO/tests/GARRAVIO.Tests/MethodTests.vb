@@ -600,6 +600,40 @@ Public Class MethodTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The printed protocol of a special method shows its formula: with the linear factor typed
+    ''' to 0, the negative intercept alone, with its sign.
+    ''' </summary>
+    <Fact>
+    Public Sub SpecialMethodProtocolPrintsANegativeInterceptWithItsSign()
+        Dim f As frmUVIS = Verbinden()
+        Dim Name As String = "S" & (DateTime.Now.Ticks Mod 1000000).ToString(CI)
+        Dim Pfad As String = Path.Combine(Application.StartupPath, "formel" & Name & ".ps")
+        Auf(Sub()
+                Using Datenbank As New frmMethodCenter(False)
+                    Datenbank.SetMyParent = f
+                    Datenbank.New_Save_Left = Methode("250", Name, "-1", "10")
+                End Using
+            End Sub)
+        Try
+            Auf(Sub() f.mnSonder.PerformClick())
+            Dim s As frmStandard = Offen(Of frmStandard)()
+            Auf(Sub()
+                    s.lstMethoden.SelectedIndex = s.lstMethoden.Items.IndexOf("250  " & Name)
+                    s.txtF1.Text = "0"
+                    s.txtBezeichnung.Text = "Probe4"
+                End Sub)
+            Messen(Sub() s.cmdOK.PerformClick(), "10", Nothing, 0.25)
+            Auf(Sub()
+                    InDatei(Pfad)
+                    s.cmdDrucken.PerformClick()
+                End Sub)
+            Assert.Contains("F(X) =  -1", Drucktext(Pfad))
+        Finally
+            Aufraeumen()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub TurbidityIsMeasuredInThe14mmCuvette()
         Dim f As frmUVIS = Verbinden()
