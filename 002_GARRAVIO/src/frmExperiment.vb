@@ -1596,10 +1596,9 @@ Friend Class frmExperiment
 
                 ' If a file already exists at Path, it is copied to Path & ".old" and then
                 ' deleted, so a save that fails partway still leaves the old data in the backup.
-                ' File.Copy is called without overwrite, so a ".old" file left behind by an
-                ' earlier failed save makes this throw. In that case nothing is written.
+                ' A ".old" file left behind by an earlier failed save is overwritten.
                 If File.Exists(Path) Then
-                    File.Copy(Path, Path & ".old")
+                    File.Copy(Path, Path & ".old", True)
                     File.Delete(Path)
                 End If
 

@@ -842,4 +842,23 @@ Public Class ScanTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub SaveOverAFileWithABackupLeftFromAnEarlierSaveWritesTheScans()
+        Dim f As frmUVIS = Main()
+        Dim Pfad As String = NeueDatei("wieder.nc")
+        File.WriteAllText(Pfad, "old")
+        File.WriteAllText(Pfad & ".old", "older")
+        Simuliert()
+        Try
+            Auf(Sub()
+                    Datei(Pfad)
+                    Experiment()
+                    f.mnCDFspeichernAls.PerformClick()
+                End Sub)
+            Assert.Contains("number_of_scans", NcDump(Pfad))
+        Finally
+            Aufraeumen()
+        End Try
+    End Sub
+
 End Class
