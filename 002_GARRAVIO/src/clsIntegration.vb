@@ -812,7 +812,7 @@ Friend Class clsIntegration
                 If MyParent._Scans(prscan).Null_Is_Calculated Then
                     halfhr -= W2(m) - W2(rightindex)
                     For index = m To W3.Length - 1 - Flanke
-                        If W1(index) <= halfhr And (W0(index) - W0(m)) < 150.0# Then
+                        If W3(index) <= halfhr And (W0(index) - W0(m)) < 150.0# Then
                             rightindex = index
                             Exit For
                         ElseIf W3(index) > W3(m) Then

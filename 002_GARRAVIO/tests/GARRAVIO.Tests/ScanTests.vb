@@ -861,4 +861,40 @@ Public Class ScanTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub AnalysisWithABaselineGivesTheUnsmoothedPeakItsOwnHalfWidths()
+        Dim f As frmUVIS = Main()
+        Probe("cell=0", "absorbance=0")
+        ' A peak at 500 nm whose sides fall to 0.52 at 498 and 502 nm and then drop to 0.1 at once.
+        File.WriteAllLines(Path.Combine(Geraeteordner, "schmal.txt"), {"400;0.1", "497.95;0.1", "498;0.52", "500;0.9", "502;0.52", "502.05;0.1", "600;0.1"})
+        Dim Ende As ManualResetEvent = Nutzer("spectrum=schmal.txt")
+        Try
+            Auf(Sub()
+                    f._Scan_Settings.Start_Value_X = 400
+                    f._Scan_Settings.End_Value_X = 600
+                    f.mnScannen.PerformClick()
+                End Sub)
+        Finally
+            Ende.Set()
+        End Try
+        Try
+            ' A flat baseline at 0.1 under the unsmoothed scan: half height 0.5, first crossed at 497.9 and 502.1 nm.
+            Dim S As frmUVIS.Scan = Auf(Function()
+                                            With f._Scans(f._Scan_Values.PresentScan)
+                                                .ZeroLinePoints.X = {400.0, 600.0}
+                                                .ZeroLinePoints.Y = {0.1, 0.1}
+                                                .Null_Is_Calculated = True
+                                            End With
+                                            f.CalculateZeroValues()
+                                            f._Scan_Fenster.cmdAnalyse.PerformClick()
+                                            Return f._Scans(f._Scan_Values.PresentScan)
+                                        End Function)
+            Assert.Equal(500, S.Peaks(0).MaximumXValue, 0)
+            Assert.Equal(4.2, S.Peaks(0).Width, 1)
+            Assert.Equal(1, S.Peaks(0).Asymetry, 2)
+        Finally
+            Aufraeumen()
+        End Try
+    End Sub
+
 End Class
