@@ -1717,12 +1717,11 @@ Friend Class frmExperiment
                             For iJ = 0 To LabelCount - 1
                                 SaveUVVIS_4(cdf, PresentScan, VariablenID_lblIDx, VariablenID_lblIDy, VariablenID_lblIDwidth, VariablenID_lblIDheight, VariablenID_lblIDfontsize, VariablenID_lblIDfontstyle, VariablenID_lblIDfontorientation, VariablenID_lblIDispeak, VariablenID_lblIDisabsorption, VariablenID_lblIDfx, VariablenID_lblIDfy, i, iJ)
                             Next
-
-                            ' iJ equals LabelCount here. SaveUVVIS_5 overwrites its Z parameter in
-                            ' its own loop, so this value is not used.
-                            SaveUVVIS_5(cdf, PresentScan, VariablenID_Integral, VariablenID_Reintegration, VariablenID_Color, IntegralCount, i, iJ)
-
                         End If
+
+                        ' SaveUVVIS_5 overwrites its Z parameter in its own loop, so the value of
+                        ' iJ is not used.
+                        SaveUVVIS_5(cdf, PresentScan, VariablenID_Integral, VariablenID_Reintegration, VariablenID_Color, IntegralCount, i, iJ)
 
                     End If
                 Next

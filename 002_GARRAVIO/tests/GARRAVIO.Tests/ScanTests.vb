@@ -897,4 +897,25 @@ Public Class ScanTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub SaveOfAScanWithAnIntegralButNoLabelsDefinesTheIntegral()
+        Dim f As frmUVIS = Main()
+        Dim Pfad As String = NeueDatei("integral.nc")
+        Simuliert()
+        Try
+            Auf(Sub()
+                    f._Scan_Fenster.cmdPeakAnalyse.PerformClick()
+                    Maus(f._Scan_Fenster.PictureBox1, MouseButtons.Left, 150, 150, 300, 150)
+                    Assert.Equal(1, f._Scans(0).IntegralCount)
+                    f.mnDeletePresentLabels.PerformClick()
+                    Datei(Pfad)
+                    Experiment()
+                    f.mnCDFspeichernAls.PerformClick()
+                End Sub)
+            Assert.Contains("integral_0_left_0", NcDump(Pfad))
+        Finally
+            Aufraeumen()
+        End Try
+    End Sub
+
 End Class
