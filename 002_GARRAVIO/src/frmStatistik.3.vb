@@ -868,7 +868,7 @@ Partial Friend Class frmStatistik
 
             If e.ColumnIndex = 2 And e.RowIndex = Messpunkte - 1 Then
                 If (Grid1.Rows(Messpunkte - 1).Cells(2).Value.ToString = String.Empty) Then Exit Sub
-                If Val(Grid1.Rows(Messpunkte - 1).Cells(2).Value.ToString) <= 0 Then Exit Sub
+                If Val(Grid1.Rows(Messpunkte - 1).Cells(2).Value.ToString.Replace(",", ".")) <= 0 Then Exit Sub
                 TableIsFilled = True
                 TableIsFixed = True
                 If Not chkSimulation.Checked Then cmdMessen.Enabled = True

@@ -859,4 +859,33 @@ Public Class MethodTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Concentrations typed from the last row up with a decimal comma (German settings), the
+    ''' last one below 1: going back to the last row fixes the table and allows measuring.
+    ''' </summary>
+    <Fact>
+    Public Sub CalibrationTypedWithADecimalCommaAllowsMeasuring()
+        Dim f As frmUVIS = Main()
+        Dim Kultur As Globalization.CultureInfo = Auf(Function() Application.CurrentCulture)
+        Try
+            Auf(Sub()
+                    Application.CurrentCulture = New Globalization.CultureInfo("de-DE")
+                    f.mnMethode.PerformClick()
+                End Sub)
+            Dim s As frmStatistik = Offen(Of frmStatistik)()
+            Dim Werte() As String = {"0", "0,2", "0,4", "0,6", "0,8"}
+            Assert.True(Auf(Function()
+                                s.lstAnzahl.SelectedIndex = 0
+                                For i As Integer = 4 To 0 Step -1
+                                    Tippe(s.Grid1, i, 2, Werte(i))
+                                Next
+                                s.Grid1.CurrentCell = s.Grid1.Rows(4).Cells(2)
+                                Return s.cmdMessen.Enabled
+                            End Function))
+        Finally
+            Aufraeumen()
+            Auf(Sub() Application.CurrentCulture = Kultur)
+        End Try
+    End Sub
+
 End Class
