@@ -1160,7 +1160,9 @@ Friend Class clsMessageWriter
                             ContainsWriteDeny = True
                         End If
                     ElseIf CurrentRule.AccessControlType.Equals(AccessControlType.Allow) Then
-                        ContainsWriteAllow = True
+                        If (CurrentRule.FileSystemRights And FileSystemRights.Write) = FileSystemRights.Write Then
+                            ContainsWriteAllow = True
+                        End If
                     End If
                 End If
             Next
