@@ -396,7 +396,7 @@ Partial Friend Class frmScan
                 End If
                 w = Math.Round(w, 1)
                 'Update New Integral Intensity to Label.
-                MyParent._Scans(prscan).Labels(MyParent._Scans(prscan).Integrals(i).Label_Index).Text = w.ToString(CI)
+                If MyParent._Scans(prscan).Integrals(i).Label_Index > -1 Then MyParent._Scans(prscan).Labels(MyParent._Scans(prscan).Integrals(i).Label_Index).Text = w.ToString(CI)
             Next i
         Catch ex As Exception
             WriteError("Sub RecalculatePeakIntegral", ex)
@@ -437,6 +437,11 @@ Partial Friend Class frmScan
             'Set New Label Index Nr.
             For x As Integer = Index To MyParent._Scans(prscan).Labels.GetUpperBound(0)
                 MyParent._Scans(prscan).Labels(x).Index -= 1
+            Next x
+            'Integrals keep pointing at their own label; one whose label is deleted has none (-1).
+            For x As Integer = 0 To MyParent._Scans(prscan).IntegralCount - 1
+                If MyParent._Scans(prscan).Integrals(x).Label_Index = Index Then MyParent._Scans(prscan).Integrals(x).Label_Index = -1
+                If MyParent._Scans(prscan).Integrals(x).Label_Index > Index Then MyParent._Scans(prscan).Integrals(x).Label_Index -= 1
             Next x
             LabelIsHit = False
         Catch ex As Exception

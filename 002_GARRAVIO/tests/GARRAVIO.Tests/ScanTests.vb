@@ -918,4 +918,63 @@ Public Class ScanTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub BaselineAfterDeletingALabelLeavesTheOtherLabelsAsTheyAre()
+        Dim f As frmUVIS = Main()
+        Simuliert()
+        ' A mode of the scan window leaves its other buttons off until the window is opened again.
+        Dim Wieder As Action = Sub()
+                                   Beantworte(Of Form)(Sub(d) d.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "No").PerformClick(), "MessageBoxForm")
+                                   f._Scan_Fenster.Close()
+                                   f.mnFensterÖffnen.PerformClick()
+                               End Sub
+        ' In label mode: a new label Text at (X, Y), or with no Text the label there deleted.
+        Dim Beschriften As Action(Of String, Integer, Integer) = Sub(Text, X, Y)
+                                                                     f._Scan_Fenster.cmdLabel.PerformClick()
+                                                                     Beantworte(Of frmScanLabel)(Sub(d)
+                                                                                                     d.txtBeschriftung.Text = Text
+                                                                                                     If Text = String.Empty Then d.cmdDelete.PerformClick() Else d.cmdOK.PerformClick()
+                                                                                                 End Sub)
+                                                                     Maus(f._Scan_Fenster.PictureBox1, MouseButtons.Left, X, Y, X, Y)
+                                                                     If Text = String.Empty Then
+                                                                         GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f._Scan_Fenster.PictureBox1, {EventArgs.Empty})
+                                                                     Else
+                                                                         Maus(f._Scan_Fenster.PictureBox1, MouseButtons.Right, X, Y, X, Y)
+                                                                     End If
+                                                                     f._Scan_Fenster.cmdLabel.PerformClick()
+                                                                     Wieder()
+                                                                 End Sub
+        ' A baseline drawn under the scan recalculates the integrals into their labels.
+        Dim Grundlinie As Func(Of String()) = Function()
+                                                  f._Scan_Fenster.cmdNullLinie.PerformClick()
+                                                  Maus(f._Scan_Fenster.PictureBox1, MouseButtons.Left, 60, 250, 60, 250)
+                                                  Maus(f._Scan_Fenster.PictureBox1, MouseButtons.Left, 350, 250, 350, 250)
+                                                  f._Scan_Fenster.cmdNullLinie.PerformClick()
+                                                  Wieder()
+                                                  Return f._Scans(0).Labels.Select(Function(l) l.Text).ToArray
+                                              End Function
+        Try
+            ' A label, an integral with its label at (150, 150) and a second label; the first is deleted.
+            Dim Texte() As String = Auf(Function()
+                                            Beschriften("Erste", 100, 60)
+                                            f._Scan_Fenster.cmdPeakAnalyse.PerformClick()
+                                            Maus(f._Scan_Fenster.PictureBox1, MouseButtons.Left, 150, 150, 300, 150)
+                                            Wieder()
+                                            Beschriften("Zweite", 100, 110)
+                                            Beschriften(String.Empty, 100, 60)
+                                            Return Grundlinie()
+                                        End Function)
+            Assert.Equal(2, Texte.Length)
+            Assert.Contains("Zweite", Texte)
+            ' Then the integral's own label is deleted.
+            Texte = Auf(Function()
+                            Beschriften(String.Empty, 150, 150)
+                            Return Grundlinie()
+                        End Function)
+            Assert.Equal({"Zweite"}, Texte)
+        Finally
+            Aufraeumen()
+        End Try
+    End Sub
+
 End Class
