@@ -240,13 +240,8 @@ Partial Friend Class frmUVIS
                 ' halves going to the even number: 2.5 becomes 2, 3.5 becomes 4.
                 _tData.ScanVerduennungsfaktor = CInt(SampleData.Rows(iRow).Item(2))
                 If SampleData.Rows(iRow).Item(3).ToString <> String.Empty Then
-                    ' Non-empty comments accumulate across rows, joined by " , ". A row with an
-                    ' empty comment clears the accumulated text.
-                    If _tData.SampleComments = String.Empty Then
-                        _tData.SampleComments = SampleData.Rows(iRow).Item(3).ToString
-                    Else
-                        _tData.SampleComments = _tData.SampleComments & " , " & SampleData.Rows(iRow).Item(3).ToString
-                    End If
+                    ' Each row's sample gets that row's comment.
+                    _tData.SampleComments = SampleData.Rows(iRow).Item(3).ToString
                 Else
                     _tData.SampleComments = String.Empty
                 End If

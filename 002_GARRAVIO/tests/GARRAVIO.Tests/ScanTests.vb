@@ -919,6 +919,33 @@ Public Class ScanTests
     End Sub
 
     <Fact>
+    Public Sub ScanSampleListSavesEachSampleWithItsOwnComment()
+        Probe("cell=0", "absorbance=0")
+        Dim f As frmUVIS = Main()
+        Dim Ende As ManualResetEvent = Nutzer(Spektrum())
+        Try
+            Auf(Sub()
+                    f.Batch_List.Tables(0).Rows.Add(Nothing, "Erste", 1, "rot", False, 0, 0, "")
+                    f.Batch_List.Tables(0).Rows.Add(Nothing, "Zweite", 1, "blau", False, 0, 0, "")
+                    f._Scan_Settings.Start_Value_X = 400
+                    f._Scan_Settings.End_Value_X = 600
+                    Beantworte(Of Form)(Sub(d) d.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Yes").PerformClick(), "MessageBoxForm")
+                    f.mnScannen.PerformClick()
+                End Sub)
+            Dim n As Integer = Auf(Function() f.Get_Scans_Length)
+            Assert.Equal("rot", Auf(Function() f._Scans(n - 2).SampleComments))
+            Assert.Equal("blau", Auf(Function() f._Scans(n - 1).SampleComments))
+        Finally
+            Ende.Set()
+            Auf(Sub()
+                    f.Batch_List.Tables(0).Rows.Clear()
+                    f._tData.UseList = False
+                End Sub)
+            Aufraeumen()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub BaselineAfterDeletingALabelLeavesTheOtherLabelsAsTheyAre()
         Dim f As frmUVIS = Main()
         Simuliert()
