@@ -280,6 +280,19 @@ Partial Friend Class frmUVIS
 
                     'Bitte warten ... Photometer kalibrieren ...
                     L = _Com1.WaitForCuvette(True, False)
+                    ' As for the later rows a device error or a failed wait ends the list; a
+                    ' cancel goes on to the Exit For below.
+                    If Not _Com1.Status Then
+                        ShowPhotometerError()
+                        ResetScannen()
+                        HaltMeasurement(True)
+                        Exit Sub
+                    End If
+                    If L <> "OK" And Not _Software.Abbrechen Then
+                        ResetScannen()
+                        HaltMeasurement(True)
+                        Exit Sub
+                    End If
                 End If
                 If iRow > 0 Then
                     'Probe wechseln
