@@ -615,7 +615,9 @@ Friend Class clsDrawScan
                 btGR.Dispose()
                 btGR = Nothing
 
+                Dim AltesBild As Image = Bld.Image ' the image shown so far; only the picture box holds it
                 Bld.Image = bmp
+                If AltesBild IsNot Nothing Then AltesBild.Dispose()
 
                 Using Grid As New Pen(MyParent._Draw_Settings.Grid_Color, MyParent._Draw_Settings.Grid_Line_Width)
 

@@ -506,7 +506,10 @@ Public Class ScanTests
         Simuliert()
         Try
             Auf(Sub()
+                    Dim Vorher As Drawing.Image = f._Scan_Fenster.PictureBox1.Image
                     Maus(f._Scan_Fenster.PictureBox1, MouseButtons.Left, 100, 100, 300, 250)
+                    ' The redraw releases the picture shown before (a released bitmap has no size).
+                    Assert.ThrowsAny(Of ArgumentException)(Function() Vorher.Width)
                     Assert.Equal(1, f._Scan_Settings.Zoom_Level)
                     Assert.True(f._Scan_Settings.End_Zoom_Value_X < 400)
                     ' The first X label (zoom level 1: one decimal) is the zoom start.
