@@ -139,8 +139,9 @@ Partial Friend Class frmFarbe
 
 					If (ColorMode > 1) Then 'Farbe
 						Protocol.Append("dC : " & MyParent.SFN(deltaC) & " ; dh : " & MyParent.SFN(deltaH) & "°" & vbCrLf)
-						Protocol.Append("dH : " & MyParent.SFN(dHH) & " ;  dEab : " & MyParent.SFN(dE) & vbCrLf)
+						Protocol.Append("dH : " & MyParent.SFN(dHH) & " ;  ")
 					End If
+					Protocol.Append("dEab : " & MyParent.SFN(dE) & vbCrLf)
 
 					' Replaces the L, a, b label with the colour distance.
 					lblErgebnis1.Text = "dEab= " & (MyParent.SFN(dE))

@@ -513,18 +513,24 @@ Public Class ColourTests
     <Fact>
     Public Sub TheHunterExportRowsHoldTheHunterValuesInClosedBrackets()
         Dim f As frmUVIS = Main()
+        Dim Alt As Integer = f._Color_Settings.Farbmodus
+        f._Color_Settings.Farbmodus = 0
         Dim Texte As New List(Of String), Boxen As System.Windows.Forms.Timer = Nothing
         Dim Farbe As frmFarbe = Oeffnen(f, Texte, Boxen)
         Dim Vorher As Integer = Skala(Farbe, 4, True)
         Try
-            Messen(f, Farbe, "Hunter eins", "cell=10", "absorbance=0")
-            Messen(f, Farbe, "Hunter zwei", "cell=10", "absorbance=0.3")
-            Dim L1 As Double = Letzter(Auf(Function() Farbe.txtReport.Text), "(?m)^L\(1\) : (-?[\d.]+)")
+            Gelb(f, Farbe, "Hunter eins")
+            Blass(f, Farbe, "Hunter zwei")
+            Dim Bericht As String = Auf(Function() Farbe.txtReport.Text)
+            Dim L1 As Double = Letzter(Bericht, "(?m)^L\(1\) : (-?[\d.]+)")
+            ' The report of the normal colour mode holds the difference that the label shows.
+            Assert.Equal(Letzter(Auf(Function() Farbe.lblErgebnis1.Text), "dEab= ([\d.]+)"), Letzter(Bericht.Substring(Bericht.LastIndexOf("L(1) :")), "dEab : ([\d.]+)"))
             ' Each sample's row holds "[L/a/b]", the second one with the Hunter L of the second sample.
             Dim Reihen() As String = Zeilen().Split(ChrW(10))
             Assert.Matches("Hunter Lab;\[[\d.]+/-?[\d.]+/-?[\d.]+\]", Reihen.Last(Function(r) r.Contains("Hunter eins")))
             Assert.InRange(Letzter(Reihen.Last(Function(r) r.Contains("Hunter zwei")), "Hunter Lab;\[(-?[\d.]+)/"), L1 - 0.2, L1 + 0.2)
         Finally
+            f._Color_Settings.Farbmodus = Alt
             Skala(Farbe, Vorher)
         End Try
         Schliessen(Farbe, Boxen)
