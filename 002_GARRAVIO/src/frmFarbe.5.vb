@@ -165,10 +165,10 @@ Partial Friend Class frmFarbe
 				Dim dasq As Double = fHa(0) + ColorRefValues(25)
 				Dim dbsq As Double = fHb(0) + ColorRefValues(26)
 
-				' Propagates these errors through dE = sqrt(dL² + da² + db²): fE = (dL·eL + da·ea
-				' + db·eb) / dE. The factor 2 cancels. For example, dL=3, da=4, db=0 give dE=5,
+				' Propagates these errors through dE = sqrt(dL² + da² + db²): fE = (|dL|·eL + |da|·ea
+				' + |db|·eb) / dE. The factor 2 cancels. For example, dL=3, da=4, db=0 give dE=5,
 				' and errors 0.2, 0.1, 0 give fE = (0.6 + 0.4) / 5 = 0.2.
-				Dim fE As Double = 2 * ((deltaL * dlsq) + (deltaA * dasq) + (deltaB * dbsq))
+				Dim fE As Double = 2 * ((System.Math.Abs(deltaL) * dlsq) + (System.Math.Abs(deltaA) * dasq) + (System.Math.Abs(deltaB) * dbsq))
 				dHH = Farbrechner.Get_Delta_H(ColorRefValues(32), HunterC(0), deltaH)
 				fE = fE / (2 * (dE))
 

@@ -499,10 +499,18 @@ Public Class ColourTests
             ' A reference saved on Hunter Lab is picked with Hunter Lab again.
             Referenz(Farbe, "Ref Hunter")
             Assert.Equal(4, Auf(Function() Farbe.lstFarbmessung.SelectedIndex))
-            Blass(f, Farbe, "Blass Hunter")
+            File.WriteAllText(Path.Combine(Geraeteordner, "orange.txt"), "450;0.7" & vbLf & "520;0.2" & vbLf & "600;0" & vbLf)
+            Messen(f, Farbe, "Orange Hunter", "cell=10", "spectrum=orange.txt")
             Dim Bericht As String = Auf(Function() Farbe.txtReport.Text)
             Dim Erwartet As Double = Letzter(Bericht, "(?m)^C : (-?[\d.]+)") - CRef
             Assert.InRange(Letzter(Bericht, "dC : (-?[\d.]+)"), Erwartet - 1.1, Erwartet + 1.1)
+            ' Darker, redder (da > 0) and less yellow (db < 0): the errors add as (|dL| eL + |da| ea + |db| eb) / dEab.
+            Dim Feld = Function(n As String) GetType(frmFarbe).GetField(n, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Farbe)
+            Dim R() As Double = Feld("ColorRefValues"), W()() As Double = {Feld("HunterL"), Feld("Huntera"), Feld("Hunterb")}, Fw()() As Double = {Feld("fHL"), Feld("fHa"), Feld("fHb")}
+            Dim d() As Double = Enumerable.Range(0, 3).Select(Function(i) Math.Round(W(i)(0) - R(16 + i), 2)).ToArray
+            Dim dE As Double = Math.Round(Math.Sqrt(d.Sum(Function(x) x * x)), 2)
+            Dim Fehler As String = Auf(Function() f.GetError(Enumerable.Range(0, 3).Sum(Function(i) Math.Abs(d(i)) * (Fw(i)(0) + R(24 + i))) / dE))
+            Assert.Matches("dEab  : [\d.]+ " & System.Text.RegularExpressions.Regex.Escape(Fehler), Bericht.Substring(Bericht.LastIndexOf("dEab  :")))
         Finally
             f._Color_Settings.Farbmodus = Alt
             Skala(Farbe, Vorher)
