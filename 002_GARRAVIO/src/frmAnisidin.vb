@@ -746,6 +746,9 @@ Friend Class frmAnisidin
         Finally
             ReadyMemory = Nothing
             ReadyMemory = Nothing
+            ' A sample measured by hand after the list is neither diluted nor a standard.
+            Verdünnungsfaktor = 0
+            StandardMeasurement.NominalValue = 0
         End Try
     End Sub
 

@@ -357,6 +357,42 @@ Public Class EnzymeBreweryTests
     End Sub
 
     <Fact>
+    Public Sub AnisidineManualSampleAfterADilutedListStandardIsNotScaled()
+        Dim f As frmUVIS = Verbunden()
+        Auf(Sub()
+                f.Batch_List.Tables(0).Rows.Clear()
+                f.Batch_List.Tables(0).Rows.Add(Nothing, "Oil 5", 1, "", True, 48, 1, "")
+                f.mnAnisidinzahl.PerformClick()
+            End Sub)
+        Dim a As frmAnisidin = Auf(Function() Application.OpenForms.OfType(Of frmAnisidin).First)
+        Dim o As frmOnline = Auf(Function() Application.OpenForms.OfType(Of frmOnline).First)
+        Try
+            Auf(Sub() a.lstMethode.SelectedIndex = 1)
+            a.BeginInvoke(Sub() a.cmdOK.PerformClick())
+            Kuevette(f, "zero", "0")
+            Kuevette(f, "A1", "0.5")
+            Kuevette(f, "A2", "0.1")
+            Warte(Function() a.cmdOK.Enabled AndAlso Not a.chkProbenliste.Checked)
+            ' one added part doubles the list standard: 2 x 24 = 48
+            Assert.Equal(" = 48", Auf(Function() a.lblErgebnis.Text))
+            ' the next sample, measured by hand, is neither diluted nor a standard
+            Auf(Sub() a.txtBezeichnung.Text = "Oil 6")
+            a.BeginInvoke(Sub() a.cmdOK.PerformClick())
+            Kuevette(f, "A1", "0.5")
+            Kuevette(f, "A2", "0.1")
+            Warte(Function() a.cmdOK.Enabled AndAlso o.Grid1.Rows.Count = 4)
+            Assert.Equal(" = 24", Auf(Function() a.lblErgebnis.Text))
+            Auf(Sub() a.cmdCopy.PerformClick())
+            Assert.DoesNotContain("(S)", String.Concat(Auf(Function() Clipboard.GetText()).Split(CChar(vbLf)).Where(Function(z) z.Contains("Oil 6"))))
+        Finally
+            Auf(Sub()
+                    a.Close()
+                    o.Close()
+                End Sub)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub BioanalyticsProteinA280A260UsesTheShownFormula()
         Dim f As frmUVIS = Verbunden()
         File.WriteAllLines(Path.Combine(Geraeteordner, "protein.txt"), {"260;1", "280;0.55"})
