@@ -833,6 +833,7 @@ Friend Class frmAnisidin
                     System.Media.SystemSounds.Asterisk.Play()
                     Antwort = MyParent._lang.GetLangVal("frmUVIS", "MessageBox FalscheKuevette") & vbNewLine & "10 mm!"
                     MessageBox.Show(Antwort, MyParent._lang.GetLangVal("General", "MessageBox Fehler"), MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    AlteBezeichnung = String.Empty
                     cmdOK.Enabled = True
                     System.Windows.Forms.Application.UseWaitCursor = False
                     Exit Sub

@@ -393,6 +393,46 @@ Public Class EnzymeBreweryTests
     End Sub
 
     <Fact>
+    Public Sub AnisidineSafeModeSampleIsRepeatedAfterAZeroInAWrongCuvette()
+        Dim f As frmUVIS = Verbunden()
+        Auf(Sub()
+                f.Batch_List.Tables(0).Rows.Clear()
+                f._Software.IsSave = True
+                f.mnAnisidinzahl.PerformClick()
+            End Sub)
+        Dim a As frmAnisidin = Auf(Function() Application.OpenForms.OfType(Of frmAnisidin).First)
+        Dim o As frmOnline = Auf(Function() Application.OpenForms.OfType(Of frmOnline).First)
+        Dim t As System.Windows.Forms.Timer = Auf(Function() Meldungen(New List(Of String)))
+        Try
+            Auf(Sub()
+                    a.lstMethode.SelectedIndex = 1
+                    a.txtBezeichnung.Text = "Oil 4"
+                End Sub)
+            a.BeginInvoke(Sub() a.cmdOK.PerformClick())
+            ' a zero in a 20 mm cuvette is refused
+            Warte(Function() f._MNMessage.Visible AndAlso f._MNMessage.txtLabel.Text.Contains("zero"))
+            Probe("absorbance=0", "cell=20")
+            Warte(Function() a.cmdOK.Enabled)
+            Probe("cell=0")
+            ' and the same sample may be measured again under its name
+            a.BeginInvoke(Sub() a.cmdOK.PerformClick())
+            Kuevette(f, "zero", "0")
+            Kuevette(f, "A1", "0.5")
+            Kuevette(f, "A2", "0.1")
+            Warte(Function() a.cmdOK.Enabled AndAlso o.Grid1.Rows.Count = 2)
+            Assert.Equal(" = 24", Auf(Function() a.lblErgebnis.Text))
+        Finally
+            Probe("cell=0")
+            Auf(Sub()
+                    t.Stop()
+                    f._Software.IsSave = False
+                    a.Close()
+                    o.Close()
+                End Sub)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub BioanalyticsProteinA280A260UsesTheShownFormula()
         Dim f As frmUVIS = Verbunden()
         File.WriteAllLines(Path.Combine(Geraeteordner, "protein.txt"), {"260;1", "280;0.55"})
