@@ -779,6 +779,7 @@ Friend Class frmAnisidin
                 System.Media.SystemSounds.Hand.Play()
                 MyParent.HaltMeasurement(True)
                 txtBezeichnung.Focus()
+                cmdOK.Enabled = True
                 Exit Sub
             End If
 

@@ -421,6 +421,10 @@ Public Class EnzymeBreweryTests
             Kuevette(f, "A2", "0.1")
             Warte(Function() a.cmdOK.Enabled AndAlso o.Grid1.Rows.Count = 2)
             Assert.Equal(" = 24", Auf(Function() a.lblErgebnis.Text))
+            ' once measured, it is refused under that name, and the OK button stays usable
+            Auf(Sub() a.cmdOK.PerformClick())
+            Assert.True(Auf(Function() a.cmdOK.Enabled))
+            Assert.Equal(2, Auf(Function() o.Grid1.Rows.Count))
         Finally
             Probe("cell=0")
             Auf(Sub()
