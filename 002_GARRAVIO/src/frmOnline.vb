@@ -2058,7 +2058,7 @@ naechstesElement:
                                 OpenSaveDialog = Save(SaveFile.Path, True, True)
                             Else
                                 Dim BackupName As String = SaveFile.Path & ".bak"
-                                System.IO.File.Copy(SaveFile.Path, BackupName)
+                                System.IO.File.Copy(SaveFile.Path, BackupName, True)
                                 System.IO.File.Delete(SaveFile.Path)
                                 OpenSaveDialog = Save(SaveFile.Path, False, True) ' excel = True, appendieren = false
                             End If
@@ -2094,7 +2094,7 @@ naechstesElement:
                             OpenSaveDialog = SaveText(SaveFile.Path, True)
                         Else
                             Dim BackupName As String = SaveFile.Path & ".bak"
-                            System.IO.File.Copy(SaveFile.Path, BackupName)
+                            System.IO.File.Copy(SaveFile.Path, BackupName, True)
                             System.IO.File.Delete(SaveFile.Path)
                             OpenSaveDialog = SaveText(SaveFile.Path, False)
                         End If

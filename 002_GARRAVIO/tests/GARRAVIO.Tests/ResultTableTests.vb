@@ -382,4 +382,23 @@ Public Class ResultTableTests
         Assert.Equal({Ort}, ds.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r(2).ToString).ToArray)
     End Sub
 
+    ''' <summary>No to the question on an existing spreadsheet replaces it, also when the backup of an earlier replace is there.</summary>
+    <Fact>
+    Public Sub ExcelExportReplacingAFileWithABackupWritesTheRows()
+        Dim f As frmUVIS = Main()
+        Dim o As frmOnline = Stick("2026-01-12", "B1")
+        Dim Name As String = Path.Combine(Ordner, "replace.xls")
+        File.WriteAllText(Name, "old")
+        File.WriteAllText(Name & ".bak", "older")
+        Auf(Sub()
+                f._Office_Applications.SaveOriginalExcelFormat = True
+                Datei(Name)
+                Beantworte(Of Form)(Sub(d) d.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "No").PerformClick(), "MessageBoxForm")
+                o.cmdExcel.PerformClick()
+                f._Office_Applications.SaveOriginalExcelFormat = False
+            End Sub)
+        Schliessen(o)
+        Assert.Contains("B1", File.ReadAllText(Name))
+    End Sub
+
 End Class
