@@ -2123,10 +2123,11 @@ naechstesElement:
                     End If
             End Select
             Errpos = 11
-            ' Set on every path that got past the dialogs, independent of the row count returned
-            ' by the writer.
-            TableIsSaved = True
-            If OnlineMessung = 0 And Not OriginalMessung And Not OriginalFile Then cmdDelete.Enabled = True
+            ' Set only when the writer reports as many rows as are ticked.
+            If OpenSaveDialog = GetSelectedRows() Then
+                TableIsSaved = True
+                If OnlineMessung = 0 And Not OriginalMessung And Not OriginalFile Then cmdDelete.Enabled = True
+            End If
             Errpos = 12
 
         Catch ex As Exception

@@ -401,4 +401,26 @@ Public Class ResultTableTests
         Assert.Contains("B1", File.ReadAllText(Name))
     End Sub
 
+    ''' <summary>No to the question on an existing OpenOffice file writes nothing, so closing asks about the unsaved table.</summary>
+    <Fact>
+    Public Sub OpenOfficeExportAnsweredNoLeavesTheTableUnsaved()
+        Dim f As frmUVIS = Main()
+        Dim o As frmOnline = Stick("2026-01-13", "N1")
+        Dim Name As String = Path.Combine(Ordner, "keep.ods")
+        File.WriteAllText(Name, "old")
+        Auf(Sub()
+                f._Office_Applications.SaveOriginalOOFormat = True
+                Datei(Name)
+                Beantworte(Of Form)(Sub(d) d.Controls.OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "No").PerformClick(), "MessageBoxForm")
+                o.cmdOpenOffice.PerformClick()
+                f._Office_Applications.SaveOriginalOOFormat = False
+            End Sub)
+        Dim Texte As New List(Of String)
+        Dim t As System.Windows.Forms.Timer = Auf(Function() Meldungen(Texte))
+        Auf(Sub() o.Close())
+        Auf(Sub() t.Stop())
+        ' The question "table not saved, close anyway?" (its text is drawn, only buttons and title are read).
+        Assert.Equal({"Yes No Note"}, Texte)
+    End Sub
+
 End Class
