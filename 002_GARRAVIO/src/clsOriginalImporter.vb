@@ -519,6 +519,7 @@ Friend Class clsOriginalImporter
 
         Dim UK_Primary(6) As DataColumn
         Dim NewKey(6) As Object
+        Dim AllAdded As Boolean = True
 
         Try
             Dim tmpDT_ As DataTable = Nothing
@@ -572,8 +573,8 @@ Friend Class clsOriginalImporter
             tmpDT_.PrimaryKey = UK_Primary
             For i As Integer = 0 To tmpDT.Rows.Count - 1
 
-                ' A failing row is skipped without a log entry. The file still counts as added,
-                ' because the function returns True.
+                ' A failing row is logged and skipped. The file then counts as not added, because
+                ' the function returns False.
                 Try
                     Dim tmpDR As DataRow = tmpDT.Rows(i)
                     NewKey(0) = tmpDR(0)
@@ -619,7 +620,8 @@ Friend Class clsOriginalImporter
 
 
                 Catch ex As Exception
-
+                    WriteError("Function AddToQuaririaDatabase, row = " & i.ToString(CI), ex)
+                    AllAdded = False
                 End Try
 
             Next
@@ -627,7 +629,7 @@ Friend Class clsOriginalImporter
 
             tmpDT_ = Nothing
 
-            Return True
+            Return AllAdded
 
         Catch ex As Exception
             WriteError("Function AddToQuaririaDatabase", ex)
