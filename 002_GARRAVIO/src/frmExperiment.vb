@@ -683,14 +683,13 @@ Friend Class frmExperiment
                     .Rows.Add(dr)
 
                     MakeDatasetAll_2(dtall, String.Empty, "Scan ")
-                    ' AktScan still holds the last element of _Scans from the column loop above.
-                    ' Each of these rows therefore repeats that scan's value in every scan column.
-                    MakeDatasetAll_2(dtall, MyParent._lang.GetLangVal("frmScandaten", "Label1") & " : ", AktScan.ExperimentTitle)
+                    ' Each of these rows gives every scan column the value of its own scan.
+                    MakeDatasetAll_2(dtall, MyParent._lang.GetLangVal("frmScandaten", "Label1") & " : ", String.Empty, Function(s) s.ExperimentTitle)
                     MyParent.ToolStripProgressBar1.Value = 1
 
-                    MakeDatasetAll_2(dtall, MyParent._lang.GetLangVal("General", "Bezeichnung") & " : ", AktScan.SampleName)
-                    MakeDatasetAll_2(dtall, MyParent._lang.GetLangVal("frmScandaten", "Label2") & " : ", AktScan.SampleAmount)
-                    MakeDatasetAll_2(dtall, MyParent._lang.GetLangVal("General", "ProbenNummer"), AktScan.SampleID)
+                    MakeDatasetAll_2(dtall, MyParent._lang.GetLangVal("General", "Bezeichnung") & " : ", String.Empty, Function(s) s.SampleName)
+                    MakeDatasetAll_2(dtall, MyParent._lang.GetLangVal("frmScandaten", "Label2") & " : ", String.Empty, Function(s) s.SampleAmount)
+                    MakeDatasetAll_2(dtall, MyParent._lang.GetLangVal("General", "ProbenNummer"), String.Empty, Function(s) s.SampleID)
 
                     dr = .NewRow
                     dr.Item(0) = MyParent._lang.GetLangVal("frmExperiment", "Label6")
@@ -724,11 +723,11 @@ Friend Class frmExperiment
                     dr.Item(1) = txtDatei.Text
                     .Rows.Add(dr)
 
-                    MakeDatasetAll_2(dtall, "TimeStamp : ", AktScan.TimeStamp.ToString(CI))
-                    If MyParent._Printer.UseGUID Then MakeDatasetAll_2(dtall, "GUID : ", AktScan.GUID)
+                    MakeDatasetAll_2(dtall, "TimeStamp : ", String.Empty, Function(s) s.TimeStamp.ToString(CI))
+                    If MyParent._Printer.UseGUID Then MakeDatasetAll_2(dtall, "GUID : ", String.Empty, Function(s) s.GUID)
 
                     If MyParent._Scans(ActiveScan).Derivation > 0 Then
-                        MakeDatasetAll_2(dtall, MyParent._lang.GetLangVal("frmScans", "Ableitung") & " : ", AktScan.ParentScan)
+                        MakeDatasetAll_2(dtall, MyParent._lang.GetLangVal("frmScans", "Ableitung") & " : ", String.Empty, Function(s) s.ParentScan)
                     End If
                 End With
 
@@ -948,7 +947,7 @@ Friend Class frmExperiment
         Return False
 
     End Function
-    Private Function MakeDatasetAll_2(ByRef ndt As DataTable, ByVal ItemName As String, ByVal Item As String) As Boolean
+    Private Function MakeDatasetAll_2(ByRef ndt As DataTable, ByVal ItemName As String, ByVal Item As String, Optional ByVal Wert As Func(Of frmUVIS.Scan, String) = Nothing) As Boolean
 
         Dim dr As DataRow = Nothing
         Dim i1 As Integer = 0
@@ -965,6 +964,8 @@ Friend Class frmExperiment
                         ' as gaps. For example, with scan 2 deleted the row reads Scan 1, Scan 3.
                         If Item = "Scan " Then
                             dr.Item(i1) = Item & (i + 1).ToString(CI)
+                        ElseIf Wert IsNot Nothing Then
+                            dr.Item(i1) = Wert(MyParent._Scans(i))
                         Else
                             dr.Item(i1) = Item
                         End If
