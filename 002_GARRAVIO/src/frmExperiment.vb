@@ -274,7 +274,7 @@ Friend Class frmExperiment
             lstEScan.SelectedIndex = Aktiv
             lstKüvette.SelectedIndex = 0
 
-            txtExperimentTitle.Text = MyParent._Scans(Aktiv).ExperimentTitle
+            txtExperimentTitle.Text = MyParent._Scans(Aktiv).GeneralExperimentTitle
             txtUhr.Text = Format(MyParent._Scans(Aktiv).DateStamp, MyParent._Software.TimeFormat)
             txtDatum.Text = Format(MyParent._Scans(Aktiv).DateStamp, MyParent._Software.DateFormat)
             If MyParent._Geraet.ConnectionType = CONNECTION_TYPE.UV_VIS Then txtPhotometer.Text = "QUARIRIA® UV/VIS" Else txtPhotometer.Text = "QUARIRIA® VIS"
@@ -2640,12 +2640,12 @@ Friend Class frmExperiment
 
             If IsActivated = False Then Exit Sub
 
-            ' Writes the trimmed general title into ExperimentTitle of every scan. This is the
-            ' same property that txtTitle edits for a single scan.
+            ' Writes the trimmed general title into GeneralExperimentTitle of every scan; txtTitle
+            ' edits each scan's own ExperimentTitle.
             If txtExperimentTitle.Text <> String.Empty Then
 
                 For i As Integer = 0 To MyParent._Scans.GetUpperBound(0)
-                    MyParent._Scans(i).ExperimentTitle = txtExperimentTitle.Text.Trim
+                    MyParent._Scans(i).GeneralExperimentTitle = txtExperimentTitle.Text.Trim
                     MyParent._Scans(i).IsSaved = False
                     IsSaved = False
                 Next
@@ -2697,8 +2697,8 @@ Friend Class frmExperiment
 
             ' Setting these boxes fires their TextChanged handlers. Those write the same values
             ' back and mark the scan unsaved. This assignment also makes txtExperimentTitle copy
-            ' this scan's title to every scan.
-            txtExperimentTitle.Text = PScan.ExperimentTitle
+            ' this scan's general title to every scan.
+            txtExperimentTitle.Text = PScan.GeneralExperimentTitle
 
             If txtFirma.Text = String.Empty Then txtFirma.Text = MyParent._MN_User.Company_Name
 
