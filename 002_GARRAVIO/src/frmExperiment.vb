@@ -759,7 +759,7 @@ Friend Class frmExperiment
                         ' Rows(i) must already exist. If a scan yields more points than FillTab
                         ' created rows, Rows(i) throws and the Catch below abandons the whole
                         ' export.
-                        For j As Integer = MxIndex To (frmUVIS.GetValue(startWert, AktScan.XPoint(AktScan.XPoint.GetUpperBound(0))) - 1) Step Steps
+                        For j As Integer = MxIndex To (frmUVIS.GetValue(startWert, AktScan.XPoint(AktScan.XPoint.GetUpperBound(0)))) Step Steps
 
                             With dtabs.Rows(i)
                                 .Item(LastScanNo) = Math.Round(AktScan.EPoint(j), 3)
