@@ -753,13 +753,15 @@ Friend Class frmExperiment
                     If AktScan.IsDeleted = False Then
                         LastScanNo += 1
                         MxIndex = frmUVIS.GetValue(startWert, AktScan.XPoint(0))
-                        i = 0
+                        i = (MxIndex + Steps - 1) \ Steps
 
 
+                        ' A scan starting later than startWert has its first point at grid index
+                        ' MxIndex: i is the first row at or after it, j the scan's own point on it.
                         ' Rows(i) must already exist. If a scan yields more points than FillTab
                         ' created rows, Rows(i) throws and the Catch below abandons the whole
                         ' export.
-                        For j As Integer = MxIndex To (frmUVIS.GetValue(startWert, AktScan.XPoint(AktScan.XPoint.GetUpperBound(0)))) Step Steps
+                        For j As Integer = i * Steps - MxIndex To (frmUVIS.GetValue(startWert, AktScan.XPoint(AktScan.XPoint.GetUpperBound(0))) - MxIndex) Step Steps
 
                             With dtabs.Rows(i)
                                 .Item(LastScanNo) = Math.Round(AktScan.EPoint(j), 3)
@@ -793,8 +795,8 @@ Friend Class frmExperiment
                         LastScanNo += 1
                         MxIndex = frmUVIS.GetValue(startWert, AktScan.XPoint(0))
 
-                        i = 0
-                        For j As Integer = MxIndex To (frmUVIS.GetValue(startWert, AktScan.XPoint(AktScan.XPoint.GetUpperBound(0)))) Step Steps
+                        i = (MxIndex + Steps - 1) \ Steps
+                        For j As Integer = i * Steps - MxIndex To (frmUVIS.GetValue(startWert, AktScan.XPoint(AktScan.XPoint.GetUpperBound(0))) - MxIndex) Step Steps
 
                             With dtabssmooth.Rows(i)
                                 .Item(LastScanNo) = Math.Round(AktScan.GPoint(j), 3)
@@ -828,8 +830,8 @@ Friend Class frmExperiment
                         LastScanNo += 1
                         MxIndex = frmUVIS.GetValue(startWert, AktScan.XPoint(0))
 
-                        i = 0
-                        For j As Integer = MxIndex To (frmUVIS.GetValue(startWert, AktScan.XPoint(AktScan.XPoint.GetUpperBound(0)))) Step Steps
+                        i = (MxIndex + Steps - 1) \ Steps
+                        For j As Integer = i * Steps - MxIndex To (frmUVIS.GetValue(startWert, AktScan.XPoint(AktScan.XPoint.GetUpperBound(0))) - MxIndex) Step Steps
 
                             With dttrans.Rows(i)
                                 .Item(LastScanNo) = Math.Round(AktScan.TPoint(j), 2)
@@ -863,8 +865,8 @@ Friend Class frmExperiment
                         LastScanNo += 1
                         MxIndex = frmUVIS.GetValue(startWert, AktScan.XPoint(0))
 
-                        i = 0
-                        For j As Integer = MxIndex To (frmUVIS.GetValue(startWert, AktScan.XPoint(AktScan.XPoint.GetUpperBound(0)))) Step Steps
+                        i = (MxIndex + Steps - 1) \ Steps
+                        For j As Integer = i * Steps - MxIndex To (frmUVIS.GetValue(startWert, AktScan.XPoint(AktScan.XPoint.GetUpperBound(0))) - MxIndex) Step Steps
 
                             With dttranssmooth.Rows(i)
                                 .Item(LastScanNo) = Math.Round(AktScan.TGPoint(j), 2)
@@ -909,8 +911,8 @@ Friend Class frmExperiment
                             LastScanNo += 1
                             MxIndex = frmUVIS.GetValue(startWert, AktScan.XPoint(0))
 
-                            i = 0
-                            For j As Integer = MxIndex To (frmUVIS.GetValue(startWert, AktScan.XPoint(AktScan.XPoint.GetUpperBound(0)))) Step Steps
+                            i = (MxIndex + Steps - 1) \ Steps
+                            For j As Integer = i * Steps - MxIndex To (frmUVIS.GetValue(startWert, AktScan.XPoint(AktScan.XPoint.GetUpperBound(0))) - MxIndex) Step Steps
 
                                 With dtzero.Rows(i)
                                     .Item(LastScanNo) = Math.Round(AktScan.ZPoint(j), 3)

@@ -1007,4 +1007,81 @@ Public Class ScanTests
         End Try
     End Sub
 
+    ''' <summary>The texts of the cells of each row of the sheet Blatt of the spreadsheet file Pfad.</summary>
+    Private Shared Function Tabelle(ByVal Pfad As String, ByVal Blatt As String) As List(Of String())
+        Dim Mappe As New Xml.XmlDocument
+        Mappe.Load(Pfad)
+        Const SS As String = "urn:schemas-microsoft-com:office:spreadsheet"
+        Return Mappe.GetElementsByTagName("Worksheet", SS).Cast(Of Xml.XmlElement).Single(Function(w) w.GetAttribute("Name", SS) = Blatt) _
+            .GetElementsByTagName("Row", SS).Cast(Of Xml.XmlElement).Select(Function(z) z.GetElementsByTagName("Data", SS).Cast(Of Xml.XmlElement).Select(Function(c) c.InnerText).ToArray).ToList
+    End Function
+
+    <Fact>
+    Public Sub ExcelExportOfAllScansGivesEachScanItsOwnDataUpToItsLastPoint()
+        Dim f As frmUVIS = Main()
+        Dim Pfad As String = NeueDatei("alle.xls")
+        Simuliert()
+        Dim S As frmUVIS.Scan = Simuliert()
+        Try
+            Auf(Sub()
+                    f._Scan_Settings.Export_All_Scans = True
+                    f.tstlstScanExport2.SelectedIndex = -1
+                    Datei(Pfad)
+                    Beantworte(Of frmExperiment)(Sub(d)
+                                                     d.txtTitle.Text = "Title A"
+                                                     d.lstEScan.SelectedIndex = 1
+                                                     d.txtTitle.Text = "Title B"
+                                                     d.txtSampleName.Text = "Sample B"
+                                                     d.txtExperimentTitle.Text = "Series"
+                                                     d.cmdOK.PerformClick()
+                                                 End Sub)
+                    f.tstlstScanExport2.SelectedIndex = 3
+                End Sub)
+            Dim Kopf As List(Of String()) = Tabelle(Pfad, "Scan_Information")
+            Assert.Equal("Series", Kopf(1)(0))
+            Assert.Equal({"Title : ", "Title A", "Title B"}, Kopf.Single(Function(z) z(0) = "Title : "))
+            Assert.Equal({"Sample name : ", "Simulation", "Sample B"}, Kopf.Single(Function(z) z(0) = "Sample name : "))
+            ' The last row of the absorbance table is 400 nm, the last point of both scans.
+            Dim Letzte As String() = Tabelle(Pfad, "Scan_Data_Abs").Last
+            Assert.Equal(Math.Round(S.EPoint(400), 3), Double.Parse(Letzte(3), Globalization.CultureInfo.InvariantCulture), 3)
+        Finally
+            Auf(Sub() f._Scan_Settings.Export_All_Scans = False)
+            Aufraeumen()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ExcelExportOfAllScansPutsALaterStartingScanAtItsOwnWavelengths()
+        Dim f As frmUVIS = Main()
+        Dim Pfad As String = NeueDatei("bereiche.xls")
+        Probe("cell=0", "absorbance=0")
+        Dim Ende As ManualResetEvent = Nutzer(Spektrum())
+        Try
+            Auf(Sub()
+                    f._Scan_Settings.Start_Value_X = 400
+                    f._Scan_Settings.End_Value_X = 420
+                    f.mnScannen.PerformClick()
+                End Sub)
+        Finally
+            Ende.Set()
+        End Try
+        Dim S As frmUVIS.Scan = Simuliert()
+        Try
+            Auf(Sub()
+                    f._Scan_Settings.Export_All_Scans = True
+                    f.tstlstScanExport2.SelectedIndex = -1
+                    Datei(Pfad)
+                    Experiment()
+                    f.tstlstScanExport2.SelectedIndex = 3
+                End Sub)
+            ' The table runs from 360 nm (simulated scan) to 420 nm (measured scan) in 1 nm rows.
+            Dim Zeilen As List(Of String()) = Tabelle(Pfad, "Scan_Data_Abs")
+            Assert.Equal({"401", "400", "0.2", Math.Round(S.EPoint(400), 3).ToString(Globalization.CultureInfo.InvariantCulture)}, Zeilen.Single(Function(z) z(1) = "400"))
+            Assert.Equal({"601", "420", "0.32", "0"}, Zeilen.Single(Function(z) z(1) = "420"))
+        Finally
+            Auf(Sub() f._Scan_Settings.Export_All_Scans = False)
+            Aufraeumen()
+        End Try
+    End Sub
+
 End Class
