@@ -2491,7 +2491,7 @@ Friend Class frmExperiment
 
                 If MyParent._Software.IsSave Then
                     If ErrorField(1) = 0 Then
-                        txtExperimentTitle.Focus()
+                        txtTitle.Focus()
                     End If
                     If ErrorField(1) = 1 Then
                         txtTitle.Focus()
@@ -2510,7 +2510,7 @@ Friend Class frmExperiment
                 Else
 
                     If ErrorField(1) = 0 Then
-                        txtExperimentTitle.Focus()
+                        txtTitle.Focus()
                         System.Media.SystemSounds.Hand.Play()
                         Return
                     End If
